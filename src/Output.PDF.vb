@@ -19,7 +19,7 @@ Partial Public Class SAP2009Outputs
     ''' ratings, then the further measures followed by the enhanced ratings. Every measure row uses
     ''' the same aCol indices as the header, so values sit under their titles.
     ''' </summary>
-    Private Sub SaveImprovements(ByVal objData As SAP2009Data, ByVal objCalc As a, ByVal objIM As SAP2009Improvements)
+    Private Sub SaveImprovements(ByVal objData As SAP2009Data, ByVal objCalc As SAP2009XMLresults, ByVal objIM As SAP2009Improvements)
         intY = intY + 10
         DrawString("Measure", aCol(1), XFontStyle.Bold, 8, False)
         DrawString("Status", aCol(2), CType(-1, XFontStyle), 8, False)

@@ -8,7 +8,7 @@ Partial Public Class RdSAP2009Calculations : Inherits SAP2009Outputs
     ''' Sets all six slots to Nothing. An omitted optional argument is cleared only in its own local
     ''' copy.
     ''' </summary>
-    Private Sub InitData(ByRef Energy_Enhanced As SAP2009Calculations.SAP2009Data, ByRef Energy_Enhanced2 As SAP2009Calculations.SAP2009Data, ByRef Energy_EnhancedGD As SAP2009Calculations.SAP2009Data, ByRef Calculations_Enhanced As SAP2009Calculations.a, Optional ByRef Calculations_Enhanced2 As SAP2009Calculations.a = Nothing, Optional ByRef Calculations_EnhancedGD As SAP2009Calculations.a = Nothing)
+    Private Sub InitData(ByRef Energy_Enhanced As SAP2009Calculations.SAP2009Data, ByRef Energy_Enhanced2 As SAP2009Calculations.SAP2009Data, ByRef Energy_EnhancedGD As SAP2009Calculations.SAP2009Data, ByRef Calculations_Enhanced As SAP2009Calculations.SAP2009XMLresults, Optional ByRef Calculations_Enhanced2 As SAP2009Calculations.SAP2009XMLresults = Nothing, Optional ByRef Calculations_EnhancedGD As SAP2009Calculations.SAP2009XMLresults = Nothing)
         Energy_Enhanced = Nothing
         Energy_Enhanced2 = Nothing
         Energy_EnhancedGD = Nothing
@@ -21,7 +21,7 @@ Partial Public Class RdSAP2009Calculations : Inherits SAP2009Outputs
     ''' with RestoreData. Only the RE and Calculations GD pairs are covered here. Any GD energy data
     ''' is left untouched.
     ''' </summary>
-    Private Sub SaveData(ByRef RE_Save As SAP2009Calculations.RdSAP2009Data, ByRef RE_Enhanced As SAP2009Calculations.RdSAP2009Data, ByRef Energy_Save As SAP2009Calculations.SAP2009Data, ByRef Energy_Enhanced As SAP2009Calculations.SAP2009Data, ByRef Calculations_Save As SAP2009Calculations.a, ByRef Calculations_Enhanced As SAP2009Calculations.a, ByRef RE_Save2 As SAP2009Calculations.RdSAP2009Data, ByRef RE_Enhanced2 As SAP2009Calculations.RdSAP2009Data, ByRef Energy_Save2 As SAP2009Calculations.SAP2009Data, ByRef Energy_Enhanced2 As SAP2009Calculations.SAP2009Data, ByRef Calculations_Save2 As SAP2009Calculations.a, ByRef Calculations_Enhanced2 As SAP2009Calculations.a, Optional ByRef RE_SaveGD As SAP2009Calculations.RdSAP2009Data = Nothing, Optional ByRef RE_EnhancedGD As SAP2009Calculations.RdSAP2009Data = Nothing, Optional ByRef Calculations_SaveGD As SAP2009Calculations.a = Nothing, Optional ByRef Calculations_EnhancedGD As SAP2009Calculations.a = Nothing)
+    Private Sub SaveData(ByRef RE_Save As SAP2009Calculations.RdSAP2009Data, ByRef RE_Enhanced As SAP2009Calculations.RdSAP2009Data, ByRef Energy_Save As SAP2009Calculations.SAP2009Data, ByRef Energy_Enhanced As SAP2009Calculations.SAP2009Data, ByRef Calculations_Save As SAP2009Calculations.SAP2009XMLresults, ByRef Calculations_Enhanced As SAP2009Calculations.SAP2009XMLresults, ByRef RE_Save2 As SAP2009Calculations.RdSAP2009Data, ByRef RE_Enhanced2 As SAP2009Calculations.RdSAP2009Data, ByRef Energy_Save2 As SAP2009Calculations.SAP2009Data, ByRef Energy_Enhanced2 As SAP2009Calculations.SAP2009Data, ByRef Calculations_Save2 As SAP2009Calculations.SAP2009XMLresults, ByRef Calculations_Enhanced2 As SAP2009Calculations.SAP2009XMLresults, Optional ByRef RE_SaveGD As SAP2009Calculations.RdSAP2009Data = Nothing, Optional ByRef RE_EnhancedGD As SAP2009Calculations.RdSAP2009Data = Nothing, Optional ByRef Calculations_SaveGD As SAP2009Calculations.SAP2009XMLresults = Nothing, Optional ByRef Calculations_EnhancedGD As SAP2009Calculations.SAP2009XMLresults = Nothing)
         RE_Save = RE_Enhanced
         Energy_Save = Energy_Enhanced
         Calculations_Save = Calculations_Enhanced
@@ -35,7 +35,7 @@ Partial Public Class RdSAP2009Calculations : Inherits SAP2009Outputs
     ''' Exact mirror of SaveData. Each Save slot is written back to its Enhanced slot, and the GD
     ''' energy data is again not touched.
     ''' </summary>
-    Private Sub RestoreData(ByRef RE_Save As SAP2009Calculations.RdSAP2009Data, ByRef RE_Enhanced As SAP2009Calculations.RdSAP2009Data, ByRef Energy_Save As SAP2009Calculations.SAP2009Data, ByRef Energy_Enhanced As SAP2009Calculations.SAP2009Data, ByRef Calculations_Save As SAP2009Calculations.a, ByRef Calculations_Enhanced As SAP2009Calculations.a, ByRef RE_Save2 As SAP2009Calculations.RdSAP2009Data, ByRef RE_Enhanced2 As SAP2009Calculations.RdSAP2009Data, ByRef Energy_Save2 As SAP2009Calculations.SAP2009Data, ByRef Energy_Enhanced2 As SAP2009Calculations.SAP2009Data, ByRef Calculations_Save2 As SAP2009Calculations.a, ByRef Calculations_Enhanced2 As SAP2009Calculations.a, Optional ByRef RE_SaveGD As SAP2009Calculations.RdSAP2009Data = Nothing, Optional ByRef RE_EnhancedGD As SAP2009Calculations.RdSAP2009Data = Nothing, Optional ByRef Calculations_SaveGD As SAP2009Calculations.a = Nothing, Optional ByRef Calculations_EnhancedGD As SAP2009Calculations.a = Nothing)
+    Private Sub RestoreData(ByRef RE_Save As SAP2009Calculations.RdSAP2009Data, ByRef RE_Enhanced As SAP2009Calculations.RdSAP2009Data, ByRef Energy_Save As SAP2009Calculations.SAP2009Data, ByRef Energy_Enhanced As SAP2009Calculations.SAP2009Data, ByRef Calculations_Save As SAP2009Calculations.SAP2009XMLresults, ByRef Calculations_Enhanced As SAP2009Calculations.SAP2009XMLresults, ByRef RE_Save2 As SAP2009Calculations.RdSAP2009Data, ByRef RE_Enhanced2 As SAP2009Calculations.RdSAP2009Data, ByRef Energy_Save2 As SAP2009Calculations.SAP2009Data, ByRef Energy_Enhanced2 As SAP2009Calculations.SAP2009Data, ByRef Calculations_Save2 As SAP2009Calculations.SAP2009XMLresults, ByRef Calculations_Enhanced2 As SAP2009Calculations.SAP2009XMLresults, Optional ByRef RE_SaveGD As SAP2009Calculations.RdSAP2009Data = Nothing, Optional ByRef RE_EnhancedGD As SAP2009Calculations.RdSAP2009Data = Nothing, Optional ByRef Calculations_SaveGD As SAP2009Calculations.SAP2009XMLresults = Nothing, Optional ByRef Calculations_EnhancedGD As SAP2009Calculations.SAP2009XMLresults = Nothing)
         RE_Enhanced = RE_Save
         Energy_Enhanced = Energy_Save
         Calculations_Enhanced = Calculations_Save
@@ -48,7 +48,7 @@ Partial Public Class RdSAP2009Calculations : Inherits SAP2009Outputs
     ''' <summary>
     ''' Restores only the GD pair and leaves the other Enhanced slots as they are.
     ''' </summary>
-    Private Sub RestoreDataGD(ByRef RE_SaveGD As SAP2009Calculations.RdSAP2009Data, ByRef RE_EnhancedGD As SAP2009Calculations.RdSAP2009Data, ByRef Calculations_SaveGD As SAP2009Calculations.a, ByRef Calculations_EnhancedGD As SAP2009Calculations.a)
+    Private Sub RestoreDataGD(ByRef RE_SaveGD As SAP2009Calculations.RdSAP2009Data, ByRef RE_EnhancedGD As SAP2009Calculations.RdSAP2009Data, ByRef Calculations_SaveGD As SAP2009Calculations.SAP2009XMLresults, ByRef Calculations_EnhancedGD As SAP2009Calculations.SAP2009XMLresults)
         RE_EnhancedGD = RE_SaveGD
         Calculations_EnhancedGD = Calculations_SaveGD
     End Sub
@@ -439,7 +439,7 @@ Partial Public Class RdSAP2009Calculations : Inherits SAP2009Outputs
     ''' <summary>
     ''' Heating counts as superseded when any of the R, S or T replacements is recommended.
     ''' </summary>
-    Private Function IsHeatingSuperseded(ByVal RE_Normal As RdSAP2009Data, ByVal Calculations_Normal As a) As Boolean
+    Private Function IsHeatingSuperseded(ByVal RE_Normal As RdSAP2009Data, ByVal Calculations_Normal As SAP2009XMLresults) As Boolean
         Dim ReturnValue As Boolean = False
         If IsMeasureRecommended_R(RE_Normal) Or IsMeasureRecommended_S(RE_Normal) Or IsMeasureRecommended_T(RE_Normal, Calculations_Normal) Then
             ReturnValue = True

@@ -14,7 +14,7 @@ Partial Public Class RdSAP2009Calculations
     ''' Every branch also requires mains gas, so the result is always False without it. The first
     ''' matching branch decides the result.
     ''' </summary>
-    Private Function IsMeasureRecommended_T(ByVal RE_Normal As RdSAP2009Data, ByVal Calculations_Normal As a) As Boolean
+    Private Function IsMeasureRecommended_T(ByVal RE_Normal As RdSAP2009Data, ByVal Calculations_Normal As SAP2009XMLresults) As Boolean
         'Is Measure Recommended - Table 9
         '* Installation of lowest cost efficient main heating system according to Table 4a. Gas boilers and Oil boilers to comply with the requirement for a minimum SEDBUK rating of 90% or minimum efficiency of 88% if type or model not in SEDBUK database.
 
@@ -133,7 +133,7 @@ Partial Public Class RdSAP2009Calculations
     ''' Same switch as SwitchHeatingSystemsImprovements, but the outcome is reported through the
     ''' ByRef flags. It does not touch the tariff, the module fields or BoilerFraction_2.
     ''' </summary>
-    Public Sub SwitchHeatingSystemsElements(ByRef pReducedData As RdSAP2009Data, ByVal pData As SAP2009Data, ByVal pCalculations As a, ByRef fMainHeatingSwitched As Boolean, ByRef fSecondaryHeatingSwitched As Boolean)
+    Public Sub SwitchHeatingSystemsElements(ByRef pReducedData As RdSAP2009Data, ByVal pData As SAP2009Data, ByVal pCalculations As SAP2009XMLresults, ByRef fMainHeatingSwitched As Boolean, ByRef fSecondaryHeatingSwitched As Boolean)
         'this function should be called immediately prior to applying changes from improvement summary
 
         Dim strTmpPrimaryHeatingType2 As String

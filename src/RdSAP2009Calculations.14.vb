@@ -14,10 +14,10 @@ Partial Public Class RdSAP2009Calculations
     ''' the outcome of the last recalculation, or True when no measure was recalculated, because the
     ''' baseline run's result is ignored.
     ''' </summary>
-    Public Function RDCalculateHeatDemand(ByVal RE_Normal As SAP2009Calculations.RdSAP2009Data, ByRef RE_Enhanced As SAP2009Calculations.RdSAP2009Data, ByRef Energy_Enhanced As SAP2009Calculations.SAP2009Data, ByRef Calculations_Enhanced As SAP2009Calculations.sCalculations, ByRef IM As SAP2009Calculations.SAP2009Improvements, ByRef HeatDemand As SAP2009Calculations.SAP2009HeatDemand) As Boolean
+    Public Function RDCalculateHeatDemand(ByVal RE_Normal As SAP2009Calculations.RdSAP2009Data, ByRef RE_Enhanced As SAP2009Calculations.RdSAP2009Data, ByRef Energy_Enhanced As SAP2009Calculations.SAP2009Data, ByRef Calculations_Enhanced As SAP2009Calculations.SAP2009XMLresults, ByRef IM As SAP2009Calculations.SAP2009Improvements, ByRef HeatDemand As SAP2009Calculations.SAP2009HeatDemand) As Boolean
 
         Dim Energy_Normal As New SAP2009Calculations.SAP2009Data
-        Dim Calculations_Normal As New SAP2009Calculations.sCalculations
+        Dim Calculations_Normal As New SAP2009Calculations.SAP2009XMLresults
 
         Dim RunningCalc As Boolean
 
@@ -151,7 +151,7 @@ Partial Public Class RdSAP2009Calculations
                 Energy_Enhanced = New SAP2009Calculations.SAP2009Data
                 ' Fresh output objects give the recalculation its own results instead of the ones
                 ' assigned from the baseline run.
-                Calculations_Enhanced = New SAP2009Calculations.sCalculations
+                Calculations_Enhanced = New SAP2009Calculations.SAP2009XMLresults
 
                 'Set the Enhanced RD against the insulation requirements
 
@@ -202,7 +202,7 @@ Partial Public Class RdSAP2009Calculations
                 ' There is no shared eligibility helper here. The condition on each line below
                 ' must match the trigger above, or a part could start the recalculation without
                 ' being filled.
-                Calculations_Enhanced = New SAP2009Calculations.sCalculations
+                Calculations_Enhanced = New SAP2009Calculations.SAP2009XMLresults
 
 
                 ' Only cavities recorded as As Built with a U-value above 0.6 are filled, so a
@@ -259,7 +259,7 @@ Partial Public Class RdSAP2009Calculations
             If IsEligible Then
                 'Clear the Energy & Calculations varibles as solid wall insulation Recommended
                 Energy_Enhanced = New SAP2009Calculations.SAP2009Data
-                Calculations_Enhanced = New SAP2009Calculations.sCalculations
+                Calculations_Enhanced = New SAP2009Calculations.SAP2009XMLresults
 
                 'Set the Enhanced RD against the insulation requirements
 

@@ -13,7 +13,7 @@ Partial Public Class RdSAP2009Calculations
     ''' per part that applies, merges like entries, then trims excess entries against that total.
     ''' The database connection opened at the start stays open until the final line.
     ''' </summary>
-    Public Sub RDCalculateEnergyBanding(ByVal objRdData As RdSAP2009Data, ByRef objData As SAP2009Data, ByRef objCalc As SAP2009Calculations.SAP2009CalculationResults, ByRef objBanding As SAP2009EnergyBanding)
+    Public Sub RDCalculateEnergyBanding(ByVal objRdData As RdSAP2009Data, ByRef objData As SAP2009Data, ByRef objCalc As SAP2009Calculations.SAP2009XMLresults, ByRef objBanding As SAP2009EnergyBanding)
         Dim dblEnv As Double
         Dim dblArea1 As Double
         Dim dblU As Double

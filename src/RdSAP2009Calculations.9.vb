@@ -18,7 +18,7 @@ Partial Public Class RdSAP2009Calculations
     ''' EnergyUse. Example: (240) of 500 before and 420 after, with factor 0.75, adds 60 to that
     ''' fuel's bucket.
     ''' </summary>
-    Private Sub CalculateGDCostSavings(ByVal strRecType As String, ByRef RE_Normal As SAP2009Calculations.RdSAP2009Data, ByRef RE_Enhanced As SAP2009Calculations.RdSAP2009Data, ByRef Calculations_Save As SAP2009Calculations.a, ByRef Calculations_Enhanced As SAP2009Calculations.a, ByRef EnergyUse As SAP2009Calculations.SAP2009EnergyUse)
+    Private Sub CalculateGDCostSavings(ByVal strRecType As String, ByRef RE_Normal As SAP2009Calculations.RdSAP2009Data, ByRef RE_Enhanced As SAP2009Calculations.RdSAP2009Data, ByRef Calculations_Save As SAP2009Calculations.SAP2009XMLresults, ByRef Calculations_Enhanced As SAP2009Calculations.SAP2009XMLresults, ByRef EnergyUse As SAP2009Calculations.SAP2009EnergyUse)
 
         Dim strFuelSaved As String
         Dim strFuelEnhanced As String

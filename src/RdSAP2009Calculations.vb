@@ -184,18 +184,6 @@ Partial Public Class RdSAP2009Calculations
 
     Dim intDoorIndex As Integer = 0
     Dim intInsulatedDoorIndex As Integer = 0
-    Dim intWindow1Index As Integer = 0
-    Dim intWindow2Index As Integer = 0
-    Dim intWindow3Index As Integer = 0
-    Dim intWindow4Index As Integer = 0
-    Dim intWindow5Index As Integer = 0
-    Dim intWindow6Index As Integer = 0
-    Dim intWindow7Index As Integer = 0
-    Dim intWindow8Index As Integer = 0
-    Dim intWindow9Index As Integer = 0
-    Dim intWindow10Index As Integer = 0
-    Dim intWindow11Index As Integer = 0
-    Dim intWindow12Index As Integer = 0
 
     Dim intWindow1ExtensionIndex As Integer = 0
     Dim intWindow2ExtensionIndex As Integer = 0
@@ -502,7 +490,7 @@ Partial Public Class RdSAP2009Calculations
     ''' CalculateRDSAP2009. The results object is discarded.
     ''' </summary>
     Public Sub ConvertRDSAP2009(ByRef objRdData As SAP2009Calculations.RdSAP2009Data, ByRef objData As SAP2009Calculations.SAP2009Data)
-        Dim objResults As SAP2009Calculations.a = Nothing
+        Dim objResults As SAP2009Calculations.SAP2009XMLresults = Nothing
         ' Clearing first means an object passed in is never reused or partly overwritten.
         objData = Nothing
         CalculateRDSAP2009(objRdData, objData, objResults, SAP2009Calculations.sapCalculationType.sapCalculationType_SAP, False, 0, Nothing, True, False)

@@ -19,7 +19,7 @@ Public Class RdSAP2009EPC
     Dim SurveyorDetailsData As UserDetails
     Dim AccrediticationScheme As SchemeDetails
     Dim SAP2005DataReducedData As RdSAP2009Data
-    Dim SAP2005CalculationsData As a
+    Dim SAP2005CalculationsData As SAP2009XMLresults
     Dim SAP2005SurveyData As SAP2009Data
     Dim AddendaItemText() As String
     Dim RRN As String
@@ -30,7 +30,7 @@ Public Class RdSAP2009EPC
     ''' <summary>
     ''' Stores the references as given; nothing is computed until a draw or format method runs.
     ''' </summary>
-    Public Sub New(ByVal HeatDemand As SAP2009HeatDemand, ByVal objIM As SAP2009Improvements, ByVal EstimatesData As SAP2009EnergyUse, ByVal objBanding As SAP2009EnergyBanding, ByVal SAP2009Recommendations As SAP2009Recommendations, ByVal EnergyPerformanceCertificateData As SAP2009Project, ByVal SurveyorDetailsData As UserDetails, ByVal AccrediticationScheme As SchemeDetails, ByVal SAP2005DataReducedData As RdSAP2009Data, ByVal SAP2005CalculationsData As a, ByVal SAP2005SurveyData As SAP2009Data, ByVal AddendaItemText() As String, ByVal RRN As String, ByVal RPDText As String)
+    Public Sub New(ByVal HeatDemand As SAP2009HeatDemand, ByVal objIM As SAP2009Improvements, ByVal EstimatesData As SAP2009EnergyUse, ByVal objBanding As SAP2009EnergyBanding, ByVal SAP2009Recommendations As SAP2009Recommendations, ByVal EnergyPerformanceCertificateData As SAP2009Project, ByVal SurveyorDetailsData As UserDetails, ByVal AccrediticationScheme As SchemeDetails, ByVal SAP2005DataReducedData As RdSAP2009Data, ByVal SAP2005CalculationsData As SAP2009XMLresults, ByVal SAP2005SurveyData As SAP2009Data, ByVal AddendaItemText() As String, ByVal RRN As String, ByVal RPDText As String)
         Me.HeatDemand = HeatDemand
         Me.objIM = objIM
         Me.EstimatesData = EstimatesData

@@ -6,8 +6,6 @@ Partial Public Class SAP2009Calculations
     Inherits SAP2009sqlInterface
 
     Public Const MAXIMUM_SAP As Integer = 100
-    Public Const TARGET_PRESSURE_TEST_LEAKAGE_RATE As Double = 10
-    Public Const ASSUMED_PRESSURE_TEST_LEAKAGE_RATE As Double = 15
     Public Const SELECT_TMP As String = "Indicative Value"
 
     ' 	Description:	Get the SAP Rating band given the SAP Value
@@ -41,7 +39,7 @@ Partial Public Class SAP2009Calculations
     ''' gives 2, up to 100 m² gives 3, and above that gives 4. For example, 85 m² gives 3. The area
     ''' comes from field 4 of the incoming pCalc, so a zero there gives 2 fans.
     ''' </summary>
-    Public Function CalculateFEE2009(ByRef pData As SAP2009Calculations.SAP2009Data, ByRef pCalc As SAP2009Calculations.Calculations) _
+    Public Function CalculateFEE2009(ByRef pData As SAP2009Calculations.SAP2009Data, ByRef pCalc As SAP2009Calculations.SAP2009XMLresults) _
                   As Boolean
         Dim bolOK As Boolean
         Dim dblTFA As Double
@@ -77,7 +75,7 @@ Partial Public Class SAP2009Calculations
 
 
     End Function
-    Public Function CalculateRHI2009(ByRef pData As SAP2009Calculations.SAP2009Data, ByRef pCalc As SAP2009Calculations.Calculations) _
+    Public Function CalculateRHI2009(ByRef pData As SAP2009Calculations.SAP2009Data, ByRef pCalc As SAP2009Calculations.SAP2009XMLresults) _
               As Boolean
 
         Dim bolOK As Boolean
@@ -92,7 +90,7 @@ Partial Public Class SAP2009Calculations
         Return bolOK
 
     End Function
-    Public Function CalculateDER2009(ByRef pData As SAP2009Data, ByRef pCalculations As SAP2009Calculations.Calculations) As Boolean
+    Public Function CalculateDER2009(ByRef pData As SAP2009Data, ByRef pCalculations As SAP2009Calculations.SAP2009XMLresults) As Boolean
 
         Dim bolOK As Boolean
 
@@ -116,7 +114,7 @@ Partial Public Class SAP2009Calculations
     ''' This overwrites pData in place with a reference dwelling. Its envelopes, openings, heating
     ''' and hot water are replaced, so the caller's actual dwelling data is lost after the call.
     ''' </summary>
-    Public Function CalculateTER2009(ByRef pData As SAP2009Data, ByRef pCalc As SAP2009Calculations.Calculations) As Boolean
+    Public Function CalculateTER2009(ByRef pData As SAP2009Data, ByRef pCalc As SAP2009Calculations.SAP2009XMLresults) As Boolean
 
         Dim bolOK As Boolean
         Dim objReader As System.Data.SqlClient.SqlDataReader = Nothing

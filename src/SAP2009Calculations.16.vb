@@ -12,7 +12,7 @@ Partial Public Class SAP2009Calculations
     ''' count (0-15). Only England is scored; elsewhere all three outputs are written as 0. Always
     ''' returns True.
     ''' </summary>
-    Function CalculateSAP_CSH(ByRef Energy As SAP2009Data, ByRef Calculations As a) As Boolean
+    Function CalculateSAP_CSH(ByRef Energy As SAP2009Data, ByRef Calculations As SAP2009XMLresults) As Boolean
         Dim Output As Boolean = True
         Dim intDiff As Integer
         Dim intCSH As Integer
@@ -99,8 +99,8 @@ Partial Public Class SAP2009Calculations
     ''' True.
     ''' </summary>
     Function CalculateSAP_ZC(ByRef pData As SAP2009Data,
-                             ByRef pCalc As a,
-                             ByRef pCalcDER As a) As Boolean
+                             ByRef pCalc As SAP2009XMLresults,
+                             ByRef pCalcDER As SAP2009XMLresults) As Boolean
 
         Dim bRead As Boolean
         Dim sSQL As String
@@ -175,7 +175,7 @@ Partial Public Class SAP2009Calculations
     ''' (fields 361-385), then copies the headline results into pData.
     ''' </summary>
     Private Function CalculateSAP_CO2andPE(ByRef pData As SAP2009Data,
-                                           ByRef pCalc As a,
+                                           ByRef pCalc As SAP2009XMLresults,
                                            ByRef CO2 As CO2Record) As Boolean
         Dim Output As Boolean = True
         Dim dblExponent As Double

@@ -14,7 +14,7 @@ Partial Public Class SAP2009Calculations
 
 
 
-    Private Function CalculateSAP_Overheating(ByRef pData As SAP2009Data, ByRef pCalc As a) As Boolean
+    Private Function CalculateSAP_Overheating(ByRef pData As SAP2009Data, ByRef pCalc As SAP2009XMLresults) As Boolean
 
         Dim strWinCurt As String
         Dim fResult As Boolean
@@ -175,7 +175,7 @@ Partial Public Class SAP2009Calculations
     'the previous sub
     Private Function CalculateSAP_Overheating_P7(ByVal strDwellingOrientation As String, _
         ByVal strITCurtains As String, _
-        ByRef pData As SAP2009Data, ByRef pCalc As a) As Boolean
+        ByRef pData As SAP2009Data, ByRef pCalc As SAP2009XMLresults) As Boolean
         Dim dblArea As Double
         Dim dblSolarTransmittanceFactor As Double
         Dim dblF As Double

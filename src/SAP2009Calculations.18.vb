@@ -11,7 +11,7 @@ Partial Public Class SAP2009Calculations
     ''' solar heating. Always returns True.
     ''' </summary>
     Private Function CalculateSAP_Solar(ByRef Energy As SAP2009Data, _
-          ByRef Calculations As Fuel) As Boolean
+          ByRef Calculations As SAP2009XMLresults) As Boolean
 
         Dim dblH18 As Double
 
@@ -356,7 +356,7 @@ Partial Public Class SAP2009Calculations
 
 #Region "PV"
     Private Sub CalculateSAP_PV(ByRef Energy As SAP2009Data, _
-          ByRef Calculations As Fuel, ByRef CO2 As CO2Record _
+          ByRef Calculations As SAP2009XMLresults, ByRef CO2 As CO2Record _
           , ByVal fCommunity As Boolean)
 
         Dim dblPVChargePerKWH As Double
@@ -542,7 +542,7 @@ Partial Public Class SAP2009Calculations
     ''' than half the rotor diameter. Otherwise it returns True.
     ''' </summary>
     Private Function CalculateSAP_MWT(ByRef Energy As SAP2009Data, _
-          ByRef Calculations As Fuel, ByRef CO2 As CO2Record _
+          ByRef Calculations As SAP2009XMLresults, ByRef CO2 As CO2Record _
           , ByVal fCommunity As Boolean) As Boolean
 
         Dim dblPVChargePerKWH As Double

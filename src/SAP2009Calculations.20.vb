@@ -19,15 +19,8 @@ Partial Public Class SAP2009Calculations
 
     'Appendix C
 
-    'From SAP2009 documentation
-    ' Target boiler efficiency when 'Primary = gas cooker' = 75%
-    Public Const TARGET_BOILER_EFFICIENCY_GAS_RANGE_COOKER = 75.0
 
-    ' Target boiler efficiency when 'Primary = oil cooker' = 80%
-    Public Const TARGET_BOILER_EFFICIENCY_OIL_RANGE_COOKER = 80.0
 
-    ' Target boiler efficiency when 'Primary = oil room heater' = 60%
-    Public Const TARGET_BOILER_EFFICIENCY_OIL_ROOM_HEATER = 60.0
 #End Region
 
 #Region "Private Functions"
@@ -38,7 +31,7 @@ Partial Public Class SAP2009Calculations
     ''' aField45, aField57, aField59, aField61, aField63, aField98, dblField204 and dblField205,
     ''' so those must be filled first.
     ''' </summary>
-    Private Function CalculateSAP_FGHRS(ByRef pData As SAP2009Data, ByRef pCalc As a) As Boolean
+    Private Function CalculateSAP_FGHRS(ByRef pData As SAP2009Data, ByRef pCalc As SAP2009XMLresults) As Boolean
         '-----------------------------------------------------------------------------------------------------------------------
         'PURPOSE: Calculate FGHRS.
         'PRECON:
@@ -448,7 +441,7 @@ Partial Public Class SAP2009Calculations
     ''' is absent.
     ''' </summary>
     Private Function CalculateSAP_FGHRSSolar(ByRef pData As SAP2009Data, _
-        ByRef pCalc As a) As Boolean
+        ByRef pCalc As SAP2009XMLresults) As Boolean
         '-----------------------------------------------------------------------------------------------------------------------
         'PURPOSE: Calculate solar kWh saved in space & DHW taking into account use of List 12 table or database
         'PRECON: electricity generated
@@ -706,7 +699,7 @@ Partial Public Class SAP2009Calculations
     ''' added to aField64 only; dblField64 is not changed. It also resets dblH8, which is set
     ''' again only when solar heating is present.
     ''' </summary>
-    Private Function CalculateSAP_WWHRS(ByRef pData As SAP2009Data, ByRef pCalc As a) As Boolean
+    Private Function CalculateSAP_WWHRS(ByRef pData As SAP2009Data, ByRef pCalc As SAP2009XMLresults) As Boolean
         '-----------------------------------------------------------------------------------------------------------------------
         'PURPOSE:
         'PRECON:

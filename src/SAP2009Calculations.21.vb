@@ -13,7 +13,7 @@ Partial Public Class SAP2009Calculations
 
 #End Region
 
-    Private Sub CalculateSAP_InternalGains(ByRef pCalc As CalcRecord, ByVal pData As SAP2009Data, ByRef CO2 As CO2Record,
+    Private Sub CalculateSAP_InternalGains(ByRef pCalc As SAP2009XMLresults, ByVal pData As SAP2009Data, ByRef CO2 As CO2Record,
                                            ByVal dblPumpsFansGains As Double, ByVal fCalculateCooling As Boolean,
                                            ByVal fReducedGains As Boolean, ByVal intCalculationType As sapCalculationType) '59(1a) 
         '-- local variables
@@ -418,7 +418,7 @@ Partial Public Class SAP2009Calculations
     End Function
 
 
-    Private Sub CalculateSAP_SolarGains(ByRef pCalc As CalcRecord, ByVal pData As SAP2009Data, ByVal fCalculateCooling As Boolean,
+    Private Sub CalculateSAP_SolarGains(ByRef pCalc As SAP2009XMLresults, ByVal pData As SAP2009Data, ByVal fCalculateCooling As Boolean,
                                         ByVal intCalculationType As sapCalculationType)
         ' local variables
         Dim overshadingRooflight As Double

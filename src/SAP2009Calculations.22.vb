@@ -3,7 +3,6 @@ Option Compare Text
 Partial Public Class SAP2009Calculations
     Inherits SAP2009sqlInterface
 
-    Public Const ASSUMED_PRESSURE_TEST_LEAKAGE_RATE As Double = 15
     ''' <summary>
     ''' This is the base heating temperature for the living area, and the rest-of-dwelling
     ''' temperatures are derived from it.
@@ -15,7 +14,7 @@ Partial Public Class SAP2009Calculations
     '
     ' Calculate SAP space cooling requirements
     '
-    Private Sub CalculateSAP_SummerHeatingRequirement(ByVal pData As SAP2009Data, ByRef pCalc As SAP2009Calculations.CalculationData, ByVal intControlNumber As Integer, ByVal dblResponsiveness As Double, ByVal intControlNumber2 As Integer, ByVal dblResponsiveness2 As Double, ByVal dblTemperatureAdjustment As Double)
+    Private Sub CalculateSAP_SummerHeatingRequirement(ByVal pData As SAP2009Data, ByRef pCalc As SAP2009Calculations.SAP2009XMLresults, ByVal intControlNumber As Integer, ByVal dblResponsiveness As Double, ByVal intControlNumber2 As Integer, ByVal dblResponsiveness2 As Double, ByVal dblTemperatureAdjustment As Double)
         '
         '' Living Area
         '
@@ -81,7 +80,7 @@ Partial Public Class SAP2009Calculations
     '
     ' Utilisation factor for the given zone
     '
-    Private Sub CalculateSAP_UF(ByRef pCalc As SAP2009Calculations.CalculationData, ByVal intType As SAP2009Calculations.sapTi, ByVal intControlNumber As Integer, ByVal strRegion As String, ByVal intCalculationType As SAP2009Calculations.sapCalculationType)
+    Private Sub CalculateSAP_UF(ByRef pCalc As SAP2009Calculations.SAP2009XMLresults, ByVal intType As SAP2009Calculations.sapTi, ByVal intControlNumber As Integer, ByVal strRegion As String, ByVal intCalculationType As SAP2009Calculations.sapCalculationType)
         ' This writes one utilisation factor per month into the array for intType, and cooling
         ' types also keep the loss and the gain-loss ratio. Cooling types use aField103 gains and
         ' the cooling external temperatures only in summer months.
@@ -213,7 +212,7 @@ Partial Public Class SAP2009Calculations
     '
     ' Mean internal temperature for the given zone
     '
-    Private Sub CalculateSAP_MIT(ByRef pCalc As SAP2009Calculations.CalculationData, ByVal intType As SAP2009Calculations.sapTi, ByVal strRegion As String, ByVal strBoilerSource As String, ByVal lngBoilerCode As Long, ByVal intControlNumber As Integer, ByVal dblResponsiveness As Double, ByVal strPrimaryHeatingType As String, ByVal dblBoilerFraction2 As Double, ByVal strNoOfHeatingSystems As String, ByVal intControlNumber2 As Integer, ByVal dblResponsiveness2 As Double, ByVal intCalculationType As SAP2009Calculations.sapCalculationType)
+    Private Sub CalculateSAP_MIT(ByRef pCalc As SAP2009Calculations.SAP2009XMLresults, ByVal intType As SAP2009Calculations.sapTi, ByVal strRegion As String, ByVal strBoilerSource As String, ByVal lngBoilerCode As Long, ByVal intControlNumber As Integer, ByVal dblResponsiveness As Double, ByVal strPrimaryHeatingType As String, ByVal dblBoilerFraction2 As Double, ByVal strNoOfHeatingSystems As String, ByVal intControlNumber2 As Integer, ByVal dblResponsiveness2 As Double, ByVal intCalculationType As SAP2009Calculations.sapCalculationType)
         ' This gives the mean internal temperature per month for the given zone. For boiler
         ' packages with a 24, 16, 11 or V heating duration it first shares extra heating days over
         ' the months. For separate systems with different controls it blends the second system
@@ -850,7 +849,7 @@ Partial Public Class SAP2009Calculations
     ''' control's value overwrites aField88 when dblBoilerFraction2 exceeds 1 - dblField91, and
     ''' otherwise goes to aField88b.
     ''' </summary>
-    Private Sub CalculateSAP_HPT(ByRef pCalc As SAP2009Calculations.CalculationData, ByVal intControlNumber As Integer, ByVal strNoOfHeatingSystems As String, ByVal intControlNumber2 As Integer, ByVal dblBoilerFraction2 As Double)
+    Private Sub CalculateSAP_HPT(ByRef pCalc As SAP2009Calculations.SAP2009XMLresults, ByVal intControlNumber As Integer, ByVal strNoOfHeatingSystems As String, ByVal intControlNumber2 As Integer, ByVal dblBoilerFraction2 As Double)
         '
         Dim dblThermalMassParameter As Double
         Dim dblMainFraction2 As Double = 0

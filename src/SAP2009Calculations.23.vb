@@ -9,7 +9,7 @@ Partial Public Class SAP2009Calculations
     ''' </summary>
     Public Const ASSUMED_PRESSURE_TEST_LEAKAGE_RATE As Double = 15
 
-    Private Sub CalculateSAP_UFC(ByRef pCalc As SAPCalculationData, ByVal strRegion As String)
+    Private Sub CalculateSAP_UFC(ByRef pCalc As SAP2009XMLresults, ByVal strRegion As String)
 
         Dim i As Integer
         Dim intMonthIndex As Integer

@@ -10,7 +10,7 @@ Partial Public Class SAP2009Calculations
     ' Fields updated for cooling energy
 
 
-    Public Function FormatUpdate_CalculationsBoth(ByVal Calculations As SAP2009Calculations.a) As String
+    Public Function FormatUpdate_CalculationsBoth(ByVal Calculations As SAP2009Calculations.SAP2009XMLresults) As String
 		' Builds the assignment list for updating a saved calculation as "Column = value" pairs
 		' separated by ", ". It has no UPDATE keyword and no WHERE clause, so the caller must add
 		' them. Starting from Nothing works because &= treats Nothing as an empty string. The

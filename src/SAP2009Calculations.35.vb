@@ -8,7 +8,7 @@ Partial Public Class SAP2009Calculations
     ''' position is its column, so a field added, removed or moved here must move to the same
     ''' position in the column list used with it, or values land in the wrong columns.
     ''' </summary>
-    Public Function FormatAppend2_CalculationsBoth(ByVal Calculations As a) As String
+    Public Function FormatAppend2_CalculationsBoth(ByVal Calculations As SAP2009XMLresults) As String
         ' Starting from Nothing is harmless: VB's & treats Nothing as an empty string, so the
         ' first append yields just the property code with no leading comma.
         Dim strReturn As String = Nothing
@@ -177,7 +177,7 @@ Partial Public Class SAP2009Calculations
     ''' per-floor array, and an index past the end of any of them throws rather than producing a
     ''' partial string.
     ''' </summary>
-    Public Function FormatUpdate_CalculationsBothSection1(ByVal Calculations As a, ByVal intIndex As Integer) As String
+    Public Function FormatUpdate_CalculationsBothSection1(ByVal Calculations As SAP2009XMLresults, ByVal intIndex As Integer) As String
         Dim strReturn As String = Nothing
         strReturn &= "PropertyCode = " & Calculations.PropertyCode
         strReturn &= ", FloorName = " & sqlText(Calculations.aFieldFloorName(intIndex))
@@ -204,7 +204,7 @@ Partial Public Class SAP2009Calculations
     ''' Values for one floor row, in the same order as FormatAppend1_CalculationsBothSection1.
     ''' PropertyCode is repeated on every floor row so each row can be tied back to its property.
     ''' </summary>
-    Public Function FormatAppend2_CalculationsBothSection1(ByVal Calculations As a, ByVal intIndex As Integer) As String
+    Public Function FormatAppend2_CalculationsBothSection1(ByVal Calculations As SAP2009XMLresults, ByVal intIndex As Integer) As String
         Dim strReturn As String = Nothing
         strReturn &= Calculations.PropertyCode
         strReturn &= ", " & sqlText(Calculations.aFieldFloorName(intIndex))
@@ -218,7 +218,7 @@ Partial Public Class SAP2009Calculations
     ''' Builds the "column = value" pairs for one building element row. All the aField26 arrays are
     ''' read at the same intIndex, so they must have been filled in step with one another.
     ''' </summary>
-    Public Function FormatUpdate_CalculationsBothSection3(ByVal Calculations As a, ByVal intIndex As Integer) As String
+    Public Function FormatUpdate_CalculationsBothSection3(ByVal Calculations As SAP2009XMLresults, ByVal intIndex As Integer) As String
         Dim strReturn As String = Nothing
         strReturn &= "PropertyCode = " & Calculations.PropertyCode
         strReturn &= ", SAPFieldNumber = " & sqlText(Calculations.aField26SAPFieldNumber(intIndex))
@@ -256,7 +256,7 @@ Partial Public Class SAP2009Calculations
     ''' SAPFieldNumber is wrapped by sqlText like ElementName, so it is treated as text, not as a
     ''' number.
     ''' </summary>
-    Public Function FormatAppend2_CalculationsBothSection3(ByVal Calculations As a, ByVal intIndex As Integer) As String
+    Public Function FormatAppend2_CalculationsBothSection3(ByVal Calculations As SAP2009XMLresults, ByVal intIndex As Integer) As String
         Dim strReturn As String = Nothing
         strReturn &= Calculations.PropertyCode
         strReturn &= ", " & sqlText(Calculations.aField26SAPFieldNumber(intIndex))
@@ -277,7 +277,7 @@ Partial Public Class SAP2009Calculations
     ''' same values repeat on every month row of that element. Flux, Field74, cFlux and Field74c
     ''' come from two-dimensional arrays and change by month.
     ''' </summary>
-    Public Function FormatUpdate_CalculationsBothSection6(ByVal Calculations As a, ByVal intIndex As Integer, ByVal intMonth As Integer) As String
+    Public Function FormatUpdate_CalculationsBothSection6(ByVal Calculations As SAP2009XMLresults, ByVal intIndex As Integer, ByVal intMonth As Integer) As String
         Dim strReturn As String = Nothing
         strReturn &= "PropertyCode = " & Calculations.PropertyCode
         strReturn &= ", Field74Name = " & sqlText(Calculations.aField74Name(intIndex))
@@ -320,7 +320,7 @@ Partial Public Class SAP2009Calculations
     ''' Writing every month of an element takes one call per month with the same intIndex. For
     ''' example, three elements over months 0 to 11 make 36 rows.
     ''' </summary>
-    Public Function FormatAppend2_CalculationsBothSection6(ByVal Calculations As a, ByVal intIndex As Integer, ByVal intMonth As Integer) As String
+    Public Function FormatAppend2_CalculationsBothSection6(ByVal Calculations As SAP2009XMLresults, ByVal intIndex As Integer, ByVal intMonth As Integer) As String
         Dim strReturn As String = Nothing
         strReturn &= Calculations.PropertyCode
         strReturn &= ", " & sqlText(Calculations.aField74Name(intIndex))

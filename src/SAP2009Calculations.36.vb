@@ -11,7 +11,7 @@ Partial Public Class SAP2009Calculations
     ''' every per-month series, and the same index is used for all 80 pairs, so every value comes
     ''' from the same month.
     ''' </summary>
-    Public Function FormatUpdate_CalculationsBothMonthly(ByVal Calculations As cCalculations, ByVal intMonth As Integer) As String
+    Public Function FormatUpdate_CalculationsBothMonthly(ByVal Calculations As SAP2009XMLresults, ByVal intMonth As Integer) As String
 
         ' The string starts as Nothing. VB string concatenation treats Nothing as an empty string,
         ' so the first += gives just the first pair. That is why the first item has no leading ",
@@ -212,7 +212,7 @@ Partial Public Class SAP2009Calculations
     ''' column or leaves the counts unequal. The update list built by
     ''' FormatUpdate_CalculationsBothMonthly should change in step as well.
     ''' </summary>
-    Public Function FormatAppend2_CalculationsBothMonthly(ByVal Calculations As cCalculations, ByVal intMonth As Integer) As String
+    Public Function FormatAppend2_CalculationsBothMonthly(ByVal Calculations As SAP2009XMLresults, ByVal intMonth As Integer) As String
         Dim strFormat As String = Nothing
         ' Here the first term has no string literal joined to it. With +, a String and a number
         ' would be added as numbers rather than joined, so CStr keeps this a text join. The later

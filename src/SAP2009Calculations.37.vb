@@ -15,7 +15,7 @@ Partial Public Class SAP2009Calculations
     ''' keyword, table name and any filter are added elsewhere. The result's column names must match
     ''' the target table exactly, so renaming a member here does not rename its column.
     ''' </summary>
-    Function FormatUpdate_CalculationsIndividual(ByVal Calculations As CalculationsRecord) As String
+    Function FormatUpdate_CalculationsIndividual(ByVal Calculations As SAP2009XMLresults) As String
 
         ' Starting from Nothing is harmless because VB's & operator treats Nothing as an empty
         ' string. The first append therefore yields text with no leading separator.

@@ -15,7 +15,7 @@ Partial Public Class SAP2009Calculations
     ''' first and then every result in a fixed order. Readers of the file locate values by position,
     ''' so adding, removing or moving any line here shifts every column after it.
     ''' </summary>
-    Public Function FormatAppend2_CalculationsIndividual(ByVal Calculations As CalculationResults) As String
+    Public Function FormatAppend2_CalculationsIndividual(ByVal Calculations As SAP2009XMLresults) As String
         ' Starting from Nothing works because the & operator treats Nothing as an empty string, so
         ' the first column has no leading separator.
         Dim tmpString As String = Nothing

@@ -8,7 +8,7 @@ Partial Public Class SAP2009Calculations
     ''' condition, so the caller must supply those and choose which row changes. Each name on the
     ''' left must match a column in the target table exactly, or the whole statement fails when run.
     ''' </summary>
-    Public Function FormatUpdate_CalculationsCommunity(ByVal Calculations As SAP2009Calculations.Calculations) As String
+    Public Function FormatUpdate_CalculationsCommunity(ByVal Calculations As SAP2009Calculations.SAP2009XMLresults) As String
 
         ' Starting from Nothing is harmless because the & operator treats a Nothing string as
         ' empty, so the first append yields "PropertyCode = ..." with no separator in front.

@@ -15,7 +15,7 @@ Partial Public Class SAP2009Calculations
     ''' in the same way. Example: PropertyCode 12, dblField301 0.5 and dblField302 3 give "12, 0.5,
     ''' 3, ...".
     ''' </summary>
-    Function FormatAppend2_CalculationsCommunity(ByVal Calculations As a) As String
+    Function FormatAppend2_CalculationsCommunity(ByVal Calculations As SAP2009XMLresults) As String
         ' Starting from Nothing does no harm, because Nothing & text gives just the text. The
         ' first value therefore needs no leading separator, and the result never begins with ", ".
         Dim output As String = Nothing
@@ -278,7 +278,7 @@ Partial Public Class SAP2009Calculations
     ''' spelling. Example: ITRating 3 and dblACH 2.5 give "..., ITRating = 3, ITBand = ..., ACH =
     ''' 2.5, ...".
     ''' </summary>
-    Function FormatUpdate_CalculationsOverheating(ByVal Calculations As a) As String
+    Function FormatUpdate_CalculationsOverheating(ByVal Calculations As SAP2009XMLresults) As String
         ' Nothing & text gives just the text, so the first assignment needs no leading separator.
         Dim output As String = Nothing
 

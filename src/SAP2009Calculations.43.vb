@@ -10,7 +10,7 @@ Partial Public Class SAP2009Calculations
     ''' names, so their order must match the column list of the insert that uses them. Text goes
     ''' through sqlText and numbers are written bare with CStr; keep that split when adding a field.
     ''' </summary>
-    Public Function FormatAppend2_CalculationsOverheating(ByVal Calculations As SAP2009CalculationValues) As String
+    Public Function FormatAppend2_CalculationsOverheating(ByVal Calculations As SAP2009XMLresults) As String
         ' VB string concatenation treats Nothing as an empty string, so the result starts with the
         ' first value and has no leading comma.
         Dim S As String = Nothing
@@ -34,7 +34,7 @@ Partial Public Class SAP2009Calculations
     ''' Builds the SET list for one monthly overheating row. intMonth indexes the a* arrays, so it
     ''' must be within their bounds for every array used here.
     ''' </summary>
-    Public Function FormatUpdate_CalculationsOverheatingMonthly(ByVal Calculations As SAP2009CalculationValues, ByVal intMonth As Integer) As String
+    Public Function FormatUpdate_CalculationsOverheatingMonthly(ByVal Calculations As SAP2009XMLresults, ByVal intMonth As Integer) As String
 
         Dim S As String = Nothing
 
@@ -79,7 +79,7 @@ Partial Public Class SAP2009Calculations
     ''' Value list matching FormatAppend1_CalculationsOverheatingMonthly column for column, nine in
     ''' all. It uses the same +6 month offset as the update.
     ''' </summary>
-    Public Function FormatAppend2_CalculationsOverheatingMonthly(ByVal Calculations As SAP2009CalculationValues, ByVal intMonth As Integer) As String
+    Public Function FormatAppend2_CalculationsOverheatingMonthly(ByVal Calculations As SAP2009XMLresults, ByVal intMonth As Integer) As String
 
         Dim S As String = Nothing
 
@@ -100,7 +100,7 @@ Partial Public Class SAP2009Calculations
     ''' Builds the SET list for one window's overheating row. intIndex selects the same position in
     ''' aOpeningName and in each a* array, so all of them must be at least intIndex + 1 long.
     ''' </summary>
-    Public Function FormatUpdate_CalculationsOverheatingGlazing(ByVal Calculations As SAP2009CalculationValues, ByVal intIndex As Integer) As String
+    Public Function FormatUpdate_CalculationsOverheatingGlazing(ByVal Calculations As SAP2009XMLresults, ByVal intIndex As Integer) As String
 
         Dim S As String = Nothing
 
@@ -140,7 +140,7 @@ Partial Public Class SAP2009Calculations
     ''' Value list matching FormatAppend1_CalculationsOverheatingGlazing. The opening name is text
     ''' and goes through sqlText; the other seven values are numeric.
     ''' </summary>
-    Public Function FormatAppend2_CalculationsOverheatingGlazing(ByVal Calculations As SAP2009CalculationValues, ByVal intIndex As Integer) As String
+    Public Function FormatAppend2_CalculationsOverheatingGlazing(ByVal Calculations As SAP2009XMLresults, ByVal intIndex As Integer) As String
 
         Dim S As String = Nothing
 

@@ -1030,6 +1030,12 @@ Partial Public Class SAP2009Calculations
         ''' This starts False, so a record where it was never set reads as not off-peak.
         ''' </summary>
         Dim _fOffPeak As Boolean
+
+        ''' <summary>
+        ''' Space heating requirement of the RHI run in kWh per year, unrounded: the heat demand
+        ''' savings of RDCalculateHeatDemand are measured against it.
+        ''' </summary>
+        Dim WHRHSH As Double
     End Structure
 
 #End Region

@@ -185,7 +185,6 @@ Partial Public Class SAP2009Calculations
     Public Const REFERENCE_WINDOW_FF As Double = 0.7
     Public Const REFERENCE_BOILER_EFFICIENCY As Double = 78
     Public Const TARGET_PRESSURE_TEST_LEAKAGE_RATE As Double = 10.0
-    Public Const ASSUMED_PRESSURE_TEST_LEAKAGE_RATE As Double = 15.0
     Public Const REFERENCE_ORIENTATION_CODE As Long = 8
     Public Const REFERENCE_WINDOW_CODE As Long = 89
 
@@ -272,9 +271,6 @@ Partial Public Class SAP2009Calculations
     Public Const intDaysInNov = 30       ' Nov
     Public Const intDaysInDec = 31       ' Dec
 
-    ' Temperature constants
-    Public Const dblHeatingTemperature = 21.0   ' 21  degrees C
-    Public Const dblSummerTemperature = 24.0    ' 24  degrees C
 
     ' Latitude
 

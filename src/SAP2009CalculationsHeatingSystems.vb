@@ -7,7 +7,6 @@ Imports System.text
 Partial Public Class SAP2009Calculations
     Inherits SAP2009sqlInterface
 
-    Public Const TARGET_PRESSURE_TEST_LEAKAGE_RATE As Double = 10
 
 #Region "Supplementary Heating"
     ''' <summary>
@@ -15,7 +14,7 @@ Partial Public Class SAP2009Calculations
     ''' that check, so a failed lookup leaves them at zero, while 306, 310 and 313 are not assigned.
     ''' </summary>
     Private Function CalculateSAP_DHWonly(ByRef Energy As SAP2009Data,
-                                ByRef Calculations As A,
+                                ByRef Calculations As SAP2009XMLresults,
                                 ByRef CO2 As CO2Record) As Boolean
         Dim sqlDr As SqlDataReader = Nothing
         Dim blnOK As Boolean

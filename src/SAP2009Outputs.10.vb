@@ -12,7 +12,7 @@ Partial Public Class SAP2009Outputs
     ''' Several text and number variables are reused from one section to the next, so a value can
     ''' carry over when a later branch does not assign it.
     ''' </summary>
-    Private Sub SaveBRegs(ByVal objData As SAP2009Data, ByRef objCalc As a, ByVal objCalcDER As a)
+    Private Sub SaveBRegs(ByVal objData As SAP2009Data, ByRef objCalc As SAP2009XMLresults, ByVal objCalcDER As SAP2009XMLresults)
         ' The arrays are indexed 1 to 5 by element column, and index 0 is never filled or read.
         Dim strElement(5) As String
         Dim dblTotalArea(5) As Double, dblTotalUA(5) As Double, dblAvgU(5) As Double

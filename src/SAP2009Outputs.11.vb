@@ -18,7 +18,7 @@ Partial Public Class SAP2009Outputs
     ' ===========================================================================================================================
     ' BUILDING REGS : MAIN HEATING
     ' ===========================================================================================================================
-    Private Sub SaveBREGS_MainHeating(ByVal objCalcDER As SAP2009Calculations.a, ByVal strPrimaryHeatingType As String, ByVal strPrimaryHeatingFuel As String, ByVal strBoilerSelect As String, ByVal strBoilerType As String, ByVal strBoilerOptions As String, ByVal fHetasApproved As Boolean, ByVal strBoilerDescription As String, ByVal intPrimaryHeatingGroup As Integer, ByVal lngBoilerCode As Long, ByVal lngHeatingCodePrimary As Long, ByRef strEfficiencySource As String, ByRef strMHSource As String, ByRef strMHDescription As String, ByRef dblEfficiencyMin As Double, ByRef strMainType As String, ByRef fBoilerInterlock As Boolean, Optional ByRef dblHPERMax As Double = 0, Optional ByRef dblHPER As Double = 0)
+    Private Sub SaveBREGS_MainHeating(ByVal objCalcDER As SAP2009Calculations.SAP2009XMLresults, ByVal strPrimaryHeatingType As String, ByVal strPrimaryHeatingFuel As String, ByVal strBoilerSelect As String, ByVal strBoilerType As String, ByVal strBoilerOptions As String, ByVal fHetasApproved As Boolean, ByVal strBoilerDescription As String, ByVal intPrimaryHeatingGroup As Integer, ByVal lngBoilerCode As Long, ByVal lngHeatingCodePrimary As Long, ByRef strEfficiencySource As String, ByRef strMHSource As String, ByRef strMHDescription As String, ByRef dblEfficiencyMin As Double, ByRef strMainType As String, ByRef fBoilerInterlock As Boolean, Optional ByRef dblHPERMax As Double = 0, Optional ByRef dblHPER As Double = 0)
         ' Stays 0 unless the SAP heating-systems row is read; it is used both as the zero fallback
         ' and as the heat pump value for electric or oil.
         Dim dblEfficiencySapDefault As Double = 0
@@ -610,7 +610,7 @@ Partial Public Class SAP2009Outputs
     ''' Works out which heating control type applies and whether it complies, from the controls
     ''' table plus extra checks on dwelling type, hot-water fraction and floor area.
     ''' </summary>
-    Private Sub SaveBREGS_MainHeatingControls(ByVal objCalc As SAP2009Calculations.a, ByVal strDwellingType1 As String, ByVal strPrimaryHeatingType As String, ByVal strPrimaryHeatingFuel As String, ByVal strBoilerOptions As String, ByVal intPrimaryHeatingGroup As Integer, ByVal strHeatingSystemControlType As String, ByVal strCommunityHeatingControlType As String, ByRef strControlType As String, ByRef fControlsCompliant As Boolean)
+    Private Sub SaveBREGS_MainHeatingControls(ByVal objCalc As SAP2009Calculations.SAP2009XMLresults, ByVal strDwellingType1 As String, ByVal strPrimaryHeatingType As String, ByVal strPrimaryHeatingFuel As String, ByVal strBoilerOptions As String, ByVal intPrimaryHeatingGroup As Integer, ByVal strHeatingSystemControlType As String, ByVal strCommunityHeatingControlType As String, ByRef strControlType As String, ByRef fControlsCompliant As Boolean)
         ' ------------------------------------------------------------------------------------------------------------
         ' BREGS STRUCTURE
 

@@ -23,7 +23,7 @@ Partial Public Class SAP2009Outputs
     ''' objCalc. The section holds the inputs, the overhang, shading and July gains tables for
     ''' glazing openings only, then the June to August rows and the overall band.
     ''' </summary>
-    Private Sub SaveOverheating(ByVal objData As SAP2009Data, ByVal objCalc As a)
+    Private Sub SaveOverheating(ByVal objData As SAP2009Data, ByVal objCalc As SAP2009XMLresults)
         DrawSectionHeading("1. Overheating Assessment Data")
 
         DrawStringC2("Region", objData.ITRegion, Nothing)
@@ -419,7 +419,7 @@ Partial Public Class SAP2009Outputs
 
 #Region "Save Existing Heat Cost Certificate"
 
-    Private Sub SaveZCHCertificate(ByVal objData As SAP2009Data, ByVal objCalc As a)
+    Private Sub SaveZCHCertificate(ByVal objData As SAP2009Data, ByVal objCalc As SAP2009XMLresults)
 
     End Sub
 

@@ -15,7 +15,7 @@ Partial Public Class SAP2009Outputs
     ''' the 5 alternative rows add 50. Two-line labels, Affects lines, headings, rules and rating
     ''' lines come on top of that.
     ''' </summary>
-    Private Sub SaveImprovementsRDSAP(ByVal objData As SAP2009Calculations.SAP2009Data, ByVal objCalc As SAP2009Calculations.SAP2009Calc, ByVal objIM As SAP2009Calculations.SAP2009Improvements)
+    Private Sub SaveImprovementsRDSAP(ByVal objData As SAP2009Calculations.SAP2009Data, ByVal objCalc As SAP2009Calculations.SAP2009XMLresults, ByVal objIM As SAP2009Calculations.SAP2009Improvements)
 
         ' Leaves a 10-unit gap above the heading. The rows in this method are 10 units apart, with
         ' 8-point text.

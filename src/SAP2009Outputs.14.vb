@@ -21,7 +21,7 @@ Partial Public Class SAP2009Outputs
     ''' status and value, so it must not be Nothing. Each measure letter is drawn in the order
     ''' written here, not alphabetically.
     ''' </summary>
-    Private Sub SaveImprovementsRDSAPNI(ByVal objData As SAP2009Data, ByVal objCalc As a, _
+    Private Sub SaveImprovementsRDSAPNI(ByVal objData As SAP2009Data, ByVal objCalc As SAP2009XMLresults, _
                                                ByVal objIM As SAP2009Improvements)
 
         ' Cells in a row share one intY. A row ends either with an explicit intY += 10 or with a

@@ -10,7 +10,7 @@ Partial Public Class SAP2009Outputs
     ''' </summary>
     Private Sub SaveEPCDataRDSAP _
     (ByVal objData As SAP2009Data _
-    , ByVal objCalc As a _
+    , ByVal objCalc As SAP2009XMLresults _
     , ByVal objEnergyUse As SAP2009EnergyUse _
     , ByVal objBanding As SAP2009EnergyBanding _
     , ByVal objIM As SAP2009Improvements _

@@ -13,7 +13,7 @@ Partial Public Class SAP2009Outputs
     ''' <summary>
     ''' RD-SAP XML File
     ''' </summary>
-    Public Sub SaveXMLRDSAP(ByVal strFileName As String, ByVal objProject As SAP2009Project, ByVal objData As SAP2009Data, ByVal objCalc As a, ByVal objBanding As SAP2009EnergyBanding,
+    Public Sub SaveXMLRDSAP(ByVal strFileName As String, ByVal objProject As SAP2009Project, ByVal objData As SAP2009Data, ByVal objCalc As SAP2009XMLresults, ByVal objBanding As SAP2009EnergyBanding,
                             ByVal objEnergyUse As SAP2009EnergyUse, ByVal objIM As SAP2009Improvements, ByVal objRHI As SAP2009HeatDemand, ByVal objRdData As RdSAP2009Data, ByVal objRec As SAP2009Recommendations, ByVal objSD As SchemeDetails, ByVal objUD As UserDetails, ByVal RPDText As String, ByVal AddendaItems() As String)
 
         ' The method works in two passes. First it maps the input objects to register codes

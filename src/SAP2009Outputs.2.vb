@@ -15,7 +15,7 @@ Partial Public Class SAP2009Outputs
     ''' followed by exactly one DrawStringY for the last cell of the row. Keep that order when
     ''' adding or removing a column.
     ''' </summary>
-    Private Sub SaveInputDataRDSAP(ByVal objProject As SAP2009Calculations.SAP2009Project, ByVal objData As SAP2009Calculations.RdSAP2009Data, ByVal objCalc As SAP2009Calculations.a)
+    Private Sub SaveInputDataRDSAP(ByVal objProject As SAP2009Calculations.SAP2009Project, ByVal objData As SAP2009Calculations.RdSAP2009Data, ByVal objCalc As SAP2009Calculations.SAP2009XMLresults)
         ' Holds two unrelated values in turn: first the related-party text, then the glazing text
         ' of each window in section 7.
         Dim strTemp1 As String

@@ -12,7 +12,7 @@ Partial Public Class SAP2009Outputs
     Public Function SaveEPC(ByVal objRHI As SAP2009Calculations.SAP2009HeatDemand, ByVal objIM As SAP2009Calculations.SAP2009Improvements, ByVal objEnergyUse As SAP2009Calculations.SAP2009EnergyUse,
             ByVal objBanding As SAP2009Calculations.SAP2009EnergyBanding, ByVal objRec As SAP2009Outputs.SAP2009Recommendations,
             ByVal objProject As SAP2009Calculations.SAP2009Project, ByVal objUD As SAP2009General.UserDetails, ByVal objSD As SAP2009General.SchemeDetails,
-            ByVal objRdData As SAP2009Calculations.RdSAP2009Data, ByVal objCalc As SAP2009Calculations.a,
+            ByVal objRdData As SAP2009Calculations.RdSAP2009Data, ByVal objCalc As SAP2009Calculations.SAP2009XMLresults,
             ByVal objData As SAP2009Calculations.SAP2009Data,
             ByVal AddendaItemText As String(), ByVal strRRN As String,
             ByVal strRPDText As String) As System.IO.MemoryStream

@@ -11,7 +11,7 @@ Partial Public Class SAP2009Outputs
 
     '-----------------------------------------------------------------------------------------------
     Sub CalculateEnergyBanding(ByVal objData As SAP2009Data, _
-                               ByVal objCalc As a, _
+                               ByVal objCalc As SAP2009XMLresults, _
                                ByRef objBanding As SAP2009EnergyBanding, _
                                Optional ByVal fMainHeatingSwitched As Boolean = False, _
                                Optional ByVal fMainHeatingAssumed As Boolean = False, _

@@ -12,19 +12,19 @@ Partial Public Class SAP2009Outputs
     ''' </summary>
     Public Function CalculateImprovementMeasures(ByRef Energy_Normal As SAP2009Data, _
                                                  ByRef Energy_Enhanced As SAP2009Data, _
-                                                 ByRef Calculations_Enhanced As SAP2009Worksheet, _
+                                                 ByRef Calculations_Enhanced As SAP2009XMLresults, _
                                                  ByRef IM As SAP2009Improvements, _
                                                  ByRef EnergyUse As SAP2009EnergyUse, _
-                                                 ByRef Calculations_Enhanced2 As SAP2009Worksheet) As Boolean
+                                                 ByRef Calculations_Enhanced2 As SAP2009XMLresults) As Boolean
 
-        Dim Calculations_Normal As New SAP2009Worksheet
+        Dim Calculations_Normal As New SAP2009XMLresults
         Dim Energy_Normal2 As New SAP2009Data
 
         Dim Energy_Enhanced_XX As New SAP2009Data
         Dim Energy_Normal_XX As New SAP2009Data
         Dim Energy_Normal2_XX As New SAP2009Data
-        Dim Calculations_Enhanced_XX As SAP2009Worksheet
-        Dim Calculations_Enhanced2_XX As SAP2009Worksheet
+        Dim Calculations_Enhanced_XX As SAP2009XMLresults
+        Dim Calculations_Enhanced2_XX As SAP2009XMLresults
 
         Dim boolResult As Boolean
         Dim boolHasCombiB As Boolean = False
@@ -626,7 +626,7 @@ Partial Public Class SAP2009Outputs
     ''' ByRef. Individual main heating reads the 2xx worksheet fields, and any other heating reads
     ''' the 3xx fields.
     ''' </summary>
-    Public Sub CalculateEnergyUse(ByVal objData As SAP2009Data, ByVal objCalc As SAP2009Worksheet, ByRef dblEnergyUse As Double, ByRef dblCO2Emissions As Double, ByRef dblLightingCost As Double, _
+    Public Sub CalculateEnergyUse(ByVal objData As SAP2009Data, ByVal objCalc As SAP2009XMLresults, ByRef dblEnergyUse As Double, ByRef dblCO2Emissions As Double, ByRef dblLightingCost As Double, _
                                   ByRef dblHeatingCost As Double, ByRef dblHWCost As Double, ByRef dblCO2EmissionsKG As Double)
 
         Dim dblInPUFansPumpsCosts As Double

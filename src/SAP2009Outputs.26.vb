@@ -16,7 +16,7 @@ Partial Public Class SAP2009Outputs
     ''' </summary>
     Private Sub PopulateSAPHeating( _
       ByVal objData As SAP2009Data, _
-      ByVal objCalc As SAP2009CalcResults, _
+      ByVal objCalc As SAP2009XMLresults, _
       ByVal objRdData As RdSAP2009Data, _
       ByVal objWriter As XmlWriter, _
       ByVal strPrefix As String, _

@@ -18,7 +18,7 @@ Partial Public Class SAP2009Outputs
     ''' overwrites whatever the previous one left in them. String comparisons follow Option Compare
     ''' Text, so tests such as = "None" or = "House" ignore case.
     ''' </summary>
-    Private Sub SaveInputData(ByVal objProject As SAP2009Project, ByVal objData As SAP2009Data, ByVal objCalc As a)
+    Private Sub SaveInputData(ByVal objProject As SAP2009Project, ByVal objData As SAP2009Data, ByVal objCalc As SAP2009XMLresults)
 
         ' This holds only the hot-water-only boiler's efficiency.
         Dim dblValue As Double

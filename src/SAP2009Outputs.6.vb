@@ -13,7 +13,7 @@ Partial Public Class SAP2009Outputs
     ''' output stops after item 109. RHI output stops after the heat demand figures. Every other
     ''' type goes on to the individual or community system results on a new page.
     ''' </summary>
-    Private Sub SaveCalculations(ByVal intOutputType As sapOutputType, ByVal objData As SAP2009Calculations.SAP2009Data, ByRef objCalc As SAP2009Calculations.a)
+    Private Sub SaveCalculations(ByVal intOutputType As sapOutputType, ByVal objData As SAP2009Calculations.SAP2009Data, ByRef objCalc As SAP2009Calculations.SAP2009XMLresults)
         Dim intItem As Integer
         Dim intC1 As Integer
 

@@ -18,7 +18,7 @@ Partial Public Class SAP2009Outputs
     ''' calls is the order on the page. objData decides which rows appear, and objCalc must already
     ''' hold the calculated figures read here.
     ''' </summary>
-    Private Sub SaveCalculationsIndividual(ByVal intOutputType As sapOutputType, ByVal objData As SAP2009Data, ByVal objCalc As a)
+    Private Sub SaveCalculationsIndividual(ByVal intOutputType As sapOutputType, ByVal objData As SAP2009Data, ByVal objCalc As SAP2009XMLresults)
         DrawSectionHeading("9a. Energy Requirements - Individual Heating Systems")
         ' The bookmark is added after the heading is drawn and points at objPage at that moment.
         ' True makes it open in the outline. This one uses the default style, while the later

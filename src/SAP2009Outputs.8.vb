@@ -15,7 +15,7 @@ Partial Public Class SAP2009Outputs
     ''' from objCalc. The only values worked out on the page are a few display-only energy cells, so
     ''' editing those formulas changes the printout but never a box total.
     ''' </summary>
-    Private Sub SaveCalculationsCommunity(ByVal intOutputType As sapOutputType, ByVal objData As SAP2009Data, ByVal objCalc As a)
+    Private Sub SaveCalculationsCommunity(ByVal intOutputType As sapOutputType, ByVal objData As SAP2009Data, ByVal objCalc As SAP2009XMLresults)
 
         'Output for the part of the program that calculates the Community Heating Scheme
         DrawSectionHeading("9b. Energy Requirements - Community Heating Scheme")

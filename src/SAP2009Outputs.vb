@@ -16,7 +16,6 @@ Partial Public Class SAP2009Outputs
     Inherits SAP2009Calculations
     'UPRN_880 - added reference to Aspose.Pdf.Kit
 
-    Const dblHeaderFontSize = 12.0#
     Const dblSubHeaderFontSize = 10.0#
     Const dblStandardFontSize = 8.0#
     Const intTopMargin = 20
@@ -78,7 +77,7 @@ Partial Public Class SAP2009Outputs
     ''' Builds one report of the chosen type and writes it to strFileName. Each report type uses
     ''' only some of the data objects passed in.
     ''' </summary>
-    Public Sub Save(ByVal strFileName As String, ByVal intOutputType As sapOutputType, ByVal objProject As SAP2009Project, ByVal objData As SAP2009Data, ByRef objCalc As SAP2009Calculations.a, ByRef objCalcDER As SAP2009Calculations.a, ByVal objDataImproved As SAP2009Data, ByVal objIM As SAP2009Improvements, ByVal objEnergyUse As SAP2009EnergyUse, ByVal objBanding As SAP2009EnergyBanding, ByVal objHeatDemand As SAP2009HeatDemand, ByVal objRdData As RdSAP2009Data, Optional ByVal fRdSAP As Boolean = False)
+    Public Sub Save(ByVal strFileName As String, ByVal intOutputType As sapOutputType, ByVal objProject As SAP2009Project, ByVal objData As SAP2009Data, ByRef objCalc As SAP2009Calculations.SAP2009XMLresults, ByRef objCalcDER As SAP2009Calculations.SAP2009XMLresults, ByVal objDataImproved As SAP2009Data, ByVal objIM As SAP2009Improvements, ByVal objEnergyUse As SAP2009EnergyUse, ByVal objBanding As SAP2009EnergyBanding, ByVal objHeatDemand As SAP2009HeatDemand, ByVal objRdData As RdSAP2009Data, Optional ByVal fRdSAP As Boolean = False)
         ' Kept in a field so other members of this class can read the report type.
         intType = intOutputType
 

@@ -11,7 +11,7 @@ Partial Public Class SAP2009Calculations
     ''' Works out the price, cost, emissions and primary energy of the hydro system. Results go to
     ''' the community or the individual fields depending on fCommunity.
     ''' </summary>
-    Private Sub CalculateSAP_HE(ByRef Energy As SAP2009Data, ByRef Calculations As a, ByRef CO2 As CO2Record, ByVal fCommunity As Boolean)
+    Private Sub CalculateSAP_HE(ByRef Energy As SAP2009Data, ByRef Calculations As SAP2009XMLresults, ByRef CO2 As CO2Record, ByVal fCommunity As Boolean)
         Dim fFound As Boolean
         Dim dblExportPrice As Double
         Dim dblPumpPrice As Double
@@ -153,7 +153,7 @@ Partial Public Class SAP2009Calculations
     ''' to the 336/337/353/354/381/382 fields, individual results to the 236/237/253/254/270/271
     ''' fields.
     ''' </summary>
-    Private Sub CalculateSAP_NT(ByRef Energy As SAP2009Data, ByRef Calculations As a, ByVal fCommunity As Boolean)
+    Private Sub CalculateSAP_NT(ByRef Energy As SAP2009Data, ByRef Calculations As SAP2009XMLresults, ByVal fCommunity As Boolean)
 
         If fCommunity Then
             ' Electricity for these systems is always priced at the pumps-and-fans price, whatever
