@@ -59,6 +59,17 @@ Partial Public Class SAP2009Calculations
             CalculateSAP_SpaceCooling(pData, pCalc, objControl, intCalculationType)
         End If
 
+        If fOkToContinue Then
+            CalculateSAP_EnergyRequirements(pData, pCalc, CO2, objControl, intCalculationType)
+            ' A new dwelling's compliance extras: Appendix P overheating, zero carbon and the
+            ' Code for Sustainable Homes level.
+            If intCalculationType = sapCalculationType.sapCalculationType_DER Then
+                If Not IsProjectTypeExisting(pData.SAPSystem) And pData.ITPresent Then CalculateSAP_Overheating(pData, pCalc)
+                If pData.ZCpresent Then CalculateSAP_ZC(pData, pCalc, pCalc)
+                CalculateSAP_CSH(pData, pCalc)
+            End If
+        End If
+
         If Not fOpen Then sqlCloseConnection()
 
         If Not fOkToContinue And fStandalone Then SAPMessage(strErrorMessage)
