@@ -495,11 +495,8 @@ Partial Public Class SAP2009Calculations
         ' Water heating efficiency and fuels and distribution loss factor
         sqlString &= ", " & sqlText(Energy.DHWonlySource)
         sqlString &= ", " & sqlText(Energy.DHWonlyFuel)
-        sqlString &= ", " & Energy.DHWonlyHeatEfficiency
-        ' Here the known flag follows the efficiency. In the community heating blocks the known
-        ' flag comes before it. Each block keeps its own order, so one block's layout cannot be
-        ' pasted over another's.
         sqlString &= ", " & BooleanToInt(Energy.DHWonlyHeatEfficiencyKnown)
+        sqlString &= ", " & Energy.DHWonlyHeatEfficiency
         sqlString &= ", " & Energy.DHWonlyFraction
         ' Only the first water-only source writes an electrical efficiency, so the second block
         ' below is one value shorter: seven against eight.
@@ -509,8 +506,8 @@ Partial Public Class SAP2009Calculations
 
         sqlString &= ", " & sqlText(Energy.DHWonlySource2)
         sqlString &= ", " & sqlText(Energy.DHWonlyFuel2)
-        sqlString &= ", " & Energy.DHWonlyHeatEfficiency2
         sqlString &= ", " & BooleanToInt(Energy.DHWonlyHeatEfficiencyKnown2)
+        sqlString &= ", " & Energy.DHWonlyHeatEfficiency2
         sqlString &= ", " & Energy.DHWonlyFraction2
         sqlString &= ", " & Energy.DHWonlyHeatingCode2
         sqlString &= ", " & Energy.DHWonlyFuelCode2

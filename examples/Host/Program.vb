@@ -1,0 +1,68 @@
+Imports System.Data.SqlClient
+Imports Microsoft.Win32
+Imports RdSAP2009_991
+
+''' <summary>
+''' The library's example host: it does the assessor application's part and no more. It writes the
+''' registry settings the library reads, then reads one property from the host tables (Project,
+''' Energy with its envelopes and openings, RdSAP1) through the library and prints what it read.
+''' Usage: Host PropertyCode OutputFolder [SQLServer [SQLDatabase]]
+''' </summary>
+Module Program
+
+    Function Main(ByVal args() As String) As Integer
+        If args.Length < 2 Then
+            Console.Error.WriteLine("usage: Host PropertyCode OutputFolder [SQLServer [SQLDatabase]]")
+            Return 2
+        End If
+        Dim lngPropertyCode As Long = CLng(args(0))
+        Dim strOutputFolder As String = args(1)
+
+        ' The installer's part: the library finds its server and catalog (ls<SQLDatabase>) here.
+        Dim objKey As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\AldaVia")
+        objKey.SetValue("SQLServer", If(args.Length > 2, args(2), "127.0.0.1,1433"))
+        objKey.SetValue("SQLDatabase", If(args.Length > 3, args(3), "RdSAP2009"))
+        objKey.Close()
+        IO.Directory.CreateDirectory(strOutputFolder)
+
+        ' Connection 1 serves the library's own look-ups, connection 2 the host's readers.
+        Dim objCalc As New SAP2009Calculations
+        Dim dr As SqlDataReader = Nothing
+        Dim strWhere As String = "PropertyCode = " & lngPropertyCode
+        objCalc.sqlOpenConnection()
+        objCalc.sqlOpenConnection2()
+
+        If Not objCalc.sqlOpenDR(dr, "Project", Nothing, strWhere, Nothing, 0, 2) Then
+            Console.Error.WriteLine("No property " & lngPropertyCode & " in Project")
+            Return 1
+        End If
+        Dim objProject As SAP2009Calculations.SAP2009Project = objCalc.InitProjectData()
+        objCalc.ReadProjectData(dr, objProject)
+        objCalc.sqlCloseDR(dr)
+        Console.WriteLine("Property {0}: {1}", objProject.PropertyCode, objProject.FullAddress)
+        Console.WriteLine("Surveyed {0}", objProject.SurveyDate)
+
+        If objCalc.sqlOpenDR(dr, "Energy", Nothing, strWhere, Nothing, 0, 2) Then
+            Dim objEnergy As SAP2009Calculations.SAP2009Data = objCalc.InitEnergyData()
+            objCalc.ReadEnergyData(dr, objEnergy)
+            objCalc.sqlCloseDR(dr)
+            objCalc.ReadEnergyData_Envelopes(lngPropertyCode, objEnergy)
+            objCalc.ReadEnergyData_Openings(lngPropertyCode, objEnergy)
+            Console.WriteLine("SAP dwelling: {0} {1}, {2}, region {3}", objEnergy.DwellingType2, objEnergy.DwellingType1, objEnergy.YearOfConstruction, objEnergy.Region)
+            Console.WriteLine("Main heating: {0}, {1}", objEnergy.PrimaryHeatingFuel, objEnergy.BoilerDescription)
+            For Each objEnvelope As SAP2009Calculations.SAP2009Data_Envelopes In objEnergy.Envelopes
+                Console.WriteLine("  envelope {0} '{1}' type {2}: {3} m2, U {4}", objEnvelope.EnvelopeCode, objEnvelope.Name, CInt(objEnvelope.EnvelopeTypeCode), objEnvelope.Area, objEnvelope.UValue)
+            Next
+            For Each objOpening As SAP2009Calculations.SAP2009Data_Openings In objEnergy.Openings
+                Console.WriteLine("  opening {0} '{1}' in envelope {2}: {3} m2, U {4}, g {5}", objOpening.OpeningCode, objOpening.Name, objOpening.EnvelopeCode, objOpening.Area, objOpening.UValue, objOpening.GValue)
+            Next
+        ElseIf objCalc.sqlCount("RdSAP1", strWhere) > 0 Then
+            Console.WriteLine("RdSAP survey (RdSAP1, RdSAP2, RdSAP3)")
+        End If
+
+        objCalc.sqlCloseConnection2()
+        objCalc.sqlCloseConnection()
+        Return 0
+    End Function
+
+End Module
