@@ -1,6 +1,6 @@
-Imports SAP2009Calculations
-Imports SAP2009Outputs
-Imports SAP2009General
+Imports RdSAP2009_991.SAP2009Calculations
+Imports RdSAP2009_991.SAP2009Outputs
+Imports RdSAP2009_991.SAP2009General
 Imports Aspose.Pdf
 
 ''' <summary>

@@ -137,7 +137,7 @@ Partial Public Class SAP2009Outputs
                     dblLimitU(intColNumber) = 0.2
                     dblLimitHighestU(intColNumber) = 0.35
 
-                Case sapEnvelopeType.sapEnvelopeType_CurtainWall
+                Case sapEnvelopeType.sapEnvelopeType_CurtainWalling
                     intColNumber = 5
                     strElement(intColNumber) = "Curtain Walls"
                     dblLimitU(intColNumber) = 2

@@ -400,9 +400,9 @@ Partial Public Class SAP2009Outputs
         DrawString("Likelihood of High Internal Temperature", aCol(1), CType(-1, XFontStyle), 8, False)
         ' The long band text is shortened so that it fits the narrow month column. Any other band
         ' text is drawn unchanged.
-        DrawString(Replace(objCalc.aITBand(0), "Not Significant", "Not Sig."), aCol(2), CType(-1, XFontStyle), 8, False)
-        DrawString(Replace(objCalc.aITBand(1), "Not Significant", "Not Sig."), aCol(3), CType(-1, XFontStyle), 8, False)
-        DrawStringY(Replace(objCalc.aITBand(2), "Not Significant", "Not Sig."), aCol(4), CType(-1, XFontStyle), 8, False)
+        DrawString(Strings.Replace(objCalc.aITBand(0), "Not Significant", "Not Sig."), aCol(2), CType(-1, XFontStyle), 8, False)
+        DrawString(Strings.Replace(objCalc.aITBand(1), "Not Significant", "Not Sig."), aCol(3), CType(-1, XFontStyle), 8, False)
+        DrawStringY(Strings.Replace(objCalc.aITBand(2), "Not Significant", "Not Sig."), aCol(4), CType(-1, XFontStyle), 8, False)
 
         NewLine()
         objXPen = New XPen(XColor.FromKnownColor(XKnownColor.Gainsboro), 0.5)

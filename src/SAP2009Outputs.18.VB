@@ -39,7 +39,7 @@ Partial Public Class SAP2009Outputs
             'Get a graphics context for the form
             objFormGFX = XGraphics.FromForm(objForm)
             'Draw the image
-            objFormGFX.DrawImage(XImage.FromGdiPlusImage(objBitmap), 0, 0)
+            objFormGFX.DrawImage(XImage.FromStream(GetManifestResourceStream("LifespanFdSAP.png")), 0, 0)
             'Free the form
             objFormGFX.Dispose()
             'Draw the form at location

@@ -115,16 +115,16 @@ Partial Public Class SAP2009Outputs
             ' Party walls count in the wall average. Envelope types not listed here are ignored.
             With colEnvelopes
                 Select Case .EnvelopeTypeCode
-                    Case EnvelopeType_Roof, EnvelopeType_ThatchedRoof
+                    Case sapEnvelopeType.sapEnvelopeType_PitchedRoof, sapEnvelopeType.sapEnvelopeType_FlatRoof
                         dblTotalRoofArea = dblTotalRoofArea + .AreaNet
                         ' The U-value of each element is area-weighted: the sum of U × area
                         ' divided by the sum of areas. For example, walls of 40 m² at 0.3 and 60
                         ' m² at 1.5 give (12 + 90) / 100 = 1.02, which is band 2.
                         dblRoofUxArea = dblRoofUxArea + (.UValue * .AreaNet)
-                    Case EnvelopeType_Wall, EnvelopeType_PartyWall
+                    Case sapEnvelopeType.sapEnvelopeType_ExternalWall, sapEnvelopeType.sapEnvelopeType_PartyWall
                         dblTotalAreaWalls = dblTotalAreaWalls + .AreaNet
                         dblWallsUxArea = dblWallsUxArea + (.UValue * .AreaNet)
-                    Case EnvelopeType_Floor, EnvelopeType_ExpExposedFloor
+                    Case sapEnvelopeType.sapEnvelopeType_GroundFloor, sapEnvelopeType.sapEnvelopeType_ExposedFloor
                         dblTotalFloorArea = dblTotalFloorArea + .AreaNet
                         dblFloorUxArea = dblFloorUxArea + (.UValue * .AreaNet)
                 End Select

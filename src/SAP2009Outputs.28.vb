@@ -63,24 +63,17 @@ Partial Public Class SAP2009Outputs : Inherits SAP2009Calculations
     End Function
 
     ''' <summary>
-    ''' The codes follow the alphabetical order of the member names, not cost order. For example,
-    ''' High is 1, Low is 2 and Zero is 6. Alternative has no code and falls to Case Else, so
-    ''' callers must handle it before calling.
+    ''' The register's categories: 1 cost effective (Normal, and Lower in Northern Ireland), 2 not
+    ''' cost effective (Higher), 3 alternative or further measures. Deselected has no code.
     ''' </summary>
     Private Function RecommendationCategoryCode(ByVal value As RecommendationCost) As Integer
         Select Case value
-            Case RecommendationCost.High
+            Case RecommendationCost.Normal, RecommendationCost.Lower
                 Return 1
-            Case RecommendationCost.Low
+            Case RecommendationCost.Higher
                 Return 2
-            Case RecommendationCost.Medium
+            Case RecommendationCost.Further, RecommendationCost.Alternative
                 Return 3
-            Case RecommendationCost.VeryHigh
-                Return 4
-            Case RecommendationCost.VeryLow
-                Return 5
-            Case RecommendationCost.Zero
-                Return 6
             Case Else
                 Throw New System.Exception("Unknown RecommendationCategoryCode value assigned")
         End Select

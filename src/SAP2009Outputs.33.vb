@@ -28,6 +28,31 @@ Partial Public Class SAP2009Outputs
         sapOutputType_BoilerDetails = 21
         sapOutputType_FGHRSDetails = 22
         sapOutputType_WWHRSDetails = 23
+
+        ' The names Save dispatches on, one for each member above, with the same values.
+        InputOnly = sapOutputType_InputData
+        InputImprove = sapOutputType_InputDataI
+        HeatDemandOnly = sapOutputType_RHI
+        FEEOnly = sapOutputType_FEE
+        EnergyRatingsOnly = sapOutputType_SAP
+        DEREmissionsOnly = sapOutputType_DER
+        TERCalculations = sapOutputType_TER
+        CalcPlusImprove = sapOutputType_SAPI
+        EnergyRatingsSummary = sapOutputType_Costs
+        EnergyRatingsPlusImprove = sapOutputType_CostsI
+        Summary = sapOutputType_Summary
+        BRegCheckList = sapOutputType_BRegs
+        Overheating = sapOutputType_Overheating
+        ZCHCertificate = sapOutputType_ZCHCertificate
+        Improvements = sapOutputType_Improvements
+        EPCData = sapOutputType_EPCDataRDSAP
+        inputRDSAP = sapOutputType_InputDataRDSAP
+        inputRDSAPApplied = sapOutputType_InputDataIRDSAP
+        Improvements2RDSAP = sapOutputType_ImprovementsRDSAP
+        Improvements2RDSAPNI = sapOutputType_ImprovementsRDSAPNI
+        BoilerDetailsRDSAP = sapOutputType_BoilerDetails
+        FGHRSDetailsRDSAP = sapOutputType_FGHRSDetails
+        WWHRSDetailsRDSAP = sapOutputType_WWHRSDetails
     End Enum
 
 
