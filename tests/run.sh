@@ -16,6 +16,22 @@ fi
 export DOTNET_CLI_TELEMETRY_OPTOUT=1 DOTNET_NOLOGO=1 LANG=en_GB.UTF-8 MONO_IOMAP=all
 dotnet build tests/RdSAP2009991.Tests.vbproj -c Release -nologo -v q
 
+# The stand-in SQL Server (stubs/SqlServer) that the database tests reach: a free port, a fresh data
+# folder; stopped by its process id when this script ends. The tests read the port from RDSAP_SQL_PORT.
+dotnet build stubs/SqlServer/SqlServer.vbproj -c Release -nologo -v q
+sqldata="$(mktemp -d)"
+dotnet stubs/SqlServer/bin/Release/net10.0/SqlServerStandIn.dll --port 0 --data "$sqldata" >"$sqldata/server.log" 2>&1 &
+sqlpid=$!
+trap 'kill "$sqlpid" 2>/dev/null || true; rm -rf "$sqldata"' EXIT
+for _ in $(seq 1 150); do
+  RDSAP_SQL_PORT="$(sed -n 's/.*listening on 127\.0\.0\.1:\([0-9]*\).*/\1/p' "$sqldata/server.log")"
+  [ -n "$RDSAP_SQL_PORT" ] && break
+  kill -0 "$sqlpid" 2>/dev/null || { cat "$sqldata/server.log"; exit 1; }
+  sleep 0.2
+done
+[ -n "$RDSAP_SQL_PORT" ] || { echo "the SQL Server stand-in did not start"; cat "$sqldata/server.log"; exit 1; }
+export RDSAP_SQL_PORT
+
 runner="$(find "${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48" -name xunit.console.exe | head -1)"
 log="$(mktemp)"
 status=0
@@ -23,4 +39,5 @@ xvfb-run -a mono "$runner" tests/bin/Release/net48/RdSAP2009991.Tests.dll -nosha
 sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/\1 \2 \3 \4/p' "$log" |
   awk '{ printf "%d passed, %d failed, %d skipped\n", $1 - $2 - $3 - $4, $2 + $3, $4 }'
 rm -f "$log"
+[ "$status" -eq 0 ] || { echo "--- SQL Server stand-in log:"; cat "$sqldata/server.log"; }
 exit $status
