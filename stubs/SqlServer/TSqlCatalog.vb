@@ -130,16 +130,18 @@ Public Class TSqlCatalog
         End Using
     End Sub
 
-    ''' <summary>The reset of a pooled connection: open transactions are rolled back, SET options dropped.</summary>
-    Public Sub Reset()
-        If intTranCount > 0 Then Raw("ROLLBACK")
-        intTranCount = 0
+    ''' <summary>The reset of a pooled connection: SET options are dropped, open transactions rolled back unless kept.</summary>
+    Public Sub Reset(ByVal fRollback As Boolean)
+        If fRollback AndAlso intTranCount > 0 Then
+            Raw("ROLLBACK")
+            intTranCount = 0
+        End If
         NoCount = False
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Try
-            Reset()
+            Reset(True)
         Catch ex As SqliteException
         End Try
         cn.Dispose()
@@ -154,11 +156,11 @@ Public Class TSqlCatalog
             Try
                 Dim strSQL As String = Translate(strStatement)
                 If strSQL IsNot Nothing Then Query(strSQL, objResult)
-            Catch ex As SqliteException
-                objResult.ErrorNumber = 50000
-                objResult.ErrorText = ex.Message
             Catch ex As TSqlError
                 objResult.ErrorNumber = ex.Number
+                objResult.ErrorText = ex.Message
+            Catch ex As Exception
+                objResult.ErrorNumber = 50000
                 objResult.ErrorText = ex.Message
             End Try
             If objResult.ErrorText IsNot Nothing Then

@@ -56,7 +56,8 @@ Public Class TdsSession
                         If Not Login(abMessage) Then Exit Do
                     Case PacketSqlBatch
                         If objCatalog Is Nothing Then Exit Do
-                        If (bStatus And (StatusResetConnection Or StatusResetConnectionSkipTran)) <> 0 Then objCatalog.Reset()
+                        If (bStatus And StatusResetConnection) <> 0 Then objCatalog.Reset(True)
+                        If (bStatus And StatusResetConnectionSkipTran) <> 0 Then objCatalog.Reset(False)
                         Batch(abMessage)
                     Case PacketAttention
                         Dim objReply As New BinaryWriter(New MemoryStream)
@@ -71,6 +72,8 @@ Public Class TdsSession
             Loop
         Catch ex As IOException
         Catch ex As SocketException
+        Catch ex As Exception
+            Console.Error.WriteLine("connection " & intSpid & " dropped: " & ex.ToString())
         Finally
             objCatalog?.Dispose()
             objClient.Close()
