@@ -35,7 +35,10 @@ export RDSAP_SQL_PORT
 runner="$(find "${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48" -name xunit.console.exe | head -1)"
 log="$(mktemp)"
 status=0
-xvfb-run -a mono "$runner" tests/bin/Release/net48/RdSAP2009991.Tests.dll -noshadow 2>&1 | tee "$log" || status=$?
+# HOME is this run's own, so the registry values the tests write (Mono keeps them under ~/.mono) are
+# this run's alone, even while another run on the machine writes its own.
+mkdir "$sqldata/home"
+HOME="$sqldata/home" xvfb-run -a mono "$runner" tests/bin/Release/net48/RdSAP2009991.Tests.dll -noshadow 2>&1 | tee "$log" || status=$?
 sed -n 's/.*Total: \([0-9]*\), Errors: \([0-9]*\), Failed: \([0-9]*\), Skipped: \([0-9]*\).*/\1 \2 \3 \4/p' "$log" |
   awk '{ printf "%d passed, %d failed, %d skipped\n", $1 - $2 - $3 - $4, $2 + $3, $4 }'
 rm -f "$log"
