@@ -22,7 +22,7 @@ INSERT INTO [Energy] (PropertyCode, SAPversion, SAPSystem, Region, TransactionTy
 VALUES (1, '9.90', 'SAP', 'Yorkshire', 'New Dwelling', '1', CONVERT(DATETIME, '14/03/2011', 103),
     'House', 'Semi-Detached', '2011', 'Standard', 10, 10,
     100, 'Suburban', 5, 5, 'Medium',
-    18.2, 'Average or unknown', 'Measured', 5.0, 2, 3, 1,
+    18.2, 'Average/unknown', 'Measured', 5.0, 2, 3, 1,
     'Natural', 'Boiler systems with radiators or underfloor heating', '1', 'Gas', 'SAP Table', 'Gas boilers (including mains gas and LPG)',
     'Condensing combi', 'Condensing combi boiler', 88.0, 'Programmer, room thermostat and TRVs', 'Pump in heated space', 'Room Sealed',
     1, 'Radiators', 'None', 'From main heating system', 0,
