@@ -19,7 +19,7 @@ INSERT INTO [Energy] (PropertyCode, SAPversion, SAPSystem, Region, TransactionTy
     FanAssistedPresent, EmitterType, SecondaryHeatingType, HotWaterHeatingType, HotWaterStoragePresent,
     WaterHeatingFuel, CylinderPresent, CylinderStatPresent, TimerPresent, HotWaterVolume,
     HotWaterInsulationType, HotWaterInsulationThickness, PipeInsulationPresent, ITRegion)
-VALUES (1, '9.90', 'SAP', 'Yorkshire', 'New Dwelling', '1', CONVERT(DATETIME, '14/03/2011', 103),
+VALUES (1, '9.90', 'SAP', 'England and Wales', 'New Dwelling', '1', CONVERT(DATETIME, '14/03/2011', 103),
     'House', 'Semi-Detached', '2011', 'Standard', 10, 10,
     100, 'Suburban', 5, 5, 'Medium',
     18.2, 'Average/unknown', 'Measured', 5.0, 2, 3, 1,
@@ -27,7 +27,7 @@ VALUES (1, '9.90', 'SAP', 'Yorkshire', 'New Dwelling', '1', CONVERT(DATETIME, '1
     'Condensing combi', 'Condensing combi boiler', 88.0, 'Programmer, room thermostat and TRVs', 'Pump in heated space', 'Room Sealed',
     1, 'Radiators', 'None', 'From main heating system', 0,
     'Gas', 0, 0, 0, '',
-    '', '', 1, 'Yorkshire');
+    '', '', 1, 'East Pennines');
 GO
 
 INSERT INTO [991 RdSAP2009-P_Data-Envelopes] (EnvelopeCode, PropertyCode, EnvelopeTypeCode, Name, Storey, UValue, KValue, Perimeter, Area, Height)

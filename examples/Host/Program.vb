@@ -48,7 +48,7 @@ Module Program
             objCalc.sqlCloseDR(dr)
             objCalc.ReadEnergyData_Envelopes(lngPropertyCode, objEnergy)
             objCalc.ReadEnergyData_Openings(lngPropertyCode, objEnergy)
-            Console.WriteLine("SAP dwelling: {0} {1}, {2}, region {3}", objEnergy.DwellingType2, objEnergy.DwellingType1, objEnergy.YearOfConstruction, objEnergy.Region)
+            Console.WriteLine("SAP dwelling: {0} {1}, {2}, {3} ({4})", objEnergy.DwellingType2, objEnergy.DwellingType1, objEnergy.YearOfConstruction, objEnergy.Region, objEnergy.ITRegion)
             Console.WriteLine("Main heating: {0}, {1}", objEnergy.PrimaryHeatingFuel, objEnergy.BoilerDescription)
             For Each objEnvelope As SAP2009Calculations.SAP2009Data_Envelopes In objEnergy.Envelopes
                 Console.WriteLine("  envelope {0} '{1}' type {2}: {3} m2, U {4}", objEnvelope.EnvelopeCode, objEnvelope.Name, CInt(objEnvelope.EnvelopeTypeCode), objEnvelope.Area, objEnvelope.UValue)
