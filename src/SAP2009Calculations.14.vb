@@ -210,8 +210,6 @@ Partial Public Class SAP2009Calculations
         ' overwritten.
         blnOK = sqlBatchExecute()
 
-        sqlCloseConnection()
-
         ' Version and date are recorded only when the batch succeeded; TimeHolder is still Nothing
         ' if the file had no Revision-Number.
         If blnOK Then
@@ -219,6 +217,8 @@ Partial Public Class SAP2009Calculations
             SetCurrentEDVersion(strEDVersion)
             SetCurrentEDDate(TimeHolder)
         End If
+
+        sqlCloseConnection()
 
         ShowHourglass(False)
 
