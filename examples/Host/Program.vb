@@ -7,6 +7,9 @@ Imports RdSAP2009_991
 ''' registry settings the library reads, then reads one property from the host tables (Project,
 ''' Energy with its envelopes and openings, RdSAP1) through the library and prints what it read.
 ''' Usage: Host PropertyCode OutputFolder [SQLServer [SQLDatabase]]
+''' The set-up jobs take a sample file in place of the property and folder: "Host products
+''' pcdf2009.dat" updates the product tables, "Host definitions ExternalDefinitions.xml" imports
+''' the External Definitions. The library asks its questions by message box.
 ''' </summary>
 Module Program
 
@@ -15,7 +18,7 @@ Module Program
             Console.Error.WriteLine("usage: Host PropertyCode OutputFolder [SQLServer [SQLDatabase]]")
             Return 2
         End If
-        Dim lngPropertyCode As Long = CLng(args(0))
+        Dim lngPropertyCode As Long = Val(args(0))
         Dim strOutputFolder As String = args(1)
 
         ' The installer's part: the library finds its server and catalog (ls<SQLDatabase>) here.
@@ -23,6 +26,7 @@ Module Program
         objKey.SetValue("SQLServer", If(args.Length > 2, args(2), "127.0.0.1,1433"))
         objKey.SetValue("SQLDatabase", If(args.Length > 3, args(3), "RdSAP2009"))
         objKey.Close()
+        If args(0) = "products" OrElse args(0) = "definitions" Then Return RunSetUpJob(args(0), args(1))
         IO.Directory.CreateDirectory(strOutputFolder)
 
         ' Connection 1 serves the library's own look-ups, connection 2 the host's readers.
@@ -63,6 +67,28 @@ Module Program
         objCalc.sqlCloseConnection2()
         objCalc.sqlCloseConnection()
         Return 0
+    End Function
+
+    ''' <summary>
+    ''' Puts the sample file where the library looks for it, runs the job and prints the versions
+    ''' the database now holds.
+    ''' </summary>
+    Function RunSetUpJob(ByVal strJob As String, ByVal strSampleFile As String) As Integer
+        Dim objCalc As New SAP2009Calculations
+        Dim fOK As Boolean
+        If strJob = "products" Then
+            IO.File.Copy(strSampleFile, objCalc.GetApplicationPath() & "auto_pcdf2009.dat", True)
+            fOK = objCalc.UpdateProductTables()
+        Else
+            ' Under Mono the library's fixed path c:\RdSAP2009_991\... lies under the working folder.
+            IO.Directory.CreateDirectory("c:/RdSAP2009_991/ProductDatabaseAndExternalDefinitions")
+            IO.File.Copy(strSampleFile, "c:\RdSAP2009_991\ProductDatabaseAndExternalDefinitions\ExternalDefinitions_3-9c.xml", True)
+            fOK = objCalc.ImportExternalDefinitions()
+        End If
+        objCalc.sqlOpenConnection()
+        Console.WriteLine("Product database {0}, External Definitions {1}", objCalc.GetCurrentProductDatabaseVersion(), objCalc.GetCurrentEDVersion())
+        objCalc.sqlCloseConnection()
+        Return If(fOK, 0, 1)
     End Function
 
 End Module
