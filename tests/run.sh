@@ -20,7 +20,7 @@ dotnet build tests/RdSAP2009991.Tests.vbproj -c Release -nologo -v q
 # folder; stopped by its process id when this script ends. The tests read the port from RDSAP_SQL_PORT.
 dotnet build stubs/SqlServer/SqlServer.vbproj -c Release -nologo -v q
 sqldata="$(mktemp -d)"
-dotnet stubs/SqlServer/bin/Release/net10.0/SqlServerStandIn.dll --port 0 --data "$sqldata" >"$sqldata/server.log" 2>&1 &
+dotnet stubs/SqlServer/bin/Release/net10.0/SqlServerStandIn.dll --port 0 --data "$sqldata" src/Database/*.sql >"$sqldata/server.log" 2>&1 &
 sqlpid=$!
 trap 'kill "$sqlpid" 2>/dev/null || true; rm -rf "$sqldata"' EXIT
 for _ in $(seq 1 150); do
