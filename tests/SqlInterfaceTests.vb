@@ -5,17 +5,12 @@ Imports Xunit
 ''' <summary>
 ''' Jobs J1 (SQL access through the library's interface) and J2 (filling UI lists from the database),
 ''' against the stand-in SQL Server that tests/run.sh starts. The connection settings are written to the
-''' registry as the host's installer would, pointing at the stand-in's port (RDSAP_SQL_PORT).
+''' registry by DatabaseFixture, as the host's installer would.
 ''' </summary>
+<Collection("Database")>
 Public Class SqlInterfaceTests
 
     Private Shared Function OpenInterface() As SAP2009sqlInterface
-        Dim strPort As String = Environment.GetEnvironmentVariable("RDSAP_SQL_PORT")
-        Assert.False(String.IsNullOrEmpty(strPort), "RDSAP_SQL_PORT is not set: run the tests with tests/run.sh")
-        Using objKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\AldaVia")
-            objKey.SetValue("SQLServer", "127.0.0.1," & strPort)
-            objKey.SetValue("SQLDatabase", "InterfaceTests")
-        End Using
         Dim objSql As New SAP2009sqlInterface
         Assert.True(objSql.sqlOpenConnection())
         Return objSql
