@@ -1,31 +1,31 @@
 -- RdSAP 2009 (9.91) Appendix S tables: default wall thickness and wall U-values by age band A-L.
 
--- RdSAP 2009 Table S3: default wall thickness (m) by construction and age band; walls with external or internal insulation
--- are 100 mm thicker. Scotland adds its own allowance in the library.
+-- RdSAP 2009 Table S3: default wall thickness (m) by construction and age band, with its own rows for walls with external
+-- or internal insulation. Scotland adds its own allowance in the library.
 CREATE TABLE [991 RdSAP2009-RdSAP_WallThickness] ([WallConstruction] NVARCHAR(255) NOT NULL DEFAULT '', [WallInsulation] NVARCHAR(255) NOT NULL DEFAULT '', [AgeBandA] FLOAT NOT NULL DEFAULT 0, [AgeBandB] FLOAT NOT NULL DEFAULT 0, [AgeBandC] FLOAT NOT NULL DEFAULT 0, [AgeBandD] FLOAT NOT NULL DEFAULT 0, [AgeBandE] FLOAT NOT NULL DEFAULT 0, [AgeBandF] FLOAT NOT NULL DEFAULT 0, [AgeBandG] FLOAT NOT NULL DEFAULT 0, [AgeBandH] FLOAT NOT NULL DEFAULT 0, [AgeBandI] FLOAT NOT NULL DEFAULT 0, [AgeBandJ] FLOAT NOT NULL DEFAULT 0, [AgeBandK] FLOAT NOT NULL DEFAULT 0, [AgeBandL] FLOAT NOT NULL DEFAULT 0);
 INSERT INTO [991 RdSAP2009-RdSAP_WallThickness] ([WallConstruction], [WallInsulation], [AgeBandA], [AgeBandB], [AgeBandC], [AgeBandD], [AgeBandE], [AgeBandF], [AgeBandG], [AgeBandH], [AgeBandI], [AgeBandJ], [AgeBandK], [AgeBandL]) VALUES
 ('Stone (Granite or Whin)', 'As Built', 0.5, 0.5, 0.5, 0.5, 0.45, 0.42, 0.42, 0.42, 0.45, 0.45, 0.45, 0.45),
-('Stone (Granite or Whin)', 'External', 0.6, 0.6, 0.6, 0.6, 0.55, 0.52, 0.52, 0.52, 0.55, 0.55, 0.55, 0.55),
-('Stone (Granite or Whin)', 'Internal', 0.6, 0.6, 0.6, 0.6, 0.55, 0.52, 0.52, 0.52, 0.55, 0.55, 0.55, 0.55),
+('Stone (Granite or Whin)', 'External', 0.57, 0.57, 0.57, 0.57, 0.52, 0.49, 0.49, 0.49, 0.52, 0.52, 0.52, 0.52),
+('Stone (Granite or Whin)', 'Internal', 0.57, 0.57, 0.57, 0.57, 0.52, 0.49, 0.49, 0.49, 0.52, 0.52, 0.52, 0.52),
 ('Stone (Sandstone)', 'As Built', 0.5, 0.5, 0.5, 0.5, 0.45, 0.42, 0.42, 0.42, 0.45, 0.45, 0.45, 0.45),
-('Stone (Sandstone)', 'External', 0.6, 0.6, 0.6, 0.6, 0.55, 0.52, 0.52, 0.52, 0.55, 0.55, 0.55, 0.55),
-('Stone (Sandstone)', 'Internal', 0.6, 0.6, 0.6, 0.6, 0.55, 0.52, 0.52, 0.52, 0.55, 0.55, 0.55, 0.55),
+('Stone (Sandstone)', 'External', 0.57, 0.57, 0.57, 0.57, 0.52, 0.49, 0.49, 0.49, 0.52, 0.52, 0.52, 0.52),
+('Stone (Sandstone)', 'Internal', 0.57, 0.57, 0.57, 0.57, 0.52, 0.49, 0.49, 0.49, 0.52, 0.52, 0.52, 0.52),
 ('Solid Brick', 'As Built', 0.22, 0.22, 0.22, 0.22, 0.24, 0.25, 0.27, 0.27, 0.3, 0.3, 0.3, 0.3),
-('Solid Brick', 'External', 0.32, 0.32, 0.32, 0.32, 0.34, 0.35, 0.37, 0.37, 0.4, 0.4, 0.4, 0.4),
-('Solid Brick', 'Internal', 0.32, 0.32, 0.32, 0.32, 0.34, 0.35, 0.37, 0.37, 0.4, 0.4, 0.4, 0.4),
+('Solid Brick', 'External', 0.29, 0.29, 0.29, 0.29, 0.31, 0.32, 0.34, 0.34, 0.37, 0.37, 0.37, 0.37),
+('Solid Brick', 'Internal', 0.29, 0.29, 0.29, 0.29, 0.31, 0.32, 0.34, 0.34, 0.37, 0.37, 0.37, 0.37),
 ('Cavity', 'As Built', 0.25, 0.25, 0.25, 0.25, 0.25, 0.26, 0.27, 0.27, 0.3, 0.3, 0.3, 0.3),
 ('Cavity', 'Filled Cavity', 0.25, 0.25, 0.25, 0.25, 0.25, 0.26, 0.27, 0.27, 0.3, 0.3, 0.3, 0.3),
 ('Cavity', 'External', 0.35, 0.35, 0.35, 0.35, 0.35, 0.36, 0.37, 0.37, 0.4, 0.4, 0.4, 0.4),
 ('Cavity', 'Internal', 0.35, 0.35, 0.35, 0.35, 0.35, 0.36, 0.37, 0.37, 0.4, 0.4, 0.4, 0.4),
 ('Timber Frame', 'As Built', 0.15, 0.15, 0.15, 0.25, 0.27, 0.27, 0.27, 0.27, 0.3, 0.3, 0.3, 0.3),
 ('Timber Frame', 'External', 0.25, 0.25, 0.25, 0.35, 0.37, 0.37, 0.37, 0.37, 0.4, 0.4, 0.4, 0.4),
-('Timber Frame', 'Internal', 0.25, 0.25, 0.25, 0.35, 0.37, 0.37, 0.37, 0.37, 0.4, 0.4, 0.4, 0.4),
+('Timber Frame', 'Internal', 0.2, 0.2, 0.2, 0.29, 0.31, 0.27, 0.27, 0.27, 0.3, 0.3, 0.3, 0.3),
 ('Cob', 'As Built', 0.54, 0.54, 0.54, 0.54, 0.54, 0.54, 0.56, 0.56, 0.59, 0.59, 0.59, 0.59),
-('Cob', 'External', 0.64, 0.64, 0.64, 0.64, 0.64, 0.64, 0.66, 0.66, 0.69, 0.69, 0.69, 0.69),
-('Cob', 'Internal', 0.64, 0.64, 0.64, 0.64, 0.64, 0.64, 0.66, 0.66, 0.69, 0.69, 0.69, 0.69),
+('Cob', 'External', 0.59, 0.59, 0.59, 0.59, 0.59, 0.59, 0.61, 0.61, 0.64, 0.64, 0.64, 0.64),
+('Cob', 'Internal', 0.59, 0.59, 0.59, 0.59, 0.59, 0.59, 0.61, 0.61, 0.64, 0.64, 0.64, 0.64),
 ('System Build', 'As Built', 0.25, 0.25, 0.25, 0.25, 0.25, 0.3, 0.3, 0.3, 0.3, 0.3, 0.3, 0.3),
-('System Build', 'External', 0.35, 0.35, 0.35, 0.35, 0.35, 0.4, 0.4, 0.4, 0.4, 0.4, 0.4, 0.4),
-('System Build', 'Internal', 0.35, 0.35, 0.35, 0.35, 0.35, 0.4, 0.4, 0.4, 0.4, 0.4, 0.4, 0.4);
+('System Build', 'External', 0.32, 0.32, 0.32, 0.32, 0.32, 0.37, 0.37, 0.37, 0.37, 0.37, 0.37, 0.37),
+('System Build', 'Internal', 0.32, 0.32, 0.32, 0.32, 0.32, 0.37, 0.37, 0.37, 0.37, 0.37, 0.37, 0.37);
 
 -- RdSAP 2009 Tables S6 (England and Wales), S7 (Scotland) and S8 (Northern Ireland): wall U-values (W/m2K) by construction,
 -- insulation and age band. Stone walls of bands A-E are also computed from thickness by the library (S5.1).
@@ -42,7 +42,7 @@ INSERT INTO [991 RdSAP2009-RDSAP_WallUValues] ([Region], [WallConstruction], [Wa
 ('England and Wales', 'Cob', 'External/Internal, 100mm', 0.26, 0.26, 0.26, 0.26, 0.26, 0.26, 0.24, 0.24, 0.21, 0.19, 0.17, 0.17),
 ('England and Wales', 'Cob', 'External/Internal, 150mm', 0.2, 0.2, 0.2, 0.2, 0.2, 0.2, 0.18, 0.18, 0.17, 0.15, 0.14, 0.14),
 ('England and Wales', 'Cavity', 'As Built', 2.1, 1.6, 1.6, 1.6, 1.6, 1, 0.6, 0.6, 0.45, 0.35, 0.3, 0.28),
-('England and Wales', 'Cavity', 'Filled Cavity', 0.5, 0.5, 0.5, 0.5, 0.5, 0.4, 0.35, 0.35, 0.35, 0.35, 0.3, 0.28),
+('England and Wales', 'Cavity', 'Filled Cavity', 0.5, 0.5, 0.5, 0.5, 0.5, 0.4, 0.35, 0.35, 0.45, 0.35, 0.3, 0.28),
 ('England and Wales', 'Cavity', 'External/Internal, 50mm', 0.31, 0.31, 0.31, 0.31, 0.31, 0.31, 0.27, 0.27, 0.25, 0.25, 0.21, 0.21),
 ('England and Wales', 'Cavity', 'External/Internal, 100mm', 0.22, 0.22, 0.22, 0.22, 0.22, 0.22, 0.2, 0.2, 0.19, 0.19, 0.17, 0.17),
 ('England and Wales', 'Cavity', 'External/Internal, 150mm', 0.17, 0.17, 0.17, 0.17, 0.17, 0.17, 0.16, 0.16, 0.15, 0.15, 0.14, 0.14),
@@ -64,7 +64,7 @@ INSERT INTO [991 RdSAP2009-RDSAP_WallUValues] ([Region], [WallConstruction], [Wa
 ('Scotland', 'Cob', 'External/Internal, 100mm', 0.26, 0.26, 0.26, 0.26, 0.26, 0.26, 0.24, 0.24, 0.21, 0.19, 0.17, 0.17),
 ('Scotland', 'Cob', 'External/Internal, 150mm', 0.2, 0.2, 0.2, 0.2, 0.2, 0.2, 0.18, 0.18, 0.17, 0.15, 0.14, 0.14),
 ('Scotland', 'Cavity', 'As Built', 2.1, 1.6, 1.6, 1.6, 1.6, 1, 0.6, 0.45, 0.45, 0.3, 0.25, 0.22),
-('Scotland', 'Cavity', 'Filled Cavity', 0.5, 0.5, 0.5, 0.5, 0.5, 0.4, 0.35, 0.35, 0.35, 0.3, 0.25, 0.22),
+('Scotland', 'Cavity', 'Filled Cavity', 0.5, 0.5, 0.5, 0.5, 0.5, 0.4, 0.35, 0.45, 0.45, 0.3, 0.25, 0.22),
 ('Scotland', 'Cavity', 'External/Internal, 50mm', 0.31, 0.31, 0.31, 0.31, 0.31, 0.31, 0.27, 0.27, 0.25, 0.25, 0.21, 0.21),
 ('Scotland', 'Cavity', 'External/Internal, 100mm', 0.22, 0.22, 0.22, 0.22, 0.22, 0.22, 0.2, 0.2, 0.19, 0.19, 0.17, 0.17),
 ('Scotland', 'Cavity', 'External/Internal, 150mm', 0.17, 0.17, 0.17, 0.17, 0.17, 0.17, 0.16, 0.16, 0.15, 0.15, 0.14, 0.14),
@@ -86,7 +86,7 @@ INSERT INTO [991 RdSAP2009-RDSAP_WallUValues] ([Region], [WallConstruction], [Wa
 ('Northern Ireland', 'Cob', 'External/Internal, 100mm', 0.26, 0.26, 0.26, 0.26, 0.26, 0.26, 0.24, 0.24, 0.21, 0.19, 0.17, 0.17),
 ('Northern Ireland', 'Cob', 'External/Internal, 150mm', 0.2, 0.2, 0.2, 0.2, 0.2, 0.2, 0.18, 0.18, 0.17, 0.15, 0.14, 0.14),
 ('Northern Ireland', 'Cavity', 'As Built', 2.1, 1.6, 1.6, 1.6, 1.6, 1, 0.6, 0.45, 0.45, 0.4, 0.3, 0.28),
-('Northern Ireland', 'Cavity', 'Filled Cavity', 0.5, 0.5, 0.5, 0.5, 0.5, 0.4, 0.35, 0.35, 0.35, 0.35, 0.3, 0.28),
+('Northern Ireland', 'Cavity', 'Filled Cavity', 0.5, 0.5, 0.5, 0.5, 0.5, 0.4, 0.35, 0.45, 0.45, 0.35, 0.3, 0.28),
 ('Northern Ireland', 'Cavity', 'External/Internal, 50mm', 0.31, 0.31, 0.31, 0.31, 0.31, 0.31, 0.27, 0.27, 0.25, 0.25, 0.21, 0.21),
 ('Northern Ireland', 'Cavity', 'External/Internal, 100mm', 0.22, 0.22, 0.22, 0.22, 0.22, 0.22, 0.2, 0.2, 0.19, 0.19, 0.17, 0.17),
 ('Northern Ireland', 'Cavity', 'External/Internal, 150mm', 0.17, 0.17, 0.17, 0.17, 0.17, 0.17, 0.16, 0.16, 0.15, 0.15, 0.14, 0.14),
