@@ -386,7 +386,7 @@ Partial Public Class RdSAP2009Calculations
 
         ' Horizontal rooflights skip the orientation lookup and always get the not-north code.
         If fRooflight And strOrientation = "Horizontal" Then
-            intOpeningTypeCode = sapOpeningType.sapOpeningType_RooflightSlopeLessThan70
+            intOpeningTypeCode = sapOpeningType.sapOpeningType_RooflightLessThan70
             lngOrientationCode = lngOrientationNotNorth
         Else
             intOpeningTypeCode = IIf(fRooflight, sapOpeningType.sapOpeningType_RooflightGreaterThan70, sapOpeningType.sapOpeningType_Window)

@@ -57,7 +57,7 @@ Partial Public Class RdSAP2009Calculations
     ByVal strInsulationThickness As String,
     ByVal fUValueKnown As Boolean,
     ByVal dblUValue As Double,
-    ByVal strRoofConstructionForRoofRooms As String,
+    Optional ByVal strRoofConstructionForRoofRooms As String = Nothing,
     Optional ByVal dblHighestUValue As Double = Nothing
     ) As String
 
