@@ -9,7 +9,8 @@ Partial Public Class RdSAP2009Calculations
     ''' Expands the RdSAP 2009 (9.91) survey objRdData into the full SAP data objData by the rules
     ''' of SAP 2009 Appendix S, then rates it with CalculateSAP2009 into objCalc unless
     ''' fConvertOnly. The envelope and window index fields are left 1-based for RDAdjustIndexes, and
-    ''' the derived U-values and areas are written back to objRdData. A missing required answer
+    ''' the derived U-values and areas are written back to objRdData, with the results of a SAP
+    ''' rating that FormatReducedEnergyCalculatedFields saves. A missing required answer
     ''' stops the run with ErrorFieldNameRDSAP and ErrorPageIndexRDSAP set. fStandalone goes to
     ''' CalculateSAP2009, which shows its error message only then.
     ''' </summary>
@@ -45,6 +46,23 @@ Partial Public Class RdSAP2009Calculations
 
         If fOK And Not fConvertOnly Then
             fOK = CalculateSAP2009(objData, objCalc, intCalculationType, fStandalone)
+            If fOK And intCalculationType = sapCalculationType.sapCalculationType_SAP Then
+                objRdData.SAPValue = objData.SAPValue
+                objRdData.SAPrating = CInt(objData.SAPrating)
+                objRdData.SAPBand = objData.SAPBand
+                objRdData.EIValue = objData.EIValue
+                objRdData.EIRating = CInt(objData.EIRating)
+                objRdData.EIBand = objData.EIBand
+                objRdData.RHISpaceHeating = objData.RHISpaceHeating
+                objRdData.RHIWaterHeating = objData.RHIWaterHeating
+                objRdData.CO2Emissions = objData.CO2Emissions
+                objRdData.CO2EmissionsM2 = objData.CO2EmissionsM2
+                objRdData.CO2EmissionsKG = objData.CO2EmissionsKG
+                objRdData.PrimaryEnergy = objData.PrimaryEnergy
+                objRdData.PrimaryEnergyM2 = objData.PrimaryEnergyM2
+                objRdData.EnergyCost = objData.EnergyCost
+                objRdData.EnergyCostM2 = objData.EnergyCostM2
+            End If
             If Not fOK Then
                 strErrorFieldNameRDSAP = ErrorFieldName
                 lngErrorPageIndexRDSAP = ErrorPageIndex

@@ -5,7 +5,8 @@ Imports RdSAP2009_991
 ''' <summary>
 ''' The library's example host: it does the assessor application's part and no more. It writes the
 ''' registry settings the library reads, then reads one property from the host tables (Project,
-''' Energy with its envelopes and openings, RdSAP1) through the library and prints what it read.
+''' Energy with its envelopes and openings, or the RdSAP survey in RdSAP1-3) through the library and
+''' prints what it read; an RdSAP survey is rated and saved back with its results.
 ''' Usage: Host PropertyCode OutputFolder [SQLServer [SQLDatabase]]
 ''' The set-up jobs take a sample file in place of the property and folder: "Host products
 ''' pcdf2009.dat" updates the product tables, "Host definitions ExternalDefinitions.xml" imports
@@ -30,8 +31,9 @@ Module Program
         IO.Directory.CreateDirectory(strOutputFolder)
 
         ' Connection 1 serves the library's own look-ups, connection 2 the host's readers.
-        Dim objCalc As New SAP2009Calculations
+        Dim objCalc As New RdSAP2009Calculations
         Dim dr As SqlDataReader = Nothing
+        Dim intResult As Integer = 0
         Dim strWhere As String = "PropertyCode = " & lngPropertyCode
         objCalc.sqlOpenConnection()
         objCalc.sqlOpenConnection2()
@@ -61,11 +63,57 @@ Module Program
                 Console.WriteLine("  opening {0} '{1}' in envelope {2}: {3} m2, U {4}, g {5}", objOpening.OpeningCode, objOpening.Name, objOpening.EnvelopeCode, objOpening.Area, objOpening.UValue, objOpening.GValue)
             Next
         ElseIf objCalc.sqlCount("RdSAP1", strWhere) > 0 Then
-            Console.WriteLine("RdSAP survey (RdSAP1, RdSAP2, RdSAP3)")
+            ' The reader on Energy found no row but is still open on connection 2.
+            objCalc.sqlCloseDR(dr)
+            intResult = RateSurvey(objCalc, strWhere)
         End If
 
         objCalc.sqlCloseConnection2()
         objCalc.sqlCloseConnection()
+        Return intResult
+    End Function
+
+    ''' <summary>
+    ''' Reads the RdSAP survey from RdSAP1, RdSAP2 and RdSAP3 (a reader each, open at once), rates
+    ''' it with CalculateRDSAP2009, prints the rating and the main elements, and saves the survey
+    ''' (with its results and derived values) and the calculation back with the Format* output.
+    ''' </summary>
+    Function RateSurvey(ByVal objCalc As RdSAP2009Calculations, ByVal strWhere As String) As Integer
+        Dim objHost As New SAP2009sqlInterface
+        Dim dr As SqlDataReader = Nothing
+        Dim dr2 As SqlDataReader = Nothing
+        Dim dr3 As SqlDataReader = Nothing
+        Dim objSurvey As SAP2009Calculations.RdSAP2009Data = objCalc.InitReducedEnergyData()
+        Dim objEnergy As SAP2009Calculations.SAP2009Data = Nothing
+        Dim objResults As New SAP2009Calculations.SAP2009XMLresults
+
+        objHost.sqlOpenConnection()
+        objHost.sqlOpenConnection2()
+        objCalc.sqlOpenDR(dr, "RdSAP1", Nothing, strWhere, Nothing, 0, 2)
+        objHost.sqlOpenDR(dr2, "RdSAP2", Nothing, strWhere, Nothing, 0, 1)
+        objHost.sqlOpenDR(dr3, "RdSAP3", Nothing, strWhere, Nothing, 0, 2)
+        objCalc.ReadReducedEnergyData(dr, dr2, dr3, objSurvey)
+        objCalc.sqlCloseDR(dr) : objHost.sqlCloseDR(dr2) : objHost.sqlCloseDR(dr3)
+        Console.WriteLine("RdSAP survey: {0} {1}, age band {2}, {3} ({4})", objSurvey.DwellingType2, objSurvey.DwellingType1, objSurvey.AgeBandMain, objSurvey.Region, objSurvey.Region2)
+        Console.WriteLine("Main heating: {0}, {1}, {2}", objSurvey.PrimaryHeatingType2, objSurvey.PrimaryHeatingType3, objSurvey.PrimaryHeatingType4)
+
+        If Not objCalc.CalculateRDSAP2009(objSurvey, objEnergy, objResults, SAP2009Calculations.sapCalculationType.sapCalculationType_SAP, False, 0, Nothing, False, True) Then
+            Console.Error.WriteLine("Not rated: {0} (survey field {1}, page {2})", objCalc.ErrorMessage, objCalc.ErrorFieldNameRDSAP, objCalc.ErrorPageIndexRDSAP)
+            Return 1
+        End If
+        Console.WriteLine("Total floor area {0:0.00} m2; walls U {1}, roof U {2}, floor U {3}", objResults.dblField4, objSurvey.WallUValueMain, objSurvey.RoofUValueMain, objSurvey.GroundFloorUValue)
+        Console.WriteLine("SAP rating {0} (band {1}), fuel costs {2:0} a year", objResults.SAPrating, objResults.SAPBand, objResults.EnergyCost)
+
+        For intTable As Integer = 1 To 3
+            objHost.sqlUpdate("RdSAP" & intTable, objCalc.FormatReducedEnergyFields(objSurvey, intTable), strWhere)
+        Next
+        If objHost.sqlCount("CalculationsBoth", strWhere) > 0 Then
+            objHost.sqlUpdate("CalculationsBoth", objCalc.FormatUpdate_CalculationsBoth(objResults), strWhere)
+        Else
+            objHost.sqlAppend("CalculationsBoth", objCalc.FormatAppend1_CalculationsBoth(), objCalc.FormatAppend2_CalculationsBoth(objResults))
+        End If
+        objHost.sqlCloseConnection2()
+        objHost.sqlCloseConnection()
         Return 0
     End Function
 
