@@ -369,6 +369,7 @@ Partial Public Class RdSAP2009Calculations
                 ' No main heating: portable electric heaters without thermostatic control.
                 .PrimaryHeatingType = "Individual heating system"
                 .PrimaryHeatingFuel = "Electricity"
+                .FuelCodePrimary = 30
                 .BoilerSelect = BOILER_SOURCE_LIST
                 .BoilerType = "Electric room htrs"
                 .BoilerOptions = "Portable electric htrs"

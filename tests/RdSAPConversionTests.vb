@@ -428,6 +428,7 @@ Public Class RdSAPConversionTests
         Dim objData As SAP2009Calculations.SAP2009Data = Converted(re)
         Assert.Equal(693L, objData.HeatingCodePrimary)
         Assert.Equal("Electricity", objData.PrimaryHeatingFuel)
+        Assert.Equal(30L, objData.FuelCodePrimary)
         Assert.Equal(6, objData.PrimaryHeatingGroup)
 
         ' A combi heats the water itself, without a cylinder; a room thermostat is its interlock.
