@@ -4,7 +4,8 @@
 -- (gas and oil boilers), one row per fuel. PrimaryHeatingType / PrimaryHeatingFuel / BoilerType / BoilerOptions are the four
 -- levels the library selects a system by; Group: 1 boilers, 2 heat pumps (wet), 3 community, 4 storage heaters, 5 warm air,
 -- 6 room heaters, 7 other electric systems. The flags say what the system is and which further inputs it takes.
-CREATE TABLE [991 RdSAP2009-SAP_HeatingSystems] ([HeatingCode] INT NOT NULL DEFAULT 0, [PrimaryHeatingType] NVARCHAR(255) NOT NULL DEFAULT '', [PrimaryHeatingFuel] NVARCHAR(255) NOT NULL DEFAULT '', [BoilerType] NVARCHAR(255) NOT NULL DEFAULT '', [BoilerOptions] NVARCHAR(255) NOT NULL DEFAULT '', [Group] INT NOT NULL DEFAULT 0, [HETASEfficiency] FLOAT NOT NULL DEFAULT 0, [EfficiencyWinter] FLOAT NOT NULL DEFAULT 0, [FlueType] NVARCHAR(255) NOT NULL DEFAULT '', [WetSystem] BIT NOT NULL DEFAULT 0, [Condensing] BIT NOT NULL DEFAULT 0, [Combi] BIT NOT NULL DEFAULT 0, [StorageCombi] BIT NOT NULL DEFAULT 0, [GasOilBoiler] BIT NOT NULL DEFAULT 0, [AutoFanAssisted] BIT NOT NULL DEFAULT 0, [FanAssisted] BIT NOT NULL DEFAULT 0, [WarmAir] BIT NOT NULL DEFAULT 0, [FGHRS] BIT NOT NULL DEFAULT 0, [OilPump] BIT NOT NULL DEFAULT 0, [Flue] BIT NOT NULL DEFAULT 0, [EmitterType] BIT NOT NULL DEFAULT 0, [ElectricBoiler] BIT NOT NULL DEFAULT 0, [SolidFuelBoiler] BIT NOT NULL DEFAULT 0, [SystemTypeThermalStore] BIT NOT NULL DEFAULT 0, [ExcludeRDSAP] BIT NOT NULL DEFAULT 0);
+-- Responsiveness: Table 4a responsiveness of the systems whose emitters are not radiators or underfloor pipes (Table 4d).
+CREATE TABLE [991 RdSAP2009-SAP_HeatingSystems] ([HeatingCode] INT NOT NULL DEFAULT 0, [PrimaryHeatingType] NVARCHAR(255) NOT NULL DEFAULT '', [PrimaryHeatingFuel] NVARCHAR(255) NOT NULL DEFAULT '', [BoilerType] NVARCHAR(255) NOT NULL DEFAULT '', [BoilerOptions] NVARCHAR(255) NOT NULL DEFAULT '', [Group] INT NOT NULL DEFAULT 0, [HETASEfficiency] FLOAT NOT NULL DEFAULT 0, [EfficiencyWinter] FLOAT NOT NULL DEFAULT 0, [FlueType] NVARCHAR(255) NOT NULL DEFAULT '', [WetSystem] BIT NOT NULL DEFAULT 0, [Condensing] BIT NOT NULL DEFAULT 0, [Combi] BIT NOT NULL DEFAULT 0, [StorageCombi] BIT NOT NULL DEFAULT 0, [GasOilBoiler] BIT NOT NULL DEFAULT 0, [AutoFanAssisted] BIT NOT NULL DEFAULT 0, [FanAssisted] BIT NOT NULL DEFAULT 0, [WarmAir] BIT NOT NULL DEFAULT 0, [FGHRS] BIT NOT NULL DEFAULT 0, [OilPump] BIT NOT NULL DEFAULT 0, [Flue] BIT NOT NULL DEFAULT 0, [EmitterType] BIT NOT NULL DEFAULT 0, [ElectricBoiler] BIT NOT NULL DEFAULT 0, [SolidFuelBoiler] BIT NOT NULL DEFAULT 0, [SystemTypeThermalStore] BIT NOT NULL DEFAULT 0, [ExcludeRDSAP] BIT NOT NULL DEFAULT 0, [Responsiveness] FLOAT NOT NULL DEFAULT 1);
 INSERT INTO [991 RdSAP2009-SAP_HeatingSystems] ([HeatingCode], [PrimaryHeatingType], [PrimaryHeatingFuel], [BoilerType], [BoilerOptions], [Group], [HETASEfficiency], [EfficiencyWinter], [FlueType], [WetSystem], [Condensing], [Combi], [StorageCombi], [GasOilBoiler], [AutoFanAssisted], [FanAssisted], [WarmAir], [FGHRS], [OilPump], [Flue], [EmitterType], [ElectricBoiler], [SolidFuelBoiler], [SystemTypeThermalStore], [ExcludeRDSAP]) VALUES
 (101, 'Individual heating system', 'Gas', 'Gas boilers 1998 or later', 'Regular non-condensing with automatic ignition', 1, 0, 73, 'Balanced', 1, 0, 0, 0, 1, 1, 1, 0, 0, 0, 1, 1, 0, 0, 1, 0),
 (101, 'Individual heating system', 'LPG', 'Gas boilers 1998 or later', 'Regular non-condensing with automatic ignition', 1, 0, 73, 'Balanced', 1, 0, 0, 0, 1, 1, 1, 0, 0, 0, 1, 1, 0, 0, 1, 0),
@@ -30,8 +31,8 @@ INSERT INTO [991 RdSAP2009-SAP_HeatingSystems] ([HeatingCode], [PrimaryHeatingTy
 (111, 'Individual heating system', 'LPG', 'Gas boilers Pre 1998, fan assisted flue', 'Combi', 1, 0, 71, 'Balanced', 1, 0, 1, 0, 1, 1, 0, 0, 0, 0, 1, 1, 0, 0, 0, 0),
 (112, 'Individual heating system', 'Gas', 'Gas boilers Pre 1998, fan assisted flue', 'Condensing combi', 1, 0, 84, 'Balanced', 1, 1, 1, 0, 1, 1, 0, 0, 1, 0, 1, 1, 0, 0, 0, 0),
 (112, 'Individual heating system', 'LPG', 'Gas boilers Pre 1998, fan assisted flue', 'Condensing combi', 1, 0, 84, 'Balanced', 1, 1, 1, 0, 1, 1, 0, 0, 1, 0, 1, 1, 0, 0, 0, 0),
-(113, 'Individual heating system', 'Gas', 'Gas boilers Pre 1998, fan assisted flue', 'Regular, condensing', 1, 0, 85, 'Balanced', 1, 1, 0, 0, 1, 1, 0, 0, 1, 0, 1, 1, 0, 0, 1, 0),
-(113, 'Individual heating system', 'LPG', 'Gas boilers Pre 1998, fan assisted flue', 'Regular, condensing', 1, 0, 85, 'Balanced', 1, 1, 0, 0, 1, 1, 0, 0, 1, 0, 1, 1, 0, 0, 1, 0),
+(113, 'Individual heating system', 'Gas', 'Gas boilers Pre 1998, fan assisted flue', 'Condensing', 1, 0, 85, 'Balanced', 1, 1, 0, 0, 1, 1, 0, 0, 1, 0, 1, 1, 0, 0, 1, 0),
+(113, 'Individual heating system', 'LPG', 'Gas boilers Pre 1998, fan assisted flue', 'Condensing', 1, 0, 85, 'Balanced', 1, 1, 0, 0, 1, 1, 0, 0, 1, 0, 1, 1, 0, 0, 1, 0),
 (114, 'Individual heating system', 'Gas', 'Gas boilers Pre 1998, balanced or open flue', 'Regular, wall mounted', 1, 0, 65, 'Open', 1, 0, 0, 0, 1, 0, 0, 0, 0, 0, 1, 1, 0, 0, 1, 0),
 (114, 'Individual heating system', 'LPG', 'Gas boilers Pre 1998, balanced or open flue', 'Regular, wall mounted', 1, 0, 65, 'Open', 1, 0, 0, 0, 1, 0, 0, 0, 0, 0, 1, 1, 0, 0, 1, 0),
 (115, 'Individual heating system', 'Gas', 'Gas boilers Pre 1998, balanced or open flue', 'Regular, floor mounted, pre 1979', 1, 0, 55, 'Open', 1, 0, 0, 0, 1, 0, 0, 0, 0, 0, 1, 1, 0, 0, 1, 0),
@@ -266,6 +267,18 @@ INSERT INTO [991 RdSAP2009-SAP_HeatingSystems] ([HeatingCode], [PrimaryHeatingTy
 (303, 'Community scheme', 'Electricity', 'Heat pump', 'N/A', 3, 0, 320, 'None', 1, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1, 0, 0, 0, 0),
 (304, 'Community scheme', 'Waste heat', 'Waste heat', 'N/A', 3, 0, 100, 'None', 1, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1, 0, 0, 0, 0),
 (305, 'Community scheme', 'Geothermal', 'Geothermal', 'N/A', 3, 0, 100, 'None', 1, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1, 0, 0, 0, 0);
+UPDATE [991 RdSAP2009-SAP_HeatingSystems] SET [Responsiveness] = 0 WHERE [BoilerOptions] = 'Old (large volume) storage htrs';
+UPDATE [991 RdSAP2009-SAP_HeatingSystems] SET [Responsiveness] = 0.2 WHERE [BoilerOptions] = 'Slimline storage htrs';
+UPDATE [991 RdSAP2009-SAP_HeatingSystems] SET [Responsiveness] = 0.2 WHERE [BoilerOptions] = 'Convector storage htrs';
+UPDATE [991 RdSAP2009-SAP_HeatingSystems] SET [Responsiveness] = 0.4 WHERE [BoilerOptions] = 'Fan storage htrs';
+UPDATE [991 RdSAP2009-SAP_HeatingSystems] SET [Responsiveness] = 0.4 WHERE [BoilerOptions] = 'Slimline storage htrs with Celect-type control';
+UPDATE [991 RdSAP2009-SAP_HeatingSystems] SET [Responsiveness] = 0.4 WHERE [BoilerOptions] = 'Convector storage htrs with Celect-type control';
+UPDATE [991 RdSAP2009-SAP_HeatingSystems] SET [Responsiveness] = 0.6 WHERE [BoilerOptions] = 'Fan storage htrs with Celect-type control';
+UPDATE [991 RdSAP2009-SAP_HeatingSystems] SET [Responsiveness] = 0.6 WHERE [BoilerOptions] = 'Integrated storage/direct acting htr';
+UPDATE [991 RdSAP2009-SAP_HeatingSystems] SET [Responsiveness] = 0 WHERE [BoilerOptions] = 'In concrete slab';
+UPDATE [991 RdSAP2009-SAP_HeatingSystems] SET [Responsiveness] = 0.25 WHERE [BoilerOptions] = 'Integrated';
+UPDATE [991 RdSAP2009-SAP_HeatingSystems] SET [Responsiveness] = 0.5 WHERE [BoilerOptions] = 'Integrated with low tariff ctl';
+UPDATE [991 RdSAP2009-SAP_HeatingSystems] SET [Responsiveness] = 0.75 WHERE [BoilerOptions] = 'In thin screed';
 
 -- SAP 2009 Table 4a room heaters as secondary heating: fuel (HeatingType1), heater (HeatingType2), and its flue.
 CREATE TABLE [991 RdSAP2009-SAP_SecondaryHeating] ([HeatingType1] NVARCHAR(255) NOT NULL DEFAULT '', [HeatingType2] NVARCHAR(255) NOT NULL DEFAULT '', [FlueType] NVARCHAR(255) NOT NULL DEFAULT '');
@@ -332,63 +345,64 @@ INSERT INTO [991 RdSAP2009-SAP_SecondaryHeating] ([HeatingType1], [HeatingType2]
 ('Bioethanol from any biomass source', 'Bioethanol fire', 'None');
 
 -- SAP 2009 Table 4e heating controls by heating group (as SAP_HeatingSystems.Group), with the EPC energy efficiency rating of
--- the controls (1-5) and whether they meet the Domestic Heating Compliance Guide minimum (CompliantElectric: electric room heaters).
-CREATE TABLE [991 RdSAP2009-SAP_HeatingSystemControls] ([Group] INT NOT NULL DEFAULT 0, [ControlType] NVARCHAR(255) NOT NULL DEFAULT '', [EnergyRating] INT NOT NULL DEFAULT 0, [Compliant] BIT NOT NULL DEFAULT 0, [CompliantElectric] BIT NOT NULL DEFAULT 0);
-INSERT INTO [991 RdSAP2009-SAP_HeatingSystemControls] ([Group], [ControlType], [EnergyRating], [Compliant], [CompliantElectric]) VALUES
-(1, 'No time or thermostatic control of room temperature', 1, 0, 0),
-(1, 'Programmer, no room thermostat', 1, 0, 0),
-(1, 'Room thermostat only', 2, 0, 0),
-(1, 'Programmer and room thermostat', 3, 0, 0),
-(1, 'Programmer and room thermostat (delayed start)', 3, 0, 0),
-(1, 'Programmer and at least two room thermostats', 4, 1, 1),
-(1, 'Programmer and at least two room thermostats (delayed start)', 4, 1, 1),
-(1, 'Programmer, room thermostat and TRVs', 4, 1, 1),
-(1, 'Programmer, room thermostat and TRVs (delayed start)', 4, 1, 1),
-(1, 'TRVs and bypass', 2, 0, 0),
-(1, 'Programmer, TRVs and bypass', 3, 0, 0),
-(1, 'Programmer, TRVs and flow switch', 4, 1, 1),
-(1, 'Programmer, TRVs and boiler energy manager', 4, 1, 1),
-(1, 'Time and temperature zone control', 5, 1, 1),
-(1, 'Time and temperature zone control (delayed start)', 5, 1, 1),
-(2, 'No time or thermostatic control of room temperature', 1, 0, 0),
-(2, 'Programmer, no room thermostat', 1, 0, 0),
-(2, 'Room thermostat only', 2, 0, 0),
-(2, 'Programmer and room thermostat', 3, 1, 1),
-(2, 'Programmer and room thermostat (delayed start)', 3, 1, 1),
-(2, 'Programmer and at least two room thermostats', 4, 1, 1),
-(2, 'Programmer and at least two room thermostats (delayed start)', 4, 1, 1),
-(2, 'Programmer, room thermostat and TRVs', 4, 1, 1),
-(2, 'Programmer, room thermostat and TRVs (delayed start)', 4, 1, 1),
-(2, 'Programmer, TRVs and bypass', 3, 1, 1),
-(2, 'Time and temperature zone control', 5, 1, 1),
-(2, 'Time and temperature zone control (delayed start)', 5, 1, 1),
-(3, 'Flat rate charging, no thermostatic control of room temperature', 1, 0, 0),
-(3, 'Flat rate charging, programmer, no room thermostat', 1, 0, 0),
-(3, 'Flat rate charging, room thermostat only', 2, 0, 0),
-(3, 'Flat rate charging, programmer and room thermostat', 3, 0, 0),
-(3, 'Flat rate charging, TRVs', 3, 0, 0),
-(3, 'Flat rate charging, programmer and TRVs', 4, 1, 1),
-(3, 'Charging system linked to use of community heating, room thermostat only', 3, 0, 0),
-(3, 'Charging system linked to use of community heating, programmer and room thermostat', 4, 1, 1),
-(3, 'Charging system linked to use of community heating, TRVs', 4, 1, 1),
-(3, 'Charging system linked to use of community heating, programmer and TRVs', 5, 1, 1),
-(4, 'Manual charge control', 2, 0, 0),
-(4, 'Automatic charge control', 3, 1, 1),
-(4, 'Celect-type controls', 4, 1, 1),
-(5, 'No time or thermostatic control of room temperature', 1, 0, 0),
-(5, 'Programmer, no room thermostat', 1, 0, 0),
-(5, 'Room thermostat only', 2, 0, 0),
-(5, 'Programmer and room thermostat', 3, 1, 1),
-(5, 'Programmer and at least two room thermostats', 4, 1, 1),
-(5, 'Time and temperature zone control', 5, 1, 1),
-(6, 'No thermostatic control of room temperature', 1, 0, 0),
-(6, 'Appliance thermostats', 3, 1, 0),
-(6, 'Programmer and appliance thermostats', 4, 1, 1),
-(6, 'Room thermostats only', 3, 1, 0),
-(6, 'Programmer and room thermostats', 4, 1, 1),
-(7, 'No time or thermostatic control of room temperature', 1, 0, 0),
-(7, 'Programmer, no room thermostat', 1, 0, 0),
-(7, 'Room thermostat only', 2, 0, 0),
-(7, 'Programmer and room thermostat', 3, 1, 1),
-(7, 'Temperature zone control', 3, 1, 1),
-(7, 'Time and temperature zone control', 4, 1, 1);
+-- the controls (1-5) and whether they meet the Domestic Heating Compliance Guide minimum (CompliantElectric: electric room heaters);
+-- Control: the Table 4e control type (1-3) the mean internal temperature takes, TemperatureAdjustment its Table 4e adjustment (degC).
+CREATE TABLE [991 RdSAP2009-SAP_HeatingSystemControls] ([Group] INT NOT NULL DEFAULT 0, [ControlType] NVARCHAR(255) NOT NULL DEFAULT '', [EnergyRating] INT NOT NULL DEFAULT 0, [Compliant] BIT NOT NULL DEFAULT 0, [CompliantElectric] BIT NOT NULL DEFAULT 0, [Control] INT NOT NULL DEFAULT 1, [TemperatureAdjustment] FLOAT NOT NULL DEFAULT 0);
+INSERT INTO [991 RdSAP2009-SAP_HeatingSystemControls] ([Group], [ControlType], [EnergyRating], [Compliant], [CompliantElectric], [Control], [TemperatureAdjustment]) VALUES
+(1, 'No time or thermostatic control of room temperature', 1, 0, 0, 1, 0.6),
+(1, 'Programmer, no room thermostat', 1, 0, 0, 1, 0.6),
+(1, 'Room thermostat only', 2, 0, 0, 1, 0),
+(1, 'Programmer and room thermostat', 3, 0, 0, 1, 0),
+(1, 'Programmer and room thermostat (delayed start)', 3, 0, 0, 1, -0.15),
+(1, 'Programmer and at least two room thermostats', 4, 1, 1, 2, 0),
+(1, 'Programmer and at least two room thermostats (delayed start)', 4, 1, 1, 2, -0.15),
+(1, 'Programmer, room thermostat and TRVs', 4, 1, 1, 2, 0),
+(1, 'Programmer, room thermostat and TRVs (delayed start)', 4, 1, 1, 2, -0.15),
+(1, 'TRVs and bypass', 2, 0, 0, 2, 0),
+(1, 'Programmer, TRVs and bypass', 3, 0, 0, 2, 0),
+(1, 'Programmer, TRVs and flow switch', 4, 1, 1, 2, 0),
+(1, 'Programmer, TRVs and boiler energy manager', 4, 1, 1, 2, 0),
+(1, 'Time and temperature zone control', 5, 1, 1, 3, 0),
+(1, 'Time and temperature zone control (delayed start)', 5, 1, 1, 3, -0.15),
+(2, 'No time or thermostatic control of room temperature', 1, 0, 0, 1, 0.3),
+(2, 'Programmer, no room thermostat', 1, 0, 0, 1, 0.3),
+(2, 'Room thermostat only', 2, 0, 0, 1, 0),
+(2, 'Programmer and room thermostat', 3, 1, 1, 1, 0),
+(2, 'Programmer and room thermostat (delayed start)', 3, 1, 1, 1, -0.15),
+(2, 'Programmer and at least two room thermostats', 4, 1, 1, 2, 0),
+(2, 'Programmer and at least two room thermostats (delayed start)', 4, 1, 1, 2, -0.15),
+(2, 'Programmer, room thermostat and TRVs', 4, 1, 1, 2, 0),
+(2, 'Programmer, room thermostat and TRVs (delayed start)', 4, 1, 1, 2, -0.15),
+(2, 'Programmer, TRVs and bypass', 3, 1, 1, 2, 0),
+(2, 'Time and temperature zone control', 5, 1, 1, 3, 0),
+(2, 'Time and temperature zone control (delayed start)', 5, 1, 1, 3, -0.15),
+(3, 'Flat rate charging, no thermostatic control of room temperature', 1, 0, 0, 1, 0.3),
+(3, 'Flat rate charging, programmer, no room thermostat', 1, 0, 0, 1, 0.3),
+(3, 'Flat rate charging, room thermostat only', 2, 0, 0, 1, 0),
+(3, 'Flat rate charging, programmer and room thermostat', 3, 0, 0, 1, 0),
+(3, 'Flat rate charging, TRVs', 3, 0, 0, 2, 0),
+(3, 'Flat rate charging, programmer and TRVs', 4, 1, 1, 2, 0),
+(3, 'Charging system linked to use of community heating, room thermostat only', 3, 0, 0, 1, 0),
+(3, 'Charging system linked to use of community heating, programmer and room thermostat', 4, 1, 1, 1, 0),
+(3, 'Charging system linked to use of community heating, TRVs', 4, 1, 1, 2, 0),
+(3, 'Charging system linked to use of community heating, programmer and TRVs', 5, 1, 1, 2, 0),
+(4, 'Manual charge control', 2, 0, 0, 3, 0.7),
+(4, 'Automatic charge control', 3, 1, 1, 3, 0.4),
+(4, 'Celect-type controls', 4, 1, 1, 3, 0.4),
+(5, 'No time or thermostatic control of room temperature', 1, 0, 0, 1, 0.3),
+(5, 'Programmer, no room thermostat', 1, 0, 0, 1, 0.3),
+(5, 'Room thermostat only', 2, 0, 0, 1, 0),
+(5, 'Programmer and room thermostat', 3, 1, 1, 1, 0),
+(5, 'Programmer and at least two room thermostats', 4, 1, 1, 2, 0),
+(5, 'Time and temperature zone control', 5, 1, 1, 3, 0),
+(6, 'No thermostatic control of room temperature', 1, 0, 0, 2, 0.3),
+(6, 'Appliance thermostats', 3, 1, 0, 3, 0),
+(6, 'Programmer and appliance thermostats', 4, 1, 1, 3, 0),
+(6, 'Room thermostats only', 3, 1, 0, 3, 0),
+(6, 'Programmer and room thermostats', 4, 1, 1, 3, 0),
+(7, 'No time or thermostatic control of room temperature', 1, 0, 0, 1, 0.3),
+(7, 'Programmer, no room thermostat', 1, 0, 0, 1, 0.3),
+(7, 'Room thermostat only', 2, 0, 0, 1, 0),
+(7, 'Programmer and room thermostat', 3, 1, 1, 1, 0),
+(7, 'Temperature zone control', 3, 1, 1, 2, 0),
+(7, 'Time and temperature zone control', 4, 1, 1, 3, 0);

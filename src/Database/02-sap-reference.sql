@@ -2,32 +2,33 @@
 -- Loaded into an empty catalog after 01-*.sql. Every column is NOT NULL (the library reads no NULLs).
 
 -- SAP 2009 Tables 1a (days), 1c (hot water use factor), 1d (temperature rise), U1/U2/U3 UK average temperature, wind,
--- horizontal solar radiation and declination; WWHRS_G2 = cold water feed temperature (Appendix G); Solar_H3_* = monthly
--- share of the annual collector radiation (mean = 1 over the year) for the collector tilts of Appendix H (Solar_H5 = horizontal);
+-- horizontal solar radiation and declination; WWHRS_G2 = cold water feed temperature (Appendix G); Solar_H3_* = Table H3
+-- monthly share of the annual collector radiation (weighted by days, mean 1) for the collector tilts; Solar_H5 = Table H5
+-- primary circuit loss factor with solar water heating;
 -- WeekEndDays/WeekDays split a 365-day year into 104 weekend days and 261 weekdays (Appendix N variable heating).
 CREATE TABLE [991 RdSAP2009-SAP_MonthlyValues] ([Month] INT NOT NULL DEFAULT 0, [NoOfDays] INT NOT NULL DEFAULT 0, [WeekEndDays] INT NOT NULL DEFAULT 0, [WeekDays] INT NOT NULL DEFAULT 0, [HotWaterUse] FLOAT NOT NULL DEFAULT 0, [TemperatureRise] FLOAT NOT NULL DEFAULT 0, [SolarRadiation] FLOAT NOT NULL DEFAULT 0, [SolarDeclination] FLOAT NOT NULL DEFAULT 0, [WindSpeed] FLOAT NOT NULL DEFAULT 0, [ExternalTemperature] FLOAT NOT NULL DEFAULT 0, [WWHRS_G2] FLOAT NOT NULL DEFAULT 0, [Solar_H3_Horizontal] FLOAT NOT NULL DEFAULT 0, [Solar_H3_30] FLOAT NOT NULL DEFAULT 0, [Solar_H3_45] FLOAT NOT NULL DEFAULT 0, [Solar_H3_60] FLOAT NOT NULL DEFAULT 0, [Solar_H3_Vertical] FLOAT NOT NULL DEFAULT 0, [Solar_H5] FLOAT NOT NULL DEFAULT 0);
 INSERT INTO [991 RdSAP2009-SAP_MonthlyValues] ([Month], [NoOfDays], [WeekEndDays], [WeekDays], [HotWaterUse], [TemperatureRise], [SolarRadiation], [SolarDeclination], [WindSpeed], [ExternalTemperature], [WWHRS_G2], [Solar_H3_Horizontal], [Solar_H3_30], [Solar_H3_45], [Solar_H3_60], [Solar_H3_Vertical], [Solar_H5]) VALUES
-(1, 31, 9, 22, 1.1, 41.2, 26, -20.7, 5.4, 4.5, 11.1, 0.237, 0.375, 0.442, 0.498, 0.549, 0.237),
-(2, 28, 8, 20, 1.06, 41.4, 54, -12.8, 5.1, 5, 10.8, 0.493, 0.671, 0.757, 0.83, 0.896, 0.493),
-(3, 31, 9, 22, 1.02, 40.1, 94, -1.8, 5.1, 6.8, 11.8, 0.858, 0.962, 1.013, 1.055, 1.094, 0.858),
-(4, 30, 8, 22, 0.98, 37.6, 150, 9.8, 4.5, 8.7, 14.7, 1.369, 1.303, 1.271, 1.244, 1.22, 1.369),
-(5, 31, 9, 22, 0.94, 36.4, 190, 18.8, 4.1, 11.7, 16.1, 1.735, 1.524, 1.422, 1.336, 1.258, 1.735),
-(6, 30, 8, 22, 0.9, 33.9, 201, 23.1, 3.9, 14.6, 18.2, 1.835, 1.582, 1.459, 1.355, 1.261, 1.835),
-(7, 31, 9, 22, 0.9, 30.4, 194, 21.2, 3.7, 16.9, 21.3, 1.771, 1.537, 1.424, 1.328, 1.241, 1.771),
-(8, 31, 9, 22, 0.94, 33.4, 164, 13.7, 3.7, 16.9, 19.2, 1.497, 1.368, 1.305, 1.253, 1.205, 1.497),
-(9, 30, 8, 22, 0.98, 33.5, 116, 2.9, 4.2, 14.3, 18.8, 1.059, 1.104, 1.126, 1.144, 1.161, 1.059),
-(10, 31, 9, 22, 1.02, 36.3, 68, -8.7, 4.5, 10.8, 16.3, 0.621, 0.784, 0.863, 0.93, 0.99, 0.621),
-(11, 30, 8, 22, 1.06, 39.4, 33, -18.4, 4.8, 7, 13.3, 0.301, 0.455, 0.53, 0.593, 0.651, 0.301),
-(12, 31, 10, 21, 1.1, 39.9, 21, -23, 5.1, 4.9, 11.8, 0.192, 0.316, 0.377, 0.428, 0.474, 0.192);
+(1, 31, 9, 22, 1.1, 41.2, 26, -20.7, 5.4, 4.5, 11.1, 0.24, 0.35, 0.39, 0.44, 0.58, 1),
+(2, 28, 8, 20, 1.06, 41.4, 54, -12.8, 5.1, 5, 10.8, 0.5, 0.63, 0.69, 0.74, 0.92, 1),
+(3, 31, 9, 22, 1.02, 40.1, 94, -1.8, 5.1, 6.8, 11.8, 0.86, 0.92, 0.95, 0.97, 1.05, 0.94),
+(4, 30, 8, 22, 0.98, 37.6, 150, 9.8, 4.5, 8.7, 14.7, 1.37, 1.3, 1.27, 1.24, 1.15, 0.7),
+(5, 31, 9, 22, 0.94, 36.4, 190, 18.8, 4.1, 11.7, 16.1, 1.74, 1.58, 1.52, 1.45, 1.25, 0.45),
+(6, 30, 8, 22, 0.9, 33.9, 201, 23.1, 3.9, 14.6, 18.2, 1.84, 1.68, 1.61, 1.54, 1.33, 0.44),
+(7, 31, 9, 22, 0.9, 30.4, 194, 21.2, 3.7, 16.9, 21.3, 1.78, 1.62, 1.55, 1.48, 1.28, 0.44),
+(8, 31, 9, 22, 0.94, 33.4, 164, 13.7, 3.7, 16.9, 19.2, 1.5, 1.39, 1.34, 1.3, 1.15, 0.48),
+(9, 30, 8, 22, 0.98, 33.5, 116, 2.9, 4.2, 14.3, 18.8, 1.06, 1.08, 1.08, 1.09, 1.1, 0.76),
+(10, 31, 9, 22, 1.02, 36.3, 68, -8.7, 4.5, 10.8, 16.3, 0.63, 0.74, 0.79, 0.84, 0.99, 0.94),
+(11, 30, 8, 22, 1.06, 39.4, 33, -18.4, 4.8, 7, 13.3, 0.31, 0.43, 0.48, 0.53, 0.69, 1),
+(12, 31, 10, 21, 1.1, 39.9, 21, -23, 5.1, 4.9, 11.8, 0.19, 0.29, 0.33, 0.37, 0.5, 1);
 
 -- SAP 2009 Appendix U regions (RegionCode 1-21 as in the PCDF postcode table, 0 = UK average): June-August mean external
 -- temperature (Table U1), horizontal solar radiation W/m2 (Table U3) and latitude (Table U4) for Appendix P overheating.
 CREATE TABLE [991 RdSAP2009-SAP_MET] ([RegionCode] INT NOT NULL DEFAULT 0, [Region] NVARCHAR(255) NOT NULL DEFAULT '', [RdRegionCode] INT NOT NULL DEFAULT 0, [MET_Jun] FLOAT NOT NULL DEFAULT 0, [MET_Jul] FLOAT NOT NULL DEFAULT 0, [MET_Aug] FLOAT NOT NULL DEFAULT 0, [SR_Jun] FLOAT NOT NULL DEFAULT 0, [SR_Jul] FLOAT NOT NULL DEFAULT 0, [SR_Aug] FLOAT NOT NULL DEFAULT 0, [Latitude] FLOAT NOT NULL DEFAULT 0);
 INSERT INTO [991 RdSAP2009-SAP_MET] ([RegionCode], [Region], [RdRegionCode], [MET_Jun], [MET_Jul], [MET_Aug], [SR_Jun], [SR_Jul], [SR_Aug], [Latitude]) VALUES
-(0, 'UK average', 0, 14.6, 16.9, 16.9, 201, 194, 164, 53.5),
-(1, 'Thames', 1, 16, 17.9, 17.8, 217, 203, 173, 51.5),
-(2, 'South East England', 2, 15.4, 17.4, 17.5, 231, 216, 182, 51),
-(3, 'Southern England', 3, 15.4, 17.3, 17.3, 235, 217, 185, 50.8),
+(0, 'UK average', 0, 14.6, 16.9, 16.9, 201, 194, 164, 1),
+(1, 'Thames', 1, 16, 17.9, 17.8, 217, 203, 173, 1),
+(2, 'South East England', 2, 15.4, 17.4, 17.5, 231, 216, 182, 1),
+(3, 'Southern England', 3, 15.4, 17.3, 17.3, 235, 217, 185, 0.94),
 (4, 'South West England', 4, 14.5, 16.2, 16.3, 233, 204, 182, 50.6),
 (5, 'Severn Valley', 5, 15, 16.7, 16.7, 226, 206, 175, 51.5),
 (6, 'Midlands', 6, 14.8, 16.6, 16.5, 208, 194, 163, 52.6),
@@ -836,42 +837,56 @@ INSERT INTO [991 RdSAP2009-SAP_KeepHotLosses] ([KeepHotFacility], [CalculateKeep
 ('Fuel and electricity, controlled by time clock', 1, 600),
 ('Fuel and electricity, not controlled by time clock', 1, 900);
 
--- SAP 2009 Appendix N (heat pumps, variable heating duration): extra days at 24 h instead of 16 h (weekend), at 24 h and at 16 h
--- instead of 9 h (weekdays) by plant size ratio PSR; interpolated between rows.
+-- SAP 2009 Appendix N Table N4 (heat pumps and micro-CHP, variable heating duration): extra days at 24 h instead of 16 h
+-- (weekend) and at 24 h and at 16 h instead of 9 h (weekdays) by plant size ratio PSR; interpolated between rows.
 CREATE TABLE [991 RdSAP2009-SAP_VariableHeatingDuration] ([PSR] FLOAT NOT NULL DEFAULT 0, [Days24_16] FLOAT NOT NULL DEFAULT 0, [Days24_9] FLOAT NOT NULL DEFAULT 0, [Days16_9] FLOAT NOT NULL DEFAULT 0);
 INSERT INTO [991 RdSAP2009-SAP_VariableHeatingDuration] ([PSR], [Days24_16], [Days24_9], [Days16_9]) VALUES
-(0.2, 104, 261, 0),
-(0.3, 95, 216, 22),
-(0.4, 85, 175, 39),
-(0.5, 76, 138, 52),
-(0.6, 66, 106, 60),
-(0.7, 57, 78, 65),
-(0.8, 47, 54, 65),
-(0.9, 38, 35, 60),
-(1, 28, 19, 52),
-(1.1, 19, 9, 39),
-(1.2, 9, 2, 22),
-(1.3, 0, 0, 0),
-(1.4, 0, 0, 0),
-(1.5, 0, 0, 0);
+(0.2, 57, 143, 8),
+(0.25, 54, 135, 2),
+(0.3, 51, 127, 10),
+(0.35, 40, 99, 20),
+(0.4, 35, 88, 29),
+(0.45, 31, 77, 40),
+(0.5, 26, 65, 31),
+(0.55, 21, 54, 41),
+(0.6, 17, 43, 30),
+(0.65, 8, 20, 51),
+(0.7, 6, 15, 36),
+(0.75, 4, 10, 40),
+(0.8, 3, 6, 24),
+(0.85, 2, 4, 27),
+(0.9, 0, 1, 15),
+(0.95, 0, 0, 15),
+(1, 0, 0, 14),
+(1.05, 0, 0, 7),
+(1.1, 0, 0, 6),
+(1.15, 0, 0, 3),
+(1.2, 0, 0, 2),
+(1.25, 0, 0, 1),
+(1.3, 0, 0, 0);
 
--- SAP 2009 Appendix N: fraction of space heat from secondary heating for a heat pump by PSR and heating duration (24/16/11 h).
-CREATE TABLE [991 RdSAP2009-SAP_SecondaryFraction] ([PSR] FLOAT NOT NULL DEFAULT 0, [HeatingDuration24] FLOAT NOT NULL DEFAULT 0, [HeatingDuration16] FLOAT NOT NULL DEFAULT 0, [HeatingDuration11] FLOAT NOT NULL DEFAULT 0);
-INSERT INTO [991 RdSAP2009-SAP_SecondaryFraction] ([PSR], [HeatingDuration24], [HeatingDuration16], [HeatingDuration11]) VALUES
-(0.2, 0.6, 0.4, 0.25),
-(0.3, 0.545, 0.364, 0.227),
-(0.4, 0.491, 0.327, 0.205),
-(0.5, 0.436, 0.291, 0.182),
-(0.6, 0.382, 0.255, 0.159),
-(0.7, 0.327, 0.218, 0.136),
-(0.8, 0.273, 0.182, 0.114),
-(0.9, 0.218, 0.145, 0.091),
-(1, 0.164, 0.109, 0.068),
-(1.1, 0.109, 0.073, 0.045),
-(1.2, 0.055, 0.036, 0.023),
-(1.3, 0, 0, 0),
-(1.4, 0, 0, 0),
-(1.5, 0, 0, 0);
+-- SAP 2009 Appendix N Table N8: fraction of space heat from secondary heating for a heat pump or micro-CHP by PSR and
+-- heating duration (24, 16 or 11 hours, or variable V); interpolated between rows.
+CREATE TABLE [991 RdSAP2009-SAP_SecondaryFraction] ([PSR] FLOAT NOT NULL DEFAULT 0, [HeatingDuration24] FLOAT NOT NULL DEFAULT 0, [HeatingDuration16] FLOAT NOT NULL DEFAULT 0, [HeatingDuration11] FLOAT NOT NULL DEFAULT 0, [HeatingDurationV] FLOAT NOT NULL DEFAULT 0);
+INSERT INTO [991 RdSAP2009-SAP_SecondaryFraction] ([PSR], [HeatingDuration24], [HeatingDuration16], [HeatingDuration11], [HeatingDurationV]) VALUES
+(0.2, 0.4, 0.53, 0.64, 0.41),
+(0.25, 0.28, 0.43, 0.57, 0.3),
+(0.3, 0.19, 0.34, 0.49, 0.2),
+(0.35, 0.12, 0.27, 0.42, 0.13),
+(0.4, 0.06, 0.2, 0.35, 0.07),
+(0.45, 0.03, 0.14, 0.29, 0.03),
+(0.5, 0.01, 0.09, 0.24, 0.01),
+(0.55, 0, 0.06, 0.19, 0),
+(0.6, 0, 0.03, 0.15, 0),
+(0.65, 0, 0.02, 0.11, 0),
+(0.7, 0, 0.01, 0.09, 0),
+(0.75, 0, 0, 0.05, 0),
+(0.8, 0, 0, 0.05, 0),
+(0.85, 0, 0, 0.03, 0),
+(0.9, 0, 0, 0.02, 0),
+(0.95, 0, 0, 0.01, 0),
+(1, 0, 0, 0.01, 0),
+(1.05, 0, 0, 0, 0);
 -- SAP 2009 Table 12: fuels by the names the library uses, with fuel code, unit price (p/kWh), additional standing charge (GBP/year),
 -- CO2 emission factor (kg/kWh) and primary energy factor; FuelFactor = Approved Document L1A 2010 fuel factor for the TER;
 -- EFA = emission factor adjustment (SAP 2009 over SAP 2005 CO2 factor). UnitPriceLatest/AdditionalPriceLatest/DateUpdated are
