@@ -137,7 +137,7 @@ Partial Public Class SAP2009Calculations
         Else
             c2 = 0.96
         End If
-        L4 = ez * dblFloorArea * L2 * c2
+        L4 = ez * L2 * c2
 
 
         'column 3 of section 3b
@@ -162,7 +162,7 @@ Partial Public Class SAP2009Calculations
             End If
         Next j
         If Not fCalculateCooling Then
-            CO2.dblLightingEnergy = M / dblFloorArea
+            CO2.dblLightingEnergy = M
         End If
 
         For j = 1 To 12 'E9 =$C$63*C39*$C$64/1000/24/B67
@@ -171,9 +171,9 @@ Partial Public Class SAP2009Calculations
                 ' 1000 / (24 * days) turns kWh per month into a mean power. For example, 100 kWh
                 ' in a 31-day month gives 100000 / 744 = 134.4. BB scales this to 0.4 when reduced
                 ' gains apply.
-                pCalc.aField67c(T) = BB * pCalc.aELc(T) * 0.85 * 1000 / dblFloorArea / (24 * pCalc.aField41(T))
+                pCalc.aField67c(T) = BB * pCalc.aELc(T) * 0.85 * 1000 / (24 * pCalc.aField41(T))
             ElseIf Not fCalculateCooling Then
-                pCalc.aField67(T) = BB * pCalc.aEL(T) * 0.85 * 1000 / dblFloorArea / (24 * pCalc.aField41(T))
+                pCalc.aField67(T) = BB * pCalc.aEL(T) * 0.85 * 1000 / (24 * pCalc.aField41(T))
             End If
         Next j
 
@@ -387,6 +387,7 @@ Partial Public Class SAP2009Calculations
             ' 0.8 * 0.7 * 0.83 = 0.83664.
             dblL5 = 0.9 * dblAg * dblZG * dblZF * dblZL
         End If
+        sqlCloseDR(objSqlDataReader)
 
         Return dblL5
 
@@ -790,6 +791,7 @@ Partial Public Class SAP2009Calculations
                 dblReturn = dblReturn + objSqlDataReader.Item("RooflightAdjustment")
             End If
         End If
+        sqlCloseDR(objSqlDataReader)
 
         If Not blnOpen Then
             sqlCloseConnection()
@@ -909,6 +911,7 @@ Partial Public Class SAP2009Calculations
                 dblReturn = 0
             End If
         End If
+        sqlCloseDR(objSqlDataReader)
 
         If Not fOpen Then
             sqlCloseConnection()

@@ -16,6 +16,7 @@ Partial Public Class SAP2009Calculations
     Public Function CalculateSAP2009(ByRef pData As SAP2009Data, ByRef pCalc As SAP2009XMLresults,
                                      ByVal intCalculationType As sapCalculationType, ByVal fStandalone As Boolean) As Boolean
         Dim CO2 As New CO2Record
+        Dim objData As SAP2009Data = GetWorksheetData(pData)
         Dim objControl As WorksheetControls = Nothing
         Dim fOpen As Boolean
 
@@ -28,13 +29,15 @@ Partial Public Class SAP2009Calculations
         InitSAP2009Counter()
         intCalculationCounter += 1
 
-        LoadStaticValues()
+        ' LoadStaticValues opens and closes connection 1 itself: it is opened again for the run and
+        ' left as the caller had it.
         fOpen = sqlIsConnectionOpen()
-        If Not fOpen Then sqlOpenConnection()
+        LoadStaticValues()
+        sqlOpenConnection()
 
-        InitSAP2009Results(pData, pCalc)
+        InitSAP2009Results(objData, pCalc)
 
-        CalculateSAP_Dimensions(pData, pCalc)
+        CalculateSAP_Dimensions(objData, pCalc)
         If pCalc.dblField4 <= 0 Then
             strErrorMessage = "The total floor area is zero"
             strErrorFieldName = "Envelopes"
@@ -44,30 +47,50 @@ Partial Public Class SAP2009Calculations
         End If
 
         If fOkToContinue Then
-            CalculateSAP_Ventilation(pData, pCalc)
-            CalculateSAP_HeatLosses(pData, pCalc)
-            CalculateSAP_WaterHeating(pData, pCalc)
-            CalculateSAP_InternalGains(pCalc, pData, CO2, GetPumpsFansGains(pData, pCalc), False,
+            CalculateSAP_Ventilation(objData, pCalc)
+            CalculateSAP_HeatLosses(objData, pCalc)
+            CalculateSAP_WaterHeating(objData, pCalc)
+            CalculateSAP_InternalGains(pCalc, objData, CO2, GetPumpsFansGains(objData, pCalc), False,
                                        intCalculationType = sapCalculationType.sapCalculationType_FEE, intCalculationType)
-            CalculateSAP_SolarGains(pCalc, pData, False, intCalculationType)
+            CalculateSAP_SolarGains(pCalc, objData, False, intCalculationType)
         End If
 
         If fOkToContinue Then
-            objControl = GetWorksheetControls(pData, intCalculationType)
-            CalculateSAP_MeanTemperature(pData, pCalc, objControl, intCalculationType)
-            CalculateSAP_SpaceHeating(pData, pCalc, intCalculationType)
-            CalculateSAP_SpaceCooling(pData, pCalc, objControl, intCalculationType)
+            objControl = GetWorksheetControls(objData, intCalculationType)
+            pCalc._dblResponsiveness = objControl.dblResponsiveness
+            pCalc._dblResponsiveness2 = objControl.dblResponsiveness2
+            CalculateSAP_MeanTemperature(objData, pCalc, objControl, intCalculationType)
+            CalculateSAP_SpaceHeating(objData, pCalc, intCalculationType)
+            CalculateSAP_SpaceCooling(objData, pCalc, objControl, intCalculationType)
+            CalculateSAP_EnergyRequirements(objData, pCalc, CO2, intCalculationType)
         End If
 
         If fOkToContinue Then
-            CalculateSAP_EnergyRequirements(pData, pCalc, CO2, objControl, intCalculationType)
-            ' A new dwelling's compliance extras: Appendix P overheating, zero carbon and the
-            ' Code for Sustainable Homes level.
+            pCalc.ElementalCompliance = IsElementalCompliant(objData)
+            ' A new dwelling's compliance extras: Appendix P overheating, zero carbon and the Code
+            ' for Sustainable Homes level.
             If intCalculationType = sapCalculationType.sapCalculationType_DER Then
-                If Not IsProjectTypeExisting(pData.SAPSystem) And pData.ITPresent Then CalculateSAP_Overheating(pData, pCalc)
-                If pData.ZCpresent Then CalculateSAP_ZC(pData, pCalc, pCalc)
-                CalculateSAP_CSH(pData, pCalc)
+                If Not IsProjectTypeExisting(objData.SAPSystem) And objData.ITPresent Then
+                    CalculateSAP_Overheating(objData, pCalc)
+                    pCalc.ITRating = Array.IndexOf({"Not Significant", "Slight", "Medium", "High"}, pCalc.ITBand) + 1
+                End If
+                CalculateSAP_ZC(objData, pCalc, pCalc)
+                If objData.ZCpresent Then
+                    With pCalc
+                        .ZC8 = .ZC4 + .ZC5 + .ZC7
+                        .ZCpassHLP = .dblField40 <= 0.8
+                        .ZCpassDER = .DERValue <= 0
+                        .ZCpassCO2 = .ZC8 <= 0
+                        .ZCpass = .ZCpassHLP And .ZCpassDER And .ZCpassCO2
+                        objData.ZCpass = .ZCpass
+                    End With
+                End If
+                CalculateSAP_CSH(objData, pCalc)
+                pData.CSH = objData.CSH
+                pData.ZCpass = objData.ZCpass
+                pData.ITBand = objData.ITBand
             End If
+            SetWorksheetResults(pData, pCalc, intCalculationType)
         End If
 
         If Not fOpen Then sqlCloseConnection()
@@ -75,6 +98,90 @@ Partial Public Class SAP2009Calculations
         If Not fOkToContinue And fStandalone Then SAPMessage(strErrorMessage)
 
         Return fOkToContinue
+    End Function
+
+    ''' <summary>
+    ''' The copy of pData the worksheet runs on, so that nothing but its results reaches the
+    ''' caller's data: no envelopes or openings count as none, unset community heat sources as
+    ''' "None".
+    ''' </summary>
+    Private Function GetWorksheetData(ByVal pData As SAP2009Data) As SAP2009Data
+        If pData.Envelopes Is Nothing Then pData.Envelopes = New SAP2009Data_Envelopes() {}
+        If pData.Openings Is Nothing Then pData.Openings = New SAP2009Data_Openings() {}
+        If pData.CommunityHeatingSource2 = Nothing Then pData.CommunityHeatingSource2 = HeatSource_None
+        If pData.CommunityHeatingSource3 = Nothing Then pData.CommunityHeatingSource3 = HeatSource_None
+        If pData.CommunityHeatingSource4 = Nothing Then pData.CommunityHeatingSource4 = HeatSource_None
+        If pData.CommunityHeatingSource5 = Nothing Then pData.CommunityHeatingSource5 = HeatSource_None
+        If pData.DHWonlySource2 = Nothing Then pData.DHWonlySource2 = HeatSource_None
+        Return pData
+    End Function
+
+    ''' <summary>
+    ''' The results the worksheet writes back to pData: SAP value, rating and band, costs, CO2,
+    ''' DER, environmental impact, primary energy, elemental compliance; the FEE for an FEE run and
+    ''' the heat demand for an RHI run.
+    ''' </summary>
+    Private Sub SetWorksheetResults(ByRef pData As SAP2009Data, ByVal pCalc As SAP2009XMLresults, ByVal intCalculationType As sapCalculationType)
+        With pCalc
+            pData.SAPValue = .SAPValue
+            pData.SAPrating = .SAPrating
+            pData.SAPBand = .SAPBand
+            pData.EnergyCost = .EnergyCost
+            pData.EnergyCostM2 = .EnergyCostM2
+            pData.CO2Emissions = .CO2Emissions
+            pData.CO2EmissionsM2 = .CO2EmissionsM2
+            pData.CO2EmissionsKG = .CO2EmissionsKG
+            pData.DERValue = .DERValue
+            pData.DERrating = .DERrating
+            pData.EIValue = .EIValue
+            pData.EIRating = .EIRating
+            pData.EIBand = .EIBand
+            pData.PrimaryEnergy = .PrimaryEnergy
+            pData.PrimaryEnergyM2 = .PrimaryEnergyM2
+            pData.ElementalCompliance = .ElementalCompliance
+            If intCalculationType = sapCalculationType.sapCalculationType_FEE Then pData.FEErating = .dblField109
+            If intCalculationType = sapCalculationType.sapCalculationType_RHI Then
+                pData.RHISpaceHeating = .dblField98
+                pData.RHIWaterHeating = .dblField64
+            End If
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' Elemental compliance of the fabric: for external walls, party walls, floors, roofs and
+    ''' openings with curtain walling, the area-weighted U-value within its target and the worst
+    ''' element within its maximum.
+    ''' </summary>
+    Private Function IsElementalCompliant(ByVal pData As SAP2009Data) As Boolean
+        Dim adblTarget() As Double = {TARGET_WALL_UVALUE, TARGET_PARTY_WALL_UVALUE, TARGET_FLOOR_UVALUE, TARGET_ROOF_UVALUE, TARGET_WINDOW_UVALUE}
+        Dim adblMaximum() As Double = {MAXIMUM_WALL_UVALUE, MAXIMUM_PARTY_WALL_UVALUE, MAXIMUM_FLOOR_UVALUE, MAXIMUM_ROOF_UVALUE, MAXIMUM_WINDOW_UVALUE}
+        Dim adblArea(4) As Double
+        Dim adblAU(4) As Double
+        Dim adblHighest(4) As Double
+        Dim i As Integer
+
+        For Each objEnvelope As SAP2009Data_Envelopes In pData.Envelopes
+            Select Case objEnvelope.EnvelopeTypeCode
+                Case sapEnvelopeType.sapEnvelopeType_ExternalWall : i = 0
+                Case sapEnvelopeType.sapEnvelopeType_PartyWall : i = 1
+                Case sapEnvelopeType.sapEnvelopeType_GroundFloor, sapEnvelopeType.sapEnvelopeType_ExposedFloor : i = 2
+                Case sapEnvelopeType.sapEnvelopeType_PitchedRoof, sapEnvelopeType.sapEnvelopeType_FlatRoof : i = 3
+                Case sapEnvelopeType.sapEnvelopeType_CurtainWalling : i = 4
+                Case Else : Continue For
+            End Select
+            adblArea(i) += objEnvelope.Area
+            adblAU(i) += objEnvelope.Area * objEnvelope.UValue
+            adblHighest(i) = Max(adblHighest(i), objEnvelope.UValue)
+        Next
+        For Each objOpening As SAP2009Data_Openings In pData.Openings
+            adblArea(4) += objOpening.Area
+            adblAU(4) += objOpening.Area * objOpening.UValue
+            adblHighest(4) = Max(adblHighest(4), objOpening.UValue)
+        Next
+        For i = 0 To 4
+            If adblArea(i) > 0 AndAlso (adblAU(i) / adblArea(i) > adblTarget(i) Or adblHighest(i) > adblMaximum(i)) Then Return False
+        Next
+        Return True
     End Function
 
     ''' <summary>
@@ -94,7 +201,11 @@ Partial Public Class SAP2009Calculations
     ''' results taken before this run keeps its own values; the scalars start at zero again.
     ''' </summary>
     Private Sub InitSAP2009Results(ByVal pData As SAP2009Data, ByRef pCalc As SAP2009XMLresults)
+        ' CalculateTER2009 sets the fuel factor before its run and reads it after.
+        Dim dblFuelFactor As Double = pCalc.FuelFactor
+
         pCalc = New SAP2009XMLresults
+        pCalc.FuelFactor = dblFuelFactor
         pCalc.PropertyCode = pData.PropertyCode
         pCalc.EnergyCode = pData.EnergyCode
 
@@ -163,13 +274,12 @@ Partial Public Class SAP2009Calculations
 #Region " Calculations - Section 1, dimensions"
 
     ''' <summary>
-    ''' (1) to (5): one row per storey, from the floors of pData.Envelopes. A storey's area is the
-    ''' sum of its floors that are not exposed; a storey that has only exposed floors takes those.
+    ''' (1) to (5): one row per storey, from the floors of pData.Envelopes; a storey's area is the
+    ''' sum of its floors and its height that of its first floor.
     ''' </summary>
     Private Sub CalculateSAP_Dimensions(ByVal pData As SAP2009Data, ByRef pCalc As SAP2009XMLresults)
         Dim lstStoreys As New List(Of Integer)
         Dim dblArea As Double
-        Dim dblAreaExposed As Double
         Dim dblHeight As Double
         Dim strName As String
         Dim i As Integer
@@ -192,21 +302,15 @@ Partial Public Class SAP2009Calculations
 
         For i = 0 To lstStoreys.Count - 1
             dblArea = 0
-            dblAreaExposed = 0
             dblHeight = 0
             strName = Nothing
             For Each objEnvelope As SAP2009Data_Envelopes In pData.Envelopes
                 If IsEnvelopeTypeFloor(objEnvelope.EnvelopeTypeCode) And objEnvelope.Storey = lstStoreys(i) Then
-                    If IsEnvelopeTypeFloorNotExposed(objEnvelope.EnvelopeTypeCode) Then
-                        dblArea += objEnvelope.Area
-                    Else
-                        dblAreaExposed += objEnvelope.Area
-                    End If
+                    dblArea += objEnvelope.Area
                     If dblHeight = 0 Then dblHeight = objEnvelope.Height
                     If strName = Nothing Then strName = objEnvelope.Name
                 End If
             Next
-            If dblArea = 0 Then dblArea = dblAreaExposed
             pCalc.aFieldFloorName(i) = strName
             pCalc.aField1(i) = dblArea
             pCalc.aField2(i) = dblHeight
@@ -225,7 +329,6 @@ Partial Public Class SAP2009Calculations
     ''' the monthly wind factor and the effective air change rate for the ventilation type.
     ''' </summary>
     Private Sub CalculateSAP_Ventilation(ByVal pData As SAP2009Data, ByRef pCalc As SAP2009XMLresults)
-        Dim dblInUseFactor As Double
         Dim j As Integer
         Dim T As Integer
 
@@ -239,8 +342,13 @@ Partial Public Class SAP2009Calculations
             .dblField8 = .dblField8a / .dblField5
 
             If pData.PressureTestType <> Nothing And pData.PressureTestType <> PRESSURE_TEST_NONE Then
-                ' (17) air permeability at 50 Pa: (18) = (17) / 20 + (8)
-                .dblField17 = pData.PressureTestValue
+                ' (17) air permeability at 50 Pa: the test, the development's average of tests plus 2, or
+                ' the assumed 15 of a small development; (18) = (17) / 20 + (8)
+                If pData.PressureTestType = PRESSURE_TEST_SMALL Then
+                    .dblField17 = ASSUMED_PRESSURE_TEST_LEAKAGE_RATE
+                Else
+                    .dblField17 = pData.PressureTestValue + If(pData.PressureTestType = PRESSURE_TEST_AVERAGE, 2, 0)
+                End If
                 .dblField18 = .dblField17 / 20 + .dblField8
             Else
                 .intField9 = If(pData.NoOfStoreys > 0, pData.NoOfStoreys, .aField1.Length)
@@ -265,8 +373,8 @@ Partial Public Class SAP2009Calculations
             .dblField20 = 1 - 0.075 * .dblField19
             .dblField21 = .dblField18 * .dblField20
 
-            ' (23a) system throughput, (23b) with the exhaust air heat pump factor, (23c) heat
-            ' recovery efficiency with its in-use factor.
+            ' (23a) mechanical ventilation at 0.5 air changes an hour, (23b) with the exhaust air
+            ' heat pump factor (1: none here), (23c) heat recovery efficiency with its in-use factor.
             .dblFmv = 1
             If IsMEV(pData.VentilationType) Or pData.VentilationType = "Positive input (from outside)" Then
                 .dblField23a = 0.5
@@ -274,8 +382,7 @@ Partial Public Class SAP2009Calculations
                 .dblDwellingAFR = .dblField23b * .dblField5 / 3.6
             End If
             If IsMVHR(pData.VentilationType) Then
-                dblInUseFactor = GetMVInUseFactor(pData, True)
-                .dblField23c = pData.MVHRValue * dblInUseFactor
+                .dblField23c = pData.MVHRValue * GetMVInUseFactor(pData, True, Nothing)
             End If
 
             For j = 1 To 12
@@ -310,15 +417,15 @@ Partial Public Class SAP2009Calculations
     End Sub
 
     ''' <summary>
-    ''' The in-use factor of the product database's MV factors table (Table 4h) for the system
-    ''' type and ducting: the heat recovery efficiency factor when fHeatRecovery, else the SFP
-    ''' factor. The second set of columns applies to an approved installation scheme. 1 if no row.
+    ''' The Table 4h in-use factor of the product database's MV factors table for the system type
+    ''' (the Table 4g row for default data): the heat recovery efficiency factor when fHeatRecovery,
+    ''' else the SFP factor for the ducting. The second set of columns applies to an approved
+    ''' installation scheme. 1 if there is no row.
     ''' </summary>
-    Private Function GetMVInUseFactor(ByVal pData As SAP2009Data, ByVal fHeatRecovery As Boolean) As Double
+    Private Function GetMVInUseFactor(ByVal pData As SAP2009Data, ByVal fHeatRecovery As Boolean, ByVal strDucting As String) As Double
         Dim objValue As Object = Nothing
         Dim strMainType As String
         Dim strField As String
-        Dim strSet As String = If(pData.ApprovedInsulationScheme, "_2", "_1")
 
         If pData.VentilationSource = VENTILATION_SOURCE_LIST Or pData.VentilationSource = Nothing Then
             strMainType = VENTILATION_SOURCE_LIST
@@ -327,21 +434,48 @@ Partial Public Class SAP2009Calculations
         Else
             strMainType = pData.VentilationType
         End If
+        If strDucting = Nothing Then strDucting = pData.VentilationDuctingType
 
         If fHeatRecovery Then
-            strField = If(pData.VentilationDuctingInsulated, "MVHR_Insulated", "MVHR_Uninsulated") & strSet
-        ElseIf Contains(pData.VentilationDuctingType, "Rigid") Then
-            strField = "SFP_Rigid" & strSet
-        ElseIf Contains(pData.VentilationDuctingType, "Flexible") Then
-            strField = "SFP_Flexible" & strSet
+            strField = If(pData.VentilationDuctingInsulated, "MVHR_Insulated", "MVHR_Uninsulated")
+        ElseIf Contains(strDucting, "Rigid") Then
+            strField = "SFP_Rigid"
+        ElseIf Contains(strDucting, "Flexible") Then
+            strField = "SFP_Flexible"
         Else
-            strField = "SFP_None" & strSet
+            strField = "SFP_None"
         End If
+        strField &= If(pData.ApprovedInsulationScheme, "_2", "_1")
 
         If sqlFindField("991 RdSAP2009-Product_MV_Factors", strField, objValue, "MainType = " & sqlText(strMainType), Nothing) Then
             Return NullToDouble(objValue, 1)
         End If
         Return 1
+    End Function
+
+    ''' <summary>
+    ''' Specific fan power in use, W/(l/s): the fan's SFP times its in-use factor; for
+    ''' decentralised extract the flow-weighted average of the kitchen (13 l/s) and other wet room
+    ''' (8 l/s) fans, in room, in duct and through the wall.
+    ''' </summary>
+    Private Function GetMVFanPower(ByVal pData As SAP2009Data) As Double
+        Dim adblKitchenSFP() As Double = {pData.KitchenSFP1, pData.KitchenSFP2, pData.KitchenSFP3}
+        Dim adblOtherSFP() As Double = {pData.OtherSFP1, pData.OtherSFP2, pData.OtherSFP3}
+        Dim aintKitchenFans() As Integer = {pData.KitchenNoOfFans1, pData.KitchenNoOfFans2, pData.KitchenNoOfFans3}
+        Dim aintOtherFans() As Integer = {pData.OtherNoOfFans1, pData.OtherNoOfFans2, pData.OtherNoOfFans3}
+        Dim dblFlow As Double = 0
+        Dim dblPower As Double = 0
+        Dim dblFactor As Double
+
+        If Not IsMEVdecentralised(pData.VentilationType) Then
+            Return pData.SFPValue * GetMVInUseFactor(pData, False, Nothing)
+        End If
+        For i As Integer = 0 To 2
+            dblFactor = GetMVInUseFactor(pData, False, If(i = 1, Nothing, "None"))
+            dblPower += (aintKitchenFans(i) * 13 * adblKitchenSFP(i) + aintOtherFans(i) * 8 * adblOtherSFP(i)) * dblFactor
+            dblFlow += aintKitchenFans(i) * 13 + aintOtherFans(i) * 8
+        Next
+        Return If(dblFlow > 0, dblPower / dblFlow, 0)
     End Function
 
 #End Region

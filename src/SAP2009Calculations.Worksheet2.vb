@@ -9,8 +9,9 @@ Partial Public Class SAP2009Calculations
 
     ''' <summary>
     ''' (42) to (65): occupancy, demand (Tables 1c/1d), distribution, storage (Tables 2, 2a, 2b),
-    ''' primary circuit (Table 3, Table H5 with solar) and combi losses (Table 3a), solar water
-    ''' heating and WWHRS (Appendices H and G), the output of the water heater and its gains.
+    ''' primary circuit (Table 3, Table H5 with solar) and combi losses (Tables 3a to 3c), solar
+    ''' water heating and WWHRS (Appendices H and G), the output of the water heater and its gains.
+    ''' A summer immersion heats the water from June to September with the boiler off.
     ''' </summary>
     Private Sub CalculateSAP_WaterHeating(ByRef pData As SAP2009Data, ByRef pCalc As SAP2009XMLresults)
         Dim strType As String = pData.HotWaterHeatingType
@@ -21,9 +22,7 @@ Partial Public Class SAP2009Calculations
         Dim dblThickness As Double
         Dim strInsulation As String
         Dim dblTemperatureFactor As Double
-        Dim dblCombiLoss As Double
-        Dim dblFu As Double
-        Dim fSummerImmersion As Boolean
+        Dim fSummerImmersion As Boolean = pData.SummerImmersionPresent
         Dim j As Integer
         Dim T As Integer
 
@@ -41,8 +40,8 @@ Partial Public Class SAP2009Calculations
             ' Instantaneous heating at the point of use has no distribution or storage losses.
             fPointOfUse = IsWH_Instantaneous(strType) Or strType = "None" Or strType = Nothing
 
-            ' (47) storage volume: the cylinder or store, 110 litres for community heating without
-            ' one in the dwelling, none for an instantaneous combi.
+            ' Storage volume: the cylinder or store, 110 litres for community heating without one
+            ' in the dwelling, none for an instantaneous combi.
             strInsulation = pData.HotWaterInsulationType
             If pData.HotWaterInsulationThickness = TB_SOURCE_OTHER Then
                 dblThickness = pData.OtherHotWaterInsulationThickness
@@ -60,57 +59,48 @@ Partial Public Class SAP2009Calculations
             Else
                 fStorage = dblVolume > 0
             End If
-            .dblField47 = If(fStorage, dblVolume, 0)
 
+            ' (47) to (49) from a declared loss (kWh/day), else (50) to (54) from the cylinder
+            ' volume and insulation; (55) the daily loss.
             If fStorage Then
-                dblTemperatureFactor = GetStorageTemperatureFactor(pData, .dblField47)
+                dblTemperatureFactor = GetStorageTemperatureFactor(pData, dblVolume)
                 If pData.HotWaterStorageLossKnown Then
-                    .dblField48 = pData.HotWaterStorageLossFactor
-                    .dblField49 = dblTemperatureFactor
-                    .dblField50 = .dblField48 * .dblField49
-                    .dblField55 = .dblField50
+                    .dblField47 = pData.HotWaterStorageLossFactor
+                    .dblField48 = dblTemperatureFactor
+                    .dblField49 = .dblField47 * .dblField48
+                    .dblField55 = .dblField49
                 Else
+                    .dblField50 = dblVolume
                     .dblField51 = GetHotWaterStorageLossFactor(strInsulation, dblThickness)
-                    .dblField52 = (120 / .dblField47) ^ (1 / 3)
+                    .dblField52 = (120 / dblVolume) ^ (1 / 3)
                     .dblField53 = dblTemperatureFactor
-                    .dblField54 = .dblField47 * .dblField51 * .dblField52 * .dblField53
+                    .dblField54 = .dblField50 * .dblField51 * .dblField52 * .dblField53
                     .dblField55 = .dblField54
                 End If
                 ' A solar store in the same vessel keeps its own share of the loss out of (57).
                 If pData.SolarHeatingPresent And pData.SolarHeatingStorageVolumeType = "Combined cylinder" Then
-                    dblSolarVolume = Min(pData.SolarHeatingStorageVolume, .dblField47)
+                    dblSolarVolume = Min(pData.SolarHeatingStorageVolume, dblVolume)
                 End If
+            Else
+                dblVolume = 0
             End If
 
             .dblField58 = If(fPointOfUse, 0, GetPrimaryCircuitLoss(pData, fStorage))
-            fSummerImmersion = pData.SummerImmersionPresent
-
-            ' Table 3a combi loss, with fu = (43) / 100 up to 1
-            dblFu = Min(.dblField43 / 100, 1)
-            If IsWH_FromCombi(strType) Or IsWH_FromStorageCombi(strType) Then
-                If IsWH_FromStorageCombi(strType) Then
-                    dblCombiLoss = If(dblVolume >= 55, 0, (600 - (dblVolume - 15) * 15) * dblFu)
-                ElseIf Contains(pData.KeepHotFacility, "No time switch") Then
-                    dblCombiLoss = 900
-                ElseIf Contains(pData.KeepHotFacility, "Time switch") Then
-                    dblCombiLoss = 600
-                Else
-                    dblCombiLoss = 600 * dblFu
-                End If
-            End If
 
             For j = 1 To 12
                 T = j - 1
                 If Not fPointOfUse Then .aField46(T) = 0.15 * .aField45(T)
                 .aField56(T) = .dblField55 * .aField41(T)
-                .aField57(T) = If(.dblField47 > 0, .aField56(T) * (.dblField47 - dblSolarVolume) / .dblField47, 0)
+                .aField57(T) = If(dblVolume > 0, .aField56(T) * (dblVolume - dblSolarVolume) / dblVolume, 0)
                 If pData.SolarHeatingPresent And pData.CylinderStatPresent Then
                     .aPrimaryCircuitLossFactor(T) = GetMonthlyValue("Solar_H5", j)
                 End If
-                .aField59(T) = .dblField58 / 365 * .aField41(T) * .aPrimaryCircuitLossFactor(T)
                 ' With a summer immersion the primary circuit is off from June to September.
-                .aField59Summer(T) = If(fSummerImmersion And j >= 6 And j <= 9, 0, .aField59(T))
-                .aField61(T) = dblCombiLoss / 365 * .aField41(T)
+                If Not (fSummerImmersion And j >= 6 And j <= 9) Then
+                    .aField59(T) = .dblField58 / 365 * .aField41(T) * .aPrimaryCircuitLossFactor(T)
+                End If
+                .aField59Summer(T) = .aField59(T)
+                .aField61(T) = GetCombiLoss(pData, pCalc, dblVolume, T)
                 .aField62(T) = 0.85 * .aField45(T) + .aField46(T) + .aField57(T) + .aField59(T) + .aField61(T)
                 .aField64(T) = .aField62(T)
             Next
@@ -118,7 +108,7 @@ Partial Public Class SAP2009Calculations
         End With
 
         ' (63) solar input, negative; WWHRS savings go straight into (64).
-        If pData.SolarHeatingPresent Or pData.WWHRSPresent1 Then
+        If pData.SolarHeatingPresent Or (pData.WWHRSPresent1 And pData.WWHRSRooms > 0) Then
             CalculateSAP_Solar(pData, pCalc)
         End If
 
@@ -126,12 +116,26 @@ Partial Public Class SAP2009Calculations
             For j = 1 To 12
                 T = j - 1
                 .aField64(T) = Max(.aField64(T) + .aField63(T), 0)
-                If fSummerImmersion And j >= 6 And j <= 9 Then
+                .aField65(T) = 0.25 * (0.85 * .aField45(T) + .aField61(T)) + 0.8 * (.aField46(T) + .aField57(T) + .aField59(T))
+            Next
+        End With
+        SplitWaterHeatingOutput(pData, pCalc)
+    End Sub
+
+    ''' <summary>
+    ''' (64) and its split into the water heater's share and, with a summer immersion, the
+    ''' immersion's share from June to September; again after FGHRS has changed (64).
+    ''' </summary>
+    Private Sub SplitWaterHeatingOutput(ByVal pData As SAP2009Data, ByRef pCalc As SAP2009XMLresults)
+        With pCalc
+            For T As Integer = 0 To 11
+                If pData.SummerImmersionPresent And T >= 5 And T <= 8 Then
                     .aField64Summer(T) = .aField64(T)
+                    .aField64Winter(T) = 0
                 Else
                     .aField64Winter(T) = .aField64(T)
+                    .aField64Summer(T) = 0
                 End If
-                .aField65(T) = 0.25 * (0.85 * .aField45(T) + .aField61(T)) + 0.8 * (.aField46(T) + .aField57(T) + .aField59(T))
             Next
             .dblField64 = .aField64.Sum()
             .dblField64Summer = .aField64Summer.Sum()
@@ -140,8 +144,48 @@ Partial Public Class SAP2009Calculations
     End Sub
 
     ''' <summary>
-    ''' Table 2b temperature factor for the store of this water heating type; a cylinder takes 1.3
-    ''' without a thermostat and 0.9 with separate timing of the hot water.
+    ''' (61)m combi loss of month T: Table 3b or 3c for a product database combi with hot water
+    ''' test data (r1 and F1; with a second test F2, F3 and the daily volume factor 100.2 - Vd,m,
+    ''' not below 0), else Table 3a: 600 x fu without keep-hot (fu = (43) / 100 up to 1), the
+    ''' keep-hot loss of the facility, or for a storage combi under 55 litres (600 - (Vc - 15) x
+    ''' 15) x fu.
+    ''' </summary>
+    Private Function GetCombiLoss(ByVal pData As SAP2009Data, ByVal pCalc As SAP2009XMLresults, ByVal dblVolume As Double, ByVal T As Integer) As Double
+        Dim strType As String = pData.HotWaterHeatingType
+        Dim astrFields() As String = {"SeparateDHWTests", "RejectedEnergyHW_Test1", "StorageLossFactor_F1", "StorageLossFactor_F2", "StorageLossFactor_F3"}
+        Dim aValues(4) As Object
+        Dim objValue As Object = Nothing
+        Dim strBoilerSelect As String = If(IsWH_From2ndHeatingSystem(strType), pData.BoilerSelect2, pData.BoilerSelect)
+        Dim lngBoilerCode As Long = If(IsWH_From2ndHeatingSystem(strType), pData.BoilerCode2, pData.BoilerCode)
+        Dim dblAnnual As Double
+
+        If Not (IsWH_FromCombi(strType) Or IsWH_FromStorageCombi(strType)) Then Return 0
+
+        If IsWH_FromCombi(strType) And IsBoilerEfficiencySourceDatabase_Gas(strBoilerSelect) AndAlso
+           sqlFindFields(GetBoilerDatabaseTableName(strBoilerSelect), astrFields, aValues, "BoilerCode = " & lngBoilerCode, Nothing) AndAlso
+           Val(NullToZLS(aValues(0), Nothing)) > 0 Then
+            If Val(NullToZLS(aValues(0), Nothing)) >= 2 Then
+                Return pCalc.aField45(T) * (NullToDouble(aValues(1), 0) + Max(100.2 - pCalc.aField44(T), 0) * NullToDouble(aValues(4), 0)) +
+                       NullToDouble(aValues(3), 0) * pCalc.aField41(T)
+            End If
+            Return pCalc.aField45(T) * NullToDouble(aValues(1), 0) + NullToDouble(aValues(2), 0) * pCalc.aField41(T)
+        End If
+
+        If IsWH_FromStorageCombi(strType) Then
+            dblAnnual = If(dblVolume >= 55, 0, (600 - (dblVolume - 15) * 15) * Min(pCalc.dblField43 / 100, 1))
+        ElseIf pData.KeepHotFacility <> Nothing And pData.KeepHotFacility <> "None" AndAlso
+               sqlFindField("991 RdSAP2009-SAP_KeepHotLosses", "KeepHotLoss", objValue, "KeepHotFacility = " & sqlText(pData.KeepHotFacility), Nothing) Then
+            dblAnnual = NullToDouble(objValue, 0)
+        Else
+            dblAnnual = 600 * Min(pCalc.dblField43 / 100, 1)
+        End If
+        Return dblAnnual / 365 * pCalc.aField41(T)
+    End Function
+
+    ''' <summary>
+    ''' Table 2b temperature factor for the store of this water heating type; an indirect cylinder
+    ''' or store takes 1.3 without a thermostat and 0.9 with separate timing of the hot water, an
+    ''' electric CPSU 1.09 + 0.012 x (winter operating temperature - 85).
     ''' </summary>
     Private Function GetStorageTemperatureFactor(ByVal pData As SAP2009Data, ByVal dblVolume As Double) As Double
         Dim strType As String = pData.HotWaterHeatingType
@@ -150,25 +194,23 @@ Partial Public Class SAP2009Calculations
         If IsWH_FromStorageCombi(strType) Then
             Return If(dblVolume >= 115, 0.82, 0.82 + 0.0022 * (115 - dblVolume))
         ElseIf IsWH_FromElectricCPSU(strType) Then
-            Select Case pData.WinterOperatingTemperature
-                Case Is >= 95 : Return 1.18
-                Case Is >= 90 : Return 1.15
-                Case Else : Return 1.09
-            End Select
+            Return 1.09 + 0.012 * (If(pData.WinterOperatingTemperature > 0, pData.WinterOperatingTemperature, 85) - 85)
+        ElseIf IsWH_ElectricImmersion(strType) Then
+            Return 0.6
         ElseIf IsWH_FromCPSU(strType) Or IsWH_FromThermalStore(strType) Then
             dblFactor = 0.89
         Else
             dblFactor = 0.6
         End If
         If Not pData.CylinderStatPresent Then dblFactor *= 1.3
-        If pData.TimerPresent And Not IsWH_ElectricImmersion(strType) Then dblFactor *= 0.9
+        If pData.TimerPresent Then dblFactor *= 0.9
         Return dblFactor
     End Function
 
     ''' <summary>
     ''' Table 3 primary circuit loss in kWh per year: none for immersion, combi and CPSU, a store in
-    ''' one casing or close-coupled; 360 for community heating; else by pipe insulation and
-    ''' cylinder thermostat.
+    ''' one casing or close-coupled by insulated pipework; 360 for community heating; else by pipe
+    ''' insulation (and length to a thermal store) and cylinder thermostat.
     ''' </summary>
     Private Function GetPrimaryCircuitLoss(ByVal pData As SAP2009Data, ByVal fStorage As Boolean) As Double
         Dim strType As String = pData.HotWaterHeatingType
@@ -179,8 +221,9 @@ Partial Public Class SAP2009Calculations
         ElseIf IsWH_FromCommunityScheme(strType) Or IsWH_CommunityHotWaterOnly(strType) Then
             Return 360
         ElseIf IsWH_FromThermalStore(strType) Then
-            If pData.ThermalStoreType = "Integrated" Or Not pData.PipeMoreThan15 Then Return 0
-            Return If(pData.PipeInsulationPresent, 280, 470)
+            If pData.ThermalStoreType = "Integrated" Then Return 0
+            If Not pData.PipeInsulationPresent Then Return 470
+            Return If(pData.PipeMoreThan15, 280, 0)
         ElseIf pData.CylinderStatPresent Then
             Return If(pData.PipeInsulationPresent, 360, 610)
         Else
@@ -193,17 +236,24 @@ Partial Public Class SAP2009Calculations
 #Region " Calculations - Sections 5 and 7, gains and controls"
 
     ''' <summary>
-    ''' Table 5a pump and fan gains in W: a central heating or oil pump in heated space 10 each,
-    ''' warm air fans 0.06 V, extract or balanced fans without heat recovery SFP x 0.12 V.
+    ''' Table 5a pump and fan gains in W: a central heating pump and an oil boiler pump in heated
+    ''' space 10 each, warm air fans 0.06 V (none with balanced ventilation), and with their
+    ''' in-use SFP the fans of balanced ventilation without heat recovery 0.06 V and of positive
+    ''' input from outside 0.12 V.
     ''' </summary>
     Private Function GetPumpsFansGains(ByVal pData As SAP2009Data, ByVal pCalc As SAP2009XMLresults) As Double
         Dim dblGains As Double = 0
+        Dim fTwoSystems As Boolean = IsMH_TwoHeatingSystems(pData.NoOfHeatingSystems)
 
-        If pData.PumpType = "Heated Space" Then dblGains += 10
-        If pData.OilPumpType = "Heated Space" Then dblGains += 10
-        If pData.WarmAirPresent Then dblGains += 0.06 * pCalc.dblField5
-        If IsMEVunbalanced(pData.VentilationType) Or IsMVnoHR(pData.VentilationType) Then
-            dblGains += pData.SFPValue * GetMVInUseFactor(pData, False) * 0.12 * pCalc.dblField5
+        If pData.PumpType = "Heated Space" Or (fTwoSystems And pData.PumpType2 = "Heated Space") Then dblGains += 10
+        If pData.OilPumpType = "Heated Space" Or (fTwoSystems And pData.OilPumpType2 = "Heated Space") Then dblGains += 10
+        If (pData.WarmAirPresent Or (fTwoSystems And pData.WarmAirPresent2)) And Not IsMEVbalanced(pData.VentilationType) Then
+            dblGains += 0.06 * pCalc.dblField5
+        End If
+        If IsMVnoHR(pData.VentilationType) Then
+            dblGains += GetMVFanPower(pData) * 0.06 * pCalc.dblField5
+        ElseIf pData.VentilationType = "Positive input (from outside)" Then
+            dblGains += GetMVFanPower(pData) * 0.12 * pCalc.dblField5
         End If
         Return dblGains
     End Function
@@ -226,19 +276,16 @@ Partial Public Class SAP2009Calculations
         End If
 
         If IsMH_Community(pData.PrimaryHeatingType) Then
-            GetControlType(pData.CommunityHeatingControlType, 0, objControl.intControlNumber, objControl.dblTemperatureAdjustment)
-            objControl.dblResponsiveness = GetResponsiveness(pData.EmitterType, pData.HeatingCodePrimary, True)
+            GetControlType(pData.CommunityHeatingControlType, 3, objControl.intControlNumber, objControl.dblTemperatureAdjustment)
         Else
             GetControlType(pData.HeatingSystemControlType, pData.PrimaryHeatingGroup, objControl.intControlNumber, objControl.dblTemperatureAdjustment)
-            objControl.dblResponsiveness = GetResponsiveness(pData.EmitterType, pData.HeatingCodePrimary,
-                                                             IsBoilerEfficiencySourceDatabase(pData.BoilerSelect) Or IsBoilerEfficiencySourceManufacturer(pData.BoilerSelect))
         End If
+        objControl.dblResponsiveness = GetResponsiveness(pData.EmitterType, pData.HeatingCodePrimary)
         objControl.intControlNumber2 = objControl.intControlNumber
         objControl.dblResponsiveness2 = objControl.dblResponsiveness
         If IsMH_Individual(pData.PrimaryHeatingType) And IsMH_TwoHeatingSystems(pData.NoOfHeatingSystems) Then
             GetControlType(pData.HeatingSystemControlType2, pData.PrimaryHeatingGroup2, objControl.intControlNumber2, dblAdjustment2)
-            objControl.dblResponsiveness2 = GetResponsiveness(pData.EmitterType2, pData.HeatingCodePrimary2,
-                                                              IsBoilerEfficiencySourceDatabase(pData.BoilerSelect2) Or IsBoilerEfficiencySourceManufacturer(pData.BoilerSelect2))
+            objControl.dblResponsiveness2 = GetResponsiveness(pData.EmitterType2, pData.HeatingCodePrimary2)
             ' Both systems heating the whole house: the adjustment is weighted by their fractions.
             objControl.dblTemperatureAdjustment = (1 - pData.BoilerFraction2) * objControl.dblTemperatureAdjustment + pData.BoilerFraction2 * dblAdjustment2
         End If
@@ -264,20 +311,21 @@ Partial Public Class SAP2009Calculations
     End Sub
 
     ''' <summary>
-    ''' Table 4d responsiveness: a wet system by its emitters (underfloor in a concrete slab 0.25,
-    ''' in screed 0.75, else 1); any other system from its row of the heating systems table.
+    ''' Table 4d responsiveness: with radiators, underfloor heating or fan coils by the emitters
+    ''' (underfloor in a concrete slab 0.25, in screed 0.75, else 1); any other system from its
+    ''' Table 4a row of the heating systems table (1 if none).
     ''' </summary>
-    Private Function GetResponsiveness(ByVal strEmitterType As String, ByVal lngHeatingCode As Long, ByVal fWetSystem As Boolean) As Double
+    Private Function GetResponsiveness(ByVal strEmitterType As String, ByVal lngHeatingCode As Long) As Double
         Dim objValue As Object = Nothing
 
-        If Not fWetSystem And Not IsMH_Emitter_RadiatorsOrUnderFloor(strEmitterType) Then
-            If sqlFindField("991 RdSAP2009-SAP_HeatingSystems", "Responsiveness", objValue, "HeatingCode = " & lngHeatingCode, Nothing) Then
-                Return NullToDouble(objValue, 1)
-            End If
+        If IsMH_Emitter_RadiatorsOrUnderFloor(strEmitterType) Or IsMH_Emitter_FanCoil(strEmitterType) Then
+            If IsMH_Emitter_UnderFloor(strEmitterType) And Contains(strEmitterType, "concrete slab") Then Return 0.25
+            If IsMH_Emitter_UnderFloor(strEmitterType) And Contains(strEmitterType, "screed") Then Return 0.75
             Return 1
         End If
-        If IsMH_Emitter_UnderFloor(strEmitterType) And Contains(strEmitterType, "concrete slab") Then Return 0.25
-        If IsMH_Emitter_UnderFloor(strEmitterType) And Contains(strEmitterType, "screed") Then Return 0.75
+        If lngHeatingCode > 0 AndAlso sqlFindField("991 RdSAP2009-SAP_HeatingSystems", "Responsiveness", objValue, "HeatingCode = " & lngHeatingCode, Nothing) Then
+            Return NullToDouble(objValue, 1)
+        End If
         Return 1
     End Function
 

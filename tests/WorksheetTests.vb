@@ -1,0 +1,272 @@
+Imports Xunit
+
+''' <summary>
+''' Job J7 (CalculateSAP2009, the SAP 2009 worksheet) on dwellings built here, against values
+''' worked out by hand from the SAP 2009 (9.90) equations and tables, then the branches the
+''' worksheet rests on. A correct run shows no message box.
+''' </summary>
+<Collection("Database")>
+Public Class WorksheetTests
+
+    Private ReadOnly objCalc As New SAP2009Calculations
+
+    Public Sub New(ByVal objDatabase As DatabaseFixture)
+        objCalc.sqlOpenConnection()
+    End Sub
+
+    Private Shared Function Envelope(ByVal lngCode As Long, ByVal intType As SAP2009Calculations.sapEnvelopeType, ByVal strName As String, ByVal intStorey As Integer,
+                                     ByVal dblU As Double, ByVal dblK As Double, ByVal dblArea As Double, ByVal dblHeight As Double) As SAP2009Calculations.SAP2009Data_Envelopes
+        Return New SAP2009Calculations.SAP2009Data_Envelopes With {.EnvelopeCode = lngCode, .EnvelopeTypeCode = intType, .Name = strName, .Storey = intStorey,
+                                                                   .UValue = dblU, .KValue = dblK, .Area = dblArea, .Height = dblHeight}
+    End Function
+
+    Private Shared Function Window(ByVal lngCode As Long, ByVal strName As String, ByVal lngOrientation As Long, ByVal dblU As Double, ByVal dblArea As Double) As SAP2009Calculations.SAP2009Data_Openings
+        Return New SAP2009Calculations.SAP2009Data_Openings With {.OpeningCode = lngCode, .EnvelopeCode = 3, .OpeningTypeCode = SAP2009Calculations.sapOpeningType.sapOpeningType_Window,
+                                                                  .Name = strName, .OrientationCode = lngOrientation, .SourceCode = 3, .ConstructionCode = 26, .UValue = dblU,
+                                                                  .GValue = 0.63, .FrameFactor = 0.7, .FrameFactorKnown = True, .Area = dblArea, .OverhangWidthCode = 1, .OverhangRatio = "0"}
+    End Function
+
+    ''' <summary>
+    ''' A detached house: two storeys of 50 m2 and 2.5 m, 150 m2 of walls (U 0.3), a roof of 50 m2
+    ''' (U 0.16), a ground floor of 50 m2 (U 0.2), 10 m2 of windows south and 8 m2 north (U 1.6, g
+    ''' 0.63, frame 0.7), a 2 m2 door (U 3); pressure tested at 5 m3/h.m2, 3 fans, one side
+    ''' sheltered; a gas condensing boiler (SEDBUK 2009 88 %) with programmer, room thermostat and
+    ''' TRVs, and a 150 litre cylinder (50 mm foam, thermostat, timer, insulated pipes).
+    ''' </summary>
+    Private Function House() As SAP2009Calculations.SAP2009Data
+        Dim objData As SAP2009Calculations.SAP2009Data = objCalc.InitEnergyData()
+        With objData
+            .PropertyCode = 9901 : .ElectricityTariff = "Standard" : .ITRegion = "East Pennines"
+            .PercentLowEnergyLights = 50 : .NoOfLights = 10 : .NoOfLowEnergyLights = 5
+            .TMPKnown = "Indicative Value" : .TMPValue = 250 : .LivingRoomArea = 20 : .Shading = "Average/unknown"
+            .PressureTestType = "Pressure test completed" : .PressureTestValue = 5
+            .NoOfStoreys = 2 : .NoOfFans = 3 : .NoOfShelteredSides = 1 : .VentilationType = "Natural"
+            .TBknown = False : .TBYValue = 0.08
+            .Envelopes = {Envelope(1, SAP2009Calculations.sapEnvelopeType.sapEnvelopeType_GroundFloor, "Ground floor", 0, 0.2, 110, 50, 2.5),
+                          Envelope(2, SAP2009Calculations.sapEnvelopeType.sapEnvelopeType_InternalFloor, "First floor", 1, 0, 18, 50, 2.5),
+                          Envelope(3, SAP2009Calculations.sapEnvelopeType.sapEnvelopeType_ExternalWall, "Walls", 0, 0.3, 60, 150, 0),
+                          Envelope(4, SAP2009Calculations.sapEnvelopeType.sapEnvelopeType_PitchedRoof, "Roof", 1, 0.16, 9, 50, 0)}
+            .Openings = {Window(11, "Front", 6, 1.6, 10), Window(12, "Rear", 2, 1.6, 8),
+                         New SAP2009Calculations.SAP2009Data_Openings With {.OpeningCode = 13, .EnvelopeCode = 3, .OpeningTypeCode = SAP2009Calculations.sapOpeningType.sapOpeningType_DoorSolidWooden,
+                                                                            .Name = "Door", .OrientationCode = 2, .SourceCode = 3, .UValue = 3, .Area = 2}}
+            .PrimaryHeatingType = "Individual heating system" : .NoOfHeatingSystems = "One heating system" : .PrimaryHeatingFuel = "Gas"
+            .BoilerSelect = "Manufacturers Data - SEDBUK 2009" : .BoilerEfficiency = 88
+            .BoilerType = "Gas boilers 1998 or later" : .BoilerOptions = "Regular condensing with automatic ignition" : .HeatingCodePrimary = 102 : .PrimaryHeatingGroup = 1
+            .HeatingSystemControlType = "Programmer, room thermostat and TRVs" : .PumpType = "Heated space" : .EmitterType = "Radiators" : .BoilerInterlock = True
+            .SecondaryHeatingType = "None"
+            .HotWaterHeatingType = "From main heating system" : .CylinderPresent = True : .CylinderStatPresent = True : .TimerPresent = True
+            .HotWaterVolume = "Other" : .OtherHotWaterVolume = 150 : .PipeInsulationPresent = True
+            .HotWaterInsulationType = "Factory insulated" : .HotWaterInsulationThickness = "Other" : .OtherHotWaterInsulationThickness = 50
+        End With
+        Return objData
+    End Function
+
+    ''' <summary>
+    ''' A flat of 60 m2 and 2.6 m between a party floor and a party ceiling: 45 m2 of walls (U 0.28)
+    ''' with 9 m2 of windows south east and 3 m2 north west (U 1.4), a 30 m2 party wall (U 0.2), not
+    ''' pressure tested, masonry, fully draught stripped; slimline storage heaters with automatic
+    ''' charge control and panel heaters as secondary, a dual immersion 110 litre cylinder (25 mm
+    ''' foam) on the 7-hour tariff.
+    ''' </summary>
+    Private Function Flat() As SAP2009Calculations.SAP2009Data
+        Dim objData As SAP2009Calculations.SAP2009Data = objCalc.InitEnergyData()
+        With objData
+            .PropertyCode = 9902 : .ElectricityTariff = "7-hour" : .ITRegion = "East Pennines" : .PercentLowEnergyLights = 60
+            .TMPKnown = "SAP Calculated Value" : .LivingRoomArea = 18 : .Shading = "More than average"
+            .PressureTestType = "Not pressure tested" : .WallStructure = "Masonry" : .FloorType = "Not suspended timber"
+            .PercentDraughtStripped = 100 : .DraughtLobbyPresent = False
+            .NoOfStoreys = 1 : .NoOfFans = 2 : .NoOfShelteredSides = 2 : .VentilationType = "Natural"
+            .TBknown = False : .TBYValue = 0.11
+            .Envelopes = {Envelope(1, SAP2009Calculations.sapEnvelopeType.sapEnvelopeType_PartyFloor, "Floor", 0, 0, 40, 60, 2.6),
+                          Envelope(2, SAP2009Calculations.sapEnvelopeType.sapEnvelopeType_PartyCeiling, "Ceiling", 0, 0, 30, 60, 0),
+                          Envelope(3, SAP2009Calculations.sapEnvelopeType.sapEnvelopeType_ExternalWall, "Walls", 0, 0.28, 60, 45, 0),
+                          Envelope(4, SAP2009Calculations.sapEnvelopeType.sapEnvelopeType_PartyWall, "Party wall", 0, 0.2, 70, 30, 0),
+                          Envelope(5, SAP2009Calculations.sapEnvelopeType.sapEnvelopeType_InternalWall, "Partitions", 0, 0, 9, 80, 0)}
+            .Openings = {Window(11, "Front", 5, 1.4, 9), Window(12, "Back", 9, 1.4, 3)}
+            .PrimaryHeatingType = "Individual heating system" : .NoOfHeatingSystems = "One heating system" : .PrimaryHeatingFuel = "Electricity"
+            .BoilerSelect = "SAP 2009 Table 4b" : .BoilerType = "Storage rads off peak" : .BoilerOptions = "Slimline storage htrs"
+            .HeatingCodePrimary = 402 : .PrimaryHeatingGroup = 4 : .HeatingSystemControlType = "Automatic charge control"
+            .SecondaryHeatingType = "Electricity" : .HeatingCodeSecondary = 693
+            .HotWaterHeatingType = "Electric dual immersion" : .ElectricImmersionOffPeak = True : .CylinderPresent = True : .CylinderStatPresent = True
+            .HotWaterVolume = "Other" : .OtherHotWaterVolume = 110
+            .HotWaterInsulationType = "Factory insulated" : .HotWaterInsulationThickness = "Other" : .OtherHotWaterInsulationThickness = 25
+        End With
+        Return objData
+    End Function
+
+    ''' <summary>Runs the worksheet as the host does and checks that it ran cleanly.</summary>
+    Private Function Calculate(ByRef objData As SAP2009Calculations.SAP2009Data,
+                               Optional ByVal intType As SAP2009Calculations.sapCalculationType = SAP2009Calculations.sapCalculationType.sapCalculationType_SAP) As SAP2009Calculations.SAP2009XMLresults
+        Dim objResults As New SAP2009Calculations.SAP2009XMLresults
+        Using objAnswerer As New MessageBoxAnswerer
+            Assert.True(objCalc.CalculateSAP2009(objData, objResults, intType, True))
+            Assert.Equal(0, objAnswerer.Answered)
+        End Using
+        Return objResults
+    End Function
+
+    <Fact>
+    Public Sub HouseWithGasBoilerRatesAsWorkedByHand()
+        Dim objData As SAP2009Calculations.SAP2009Data = House()
+        Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
+        With objResults
+            ' (4) 50 + 50 = 100 m2, (5) 2 x 50 x 2.5 = 250 m3
+            Assert.Equal(100.0, .dblField4, 6)
+            Assert.Equal(250.0, .dblField5, 6)
+            ' (8) 3 fans x 10 / 250 = 0.12; (18) = 5 / 20 + 0.12 = 0.37; (21) = 0.37 x (1 - 0.075)
+            ' = 0.34225; natural ventilation (25)m = 0.5 + 0.5 (22b)m^2, January (22b) = 0.34225 x
+            ' 5.4 / 4 = 0.462 gives 0.6067, the year 0.57558.
+            Assert.Equal(0.37, .dblField18, 6)
+            Assert.Equal(0.6067, .aField25(0), 4)
+            Assert.Equal(0.57558, .dblField25, 5)
+            ' (33) windows 18 x 1 / (1 / 1.6 + 0.04) = 27.068, door 2 x 3 = 6, walls (150 - 20) x 0.3
+            ' = 39, roof 8, floor 10: 90.068; (36) 0.08 x 250 = 20; (39) = 110.068 + 0.33 x 0.57558
+            ' x 250 = 157.553 on average.
+            Assert.Equal(90.068, .dblField33, 3)
+            Assert.Equal(157.553, .dblField39, 3)
+            ' N = 1 + 1.76 (1 - e^(-0.000349 x 86.1^2)) + 0.0013 x 86.1 = 2.7395, (43) 25 N + 36 =
+            ' 104.488 l/day, (45) = sum 4.19 Vd,m nm dTm / 3600 = 1647.94; storage 150 x (0.005 +
+            ' 0.55 / 54) x (120 / 150)^(1/3) x 0.6 x 0.9 = 1.14183 kWh/day; primary loss 360 (Table
+            ' 3, insulated, thermostat): (64) = 1647.94 + 416.77 + 360 = 2424.71.
+            Assert.Equal(1647.938, .dblField45, 3)
+            Assert.Equal(1.14183, .dblField55, 5)
+            Assert.Equal(2424.707, .dblField64, 3)
+            ' Tables 9a-9c: control type 2, responsiveness 1, fLA 0.2, TMP 250: (93) January 18.531,
+            ' the year 19.287; (98) = sum over October to May of 0.024 [(39)m ((93)m - Te) - (94)m
+            ' (84)m] nm = 5258.88 kWh, (99) = (109) = 52.589 kWh/m2.
+            Assert.Equal(18.531, .aField93(0), 3)
+            Assert.Equal(19.287, .aField93.Average(), 3)
+            Assert.Equal(5258.877, .dblField98, 2)
+            Assert.Equal(52.589, .dblField99, 3)
+            Assert.Equal(52.589, .dblField109, 3)
+        End With
+    End Sub
+
+    <Fact>
+    Public Sub FlatWithStorageHeatersOnSevenHourRatesAsWorkedByHand()
+        Dim objData As SAP2009Calculations.SAP2009Data = Flat()
+        Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
+        With objResults
+            Assert.Equal(60.0, .dblField4, 6)
+            Assert.Equal(156.0, .dblField5, 6)
+            ' No pressure test: (8) 20 / 156 = 0.128205, (11) masonry 0.35, (13) no lobby 0.05,
+            ' (15) 0.25 - 0.2 = 0.05: (16) = 0.578205; (21) = 0.578205 x (1 - 0.15) = 0.491474;
+            ' (25) 0.655854 on average.
+            Assert.Equal(0.578205, .dblField16, 6)
+            Assert.Equal(0.655854, .dblField25, 6)
+            ' The party wall counts in (32) but not in the exposed area: (31) 45, (33) walls 33 x
+            ' 0.28 = 9.24, windows 12 x 1 / (1 / 1.4 + 0.04) = 15.909, party wall 6: 31.149; (36)
+            ' 0.11 x 45 = 4.95; (35) = (60 x 40 + 60 x 30 + 33 x 60 + 30 x 70 + 80 x 9) / 60 = 150;
+            ' (39) = 36.099 + 0.33 x 0.655854 x 156 = 69.862 on average.
+            Assert.Equal(45.0, .dblField31, 6)
+            Assert.Equal(31.149, .dblField33, 3)
+            Assert.Equal(150.0, .dblField35, 6)
+            Assert.Equal(69.862, .dblField39, 3)
+            ' N 1.98163, (45) 1349.11; storage 110 x (0.005 + 0.55 / 29) x (120 / 110)^(1/3) x 0.6
+            ' x 365 = 594.30, no primary loss: (64) 1943.43.
+            Assert.Equal(1349.11, .dblField45, 2)
+            Assert.Equal(1943.43, .dblField64, 2)
+            ' Control type 3 with +0.4 K (Table 4e), responsiveness 0.2 (Table 4a), fLA 0.3: (93)
+            ' 20.181 on average; (98) 2058.01 kWh, (99) 34.300 kWh/m2.
+            Assert.Equal(20.181, .aField93.Average(), 3)
+            Assert.Equal(2058.01, .dblField98, 2)
+            Assert.Equal(34.3, .dblField99, 3)
+        End With
+    End Sub
+
+    <Fact>
+    Public Sub VentilationFollowsTheAirTestAndTheSystem()
+        ' Untested dwellings of a development take their average of tests plus 2, of a small
+        ' development the assumed 15: (18) = 15 / 20 + 0.12 = 0.87.
+        Dim objData As SAP2009Calculations.SAP2009Data = House()
+        objData.PressureTestType = SAP2009Calculations.PRESSURE_TEST_AVERAGE : objData.PressureTestValue = 3
+        Assert.Equal(0.37, Calculate(objData).dblField18, 6)
+        objData = House()
+        objData.PressureTestType = SAP2009Calculations.PRESSURE_TEST_SMALL
+        Assert.Equal(0.87, Calculate(objData).dblField18, 6)
+
+        objCalc.sqlExecuteCommand("DELETE FROM [991 RdSAP2009-Product_MV_Factors] WHERE MainType IN ('Balanced mechanical', 'Mechanical extract (centralised)')")
+        objCalc.sqlAppend("991 RdSAP2009-Product_MV_Factors", "MainType, SFP_Rigid_1, MVHR_Insulated_1", "'Balanced mechanical', 1.4, 0.85")
+        objCalc.sqlAppend("991 RdSAP2009-Product_MV_Factors", "MainType, SFP_Rigid_1", "'Mechanical extract (centralised)', 1.3")
+
+        ' MVHR 88 % with in-use factor 0.85: (23c) 74.8; (25)m = (22b)m + 0.5 x (1 - 0.748), the
+        ' house's (22b) 0.385744 on average gives 0.511744; (230a) = 0.8 x 1.4 x 1.22 x 250 = 341.6.
+        objData = House()
+        objData.VentilationType = "Balanced mechanical (heat recovery)" : objData.VentilationSource = "Product Database"
+        objData.SFPValue = 0.8 : objData.MVHRValue = 88 : objData.VentilationDuctingType = "Rigid" : objData.VentilationDuctingInsulated = True
+        Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
+        Assert.Equal(0.5, objResults.dblField23b, 6)
+        Assert.Equal(74.8, objResults.dblField23c, 6)
+        Assert.Equal(0.511744, objResults.dblField25, 6)
+        Assert.Equal(341.6, objResults.dblField230a, 6)
+
+        ' Centralised extract: (22b)m is above 0.5 x (23b) all year, so (25)m = (22b)m + 0.25,
+        ' 0.635744 on average; (230a) = 0.6 x 1.3 x 1.22 x 250 = 237.9.
+        objData = House()
+        objData.VentilationType = "Mechanical extract (centralised)" : objData.VentilationSource = "Product Database"
+        objData.SFPValue = 0.6 : objData.VentilationDuctingType = "Rigid"
+        objResults = Calculate(objData)
+        Assert.Equal(0.635744, objResults.dblField25, 6)
+        Assert.Equal(237.9, objResults.dblField230a, 6)
+    End Sub
+
+    <Fact>
+    Public Sub WaterHeatingFollowsTheHeater()
+        ' Appendix H, 3 m2 evacuated tube (0.6, 3) facing south at 30 degrees, 60 litres of the 150
+        ' in the cylinder: (H7) 3 x 0.6 x 1073 = 1931.4, (H8) 1931.4 / 1647.94 = 1.17201, (H9) 1 -
+        ' e^(-1 / 1.17201) = 0.573966, (H10) 0.97 - 0.0367 x 5 + 0.0006 x 25 = 0.8015, (H16) 1 +
+        ' 0.2 ln(87 / 104.488) = 0.963367: (H17) = -855.96; July (63) = -855.96 x 1.62 (Table H3)
+        ' x 31 / 365 = -117.77. The primary loss (59) takes the Table H5 factors (March 0.94), and
+        ' stops from June to September, when the summer immersion heats the water.
+        Dim objData As SAP2009Calculations.SAP2009Data = House()
+        objData.SolarHeatingPresent = True : objData.SolarHeatingCollectorType = "Evacuated tube" : objData.SolarHeatingAreaType = "Aperture"
+        objData.SolarHeatingArea = 3 : objData.SolarHeatingCollectorOrientation = "South" : objData.SolarHeatingCollectorAngle = "30 degrees"
+        objData.SolarHeatingShading = "None or very little" : objData.SolarHeatingStorageVolumeType = "Combined cylinder" : objData.SolarHeatingStorageVolume = 60
+        objData.SummerImmersionPresent = True : objData.SummerImmersionType = "Single"
+        Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
+        Assert.Equal(1.17201, objResults.dblH8, 5)
+        Assert.Equal(-855.96, objResults.dblH17, 2)
+        Assert.Equal(-117.77, objResults.aField63(6), 2)
+        Assert.Equal(360 * 31 / 365 * 0.94, objResults.aField59(2), 6)
+        Assert.Equal(0.0, objResults.aField59(6), 6)
+
+        ' A combi with an electrically heated keep-hot facility on a time clock: Table 3a loss 600
+        ' a year in (61), the keep-hot's 600 kWh electricity in (230f), and (219) heats only the
+        ' demand, July (45) 103.147 / 0.795 = 129.745.
+        objData = House()
+        objData.HotWaterHeatingType = "From combi boiler" : objData.BoilerOptions = "Condensing combi with automatic ignition" : objData.HeatingCodePrimary = 104
+        objData.KeepHotFacility = "Electricity, controlled by time clock" : objData.CylinderPresent = False
+        objResults = Calculate(objData)
+        Assert.Equal(600.0, objResults.aField61.Sum(), 6)
+        Assert.Equal(objResults.dblField45 + 600, objResults.dblField64, 6)
+        Assert.Equal(600.0, objResults.dblField230f, 6)
+        Assert.Equal(129.745, objResults.aField219(6), 3)
+    End Sub
+
+    <Fact>
+    Public Sub CoolingAddsToTheFabricEnergyEfficiency()
+        ' Air conditioning of class B (EER 3.0) on 40 m2: (108) = (107) / (4), (109) = (99) +
+        ' (108), the cooling electricity (221) = (107) / 3.0, June to August only.
+        Dim objData As SAP2009Calculations.SAP2009Data = House()
+        objData.FixedAirConditioningPresent = True : objData.ACCooledArea = 40 : objData.ACEnergyLabelClass = "B"
+        Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
+        With objResults
+            Assert.True(.dblField107 > 0)
+            Assert.Equal(.dblField107, .aField107(5) + .aField107(6) + .aField107(7), 6)
+            Assert.Equal(.dblField107 / 100, .dblField108, 6)
+            Assert.Equal(.dblField99 + .dblField108, .dblField109, 6)
+            Assert.Equal(.dblField107 / 3.0, .dblField221, 6)
+        End With
+
+        ' The FEE run cools the whole floor with 100 % low-energy lights and no stored hot water.
+        objData = House()
+        objResults = New SAP2009Calculations.SAP2009XMLresults With {.dblField4 = 100}
+        Using objAnswerer As New MessageBoxAnswerer
+            Assert.True(objCalc.CalculateFEE2009(objData, objResults))
+            Assert.Equal(0, objAnswerer.Answered)
+        End Using
+        Assert.Equal(objResults.dblField99 + objResults.dblField108, objData.FEErating, 6)
+        Assert.True(objResults.dblField108 > 0)
+    End Sub
+
+End Class
