@@ -3,7 +3,8 @@ Imports Xunit
 ''' <summary>
 ''' Job J7 (CalculateSAP2009, the SAP 2009 worksheet) on dwellings built here, against values
 ''' worked out by hand from the SAP 2009 (9.90) equations and tables, then the branches the
-''' worksheet rests on. A correct run shows no message box.
+''' worksheet rests on; J12a (CalculateImprovementMeasures) and J17 (the results written with the
+''' library's Format* output). A correct run shows no message box.
 ''' </summary>
 <Collection("Database")>
 Public Class WorksheetTests
@@ -139,7 +140,29 @@ Public Class WorksheetTests
             Assert.Equal(5258.877, .dblField98, 2)
             Assert.Equal(52.589, .dblField99, 3)
             Assert.Equal(52.589, .dblField109, 3)
+            ' Appendix D: SEDBUK 2009 88 gives 88.9 in winter, 78.8 in summer; (211) = 5258.88 /
+            ' 0.889 = 5915.50; (219) = sum (64)m / (217)m with (217)m = ((64)m + (98)m) / ((64)m /
+            ' 78.8 + (98)m / 88.9) = 2896.50; pump 130; lighting (Appendix L, C1 0.75) 618.28.
+            Assert.Equal(88.9, .dblField206, 6)
+            Assert.Equal(5915.50, .dblField211, 2)
+            Assert.Equal(2896.50, .dblField219, 2)
+            Assert.Equal(130.0, .dblField231, 6)
+            Assert.Equal(618.28, .dblField232, 2)
+            ' (255) gas 3.10 p x 8812.0 + electricity 11.46 p x 748.28 + gas standing charge 106 =
+            ' 464.93; ECF = 0.47 x 464.93 / 145 = 1.5070; SAP = 100 - 13.95 x 1.5070 = 78.98: 79 C.
+            Assert.Equal(464.93, .dblField255, 2)
+            Assert.Equal(78.977, .dblField258, 3)
+            ' CO2: 8812.0 x 0.198 + 748.28 x 0.517 = 2131.64 kg; EI = 100 - 1.34 x 2131.64 / 145 =
+            ' 80.30: 80 C.
+            Assert.Equal(2131.64, .dblField272, 2)
+            Assert.Equal(80.301, .dblField274, 3)
         End With
+        ' Written back to the dwelling as the output writers read them.
+        Assert.Equal(79, objData.SAPrating)
+        Assert.Equal("C", objData.SAPBand)
+        Assert.Equal(80, objData.EIRating)
+        Assert.Equal(464.93, objData.EnergyCost, 2)
+        Assert.Equal(2131.64, objData.CO2EmissionsKG, 2)
     End Sub
 
     <Fact>
@@ -171,7 +194,25 @@ Public Class WorksheetTests
             Assert.Equal(20.181, .aField93.Average(), 3)
             Assert.Equal(2058.01, .dblField98, 2)
             Assert.Equal(34.3, .dblField99, 3)
+            ' Table 11: storage heaters 0.15 secondary; (211) 2058.01 x 0.85 = 1749.31, (215)
+            ' 308.70 at 100 %; Table 13: high-rate fraction of the dual immersion ((6.8 - 0.024 x
+            ' 110) x 1.98163 + 14 - 0.07 x 110) / 100 = 0.145436.
+            Assert.Equal(0.15, .dblField201, 6)
+            Assert.Equal(1749.31, .dblField211, 2)
+            Assert.Equal(308.7, .dblField215, 2)
+            Assert.Equal(0.145436, .dblField243, 6)
+            ' (255) space 1749.31 x 4.70 p + secondary 308.70 x 13.81 p + water 1943.43 x (0.145436
+            ' x 13.81 + 0.854564 x 4.70) p + lighting 397.01 x (0.9 x 13.81 + 0.1 x 4.70) p + 24
+            ' standing = 317.15; ECF 0.47 x 317.15 / 105 = 1.41962: SAP 80.196, 80 C.
+            Assert.Equal(317.15, .dblField255, 2)
+            Assert.Equal(80.196, .dblField258, 3)
+            ' CO2 (1749.31 + 308.70 + 1943.43 + 397.01) x 0.517 = 2274.00; EI 100 - 1.34 x 21.657
+            ' = 70.98: 71.
+            Assert.Equal(2274.0, .dblField272, 2)
         End With
+        Assert.Equal(80, objData.SAPrating)
+        Assert.Equal("C", objData.SAPBand)
+        Assert.Equal(71, objData.EIRating)
     End Sub
 
     <Fact>
@@ -267,6 +308,132 @@ Public Class WorksheetTests
         End Using
         Assert.Equal(objResults.dblField99 + objResults.dblField108, objData.FEErating, 6)
         Assert.True(objResults.dblField108 > 0)
+    End Sub
+
+    <Fact>
+    Public Sub SecondMainSystemAndSecondaryHeatingShareTheDemand()
+        ' Table 11: a gas boiler leaves 0.1 to the gas fire (63 %); the electric room heaters take
+        ' 0.2 of the rest: (204) 0.72, (205) 0.18. (211) = 5258.88 x 0.72 / 0.889 = 4259.16,
+        ' (213) 5258.88 x 0.18 = 946.60, (215) 5258.88 x 0.1 / 0.63 = 834.74.
+        Dim objData As SAP2009Calculations.SAP2009Data = House()
+        objData.NoOfHeatingSystems = "Two heating systems (both systems heat the whole dwelling)"
+        objData.PrimaryHeatingFuel2 = "Electricity" : objData.BoilerSelect2 = "SAP 2009 Table 4b" : objData.BoilerType2 = "Electric room htrs"
+        objData.BoilerOptions2 = "Panel, conv or radiant emitters" : objData.HeatingCodePrimary2 = 691 : objData.PrimaryHeatingGroup2 = 6
+        objData.HeatingSystemControlType2 = "Programmer and appliance thermostats" : objData.BoilerFraction2 = 0.2
+        objData.SecondaryHeatingType = "Gas" : objData.HeatingCodeSecondary = 603
+        Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
+        With objResults
+            Assert.Equal(0.1, .dblField201, 6)
+            Assert.Equal(0.72, .dblField204, 6)
+            Assert.Equal(0.18, .dblField205, 6)
+            Assert.Equal(4259.16, .dblField211, 2)
+            Assert.Equal(946.6, .dblField213, 2)
+            Assert.Equal(834.74, .dblField215, 2)
+        End With
+    End Sub
+
+    <Fact>
+    Public Sub CommunityHeatingWithChpLeavesTheInputAlone()
+        ' 40 % CHP and 60 % boilers, flat-rate charging (Table 4c(3): 1.05), distribution loss
+        ' factor 1.2: (307a) = (98) x 0.4 x 1.05 x 1.2, (310b) = (64) x 0.6 x 1.05 x 1.2; (313) 1 %
+        ' of the heat for the electricity to pump it.
+        Dim objData As SAP2009Calculations.SAP2009Data = Flat()
+        With objData
+            .PrimaryHeatingType = "Community scheme" : .PrimaryHeatingFuel = Nothing : .BoilerSelect = Nothing : .BoilerType = Nothing : .BoilerOptions = Nothing
+            .HeatingCodePrimary = 0 : .PrimaryHeatingGroup = 3 : .EmitterType = "Radiators" : .SecondaryHeatingType = "None" : .ElectricityTariff = "Standard"
+            .CommunityHeatingSource1 = "CHP" : .CommunityHeatingFuel1 = "Gas" : .CommunityHeatingFraction1 = 0.4 : .CommunityHeatingEfficiency1 = 50 : .CHPElectricalEfficiency1 = 30
+            .CommunityHeatingSource2 = "Boilers" : .CommunityHeatingFuel2 = "Gas" : .CommunityHeatingFraction2 = 0.6 : .CommunityHeatingEfficiency2 = 85
+            .CommunityHeatingControlType = "Flat rate charging, programmer and TRVs" : .MainsDistributionType = "Unknown"
+            .HotWaterHeatingType = "From community scheme" : .CommunityHeatingSource3 = Nothing
+        End With
+        Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
+        With objResults
+            Assert.Equal(1.05, .dblField305, 6)
+            Assert.Equal(1.2, .dblField306, 6)
+            Assert.Equal(.dblField98 * 0.4 * 1.05 * 1.2, .dblField307a, 6)
+            Assert.Equal(.dblField64 * 0.6 * 1.05 * 1.2, .dblField310b, 6)
+            Assert.Equal(0.01 * (.dblField307a + .dblField307b + .dblField310a + .dblField310b), .dblField313, 6)
+            Assert.True(.dblField355 > 0)
+        End With
+        ' The unused sources stay as the caller left them.
+        Assert.Null(objData.CommunityHeatingSource3)
+        Assert.True(objData.SAPrating > 0)
+    End Sub
+
+    <Fact>
+    Public Sub HeatPumpFromTheProductDatabaseUsesAppendixN()
+        objCalc.sqlExecuteCommand("DELETE FROM [991 RdSAP2009-Product_MH_HeatPump] WHERE BoilerCode = 990001")
+        objCalc.sqlAppend("991 RdSAP2009-Product_MH_HeatPump", "BoilerCode, Fuel, EmitterType, HeatSource, ServiceProvision, HWVessel, EfficiencyWaterHeating_2, MaximumOutput, HeatingDuration, TotalPlantSizeRatios, PlantSizeRatio_A1, Efficiency_A1, Hours_A1, PlantSizeRatio_B1, Efficiency_B1, Hours_B1",
+                          "990001, 'Electricity', 'Radiators', 'Air', 'Space and water heating all year', 'Separate, specified', 170, 2, '24', 2, 0.5, 300, 3000, 1.0, 250, 2000")
+        ' Design heat loss 157.553 x 24.2 = 3812.8 W, PSR 2 kW / 3.8128 = 0.5246; 1/efficiency
+        ' interpolated between PSR 0.5 (300 %) and 1.0 (250 %): 297.08 %; water heating 170 %:
+        ' (219) = 2424.71 / 1.7 = 1426.30.
+        Dim objData As SAP2009Calculations.SAP2009Data = House()
+        objData.PrimaryHeatingFuel = "Electricity" : objData.BoilerSelect = "Product Database (Heat Pumps)" : objData.BoilerCode = 990001
+        objData.HeatingCodePrimary = 0 : objData.PrimaryHeatingGroup = 2 : objData.BoilerType = Nothing : objData.BoilerOptions = Nothing
+        objData.HotWaterHeatingType = "From heat pump"
+        Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
+        Assert.Equal(0.5246, objResults.dblPSR, 4)
+        Assert.Equal(297.08, objResults.dblField206, 2)
+        Assert.Equal(1426.3, objResults.dblField219, 2)
+    End Sub
+
+    <Fact>
+    Public Sub LowEnergyLightingIsRecommendedOnlyWhereMissing()
+        Dim objImprovements As SAP2009Calculations.SAP2009Improvements = Nothing
+        Dim objUse As SAP2009Calculations.SAP2009EnergyUse = Nothing
+        Dim objResults As New SAP2009Calculations.SAP2009XMLresults
+        Dim objResults2 As New SAP2009Calculations.SAP2009XMLresults
+        Dim objNormal As SAP2009Calculations.SAP2009Data = House()
+        Dim objEnhanced As SAP2009Calculations.SAP2009Data = House()
+        Dim objOutputs As New SAP2009Outputs
+        Using objAnswerer As New MessageBoxAnswerer
+            objOutputs.CalculateImprovementMeasures(objNormal, objEnhanced, objResults, objImprovements, objUse, objResults2)
+            Assert.Equal(0, objAnswerer.Answered)
+        End Using
+        Assert.Equal(SAP2009Calculations.s_R, objImprovements.E_Status)
+        Assert.True(objImprovements.E_SAPchange >= 0.45)
+        Assert.True(objImprovements.E_CostSaving > 0)
+
+        objNormal = House() : objNormal.PercentLowEnergyLights = 100
+        objEnhanced = objNormal
+        objImprovements = Nothing
+        objOutputs.CalculateImprovementMeasures(objNormal, objEnhanced, objResults, objImprovements, objUse, objResults2)
+        Assert.Equal(SAP2009Calculations.s_AI, objImprovements.E_Status)
+        Assert.Equal(0.0, objImprovements.E_SAPchange)
+    End Sub
+
+    <Fact>
+    Public Sub ResultsAreSavedToTheHostTables()
+        Dim objData As SAP2009Calculations.SAP2009Data = House()
+        objData.PropertyCode = 9903
+        Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
+        Dim objValue As Object = Nothing
+        objCalc.sqlDelete("CalculationsBoth", "PropertyCode = 9903")
+        objCalc.sqlDelete("CalculationsIndividual", "PropertyCode = 9903")
+        objCalc.sqlDelete("CalculationsBothMonthly", "PropertyCode = 9903")
+
+        Assert.True(objCalc.sqlAppend("CalculationsBoth", objCalc.FormatAppend1_CalculationsBoth(), objCalc.FormatAppend2_CalculationsBoth(objResults)))
+        Assert.True(objCalc.sqlAppend("CalculationsIndividual", objCalc.FormatAppend1_CalculationsIndividual(), objCalc.FormatAppend2_CalculationsIndividual(objResults)))
+        For intMonth As Integer = 0 To 11
+            Assert.True(objCalc.sqlAppend("CalculationsBothMonthly", objCalc.FormatAppend1_CalculationsBothMonthly(), objCalc.FormatAppend2_CalculationsBothMonthly(objResults, intMonth)))
+        Next
+        Assert.True(objCalc.sqlFindField("CalculationsBoth", "SAPRating", objValue, "PropertyCode = 9903"))
+        Assert.Equal(79.0, CDbl(objValue))
+        Assert.True(objCalc.sqlFindField("CalculationsIndividual", "Field211", objValue, "PropertyCode = 9903"))
+        Assert.Equal(objResults.dblField211, CDbl(objValue), 6)
+        Assert.True(objCalc.sqlFindField("CalculationsBothMonthly", "Field98", objValue, "PropertyCode = 9903 AND Month = 1"))
+        Assert.Equal(objResults.aField98(0), CDbl(objValue), 6)
+
+        ' A second run on the flat updates the same row.
+        objData = Flat()
+        objData.PropertyCode = 9903
+        objResults = Calculate(objData)
+        Assert.True(objCalc.sqlUpdate("CalculationsBoth", objCalc.FormatUpdate_CalculationsBoth(objResults), "PropertyCode = 9903"))
+        Assert.True(objCalc.sqlFindField("CalculationsBoth", "SAPBand", objValue, "PropertyCode = 9903"))
+        Assert.Equal("C", objValue)
+        Assert.True(objCalc.sqlFindField("CalculationsBoth", "CO2Emissions", objValue, "PropertyCode = 9903"))
+        Assert.Equal(objResults.CO2Emissions, CDbl(objValue), 6)
     End Sub
 
 End Class
