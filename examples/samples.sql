@@ -18,16 +18,18 @@ INSERT INTO [Energy] (PropertyCode, SAPversion, SAPSystem, Region, TransactionTy
     BoilerOptions, BoilerDescription, BoilerEfficiency, HeatingSystemControlType, PumpType, FlueType,
     FanAssistedPresent, EmitterType, SecondaryHeatingType, HotWaterHeatingType, HotWaterStoragePresent,
     WaterHeatingFuel, CylinderPresent, CylinderStatPresent, TimerPresent, HotWaterVolume,
-    HotWaterInsulationType, HotWaterInsulationThickness, PipeInsulationPresent, ITRegion)
+    HotWaterInsulationType, HotWaterInsulationThickness, PipeInsulationPresent, ITRegion, HeatingCodePrimary,
+    PrimaryHeatingGroup, BoilerInterlock, TMPKnown, TBYValue)
 VALUES (1, '9.90', 'SAP', 'England and Wales', 'New Dwelling', '1', CONVERT(DATETIME, '14/03/2011', 103),
     'House', 'Semi-Detached', '2011', 'Standard', 10, 10,
     100, 'Suburban', 5, 5, 'Medium',
-    18.2, 'Average/unknown', 'Measured', 5.0, 2, 3, 1,
-    'Natural', 'Boiler systems with radiators or underfloor heating', '1', 'Gas', 'SAP Table', 'Gas boilers (including mains gas and LPG)',
-    'Condensing combi', 'Condensing combi boiler', 88.0, 'Programmer, room thermostat and TRVs', 'Pump in heated space', 'Room Sealed',
-    1, 'Radiators', 'None', 'From main heating system', 0,
+    18.2, 'Average/unknown', 'Design stage - predicted', 5.0, 2, 3, 1,
+    'Natural', 'Individual heating system', 'One heating system', 'Gas', 'Manufacturers Data - SEDBUK 2009', 'Gas boilers 1998 or later',
+    'Condensing combi with automatic ignition', 'Condensing combi boiler', 88.0, 'Programmer, room thermostat and TRVs', 'Heated Space', 'Room Sealed',
+    1, 'Radiators', 'None', 'From combi boiler', 0,
     'Gas', 0, 0, 0, '',
-    '', '', 1, 'East Pennines');
+    '', '', 1, 'East Pennines', 104,
+    1, 1, 'SAP Calculated Value', 0.08);
 GO
 
 INSERT INTO [991 RdSAP2009-P_Data-Envelopes] (EnvelopeCode, PropertyCode, EnvelopeTypeCode, Name, Storey, UValue, KValue, Perimeter, Area, Height)
@@ -38,14 +40,16 @@ INSERT INTO [991 RdSAP2009-P_Data-Envelopes] (EnvelopeCode, PropertyCode, Envelo
 VALUES (103, 1, 9, 'Party wall', 0, 0, 70, 0, 38.4, 0);
 INSERT INTO [991 RdSAP2009-P_Data-Envelopes] (EnvelopeCode, PropertyCode, EnvelopeTypeCode, Name, Storey, UValue, KValue, Perimeter, Area, Height)
 VALUES (104, 1, 2, 'Pitched roof, insulated at ceiling', 1, 0.13, 9, 0, 42.0, 0);
+INSERT INTO [991 RdSAP2009-P_Data-Envelopes] (EnvelopeCode, PropertyCode, EnvelopeTypeCode, Name, Storey, UValue, KValue, Perimeter, Area, Height)
+VALUES (105, 1, 7, 'First floor', 1, 0, 18, 0, 42.0, 2.5);
 GO
 
 INSERT INTO [991 RdSAP2009-P_Data-Openings] (OpeningCode, EnvelopeCode, OpeningTypeCode, Name, OrientationCode, ConstructionCode, SourceCode, UValue, GValue, FrameFactorKnown, FrameFactor, Width, Height, Area, Description, OverhangWidthCode, OverhangRatio)
-VALUES (201, 102, 4, 'Front windows', 1, 0, 1, 1.6, 0.63, 1, 0.7, 2.4, 1.2, 5.76, 'Double glazed, PVC-U, low-E', 0, '0');
+VALUES (201, 102, 4, 'Front windows', 1, 0, 3, 1.6, 0.63, 1, 0.7, 2.4, 1.2, 5.76, 'Double glazed, PVC-U, low-E', 0, '0');
 INSERT INTO [991 RdSAP2009-P_Data-Openings] (OpeningCode, EnvelopeCode, OpeningTypeCode, Name, OrientationCode, ConstructionCode, SourceCode, UValue, GValue, FrameFactorKnown, FrameFactor, Width, Height, Area, Description, OverhangWidthCode, OverhangRatio)
-VALUES (202, 102, 4, 'Rear windows', 5, 0, 1, 1.6, 0.63, 1, 0.7, 3.0, 1.2, 7.2, 'Double glazed, PVC-U, low-E', 0, '0');
+VALUES (202, 102, 4, 'Rear windows', 5, 0, 3, 1.6, 0.63, 1, 0.7, 3.0, 1.2, 7.2, 'Double glazed, PVC-U, low-E', 0, '0');
 INSERT INTO [991 RdSAP2009-P_Data-Openings] (OpeningCode, EnvelopeCode, OpeningTypeCode, Name, OrientationCode, ConstructionCode, SourceCode, UValue, GValue, FrameFactorKnown, FrameFactor, Width, Height, Area, Description, OverhangWidthCode, OverhangRatio)
-VALUES (203, 102, 1, 'Front door', 1, 0, 1, 2.0, 0, 0, 0, 0.9, 2.1, 1.89, 'Solid wooden door', 0, '0');
+VALUES (203, 102, 1, 'Front door', 1, 0, 3, 2.0, 0, 0, 0, 0.9, 2.1, 1.89, 'Solid wooden door', 0, '0');
 GO
 
 INSERT INTO [RdSAP1] (PropertyCode, SAPversion, SAPsystem, SurveyDate, Competency, RPD, Region, TransactionType,

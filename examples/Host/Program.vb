@@ -5,7 +5,8 @@ Imports RdSAP2009_991
 ''' <summary>
 ''' The library's example host: it does the assessor application's part and no more. It writes the
 ''' registry settings the library reads, then reads one property from the host tables (Project,
-''' Energy with its envelopes and openings, RdSAP1) through the library and prints what it read.
+''' Energy with its envelopes and openings, RdSAP1) through the library and prints what it read;
+''' a SAP dwelling is rated, and its results saved to the host tables.
 ''' Usage: Host PropertyCode OutputFolder [SQLServer [SQLDatabase]]
 ''' The set-up jobs take a sample file in place of the property and folder: "Host products
 ''' pcdf2009.dat" updates the product tables, "Host definitions ExternalDefinitions.xml" imports
@@ -60,6 +61,7 @@ Module Program
             For Each objOpening As SAP2009Calculations.SAP2009Data_Openings In objEnergy.Openings
                 Console.WriteLine("  opening {0} '{1}' in envelope {2}: {3} m2, U {4}, g {5}", objOpening.OpeningCode, objOpening.Name, objOpening.EnvelopeCode, objOpening.Area, objOpening.UValue, objOpening.GValue)
             Next
+            CalculateAndSave(objCalc, objEnergy, strWhere)
         ElseIf objCalc.sqlCount("RdSAP1", strWhere) > 0 Then
             Console.WriteLine("RdSAP survey (RdSAP1, RdSAP2, RdSAP3)")
         End If
@@ -68,6 +70,36 @@ Module Program
         objCalc.sqlCloseConnection()
         Return 0
     End Function
+
+    ''' <summary>
+    ''' The SAP 2009 worksheet on the dwelling: prints its ratings, CO2 and fuel costs, and saves the
+    ''' dwelling with its results to the Energy and Calculations* tables.
+    ''' </summary>
+    Sub CalculateAndSave(ByVal objCalc As SAP2009Calculations, ByVal objEnergy As SAP2009Calculations.SAP2009Data, ByVal strWhere As String)
+        Dim objResults As New SAP2009Calculations.SAP2009XMLresults
+        If Not objCalc.CalculateSAP2009(objEnergy, objResults, SAP2009Calculations.sapCalculationType.sapCalculationType_SAP, True) Then
+            Console.WriteLine("SAP calculation failed: {0}", objCalc.ErrorMessage)
+            Return
+        End If
+        Console.WriteLine("SAP rating {0} ({1}), environmental impact rating {2} ({3})", objEnergy.SAPrating, objEnergy.SAPBand, objEnergy.EIRating, objEnergy.EIBand)
+        Console.WriteLine("CO2 {0:0} kg a year; fuel costs {1:0.00} a year (heating {2:0.00}, hot water {3:0.00}, lighting {4:0.00})",
+                          objEnergy.CO2EmissionsKG, objEnergy.EnergyCost, objResults.dblField240 + objResults.dblField241 + objResults.dblField242 + objResults.dblField340a,
+                          objResults.dblField245 + objResults.dblField246 + objResults.dblField247 + objResults.dblField342a, objResults.dblField250 + objResults.dblField350)
+
+        objCalc.sqlUpdate("Energy", objCalc.FormatEnergyFields(objEnergy), strWhere)
+        For Each strTable As String In {"CalculationsBoth", "CalculationsIndividual", "CalculationsCommunity", "CalculationsBothMonthly"}
+            objCalc.sqlDelete(strTable, strWhere)
+        Next
+        objCalc.sqlAppend("CalculationsBoth", objCalc.FormatAppend1_CalculationsBoth(), objCalc.FormatAppend2_CalculationsBoth(objResults))
+        If objCalc.IsMH_Community(objEnergy.PrimaryHeatingType) Then
+            objCalc.sqlAppend("CalculationsCommunity", objCalc.FormatAppend1_CalculationsCommunity(), objCalc.FormatAppend2_CalculationsCommunity(objResults))
+        Else
+            objCalc.sqlAppend("CalculationsIndividual", objCalc.FormatAppend1_CalculationsIndividual(), objCalc.FormatAppend2_CalculationsIndividual(objResults))
+        End If
+        For intMonth As Integer = 0 To 11
+            objCalc.sqlAppend("CalculationsBothMonthly", objCalc.FormatAppend1_CalculationsBothMonthly(), objCalc.FormatAppend2_CalculationsBothMonthly(objResults, intMonth))
+        Next
+    End Sub
 
     ''' <summary>
     ''' Puts the sample file where the library looks for it, runs the job and prints the versions
