@@ -20,16 +20,18 @@ INSERT INTO [Energy] (PropertyCode, SAPversion, SAPSystem, Region, TransactionTy
     BoilerOptions, BoilerDescription, BoilerEfficiency, HeatingSystemControlType, PumpType, FlueType,
     FanAssistedPresent, EmitterType, SecondaryHeatingType, HotWaterHeatingType, HotWaterStoragePresent,
     WaterHeatingFuel, CylinderPresent, CylinderStatPresent, TimerPresent, HotWaterVolume,
-    HotWaterInsulationType, HotWaterInsulationThickness, PipeInsulationPresent, ITRegion)
+    HotWaterInsulationType, HotWaterInsulationThickness, PipeInsulationPresent, ITRegion, HeatingCodePrimary,
+    PrimaryHeatingGroup, BoilerInterlock, TMPKnown, TBYValue)
 VALUES (1, '9.90', 'SAP', 'England and Wales', 'New Dwelling', '1', CONVERT(DATETIME, '14/03/2011', 103),
     'House', 'Semi-Detached', '2011', 'Standard', 10, 10,
     100, 'Suburban', 5, 5, 'Medium',
-    18.2, 'Average/unknown', 'Measured', 5.0, 2, 3, 1,
-    'Natural', 'Boiler systems with radiators or underfloor heating', '1', 'Gas', 'SAP Table', 'Gas boilers (including mains gas and LPG)',
-    'Condensing combi', 'Condensing combi boiler', 88.0, 'Programmer, room thermostat and TRVs', 'Pump in heated space', 'Room Sealed',
-    1, 'Radiators', 'None', 'From main heating system', 0,
+    18.2, 'Average/unknown', 'Design stage - predicted', 5.0, 2, 3, 1,
+    'Natural', 'Individual heating system', 'One heating system', 'Gas', 'Manufacturers Data - SEDBUK 2009', 'Gas boilers 1998 or later',
+    'Condensing combi with automatic ignition', 'Condensing combi boiler', 88.0, 'Programmer, room thermostat and TRVs', 'Heated Space', 'Room Sealed',
+    1, 'Radiators', 'None', 'From combi boiler', 0,
     'Gas', 0, 0, 0, '',
-    '', '', 1, 'East Pennines');
+    '', '', 1, 'East Pennines', 104,
+    1, 1, 'SAP Calculated Value', 0.08);
 GO
 
 INSERT INTO [991 RdSAP2009-P_Data-Envelopes] (EnvelopeCode, PropertyCode, EnvelopeTypeCode, Name, Storey, UValue, KValue, Perimeter, Area, Height)
@@ -40,14 +42,16 @@ INSERT INTO [991 RdSAP2009-P_Data-Envelopes] (EnvelopeCode, PropertyCode, Envelo
 VALUES (103, 1, 9, 'Party wall', 0, 0, 70, 0, 38.4, 0);
 INSERT INTO [991 RdSAP2009-P_Data-Envelopes] (EnvelopeCode, PropertyCode, EnvelopeTypeCode, Name, Storey, UValue, KValue, Perimeter, Area, Height)
 VALUES (104, 1, 2, 'Pitched roof, insulated at ceiling', 1, 0.13, 9, 0, 42.0, 0);
+INSERT INTO [991 RdSAP2009-P_Data-Envelopes] (EnvelopeCode, PropertyCode, EnvelopeTypeCode, Name, Storey, UValue, KValue, Perimeter, Area, Height)
+VALUES (105, 1, 7, 'First floor', 1, 0, 18, 0, 42.0, 2.5);
 GO
 
 INSERT INTO [991 RdSAP2009-P_Data-Openings] (OpeningCode, EnvelopeCode, OpeningTypeCode, Name, OrientationCode, ConstructionCode, SourceCode, UValue, GValue, FrameFactorKnown, FrameFactor, Width, Height, Area, Description, OverhangWidthCode, OverhangRatio)
-VALUES (201, 102, 4, 'Front windows', 1, 0, 1, 1.6, 0.63, 1, 0.7, 2.4, 1.2, 5.76, 'Double glazed, PVC-U, low-E', 0, '0');
+VALUES (201, 102, 4, 'Front windows', 1, 0, 3, 1.6, 0.63, 1, 0.7, 2.4, 1.2, 5.76, 'Double glazed, PVC-U, low-E', 0, '0');
 INSERT INTO [991 RdSAP2009-P_Data-Openings] (OpeningCode, EnvelopeCode, OpeningTypeCode, Name, OrientationCode, ConstructionCode, SourceCode, UValue, GValue, FrameFactorKnown, FrameFactor, Width, Height, Area, Description, OverhangWidthCode, OverhangRatio)
-VALUES (202, 102, 4, 'Rear windows', 5, 0, 1, 1.6, 0.63, 1, 0.7, 3.0, 1.2, 7.2, 'Double glazed, PVC-U, low-E', 0, '0');
+VALUES (202, 102, 4, 'Rear windows', 5, 0, 3, 1.6, 0.63, 1, 0.7, 3.0, 1.2, 7.2, 'Double glazed, PVC-U, low-E', 0, '0');
 INSERT INTO [991 RdSAP2009-P_Data-Openings] (OpeningCode, EnvelopeCode, OpeningTypeCode, Name, OrientationCode, ConstructionCode, SourceCode, UValue, GValue, FrameFactorKnown, FrameFactor, Width, Height, Area, Description, OverhangWidthCode, OverhangRatio)
-VALUES (203, 102, 1, 'Front door', 1, 0, 1, 2.0, 0, 0, 0, 0.9, 2.1, 1.89, 'Solid wooden door', 0, '0');
+VALUES (203, 102, 1, 'Front door', 1, 0, 3, 2.0, 0, 0, 0, 0.9, 2.1, 1.89, 'Solid wooden door', 0, '0');
 GO
 
 INSERT INTO [RdSAP1] (PropertyCode, TERValue, TERRating, DERValue, DERRating, EIValue, EIRating, EIBand, SAPValue, SAPRating, SAPBand, RHISpaceHeating, RHIWaterHeating, CO2emissions, CO2emissionsM2, CO2emissionsKG, PrimaryEnergy, PrimaryEnergyM2, EnergyCost, EnergyCostM2, SAPversion, SAPsystem, SurveyDate, Competency, RPD, Addenda1, Addenda2, Addenda3, Addenda4, Addenda5, Addenda6, Addenda7, Addenda8, Addenda9, Addenda10, Region, Region2, TransactionType, DwellingType1, DwellingType2, DwellingType3, WelshEPC, ScotlandCR, ScotlandER, AgeBandMain, AgeBandExtension, AgeBandExtension2, AgeBandExtension3, AgeBandExtension4, AgeBandRoof, AgeBandRoofExtension, AgeBandRoofExtension2, AgeBandRoofExtension3, AgeBandRoofExtension4, NoOfOpenChimneys, NoOfRooms, NoOfHeatedRooms, ConservatoryType, VentilationType, TerrainType, NoOfStoreys, NoOfStoreysExtension, NoOfStoreysExtension2, NoOfStoreysExtension3, NoOfStoreysExtension4, NoOfLights, NoOfLEL, LELPercentage, FixedAirConditioningPresent, WallConstructionMain, WallInsulationMain, WallUValueKnownMain, WallUValueMain, WallUValueEvidenceMain, WallInsulationThicknessMain, WallInsulationEvidenceMain, WallThicknessKnownMain, WallThicknessMain, WallDryLiningPresentMain, WallConstructionAlt, WallInsulationAlt, WallUValueKnownAlt, WallUValueAlt, WallUValueEvidenceAlt, WallInsulationThicknessAlt, WallInsulationEvidenceAlt, WallThicknessKnownAlt, WallThicknessAlt, WallAreaAlt, WallDryLiningPresentAlt, WallShelteredAlt, WallConstructionExtension, WallInsulationExtension, WallUValueKnownExtension, WallUValueExtension, WallUValueEvidenceExtension, WallInsulationThicknessExtension, WallInsulationEvidenceExtension, WallThicknessKnownExtension, WallThicknessExtension, WallDryLiningPresentExtension, WallConstructionExtensionAlt, WallInsulationExtensionAlt, WallUValueKnownExtensionAlt, WallUValueExtensionAlt, WallUValueEvidenceExtensionAlt, WallInsulationThicknessExtensionAlt, WallInsulationEvidenceExtensionAlt, WallThicknessKnownExtensionAlt, WallThicknessExtensionAlt, WallAreaExtensionAlt, WallDryLiningPresentExtensionAlt, WallConstructionExtension2, WallInsulationExtension2, WallUValueKnownExtension2, WallUValueExtension2, WallUValueEvidenceExtension2, WallInsulationThicknessExtension2, WallInsulationEvidenceExtension2, WallThicknessKnownExtension2, WallThicknessExtension2, WallDryLiningPresentExtension2, WallConstructionExtension2Alt, WallInsulationExtension2Alt, WallUValueKnownExtension2Alt, WallUValueExtension2Alt, WallUValueEvidenceExtension2Alt, WallInsulationThicknessExtension2Alt, WallInsulationEvidenceExtension2Alt, WallThicknessKnownExtension2Alt, WallThicknessExtension2Alt, WallAreaExtension2Alt, WallDryLiningPresentExtension2Alt, WallConstructionExtension3, WallInsulationExtension3, WallUValueKnownExtension3, WallUValueExtension3, WallUValueEvidenceExtension3, WallInsulationThicknessExtension3, WallInsulationEvidenceExtension3, WallThicknessKnownExtension3, WallThicknessExtension3, WallDryLiningPresentExtension3, WallConstructionExtension3Alt, WallInsulationExtension3Alt, WallUValueKnownExtension3Alt, WallUValueExtension3Alt, WallUValueEvidenceExtension3Alt, WallInsulationThicknessExtension3Alt, WallInsulationEvidenceExtension3Alt, WallThicknessKnownExtension3Alt, WallThicknessExtension3Alt, WallAreaExtension3Alt, WallDryLiningPresentExtension3Alt, WallConstructionExtension4, WallInsulationExtension4, WallUValueKnownExtension4, WallUValueExtension4, WallUValueEvidenceExtension4, WallInsulationThicknessExtension4, WallInsulationEvidenceExtension4, WallThicknessKnownExtension4, WallThicknessExtension4, WallDryLiningPresentExtension4, WallConstructionExtension4Alt, WallInsulationExtension4Alt, WallUValueKnownExtension4Alt, WallUValueExtension4Alt, WallUValueEvidenceExtension4Alt, WallInsulationThicknessExtension4Alt, WallInsulationEvidenceExtension4Alt, WallThicknessKnownExtension4Alt, WallThicknessExtension4Alt, WallAreaExtension4Alt, WallDryLiningPresentExtension4Alt)

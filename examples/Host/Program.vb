@@ -6,7 +6,8 @@ Imports RdSAP2009_991
 ''' The library's example host: it does the assessor application's part and no more. It writes the
 ''' registry settings the library reads, then reads one property from the host tables (Project,
 ''' Energy with its envelopes and openings, or the RdSAP survey in RdSAP1-3) through the library and
-''' prints what it read; an RdSAP survey is rated and saved back with its results.
+''' prints what it read; a SAP dwelling or an RdSAP survey is rated, and its results saved to the
+''' host tables.
 ''' Usage: Host PropertyCode OutputFolder [SQLServer [SQLDatabase]]
 ''' The set-up jobs take a sample file in place of the property and folder: "Host products
 ''' pcdf2009.dat" updates the product tables, "Host definitions ExternalDefinitions.xml" imports
@@ -62,6 +63,7 @@ Module Program
             For Each objOpening As SAP2009Calculations.SAP2009Data_Openings In objEnergy.Openings
                 Console.WriteLine("  opening {0} '{1}' in envelope {2}: {3} m2, U {4}, g {5}", objOpening.OpeningCode, objOpening.Name, objOpening.EnvelopeCode, objOpening.Area, objOpening.UValue, objOpening.GValue)
             Next
+            CalculateAndSave(objCalc, objEnergy, strWhere)
         ElseIf objCalc.sqlCount("RdSAP1", strWhere) > 0 Then
             ' The reader on Energy found no row but is still open on connection 2.
             objCalc.sqlCloseDR(dr)
@@ -102,20 +104,54 @@ Module Program
             Return 1
         End If
         Console.WriteLine("Total floor area {0:0.00} m2; walls U {1}, roof U {2}, floor U {3}", objResults.dblField4, objSurvey.WallUValueMain, objSurvey.RoofUValueMain, objSurvey.GroundFloorUValue)
-        Console.WriteLine("SAP rating {0} (band {1}), fuel costs {2:0} a year", objResults.SAPrating, objResults.SAPBand, objResults.EnergyCost)
+        Console.WriteLine("SAP rating {0} ({1}), environmental impact rating {2} ({3}), fuel costs {4:0.00} a year", objEnergy.SAPrating, objEnergy.SAPBand, objEnergy.EIRating, objEnergy.EIBand, objEnergy.EnergyCost)
 
         For intTable As Integer = 1 To 3
             objHost.sqlUpdate("RdSAP" & intTable, objCalc.FormatReducedEnergyFields(objSurvey, intTable), strWhere)
         Next
-        If objHost.sqlCount("CalculationsBoth", strWhere) > 0 Then
-            objHost.sqlUpdate("CalculationsBoth", objCalc.FormatUpdate_CalculationsBoth(objResults), strWhere)
-        Else
-            objHost.sqlAppend("CalculationsBoth", objCalc.FormatAppend1_CalculationsBoth(), objCalc.FormatAppend2_CalculationsBoth(objResults))
-        End If
         objHost.sqlCloseConnection2()
         objHost.sqlCloseConnection()
+        SaveResults(objCalc, objEnergy, objResults, strWhere)
         Return 0
     End Function
+
+    ''' <summary>
+    ''' The SAP 2009 worksheet on the dwelling: prints its ratings, CO2 and fuel costs, and saves the
+    ''' dwelling with its results to the Energy and Calculations* tables.
+    ''' </summary>
+    Sub CalculateAndSave(ByVal objCalc As SAP2009Calculations, ByVal objEnergy As SAP2009Calculations.SAP2009Data, ByVal strWhere As String)
+        Dim objResults As New SAP2009Calculations.SAP2009XMLresults
+        If Not objCalc.CalculateSAP2009(objEnergy, objResults, SAP2009Calculations.sapCalculationType.sapCalculationType_SAP, True) Then
+            Console.WriteLine("SAP calculation failed: {0}", objCalc.ErrorMessage)
+            Return
+        End If
+        Console.WriteLine("SAP rating {0} ({1}), environmental impact rating {2} ({3})", objEnergy.SAPrating, objEnergy.SAPBand, objEnergy.EIRating, objEnergy.EIBand)
+        Console.WriteLine("CO2 {0:0} kg a year; fuel costs {1:0.00} a year (heating {2:0.00}, hot water {3:0.00}, lighting {4:0.00})",
+                          objEnergy.CO2EmissionsKG, objEnergy.EnergyCost, objResults.dblField240 + objResults.dblField241 + objResults.dblField242 + objResults.dblField340a,
+                          objResults.dblField245 + objResults.dblField246 + objResults.dblField247 + objResults.dblField342a, objResults.dblField250 + objResults.dblField350)
+
+        objCalc.sqlUpdate("Energy", objCalc.FormatEnergyFields(objEnergy), strWhere)
+        SaveResults(objCalc, objEnergy, objResults, strWhere)
+    End Sub
+
+    ''' <summary>
+    ''' The calculation of the property into the host's results tables, replacing any earlier one.
+    ''' </summary>
+    Sub SaveResults(ByVal objCalc As SAP2009Calculations, ByVal objEnergy As SAP2009Calculations.SAP2009Data,
+                    ByVal objResults As SAP2009Calculations.SAP2009XMLresults, ByVal strWhere As String)
+        For Each strTable As String In {"CalculationsBoth", "CalculationsIndividual", "CalculationsCommunity", "CalculationsBothMonthly"}
+            objCalc.sqlDelete(strTable, strWhere)
+        Next
+        objCalc.sqlAppend("CalculationsBoth", objCalc.FormatAppend1_CalculationsBoth(), objCalc.FormatAppend2_CalculationsBoth(objResults))
+        If objCalc.IsMH_Community(objEnergy.PrimaryHeatingType) Then
+            objCalc.sqlAppend("CalculationsCommunity", objCalc.FormatAppend1_CalculationsCommunity(), objCalc.FormatAppend2_CalculationsCommunity(objResults))
+        Else
+            objCalc.sqlAppend("CalculationsIndividual", objCalc.FormatAppend1_CalculationsIndividual(), objCalc.FormatAppend2_CalculationsIndividual(objResults))
+        End If
+        For intMonth As Integer = 0 To 11
+            objCalc.sqlAppend("CalculationsBothMonthly", objCalc.FormatAppend1_CalculationsBothMonthly(), objCalc.FormatAppend2_CalculationsBothMonthly(objResults, intMonth))
+        Next
+    End Sub
 
     ''' <summary>
     ''' Puts the sample file where the library looks for it, runs the job and prints the versions
