@@ -67,7 +67,7 @@ Module Program
         ElseIf objCalc.sqlCount("RdSAP1", strWhere) > 0 Then
             ' The reader on Energy found no row but is still open on connection 2.
             objCalc.sqlCloseDR(dr)
-            intResult = RateSurvey(objCalc, strWhere)
+            intResult = RateSurvey(objCalc, lngPropertyCode, strWhere)
         End If
 
         objCalc.sqlCloseConnection2()
@@ -80,7 +80,7 @@ Module Program
     ''' it with CalculateRDSAP2009, prints the rating and the main elements, and saves the survey
     ''' (with its results and derived values) and the calculation back with the Format* output.
     ''' </summary>
-    Function RateSurvey(ByVal objCalc As RdSAP2009Calculations, ByVal strWhere As String) As Integer
+    Function RateSurvey(ByVal objCalc As RdSAP2009Calculations, ByVal lngPropertyCode As Long, ByVal strWhere As String) As Integer
         Dim objHost As New SAP2009sqlInterface
         Dim dr As SqlDataReader = Nothing
         Dim dr2 As SqlDataReader = Nothing
@@ -96,6 +96,8 @@ Module Program
         objHost.sqlOpenDR(dr3, "RdSAP3", Nothing, strWhere, Nothing, 0, 2)
         objCalc.ReadReducedEnergyData(dr, dr2, dr3, objSurvey)
         objCalc.sqlCloseDR(dr) : objHost.sqlCloseDR(dr2) : objHost.sqlCloseDR(dr3)
+        ' The survey's key is the host's own; the reader leaves it.
+        objSurvey.PropertyCode = lngPropertyCode
         Console.WriteLine("RdSAP survey: {0} {1}, age band {2}, {3} ({4})", objSurvey.DwellingType2, objSurvey.DwellingType1, objSurvey.AgeBandMain, objSurvey.Region, objSurvey.Region2)
         Console.WriteLine("Main heating: {0}, {1}, {2}", objSurvey.PrimaryHeatingType2, objSurvey.PrimaryHeatingType3, objSurvey.PrimaryHeatingType4)
 
