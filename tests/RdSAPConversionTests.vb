@@ -124,6 +124,19 @@ Public Class RdSAPConversionTests
         Return objData
     End Function
 
+    ''' <summary>
+    ''' The survey rated by CalculateRDSAP2009 as the host runs it, a standalone SAP rating; no
+    ''' message box may open.
+    ''' </summary>
+    Private Function Rated(ByRef re As SAP2009Calculations.RdSAP2009Data, ByRef objResults As SAP2009Calculations.SAP2009XMLresults) As SAP2009Calculations.SAP2009Data
+        Dim objData As SAP2009Calculations.SAP2009Data = Nothing
+        Using objAnswerer As New MessageBoxAnswerer
+            Assert.True(objCalc.CalculateRDSAP2009(re, objData, objResults, SAP2009Calculations.sapCalculationType.sapCalculationType_SAP, False, 0, Nothing, False, True))
+            Assert.Equal(0, objAnswerer.Answered)
+        End Using
+        Return objData
+    End Function
+
     Private Shared Function Envelope(ByVal objData As SAP2009Calculations.SAP2009Data, ByVal strName As String) As SAP2009Calculations.SAP2009Data_Envelopes
         Return Array.Find(objData.Envelopes, Function(objEnvelope) objEnvelope.Name = strName)
     End Function
@@ -137,9 +150,17 @@ Public Class RdSAPConversionTests
     End Function
 
     <Fact>
-    Public Sub SemiDetachedHouseWithGasBoilerIsExpanded()
+    Public Sub SemiDetachedHouseWithGasBoilerIsExpandedAndRated()
         Dim re As SAP2009Calculations.RdSAP2009Data = WrittenAndRead(House())
-        Dim objData As SAP2009Calculations.SAP2009Data = Converted(re)
+        Dim objResults As New SAP2009Calculations.SAP2009XMLresults
+        Dim objData As SAP2009Calculations.SAP2009Data = Rated(re, objResults)
+
+        ' The rating, kept in the survey too, on the total floor area of the two storeys.
+        Assert.Equal(90.0, objResults.dblField4, 9)
+        Assert.Equal(53, objResults.SAPrating)
+        Assert.Equal("E", objResults.SAPBand)
+        Assert.Equal(objResults.SAPrating, re.SAPrating)
+        Assert.Equal(objResults.SAPBand, re.SAPBand)
 
         ' Storeys: room height, plus 0.25 m above the lowest storey (S3.6).
         Dim objGround As SAP2009Calculations.SAP2009Data_Envelopes = Envelope(objData, "Ground Floor (Main Property)")
@@ -216,9 +237,14 @@ Public Class RdSAPConversionTests
     End Sub
 
     <Fact>
-    Public Sub TopFloorFlatWithStorageHeatersIsExpanded()
+    Public Sub TopFloorFlatWithStorageHeatersIsExpandedAndRated()
         Dim re As SAP2009Calculations.RdSAP2009Data = WrittenAndRead(Flat())
-        Dim objData As SAP2009Calculations.SAP2009Data = Converted(re)
+        Dim objResults As New SAP2009Calculations.SAP2009XMLresults
+        Dim objData As SAP2009Calculations.SAP2009Data = Rated(re, objResults)
+
+        Assert.Equal(60.0, objResults.dblField4, 9)
+        Assert.Equal(70, objResults.SAPrating)
+        Assert.Equal("C", objResults.SAPBand)
 
         ' Another dwelling below: a floor with no heat loss; the loft above loses heat.
         Dim objFloor As SAP2009Calculations.SAP2009Data_Envelopes = Envelope(objData, "Ground Floor (Main Property)")
