@@ -484,7 +484,8 @@ Partial Public Class RdSAP2009Calculations
                     Case Else : strInsulationType = "Jacket" : strInsulationThickness = "12mm"
                 End Select
             End If
-            ' Insulation suppliers' foam is the factory insulation of SAP.
+            ' Volume and thickness go in as "Other" values. Foam is SAP's factory insulation, and a
+            ' jacket (or none, of no thickness) a loose jacket.
             .HotWaterVolume = TB_SOURCE_OTHER
             .OtherHotWaterVolume = dblVolume
             .CylinderPresent = dblVolume > 0
