@@ -180,6 +180,7 @@ Partial Public Class RdSAP2009Calculations
         RE_Enhanced.PrimaryHeatingType3 = "Gas fired warm air, bal or open flue"
         RE_Enhanced.PrimaryHeatingType4 = "Ducted on/off control, post-1998"
         RE_Enhanced.BoilerEfficiency = 76.0#
+        RE_Enhanced.HeatingCodePrimary = 0
         RE_Enhanced.FlueType = "Room sealed"
         RE_Enhanced.FanAssistedPresent = True
         RE_Enhanced.PrimaryHeatingEmitterType = s_NA
@@ -230,6 +231,7 @@ Partial Public Class RdSAP2009Calculations
         RE_Enhanced.MainsGasAvailable = False
 
         RE_Enhanced.BoilerCode = 0
+        RE_Enhanced.HeatingCodePrimary = 0
         Text = Nothing
         ' The filter is built from the type fields assigned above, so those assignments must come
         ' first. Concatenating onto Nothing starts from an empty string.

@@ -300,6 +300,7 @@ Partial Public Class RdSAP2009Calculations
         strImprovementMeasure = s_NA
         fSecondaryHeatingAssumed = False
         fHeatingSystemsSwitched = False
+        fImprovementMeasureS = False
         dblBoilerFraction2 = 0
         strElectricityTariff = Nothing
         fCalculateImprovements = False
