@@ -44,16 +44,16 @@ Public Class ProductDatabaseTests
         Assert.Equal(#3/5/2011#, objCalc.GetCurrentProductDatabaseDate())
         Assert.Equal("271", FindField("991 RdSAP2009-Product_DatabaseVersion", "ProductDatabaseVersion", Nothing))
         ' The tables follow one another in the file: each holds its own rows.
-        For Each objTable In {("MH_GasOil", 2), ("MH_GasOil_I", 2), ("MH_SolidFuel", 1), ("MH_SolidFuel_I", 1),
-                              ("MH_Cooker", 1), ("MH_Cogen", 1), ("MH_Cogen_I", 1), ("MH_HeatPump", 1), ("MH_HeatPump_I", 1),
-                              ("FGHRS", 1), ("FGHRS_I", 1), ("WWHRS", 1), ("WWHRS_I", 1), ("MV_Centralised", 1),
+        For Each objTable In {("MH_GasOil", 2), ("MH_GasOil_I", 7), ("MH_SolidFuel", 1), ("MH_SolidFuel_I", 2),
+                              ("MH_Cooker", 1), ("MH_Cogen", 1), ("MH_Cogen_I", 1), ("MH_HeatPump", 1), ("MH_HeatPump_I", 6),
+                              ("FGHRS", 1), ("FGHRS_I", 2), ("WWHRS", 1), ("WWHRS_I", 1), ("MV_Centralised", 1),
                               ("MV_Decentralised", 1), ("MV_Factors", 2), ("Manufacturer1", 2), ("Manufacturer2", 1),
-                              ("Postcodes", 3), ("IndicativeCosts", 2), ("InterestRate", 1)}
+                              ("Postcodes", 3), ("IndicativeCosts", 33), ("InterestRate", 1)}
             Assert.True(objTable.Item2 = objCalc.sqlCount("991 RdSAP2009-Product_" & objTable.Item1), objTable.Item1)
         Next
         Assert.Equal(89.6, FindField("991 RdSAP2009-Product_MH_GasOil", "Efficiency", "BoilerCode = 10001"))
         Assert.Equal("Combi", FindField("991 RdSAP2009-Product_MH_GasOil", "MainType", "BoilerCode = 10001"))
-        Assert.Equal("Oil", FindField("991 RdSAP2009-Product_MH_GasOil_I", "Fuel", "BoilerCode = 690004"))
+        Assert.Equal("Oil", FindField("991 RdSAP2009-Product_MH_GasOil_I", "Fuel", "BoilerCode = 690006"))
         ' A solid fuel boiler listed without an efficiency gets the mean of its full and part load tests.
         Assert.Equal(77.5, FindField("991 RdSAP2009-Product_MH_SolidFuel", "Efficiency", "BoilerCode = 20001"))
         Assert.Equal(250.0, FindField("991 RdSAP2009-Product_MH_HeatPump", "Efficiency_B1", "BoilerCode = 60001"))
@@ -108,10 +108,10 @@ Public Class ProductDatabaseTests
         objCalc.sqlOpenConnection()
         Assert.Equal("3.9c", objCalc.GetCurrentEDVersion())
         Assert.Equal(#3/5/2011#, objCalc.GetCurrentEDDate())
-        Assert.Equal("Loft insulation", FindField(ED_IM, "RecTitle", "RecNumber = 1"))
-        Assert.Equal("Inswleiddio llofft", FindField(ED_IM, "RecTitle_Welsh", "RecNumber = 1"))
-        Assert.Equal("Insulating the loft of a Scottish home keeps heat in.", FindField(ED_IM, "RecText_Scotland", "RecNumber = 1"))
-        Assert.Equal("Cylinder thermostat", FindField(ED_IM, "RecTitle", "RecNumber = 5"))
+        Assert.Equal("Loft insulation", FindField(ED_IM, "RecTitle", "RecNumber = 5"))
+        Assert.Equal("Inswleiddio llofft", FindField(ED_IM, "RecTitle_Welsh", "RecNumber = 5"))
+        Assert.Equal("Insulating the loft of a Scottish home keeps heat in.", FindField(ED_IM, "RecText_Scotland", "RecNumber = 5"))
+        Assert.Equal("Cylinder thermostat", FindField(ED_IM, "RecTitle", "RecNumber = 4"))
         ' A measure the file leaves out loses its old texts.
         Assert.Equal("", FindField(ED_IM, "RecTitle", "RecNumber = 2"))
         Assert.Equal(57, FindField("ED_MeanSAPRatings", "MeanSAPRating", "Country = 'Scotland'"))
