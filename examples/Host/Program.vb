@@ -114,8 +114,32 @@ Module Program
         objHost.sqlCloseConnection2()
         objHost.sqlCloseConnection()
         SaveResults(objCalc, objEnergy, objResults, strWhere)
+        RecommendImprovements(objCalc, objSurvey, strWhere)
         Return 0
     End Function
+
+    ''' <summary>
+    ''' The improvement measures of the survey (SAP 2009 Appendix T): prints those kept, with their
+    ''' SAP gains, and the potential rating, and saves them to RdSAPImprovements.
+    ''' </summary>
+    Sub RecommendImprovements(ByVal objCalc As RdSAP2009Calculations, ByVal objSurvey As SAP2009Calculations.RdSAP2009Data, ByVal strWhere As String)
+        Dim objIM As New SAP2009Calculations.SAP2009Improvements
+        Dim objEnergyUse As New SAP2009Calculations.SAP2009EnergyUse
+        Dim objImproved As SAP2009Calculations.RdSAP2009Data = Nothing
+        Dim objImprovedEnergy As SAP2009Calculations.SAP2009Data = Nothing
+        Dim objImprovedResults As New SAP2009Calculations.SAP2009XMLresults
+
+        If Not objCalc.RDCalculateImprovementMeasures(objSurvey, objImproved, objImprovedEnergy, objImprovedResults, objIM, objEnergyUse) Then Return
+        For Each objMeasure As SAP2009Outputs.CalcRecommendations In New SAP2009Outputs.SAP2009Recommendations(objIM, objSurvey).Recommendations
+            If objMeasure.Status = SAP2009Calculations.s_R Then
+                Console.WriteLine("  {0,-2} improvement {1,2}: SAP +{2:0.00}, saves {3} a year", objMeasure.Letter, objMeasure.RecNumber, objMeasure.SAPchange, objMeasure.CostSaving)
+            End If
+        Next
+        Console.WriteLine("Potential SAP rating {0} ({1}), environmental impact rating {2} ({3})", objIM.Potential_SAPrating, objIM.Potential_SAPband, objIM.Potential_EIrating, objIM.Potential_EIband)
+        If Not objCalc.sqlIsConnectionOpen() Then objCalc.sqlOpenConnection()
+        objCalc.sqlDelete("RdSAPImprovements", strWhere)
+        objCalc.sqlAppend("RdSAPImprovements", objCalc.FormatReducedImprovementFieldNames(), objCalc.FormatReducedImprovementFieldValues(objIM))
+    End Sub
 
     ''' <summary>
     ''' The SAP 2009 worksheet on the dwelling: prints its ratings, CO2 and fuel costs, and saves the
