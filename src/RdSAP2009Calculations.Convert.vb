@@ -34,10 +34,14 @@ Partial Public Class RdSAP2009Calculations
         If fOK Then
             objData = InitEnergyData()
             RDConvertGeneral(objRdData, objData)
-            RDConvertMainProperty(objRdData, objData)
+            RDConvertBuildingParts(objRdData, objData)
             RDConvertMainHeating(objRdData, objData)
             RDConvertWaterHeating(objRdData, objData)
             RDConvertVentilation(objRdData, objData)
+            ' The energy banding reads the net areas of roofs and floors too.
+            For i As Integer = 1 To intEnvCount
+                If objData.Envelopes(i).AreaNet = 0 Then objData.Envelopes(i).AreaNet = objData.Envelopes(i).Area
+            Next
             ' Slot 0 was never filled. The index fields keep counting from 1 until RDAdjustIndexes.
             RDDeleteEnvelope(objData, 0)
         End If
@@ -144,191 +148,6 @@ Partial Public Class RdSAP2009Calculations
                 Case Else : .TBYValue = 0.15
             End Select
         End With
-    End Sub
-
-    ''' <summary>
-    ''' The main building part: its storeys (converted to internal dimensions if measured
-    ''' externally), walls, roof, ground and exposed floors, typical windows and the doors, with the
-    ''' living area from the room count (Table S16).
-    ''' </summary>
-    Private Sub RDConvertMainProperty(ByRef objRdData As RdSAP2009Data, ByRef objData As SAP2009Data)
-        Dim astrStorey() As String = {"Ground Floor", "First Floor", "Second Floor", "Third Floor", "Fourth Floor", "Fifth Floor", "Sixth Floor", "Seventh Floor"}
-        Dim aintFloorIndex(7) As Integer
-        Dim adblLivingAreaFraction() As Double = {0.75, 0.5, 0.3, 0.25, 0.21, 0.18, 0.16, 0.14, 0.13, 0.12, 0.11, 0.1, 0.1, 0.09, 0.09}
-        Dim dblTFA As Double = 0
-        Dim dblPratio As Double
-        Dim dblAratio As Double
-        Dim dblWallThickness As Double
-        Dim dblGrossWallArea As Double = 0
-        Dim dblRoofArea As Double = 0
-        Dim dblWindowArea As Double
-        Dim dblWindowArea1 As Double
-        Dim dblWindowArea2 As Double
-        Dim dblDoorArea As Double
-        Dim dblU As Double
-        Dim strFloorType As String = Nothing
-        Dim i As Integer
-
-        With objRdData
-            Dim adblArea() As Double = {.GroundFloorArea, .FirstFloorArea, .SecondFloorArea, .ThirdFloorArea, .FourthFloorArea, .FifthFloorArea, .SixthFloorArea, .SeventhFloorArea}
-            Dim adblHeight() As Double = {.GroundFloorHeight, .FirstFloorHeight, .SecondFloorHeight, .ThirdFloorHeight, .FourthFloorHeight, .FifthFloorHeight, .SixthFloorHeight, .SeventhFloorHeight}
-            Dim adblPerimeter() As Double = {.GroundFloorPerimeter, .FirstFloorPerimeter, .SecondFloorPerimeter, .ThirdFloorPerimeter, .FourthFloorPerimeter, .FifthFloorPerimeter, .SixthFloorPerimeter, .SeventhFloorPerimeter}
-
-            ' Table S3 when the thickness was not measured.
-            dblWallThickness = CDbl(IIf(.WallThicknessKnownMain, .WallThicknessMain, RDCalculateWallThickness(.Region, .AgeBandMain, .WallConstructionMain, .WallInsulationMain)))
-
-            ' S3.6: the storey height is the room height, plus 0.25 m above the lowest storey. The
-            ' gross wall area is the internal heat loss perimeter times the storey height.
-            For i = 0 To 7
-                RDAddInternalFloor(objData, aintFloorIndex(i), astrStorey(i) & " (Main Property)", i, .NoOfStoreys, adblArea(i), adblHeight(i) + CDbl(IIf(i = 0, 0, 0.25)), adblPerimeter(i))
-                RDConvertToInternalDimensions(objData, objRdData, i, .NoOfStoreys, dblTFA, dblPratio, dblAratio, dblWallThickness, adblPerimeter(i), adblArea(i))
-                If aintFloorIndex(i) > 0 Then
-                    dblGrossWallArea += objData.Envelopes(aintFloorIndex(i)).Perimeter * objData.Envelopes(aintFloorIndex(i)).Height
-                    ' S3.8: the roof area is the greatest of the floor areas.
-                    dblRoofArea = Math.Max(dblRoofArea, objData.Envelopes(aintFloorIndex(i)).Area)
-                End If
-            Next
-        End With
-        intGroundFloorIndex = aintFloorIndex(0)
-        intFirstFloorIndex = aintFloorIndex(1)
-        intSecondFloorIndex = aintFloorIndex(2)
-        intThirdFloorIndex = aintFloorIndex(3)
-        intFourthFloorIndex = aintFloorIndex(4)
-        intFifthFloorIndex = aintFloorIndex(5)
-        intSixthFloorIndex = aintFloorIndex(6)
-        intSeventhFloorIndex = aintFloorIndex(7)
-
-        ' The lowest floor: its U-value (BS EN ISO 13370 on the internal area and perimeter, or
-        ' Table S12), the suspended floor type the infiltration reads, and its envelope type.
-        With objData.Envelopes(intGroundFloorIndex)
-            RDCalculateGroundFloorValues(objRdData.Region, objRdData.AgeBandMain, objRdData.GroundFloorType, objRdData.GroundFloorConstruction, objRdData.GroundFloorInsulation,
-                                         objRdData.GroundFloorInsulationThickness, .Area, .Perimeter, dblWallThickness, dblU, strFloorType, objRdData._GroundFloorInsulationThicknessAssumed)
-            If objRdData.GroundFloorUValueKnown Then dblU = objRdData.GroundFloorUValue
-            objRdData.GroundFloorUValue = dblU
-            objData.FloorType = strFloorType
-            .UValue = dblU
-            .EnvelopeTypeCode = RDGetFloorEnvelopeType(objRdData.GroundFloorType)
-        End With
-
-        ' S3.11: an upper storey larger than the one below has the difference as exposed floor.
-        If objRdData.ExposedFloorLevel >= 1 And objRdData.ExposedFloorLevel <= 7 And objRdData.ExposedFloorType <> s_NA Then
-            Dim objEnv As New SAP2009Data_Envelopes
-            objEnv.Area = objData.Envelopes(aintFloorIndex(objRdData.ExposedFloorLevel)).Area - objData.Envelopes(aintFloorIndex(objRdData.ExposedFloorLevel - 1)).Area
-            If objEnv.Area > 0 Then
-                RDCalculateGroundFloorValues(objRdData.Region, objRdData.AgeBandMain, objRdData.ExposedFloorType, Nothing, objRdData.ExposedFloorInsulation, Nothing, objEnv.Area, 0, dblWallThickness, dblU, Nothing, Nothing)
-                If Not objRdData.ExposedFloorUValueKnown Then objRdData.ExposedFloorUValue = dblU
-                objEnv.EnvelopeTypeCode = sapEnvelopeType.sapEnvelopeType_ExposedFloor
-                objEnv.Name = "Exposed Floor (Main Property)"
-                objEnv.Storey = objRdData.ExposedFloorLevel
-                objEnv.UValue = objRdData.ExposedFloorUValue
-                RDAddEnvelope(objData, objEnv)
-                intExposedFloorIndex = intEnvCount
-            End If
-        End If
-
-        RDAddExternalWall(objData, intWall1Index, "Walls (Main Property)", objRdData.Region, objRdData.AgeBandMain, objRdData.WallConstructionMain, objRdData.WallInsulationMain,
-                          objRdData.WallUValueKnownMain, objRdData.WallUValueMain, objRdData.WallInsulationThicknessMain, dblWallThickness, objRdData.WallDryLiningPresentMain)
-        objRdData.WallUValueMain = objData.Envelopes(intWall1Index).UValue
-
-        ' The roof U-value is kept in the survey for the energy banding, also with a dwelling above.
-        objRdData._RoofArea = dblRoofArea
-        If Not objRdData.RoofUValueKnownMain Then
-            objRdData.RoofUValueMain = RDCalculateRoofUValue(False, Nothing, objRdData.RoofConstructionMain, objRdData.RoofInsulationTypeMain, objRdData.RoofInsulationThicknessMain,
-                                                             objRdData.AgeBandMain, objRdData.Region, objRdData.RoofInsulationExtraMain)
-        End If
-        If RDIsRoofExposed(objRdData.RoofConstructionMain) Then RdAddRoof(objData, intRoof1Index, "Roof (Main Property)", dblRoofArea, objRdData.RoofUValueMain)
-
-        ' S3.7: doors of 1.85 m² in the main part; windows from Table S4 (25% less or more than
-        ' typical), split by the multiple glazed percentage and limited to 90% of the facade.
-        dblDoorArea = objRdData.NoOfDoors * 1.85
-        If objRdData.WindowAreaMain = "Typical" Or objRdData.WindowAreaMain = "Less than Typical" Or objRdData.WindowAreaMain = "Greater than Typical" Then
-            dblWindowArea = RDCalculateWindowArea(objRdData.DwellingType1, objRdData.AgeBandMain, dblTFA)
-            If objRdData.WindowAreaMain = "Less than Typical" Then dblWindowArea *= 0.75
-            If objRdData.WindowAreaMain = "Greater than Typical" Then dblWindowArea *= 1.25
-            dblWindowArea1 = dblWindowArea * CDbl(IIf(objRdData.DoubleGlazingPercentageMain > 0, objRdData.DoubleGlazingPercentageMain, 100)) / 100
-            dblWindowArea2 = dblWindowArea - dblWindowArea1
-            RDAdjustWindowArea(dblWindowArea, dblGrossWallArea - dblDoorArea, objRdData.DoubleGlazingPercentageMain, dblWindowArea1, dblWindowArea2)
-
-            If objRdData.DoubleGlazingPercentageMain > 0 Then
-                RDAddTypicalWindow(objData, intWindow1Index, "Windows (Main Property)", RDGetMultipleGlazingType(objRdData), objRdData, dblWindowArea1)
-            Else
-                RDAddTypicalWindow(objData, intWindow1Index, "Windows (Main Property)", RDGetSingleGlazingType(objRdData), objRdData, dblWindowArea1)
-            End If
-            If dblWindowArea2 > 0 Then RDAddTypicalWindow(objData, intWindow2Index, "Single Glazed Windows (Main Property)", RDGetSingleGlazingType(objRdData), objRdData, dblWindowArea2)
-        End If
-
-        ' Table S15: uninsulated doors 3.0 (2.0 in age band K), insulated doors as given.
-        If objRdData.NoOfDoors > objRdData.NoOfInsulatedDoors Then
-            RDAddWindowConservatory(objData, intDoorIndex, sapOpeningType.sapOpeningType_DoorSolidWooden, "Doors (Main Property)", lngOrientationUnknown, lngGlazingCodeWoodenDoor,
-                                    CDbl(IIf(objRdData.AgeBandMain = "K", 2.0, 3.0)), 0, (objRdData.NoOfDoors - objRdData.NoOfInsulatedDoors) * 1.85)
-        End If
-        If objRdData.NoOfInsulatedDoors > 0 Then
-            RDAddWindowConservatory(objData, intInsulatedDoorIndex, sapOpeningType.sapOpeningType_DoorSolidWooden, "Insulated Doors (Main Property)", lngOrientationUnknown, lngGlazingCodeWoodenDoor,
-                                    objRdData.DoorsUValue, 0, objRdData.NoOfInsulatedDoors * 1.85)
-        End If
-
-        ' Openings are not attached to an envelope, so the wall carries its net area itself.
-        With objData.Envelopes(intWall1Index)
-            .AreaGross = dblGrossWallArea
-            .AreaNet = dblGrossWallArea - dblWindowArea1 - dblWindowArea2 - dblDoorArea
-            .Area = .AreaNet
-        End With
-
-        objData.LivingRoomArea = dblTFA * adblLivingAreaFraction(Math.Min(Math.Max(objRdData.NoOfRooms, 1), 15) - 1)
-    End Sub
-
-    ''' <summary>
-    ''' The envelope type of the lowest floor of a building part by its RdSAP floor type.
-    ''' </summary>
-    Private Function RDGetFloorEnvelopeType(ByVal strGroundFloorType As String) As sapEnvelopeType
-        Select Case strGroundFloorType
-            Case "Ground Floor" : Return sapEnvelopeType.sapEnvelopeType_GroundFloor
-            Case "Another Dwelling Below" : Return sapEnvelopeType.sapEnvelopeType_PartyFloor
-            Case "Same Dwelling Below" : Return sapEnvelopeType.sapEnvelopeType_InternalFloor
-            Case Else : Return sapEnvelopeType.sapEnvelopeType_ExposedFloor
-        End Select
-    End Function
-
-    ''' <summary>
-    ''' The window type letter (as RDAddWindowNonTypical reads them) of the multiple glazing: the
-    ''' installation date band of double glazing, D for secondary and F for triple glazing.
-    ''' </summary>
-    Private Function RDGetMultipleGlazingType(ByVal objRdData As RdSAP2009Data) As String
-        Select Case objRdData.DoubleGlazingTypeMain
-            Case "Secondary" : Return "D"
-            Case "Triple" : Return "F"
-            Case Else : Return Left(objRdData.DoubleGlazingInstalledMain, 1)
-        End Select
-    End Function
-
-    ''' <summary>
-    ''' Single glazing, or secondary glazing where the improvement applies it.
-    ''' </summary>
-    Private Function RDGetSingleGlazingType(ByVal objRdData As RdSAP2009Data) As String
-        Return CStr(IIf(objRdData.ApplySecondaryGlazing, "D", "E"))
-    End Function
-
-    ''' <summary>
-    ''' A typical window with the Table S14 U- and g-values of its type letter, or the known values
-    ''' of the multiple glazing.
-    ''' </summary>
-    Private Sub RDAddTypicalWindow(ByRef objData As SAP2009Data, ByRef intWindowIndex As Integer, ByVal strName As String, ByVal strWindowType As String,
-                                   ByVal objRdData As RdSAP2009Data, ByVal dblArea As Double)
-        Dim lngGlazingCode As Long = lngGlazingCodeDoubleGlazedUPVC
-        Dim dblUValue As Double = 3.1
-        Dim dblGValue As Double = 0.76
-
-        Select Case strWindowType
-            Case "B" : dblUValue = 2.0 : dblGValue = REFERENCE_WINDOW_GVALUE
-            Case "D" : lngGlazingCode = lngGlazingCodeSecondaryGlazedUPVC : dblUValue = 2.4
-            Case "E" : lngGlazingCode = lngGlazingCodeSingleGlazedWood : dblUValue = 4.8 : dblGValue = 0.85
-            Case "F" : lngGlazingCode = lngGlazingCodeTripleGlazedUPVC : dblUValue = 1.8 : dblGValue = 0.68
-        End Select
-        If objRdData.DoubleGlazingValuesKnown And strWindowType = RDGetMultipleGlazingType(objRdData) And objRdData.DoubleGlazingPercentageMain > 0 Then
-            dblUValue = objRdData.DoubleGlazingUValue
-            dblGValue = objRdData.DoubleGlazingGValue
-        End If
-        RDAddWindowTypical(objData, intWindowIndex, strName, lngGlazingCode, dblUValue, dblGValue, objRdData.DoubleGlazingSource, dblArea)
     End Sub
 
     ''' <summary>
