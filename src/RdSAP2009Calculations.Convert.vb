@@ -151,40 +151,134 @@ Partial Public Class RdSAP2009Calculations
     End Sub
 
     ''' <summary>
-    ''' Main heating system 1 from the Table 4a/4b system the survey names (its row gives the group,
-    ''' wet system and oil pump) or a product database boiler, with its controls, pump and boiler
-    ''' interlock, and the electricity tariff. No main heating is taken as portable electric heaters.
+    ''' Main heating: system 1 and, where the survey has one, system 2 (heating the whole dwelling
+    ''' with system 1 or separate parts of it, its fraction the share of the floor area it serves, or
+    ''' hot water only), or a community scheme; the electricity tariff (S12, unless an improvement
+    ''' run sets it); the secondary system as recorded, or assumed as portable electric heaters where
+    ''' habitable rooms are unheated or the main system is off-peak storage or slab underfloor
+    ''' heating.
     ''' </summary>
     Private Sub RDConvertMainHeating(ByVal objRdData As RdSAP2009Data, ByRef objData As SAP2009Data)
+        Dim objSystem2 As New SAP2009Data
+        Dim objValue As Object = Nothing
+
+        With objData
+            .NoOfHeatingSystems = HeatingSystem_Single
+            RDConvertHeatingSystem(objRdData, 1, objData)
+            If RDIsCommunity(objRdData.PrimaryHeatingType1) Then
+                RDConvertCommunityHeating(objRdData, objData)
+            ElseIf objRdData.PrimaryHeatingType1_2 <> Nothing And objRdData.PrimaryHeatingType1_2 <> "None" Then
+                RDConvertHeatingSystem(objRdData, 2, objSystem2)
+                .NoOfHeatingSystems = If(objRdData.HeatingSeparate, HeatingSystem_Separate, HeatingSystem_WholeHouse)
+                .BoilerFraction2 = If(objRdData.BoilerDHWOnly_2, 0, objRdData.BoilerFraction_2)
+                .BoilerDHWOnly2 = objRdData.BoilerDHWOnly_2
+                .PrimaryHeatingFuel2 = objSystem2.PrimaryHeatingFuel
+                .FuelCodePrimary2 = objSystem2.FuelCodePrimary
+                .BoilerSelect2 = objSystem2.BoilerSelect
+                .BoilerCode2 = objSystem2.BoilerCode
+                .BoilerMainType2 = objSystem2.BoilerMainType
+                .BoilerType2 = objSystem2.BoilerType
+                .BoilerOptions2 = objSystem2.BoilerOptions
+                .HeatingCodePrimary2 = objSystem2.HeatingCodePrimary
+                .BoilerEfficiency2 = objSystem2.BoilerEfficiency
+                .BoilerEfficiencySummer2 = objSystem2.BoilerEfficiencySummer
+                .BoilerECase2 = objSystem2.BoilerECase
+                .BoilerEWater2 = objSystem2.BoilerEWater
+                .PrimaryHeatingGroup2 = objSystem2.PrimaryHeatingGroup
+                .HeatingSystemControlType2 = objSystem2.HeatingSystemControlType
+                .HeatingCodeControls2 = objSystem2.HeatingCodeControls
+                .EmitterType2 = objSystem2.EmitterType
+                .FlueType2 = objSystem2.FlueType
+                .FanAssistedPresent2 = objSystem2.FanAssistedPresent
+                .WarmAirPresent2 = objSystem2.WarmAirPresent
+                .PumpType2 = objSystem2.PumpType
+                .OilPumpType2 = objSystem2.OilPumpType
+                .FGHRSPresent2 = objSystem2.FGHRSPresent1
+                .FGHRSCode2 = objSystem2.FGHRSCode1
+                .FGHRSCloseCoupledStore2 = objSystem2.FGHRSCloseCoupledStore1
+                .FGHRSPVPresent2 = objSystem2.FGHRSPVPresent1
+                .FGHRSPVPower2 = objSystem2.FGHRSPVPower1
+                .FGHRSPVOrientation2 = objSystem2.FGHRSPVOrientation1
+                .FGHRSPVAngle2 = objSystem2.FGHRSPVAngle1
+                .FGHRSPVShading2 = objSystem2.FGHRSPVShading1
+                ._FGHRSIllustrative2 = objRdData._FGHRSIllustrative2
+            End If
+            ._FGHRSIllustrative1 = objRdData._FGHRSIllustrative1
+
+            ' Improvement runs may set the tariff themselves.
+            If strElectricityTariff <> Nothing Then
+                .ElectricityTariff = strElectricityTariff
+            Else
+                .ElectricityTariff = RDGetElectricityTariff(objRdData.MeterType, objRdData.BoilerSelect, objRdData.PrimaryHeatingType3, objRdData.PrimaryHeatingType4,
+                                                           objRdData.BoilerSelect_2, objRdData.PrimaryHeatingType3_2, objRdData.PrimaryHeatingType4_2, RDGetHeatSource(objRdData))
+            End If
+            If .FuelCodePrimary = 0 Then .FuelCodePrimary = RDGetFuelCodePrimary(objRdData.MeterType, .PrimaryHeatingFuel)
+
+            ' The secondary system as recorded; its efficiency comes from Table 4a by its code.
+            .SecondaryHeatingType = objRdData.SecondaryHeatingType1
+            .SecondaryHeatingSubType = objRdData.SecondaryHeatingType2
+            .HeatingCodeSecondary = objRdData.HeatingCodeSecondary
+            .FuelCodeSecondary = objRdData.FuelCodeSecondary
+            .GasFireSelect = "SAP 2009 Table 4a"
+            If IsSecondaryHeatingAssumed(objRdData.NoOfRooms, objRdData.NoOfHeatedRooms, objRdData.PrimaryHeatingType1, objRdData.PrimaryHeatingType3,
+                                         objRdData.PrimaryHeatingType4, objRdData.SecondaryHeatingType1) Then
+                .SecondaryHeatingType = "Electricity"
+                .SecondaryHeatingSubType = "Portable electric htrs"
+                .HeatingCodeSecondary = 693
+                .FuelCodeSecondary = 30
+            End If
+            If .HeatingCodeSecondary = 0 And .SecondaryHeatingType <> Nothing And .SecondaryHeatingType <> "None" AndAlso
+               sqlFindField("991 RdSAP2009-SAP_HeatingSystems", "HeatingCode", objValue, "PrimaryHeatingFuel = " & sqlText(.SecondaryHeatingType) &
+                            " AND BoilerOptions = " & sqlText(.SecondaryHeatingSubType) & " AND [Group] = 6", Nothing) Then
+                .HeatingCodeSecondary = NullToLong(objValue, 0)
+            End If
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' Main heating system intSystem (1 or 2) into the system 1 fields of objSystem: the Table
+    ''' 4a/4b system the survey names (its row gives the code, group, wet system and oil pump) or a
+    ''' product database boiler, heat pump or micro-CHP, with its controls, emitters, flue, pump and
+    ''' flue gas heat recovery. No main heating is taken as portable electric heaters.
+    ''' </summary>
+    Private Sub RDConvertHeatingSystem(ByVal objRdData As RdSAP2009Data, ByVal intSystem As Integer, ByRef objSystem As SAP2009Data)
         Dim dr As SqlDataReader = Nothing
         Dim objValue As Object = Nothing
         Dim strWhere As String
         Dim fWetSystem As Boolean = False
         Dim fOilPump As Boolean = False
 
-        With objData
-            .NoOfHeatingSystems = HeatingSystem_Single
-            .PrimaryHeatingType = objRdData.PrimaryHeatingType1
-            .PrimaryHeatingFuel = objRdData.PrimaryHeatingType2
-            .FuelCodePrimary = objRdData.FuelCodePrimary
-            .BoilerSelect = objRdData.BoilerSelect
-            .BoilerCode = objRdData.BoilerCode
-            .BoilerMainType = objRdData._MainType
-            .BoilerType = objRdData.PrimaryHeatingType3
-            .BoilerOptions = objRdData.PrimaryHeatingType4
-            .HeatingCodePrimary = objRdData.HeatingCodePrimary
-            .BoilerEfficiency = objRdData.BoilerEfficiency
-            .BoilerECase = objRdData._BoilerECase
-            .BoilerEWater = objRdData._BoilerEWater
-            .PrimaryHeatingGroup = objRdData.PrimaryHeatingGroup
-            .HeatingSystemControlType = objRdData.PrimaryHeatingControlType
-            .HeatingCodeControls = objRdData.HeatingCodeControls
-            .EmitterType = objRdData.PrimaryHeatingEmitterType
-            .FlueType = objRdData.FlueType
-            .FanAssistedPresent = objRdData.FanAssistedPresent Or objRdData.AutoFanAssisted
-            .WarmAirPresent = objRdData.NoOfWarmAir > 0
+        objRdData.pSelectedIndex = intSystem
+        With objSystem
+            .PrimaryHeatingType = objRdData.pPrimaryHeatingType1
+            .PrimaryHeatingFuel = objRdData.pPrimaryHeatingType2
+            .FuelCodePrimary = objRdData.pFuelCodePrimary
+            .BoilerSelect = objRdData.pBoilerSelect
+            .BoilerCode = objRdData.pBoilerCode
+            .BoilerMainType = objRdData.p_MainType
+            .BoilerType = objRdData.pPrimaryHeatingType3
+            .BoilerOptions = objRdData.pPrimaryHeatingType4
+            .HeatingCodePrimary = objRdData.pHeatingCodePrimary
+            .BoilerEfficiency = objRdData.pBoilerEfficiency
+            .BoilerECase = objRdData.p_BoilerECase
+            .BoilerEWater = objRdData.p_BoilerEWater
+            .PrimaryHeatingGroup = objRdData.pPrimaryHeatingGroup
+            .HeatingSystemControlType = objRdData.pPrimaryHeatingControlType
+            .HeatingCodeControls = objRdData.pHeatingCodeControls
+            .EmitterType = objRdData.pPrimaryHeatingEmitterType
+            .FlueType = objRdData.pFlueType
+            .FanAssistedPresent = objRdData.pFanAssistedPresent Or objRdData.pAutoFanAssisted
+            .WarmAirPresent = objRdData.pNoOfWarmAir > 0
+            .FGHRSPresent1 = objRdData.pFGHRSPresent
+            .FGHRSCode1 = objRdData.pFGHRSCode
+            .FGHRSCloseCoupledStore1 = objRdData.pFGHRSCloseCoupledStore
+            .FGHRSPVPresent1 = objRdData.pFGHRSPVPresent
+            .FGHRSPVPower1 = objRdData.pFGHRSPVPower
+            .FGHRSPVOrientation1 = objRdData.pFGHRSPVOrientation
+            .FGHRSPVAngle1 = objRdData.pFGHRSPVAngle
+            .FGHRSPVShading1 = objRdData.pFGHRSPVShading
 
-            If objRdData.PrimaryHeatingType1 = "None" Then
+            If objRdData.pPrimaryHeatingType1 = "None" Then
                 ' No main heating: portable electric heaters without thermostatic control.
                 .PrimaryHeatingType = "Individual heating system"
                 .PrimaryHeatingFuel = "Electricity"
@@ -198,6 +292,7 @@ Partial Public Class RdSAP2009Calculations
                 .HeatingSystemControlType = "No thermostatic control of room temperature"
                 .HeatingCodeControls = 2601
             End If
+            If RDIsCommunity(objRdData.pPrimaryHeatingType1) Then Exit Sub
 
             If IsBoilerEfficiencySourceDatabase(.BoilerSelect) Then
                 ' A product database boiler heats water through radiators; an oil one has its pump.
@@ -217,6 +312,8 @@ Partial Public Class RdSAP2009Calculations
                 If sqlOpenDR(dr, "991 RdSAP2009-SAP_HeatingSystems", Nothing, strWhere, Nothing, 0, 1) Then
                     .HeatingCodePrimary = NullToLong(dr("HeatingCode"), 0)
                     .PrimaryHeatingGroup = NullToInt(dr("Group"), .PrimaryHeatingGroup)
+                    ' The energy banding rates the system on its efficiency.
+                    If .BoilerEfficiency <= 0 Then .BoilerEfficiency = NullToDouble(dr("EfficiencyWinter"), 0)
                     fWetSystem = CBool(dr("WetSystem"))
                     fOilPump = CBool(dr("OilPump"))
                 End If
@@ -226,29 +323,83 @@ Partial Public Class RdSAP2009Calculations
             ' Table 5a/4f: the central heating pump (and an oil boiler's pump) in heated space.
             If fWetSystem Then .PumpType = "Heated Space"
             If fOilPump Then .OilPumpType = "Heated Space"
+        End With
+    End Sub
 
-            ' Improvement runs may set the tariff themselves.
-            If strElectricityTariff <> Nothing Then
-                .ElectricityTariff = strElectricityTariff
-            Else
-                .ElectricityTariff = RDGetElectricityTariff(objRdData.MeterType, objRdData.BoilerSelect, objRdData.PrimaryHeatingType3, objRdData.PrimaryHeatingType4,
-                                                           objRdData.BoilerSelect_2, objRdData.PrimaryHeatingType3_2, objRdData.PrimaryHeatingType4_2, objRdData._HeatSource)
-            End If
-            If .FuelCodePrimary = 0 Then .FuelCodePrimary = RDGetFuelCodePrimary(objRdData.MeterType, .PrimaryHeatingFuel)
+    ''' <summary>
+    ''' A community scheme (S10): its heat from boilers of the scheme's fuel, from CHP (its fuel,
+    ''' efficiencies and fraction as surveyed) with boilers for the rest, from a heat pump, waste heat
+    ''' or geothermal heat, at the Table 4a efficiencies where the survey gives none (boilers 80%,
+    ''' heat pump 300%, CHP 50% heat and 25% electricity on 35% of the heat); its charging and
+    ''' controls (Table 4c(3)), and the loss of its distribution system (Table 12c, unknown if not
+    ''' surveyed).
+    ''' </summary>
+    Private Sub RDConvertCommunityHeating(ByVal objRdData As RdSAP2009Data, ByRef objData As SAP2009Data)
+        Dim objValue As Object = Nothing
+        Dim dblCHPFraction As Double = CDbl(IIf(objRdData.CHPfraction > 0, objRdData.CHPfraction, 0.35))
 
-            ' The secondary system as recorded; its efficiency comes from Table 4a by its code.
-            .SecondaryHeatingType = objRdData.SecondaryHeatingType1
-            .SecondaryHeatingSubType = objRdData.SecondaryHeatingType2
-            .HeatingCodeSecondary = objRdData.HeatingCodeSecondary
-            .FuelCodeSecondary = objRdData.FuelCodeSecondary
-            .GasFireSelect = "SAP 2009 Table 4a"
-            If .HeatingCodeSecondary = 0 And .SecondaryHeatingType <> Nothing And .SecondaryHeatingType <> "None" AndAlso
-               sqlFindField("991 RdSAP2009-SAP_HeatingSystems", "HeatingCode", objValue, "PrimaryHeatingFuel = " & sqlText(.SecondaryHeatingType) &
-                            " AND BoilerOptions = " & sqlText(.SecondaryHeatingSubType) & " AND [Group] = 6", Nothing) Then
-                .HeatingCodeSecondary = NullToLong(objValue, 0)
+        With objData
+            .PrimaryHeatingType = "Community scheme"
+            .PrimaryHeatingGroup = 3
+            .BoilerSelect = BOILER_SOURCE_LIST
+            .CommunityHeatingControlType = objRdData.PrimaryHeatingControlType
+            .CommunityHeatingControlCode = objRdData.HeatingCodeControls
+            .MainsDistributionType = CStr(IIf(objRdData.MainsDistributionType = Nothing Or objRdData.MainsDistributionType = s_NA, DistributionLossSource_Unknown, objRdData.MainsDistributionType))
+            RDSetCommunitySource(objData, 2, HeatSource_None, Nothing, 0, 0)
+            Select Case objRdData.PrimaryHeatingType1
+                Case "Community scheme - CHP"
+                    RDSetCommunitySource(objData, 1, HeatSource_CHP, objRdData.CHPFuel, CDbl(IIf(objRdData.CHPHeatEfficiency > 0, objRdData.CHPHeatEfficiency, 50)), dblCHPFraction)
+                    .CHPElectricalEfficiency1 = CDbl(IIf(objRdData.CHPElectricalEfficiency > 0, objRdData.CHPElectricalEfficiency, 25))
+                    RDSetCommunitySource(objData, 2, HeatSource_Boilers, objRdData.PrimaryHeatingType2, 80, 1 - dblCHPFraction)
+                Case "Community scheme - heat pump"
+                    RDSetCommunitySource(objData, 1, HeatSource_HeatPump, "Electricity", 300, 1)
+                Case "Community scheme - waste heat"
+                    RDSetCommunitySource(objData, 1, HeatSource_WasteHeat, "Waste heat from power stations", 100, 1)
+                Case "Community scheme - geothermal"
+                    RDSetCommunitySource(objData, 1, HeatSource_Geothermal, "Geothermal heat source", 100, 1)
+                Case Else
+                    RDSetCommunitySource(objData, 1, HeatSource_Boilers, objRdData.PrimaryHeatingType2, 80, 1)
+            End Select
+            .BoilerType = .CommunityHeatingSource1
+            .BoilerOptions = s_NA
+            .PrimaryHeatingFuel = .CommunityHeatingFuel1
+            .FuelCodePrimary = .CommunityFuelCode1
+            If sqlFindField("991 RdSAP2009-SAP_HeatingSystems", "HeatingCode", objValue, "PrimaryHeatingType = " & sqlText(.PrimaryHeatingType) &
+                            " AND BoilerType = " & sqlText(.BoilerType), Nothing) Then
+                .HeatingCodePrimary = NullToLong(objValue, 0)
             End If
         End With
     End Sub
+
+    Private Sub RDSetCommunitySource(ByRef objData As SAP2009Data, ByVal intSource As Integer, ByVal strSource As String, ByVal strFuel As String,
+                                     ByVal dblEfficiency As Double, ByVal dblFraction As Double)
+        With objData
+            If intSource = 1 Then
+                .CommunityHeatingSource1 = strSource : .CommunityHeatingFuel1 = strFuel : .CommunityFuelCode1 = GetFuelCodeCommunity(strFuel)
+                .CommunityHeatingEfficiency1 = dblEfficiency : .CommunityHeatingFraction1 = dblFraction
+            Else
+                .CommunityHeatingSource2 = strSource : .CommunityHeatingFuel2 = strFuel : .CommunityFuelCode2 = GetFuelCodeCommunity(strFuel)
+                .CommunityHeatingEfficiency2 = dblEfficiency : .CommunityHeatingFraction2 = dblFraction
+            End If
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' The heat source (Ground, Water or Air) of a product database heat pump among the main
+    ''' systems, which decides the tariff of an unknown meter.
+    ''' </summary>
+    Private Function RDGetHeatSource(ByVal objRdData As RdSAP2009Data) As String
+        Dim objValue As Object = Nothing
+
+        For intSystem As Integer = 1 To 2
+            objRdData.pSelectedIndex = intSystem
+            If IsBoilerEfficiencySourceDatabase_HeatPump(objRdData.pBoilerSelect) AndAlso
+               sqlFindField(GetBoilerDatabaseTableName(objRdData.pBoilerSelect), "HeatSource", objValue, "BoilerCode = " & objRdData.pBoilerCode, Nothing) Then
+                Return NullToZLS(objValue, Nothing)
+            End If
+        Next
+        Return objRdData._HeatSource
+    End Function
 
     ''' <summary>
     ''' Water heating as surveyed: from the main system (a combi, storage combi or CPSU by its
