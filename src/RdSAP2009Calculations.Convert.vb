@@ -38,6 +38,7 @@ Partial Public Class RdSAP2009Calculations
             RDConvertMainHeating(objRdData, objData)
             RDConvertWaterHeating(objRdData, objData)
             RDConvertVentilation(objRdData, objData)
+            RDConvertRenewables(objRdData, objData)
             ' The energy banding reads the net areas of roofs and floors too.
             For i As Integer = 1 To intEnvCount
                 If objData.Envelopes(i).AreaNet = 0 Then objData.Envelopes(i).AreaNet = objData.Envelopes(i).Area
@@ -402,26 +403,45 @@ Partial Public Class RdSAP2009Calculations
     End Function
 
     ''' <summary>
-    ''' Water heating as surveyed: from the main system (a combi, storage combi or CPSU by its
-    ''' type), an immersion (standard tariff unless the meter is off-peak) or none, which is taken
-    ''' as an electric immersion. The cylinder takes its Table S17 size and the surveyed insulation,
-    ''' or the Table S18 defaults when it could not be inspected. Then the boiler interlock.
+    ''' Water heating as surveyed: from the main system (system 2 where it supplies hot water only;
+    ''' by its kind: a community scheme, heat pump or micro-CHP of the product database, a combi,
+    ''' storage combi, CPSU or electric CPSU, else through a cylinder; electric systems without a
+    ''' boiler by an immersion), an immersion (standard tariff unless the meter is off-peak), a
+    ''' community scheme for hot water only, any other heater as it is, or none, which is taken as
+    ''' an electric immersion. The cylinder takes its Table S17 size and the surveyed insulation, or
+    ''' the Table S18 defaults when it could not be inspected; a CPSU or storage combi its store.
+    ''' A dual immersion a solid fuel boiler replaced stays for the summer. Then solar water heating,
+    ''' waste water heat recovery and the boiler interlock.
     ''' </summary>
     Private Sub RDConvertWaterHeating(ByVal objRdData As RdSAP2009Data, ByRef objData As SAP2009Data)
         Dim strType As String = objRdData.WaterHeatingType
         Dim strInsulationType As String = objRdData.CylinderInsulationType
         Dim strInsulationThickness As String = objRdData.CylinderInsulationThickness
+        Dim fSecond As Boolean = IsMH_TwoHeatingSystems(objData.NoOfHeatingSystems) And objRdData.BoilerDHWOnly_2
         Dim dblVolume As Double
-        Dim fRoomThermostat As Boolean
 
         With objData
             If strType = "From main heating system" Then
-                If IsMH_Combi(.BoilerOptions) Or objRdData._Combi Then strType = "From combi boiler"
-                If objRdData._StorageCombi Then strType = "From storage combi boiler"
-                If IsMH_CPSU(.BoilerType) Then strType = "From CPSU"
-                If IsMH_ElectricCPSU(.BoilerOptions) Then strType = "From electric CPSU"
-                ' Electric systems without a boiler heat the water with an immersion.
-                If .PumpType = Nothing And IsMH_Fuel_Electric(.PrimaryHeatingFuel) And Not IsMH_ElectricCPSU(.BoilerOptions) Then strType = "Electric immersion"
+                objRdData.pSelectedIndex = If(fSecond, 2, 1)
+                If IsMH_Community(.PrimaryHeatingType) Then
+                    strType = "From community scheme"
+                ElseIf IsBoilerEfficiencySourceDatabase_HeatPump(objRdData.pBoilerSelect) Then
+                    strType = "From heat pump"
+                ElseIf IsBoilerEfficiencySourceDatabase_Cogen(objRdData.pBoilerSelect) Then
+                    strType = "From micro-cogeneration"
+                ElseIf objRdData.p_StorageCombi Then
+                    strType = "From storage combi boiler"
+                ElseIf IsMH_Combi(objRdData.pPrimaryHeatingType4) Or objRdData.p_Combi Then
+                    strType = "From combi boiler"
+                ElseIf IsMH_ElectricCPSU(objRdData.pPrimaryHeatingType4) Then
+                    strType = "From electric CPSU"
+                ElseIf IsMH_CPSU(objRdData.pPrimaryHeatingType3) Or objRdData.p_MainType = "CPSU" Then
+                    strType = "From CPSU"
+                ElseIf If(fSecond, .PumpType2, .PumpType) = Nothing And IsMH_Fuel_Electric(objRdData.pPrimaryHeatingType2) Then
+                    ' Electric systems without a boiler heat the water with an immersion.
+                    strType = "Electric immersion"
+                End If
+                If fSecond And Left(strType, 5) = "From " Then strType &= " (second)"
             ElseIf strType = "None" Then
                 strType = "Electric immersion"
             End If
@@ -454,6 +474,12 @@ Partial Public Class RdSAP2009Calculations
                     Case Else : strInsulationType = "Jacket" : strInsulationThickness = "12mm"
                 End Select
             End If
+            ' The store of a product database CPSU or storage combi.
+            If dblVolume = 0 And objRdData.p_StoreVolume > 0 And (IsWH_FromCPSU(strType) Or IsWH_FromStorageCombi(strType)) Then
+                dblVolume = objRdData.p_StoreVolume
+                strInsulationType = CStr(IIf(Contains(objRdData.p_StoreInsulationType, "Foam"), "Foam", "Jacket"))
+                strInsulationThickness = objRdData.p_StoreInsulationThickness
+            End If
             ' Volume and thickness go in as "Other" values. Foam is SAP's factory insulation, and a
             ' jacket (or none, of no thickness) a loose jacket.
             .HotWaterVolume = TB_SOURCE_OTHER
@@ -467,28 +493,110 @@ Partial Public Class RdSAP2009Calculations
             .TimerPresent = objRdData._TimerPresent
             ' Table S18: primary pipework insulated in age band K only.
             .PipeInsulationPresent = objRdData.AgeBandMain = "K"
+            If fSummerImmersionDual And IsWH_FromMainHeatingSystem(strType) Then
+                .SummerImmersionPresent = True
+                .SummerImmersionType = "Dual"
+            End If
+
+            If objRdData.WaterHeatingType = "Community scheme - hot water only" Then
+                .DHWonlySource = objRdData.DHWOnlySource
+                .DHWonlyFuel = objRdData.DHWOnlyFuel
+                .DHWonlyHeatEfficiencyKnown = objRdData.DHWOnlyHeatEfficiency > 0
+                .DHWonlyHeatEfficiency = objRdData.DHWOnlyHeatEfficiency
+                .DHWonlyFraction = CDbl(IIf(objRdData.DHWOnlyFraction > 0, objRdData.DHWOnlyFraction, 1))
+                .DHWonlyElectricalEfficiency = objRdData.DHWOnlyElectricalEfficiency
+                .DHWonlyHeatingCode = objRdData.DHWOnlyHeatingCode
+                .DHWonlyFuelCode = objRdData.DHWOnlyFuelCode
+                .DHWOnlyCharging = objRdData.DHWOnlyCharging
+                .DHWonlyMainsDistributionType = CStr(IIf(objRdData.DHWOnlyMainsDistributionType = Nothing Or objRdData.DHWOnlyMainsDistributionType = s_NA,
+                                                         DistributionLossSource_Unknown, objRdData.DHWOnlyMainsDistributionType))
+            End If
 
             ' Interlock: a room thermostat, and a cylinder thermostat where the boiler heats a
             ' cylinder.
-            fRoomThermostat = (Contains(.HeatingSystemControlType, "room thermostat") And Not Contains(.HeatingSystemControlType, "no room thermostat")) Or
-                              Contains(.HeatingSystemControlType, "zone control") Or Contains(.HeatingSystemControlType, "flow switch") Or
-                              Contains(.HeatingSystemControlType, "boiler energy manager")
-            .BoilerInterlock = fRoomThermostat And (.CylinderStatPresent Or Not (IsWH_FromMainHeating(strType) And .CylinderPresent))
+            .BoilerInterlock = RDIsRoomThermostat(.HeatingSystemControlType) And (.CylinderStatPresent Or Not (IsWH_FromMainHeating(strType) And Not fSecond And .CylinderPresent))
+            .BoilerInterlock2 = RDIsRoomThermostat(.HeatingSystemControlType2) And (.CylinderStatPresent Or Not (IsWH_FromMainHeating(strType) And fSecond And .CylinderPresent))
+        End With
+        RDConvertSolarWaterHeating(objRdData, objData)
+    End Sub
+
+    Private Function RDIsRoomThermostat(ByVal strControlType As String) As Boolean
+        Return (Contains(strControlType, "room thermostat") And Not Contains(strControlType, "no room thermostat")) Or
+               Contains(strControlType, "zone control") Or Contains(strControlType, "flow switch") Or Contains(strControlType, "boiler energy manager")
+    End Function
+
+    ''' <summary>
+    ''' Solar water heating with its collector as surveyed, or where its details are not known a
+    ''' flat plate collector of 3 m² facing south at 30° with modest overshading and the Table H1
+    ''' efficiency and heat loss; its store as surveyed, else 75 litres of solar storage in the
+    ''' cylinder. Waste water heat recovery systems of the product database with the showers they
+    ''' serve and the rooms with a mixer shower.
+    ''' </summary>
+    Private Sub RDConvertSolarWaterHeating(ByVal objRdData As RdSAP2009Data, ByRef objData As SAP2009Data)
+        With objData
+            .SolarHeatingPresent = objRdData.SolarHeatingPresent
+            If objRdData.SolarHeatingPresent Then
+                .SolarHeatingCollectorType = CStr(IIf(objRdData.SolarHeatingKnown And objRdData.SolarHeatingCollectorType <> "Flat plate", objRdData.SolarHeatingCollectorType, "Flat plate - glazed"))
+                .SolarHeatingAreaType = "Aperture"
+                .SolarHeatingArea = CDbl(IIf(objRdData.SolarHeatingKnown, objRdData.SolarHeatingArea, 3))
+                .SolarHeatingZLCEfficiencyKnown = objRdData.SolarHeatingKnown And objRdData.SolarHeatingCollectorSource = "Declared value"
+                .SolarHeatingZLCEfficiency = objRdData.SolarHeatingZLCEfficiency
+                .SolarHeatingCollectorHeatLossKnown = .SolarHeatingZLCEfficiencyKnown
+                .SolarHeatingCollectorHeatLoss = objRdData.SolarHeatingAreaCollectorHeatLoss
+                .SolarHeatingCollectorOrientation = CStr(IIf(objRdData.SolarHeatingKnown, objRdData.SolarHeatingCollectorOrientation, "South"))
+                .SolarHeatingCollectorAngle = CStr(IIf(objRdData.SolarHeatingKnown, objRdData.SolarHeatingCollectorAngle, "30 degrees"))
+                .SolarHeatingShading = CStr(IIf(objRdData.SolarHeatingKnown, objRdData.SolarHeatingShading, "Modest"))
+                .SolarHeatingHeatPumpPresent = objRdData.SolarHeatingPumpType = "PV powered"
+                If objRdData.SolarHeatingStorageKnown Then
+                    .SolarHeatingStorageVolumeType = CStr(IIf(objRdData.SolarHeatingStorageCombined, "Combined cylinder", "Separate solar cylinder"))
+                    .SolarHeatingStorageVolume = objRdData.SolarHeatingStorageVolume
+                Else
+                    .SolarHeatingStorageVolumeType = "Combined cylinder"
+                    .SolarHeatingStorageVolume = 75
+                End If
+            End If
+
+            .WWHRSRooms = CInt(IIf(objRdData.WWHRSRooms2 + objRdData.WWHRSRooms3 > 0, objRdData.WWHRSRooms2 + objRdData.WWHRSRooms3, objRdData.WWHRSRooms))
+            .WWHRSPresent1 = objRdData.WWHRSPresent1
+            .WWHRSCode1 = objRdData.WWHRSCode1
+            .WWHRSShowersBath1 = objRdData.WWHRSShowersBath1
+            .WWHRSShowersNoBath1 = objRdData.WWHRSShowersNoBath1
+            .WWHRSPresent2 = objRdData.WWHRSPresent2
+            .WWHRSCode2 = objRdData.WWHRSCode2
+            .WWHRSShowersBath2 = objRdData.WWHRSShowersBath2
+            .WWHRSShowersNoBath2 = objRdData.WWHRSShowersNoBath2
+            ._WWHRSIllustrative1 = objRdData._WWHRSIllustrative1
+            ._WWHRSIllustrative2 = objRdData._WWHRSIllustrative2
         End With
     End Sub
 
     ''' <summary>
     ''' Table S5: open chimneys and flues of the heating appliances, flueless gas fires, extract
     ''' fans by age band and room count, sheltered sides, draught lobby and the wall structure.
+    ''' Mechanical ventilation takes the Table 4g defaults: extract at 0.8 W/(l/s), balanced with
+    ''' heat recovery at 2.0 W/(l/s) and 66% efficiency.
     ''' </summary>
     Private Sub RDConvertVentilation(ByVal objRdData As RdSAP2009Data, ByRef objData As SAP2009Data)
         Dim objValue As Object = Nothing
         Dim fFlat As Boolean = objRdData.DwellingType1 = "Flat" Or objRdData.DwellingType1 = "Maisonette"
 
         With objData
-            .VentilationType = CStr(IIf(objRdData.VentilationType <> Nothing, objRdData.VentilationType, "Natural"))
+            Select Case objRdData.VentilationType
+                Case "Mechanical"
+                    .VentilationType = "Mechanical extract (centralised)"
+                    .VentilationSource = VENTILATION_SOURCE_LIST
+                    .SFPValue = 0.8
+                Case "Mechanical with Heat Recovery"
+                    .VentilationType = "Balanced mechanical (heat recovery)"
+                    .VentilationSource = VENTILATION_SOURCE_LIST
+                    .SFPValue = 2.0
+                    .MVHRValue = 66
+                Case Else
+                    .VentilationType = "Natural"
+            End Select
             .NoOfChimneysOther = objRdData.NoOfOpenChimneys
             If objRdData.FlueType = "Open" Then .NoOfFluesMH = 1
+            If IsMH_TwoHeatingSystems(.NoOfHeatingSystems) And objRdData.FlueType_2 = "Open" Then .NoOfFluesMH += 1
             If sqlFindField("991 RdSAP2009-SAP_SecondaryHeating", "FlueType", objValue, "HeatingType1 = " & sqlText(.SecondaryHeatingType) &
                             " AND HeatingType2 = " & sqlText(.SecondaryHeatingSubType), Nothing) AndAlso NullToZLS(objValue, Nothing) = "Open" Then
                 .NoOfFluesSH = 1
@@ -503,11 +611,55 @@ Partial Public Class RdSAP2009Calculations
                     .NoOfFans = CInt(IIf(objRdData.NoOfRooms <= 2, 1, IIf(objRdData.NoOfRooms <= 5, 2, IIf(objRdData.NoOfRooms <= 8, 3, 4))))
             End Select
             .NoOfVents = 0
+            .PressureTestType = PRESSURE_TEST_NONE
 
             ' Flats and maisonettes up to the third storey above ground have 4 sheltered sides.
             .NoOfShelteredSides = CDbl(IIf(fFlat And objRdData.BlockFloorLevel <= 3, 4, 2))
             .DraughtLobbyPresent = fFlat And (objRdData.BlockCorridorType = "Heated Corridor" Or objRdData.BlockCorridorType = "Unheated Corridor")
             .WallStructure = CStr(IIf(objRdData.WallConstructionMain = "Timber Frame", "Timber frame", "Masonry"))
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' S11: photovoltaics as surveyed (up to three arrays) or, where their details are not known,
+    ''' 0.12 kWp a m² of the surveyed share of the roof area, facing south at 30° with modest
+    ''' overshading (the peak power kept in the survey); a wind turbine as surveyed, else one of
+    ''' 2 m rotor diameter 2 m above the ridge; fixed air conditioning cooling the whole dwelling at
+    ''' the Table 10c default efficiency.
+    ''' </summary>
+    Private Sub RDConvertRenewables(ByRef objRdData As RdSAP2009Data, ByRef objData As SAP2009Data)
+        Dim dblRoofArea As Double = objRdData._RoofArea + objRdData._RoofAreaExtension + objRdData._RoofAreaExtension2 + objRdData._RoofAreaExtension3 + objRdData._RoofAreaExtension4 +
+                                    objRdData.RoofFloorArea + objRdData.RoofFloorAreaExtension + objRdData.RoofFloorAreaExtension2 + objRdData.RoofFloorAreaExtension3 + objRdData.RoofFloorAreaExtension4
+
+        With objData
+            .PVPresent = objRdData.PVPresent
+            If objRdData.PVPresent And objRdData.PVKnown Then
+                .PVPower = objRdData.PVPower : .PVOrientation = objRdData.PVOrientation : .PVAngle = objRdData.PVAngle : .PVShading = objRdData.PVShading
+                .PVPresent2 = objRdData.PVPower2 > 0
+                .PVPower2 = objRdData.PVPower2 : .PVOrientation2 = objRdData.PVOrientation2 : .PVAngle2 = objRdData.PVAngle2 : .PVShading2 = objRdData.PVShading2
+                .PVPresent3 = objRdData.PVPower3 > 0
+                .PVPower3 = objRdData.PVPower3 : .PVOrientation3 = objRdData.PVOrientation3 : .PVAngle3 = objRdData.PVAngle3 : .PVShading3 = objRdData.PVShading3
+            ElseIf objRdData.PVPresent Then
+                .PVPower = 0.12 * dblRoofArea * objRdData.PVPercentage / 100
+                .PVOrientation = "South"
+                .PVAngle = "30 degrees"
+                .PVShading = "Modest"
+            End If
+            objRdData._PVPower = .PVPower + .PVPower2 + .PVPower3
+
+            .MWT_Present = objRdData.WTPresent
+            If objRdData.WTPresent Then
+                .MWT_NoOfTurbines = CInt(IIf(objRdData.WTKnown, objRdData.WTNoOfTurbines, 1))
+                .MWT_RotorDiameter = CDbl(IIf(objRdData.WTKnown, objRdData.WTRotorDiameter, 2))
+                .MWT_TurbineHeight = CDbl(IIf(objRdData.WTKnown, objRdData.WTTurbineHeight, 2))
+            End If
+
+            .FixedAirConditioningPresent = objRdData.FixedAirConditioningPresent
+            If .FixedAirConditioningPresent Then
+                .ACFuel = "Electricity"
+                .ACEERKnown = False
+                .ACCooledArea = .Envelopes.Where(Function(objEnvelope) IsEnvelopeTypeFloor(objEnvelope.EnvelopeTypeCode)).Sum(Function(objEnvelope) objEnvelope.Area)
+            End If
         End With
     End Sub
 
