@@ -130,7 +130,7 @@ Partial Public Class RdSAP2009Calculations
             Next
             If RDPartValue(objSurvey, "AgeBandRoof%", p) <> s_NA Then
                 intIndex = 0
-                RDAddRoofFloor(objData, intIndex, "Roof Room (" & astrRDPartName(p) & ")", RDPartValue(objSurvey, "AgeBandRoof%", p), aPart(p).intLevel + aPart(p).intStoreys,
+                RDAddRoofFloor(objData, intIndex, "Roof Room (" & astrRDPartName(p) & ")", RDPartValue(objSurvey, "AgeBandRoof%", p), aPart(p).intLevel + aPart(p).intStoreys - 1,
                                RDPartValue(objSurvey, "RoofFloorArea%", p), dblTFA)
                 RDSetIndex("intRoofFloor%Index", p, intIndex)
                 aPart(p).dblFloorArea += objData.Envelopes(intIndex).Area
@@ -279,8 +279,8 @@ Partial Public Class RdSAP2009Calculations
 
     ''' <summary>
     ''' S3.7: windows and rooflights measured one by one (up to 12) where the window area is much
-    ''' less or much greater than typical, each in the building part it was recorded in; the
-    ''' single glazed ones secondary glazed where the improvement applies it.
+    ''' less or much greater than typical, each in the building part it was recorded in; single
+    ''' glazed windows (not rooflights) secondary glazed where the improvement applies it.
     ''' </summary>
     Private Sub RDConvertMeasuredWindows(ByVal objRdData As RdSAP2009Data, ByRef objData As SAP2009Data, ByRef aPart() As RDBuildingPart)
         Dim fTriple, fDouble, fSecondary As Boolean
@@ -294,7 +294,7 @@ Partial Public Class RdSAP2009Calculations
             p = Array.IndexOf(astrRDPartLocation, objRdData.pWindowLocation)
             If p < 0 OrElse objRdData.pWindowArea <= 0 Then Continue For
             strType = objRdData.pWindowType
-            If objRdData.ApplySecondaryGlazing And Left(strType, 1) = "E" Then strType = "D"
+            If objRdData.ApplySecondaryGlazing And Not objRdData.pRooflight And Left(strType, 1) = "E" Then strType = "D"
             intIndex = 0
             RDAddWindowNonTypical(objData, intIndex, CStr(IIf(objRdData.pRooflight, "Rooflight ", "Window ")) & w & " (" & astrRDPartName(p) & ")", strType, objRdData.pRooflight,
                                   objRdData.pWindowOrientation, objRdData.pDoubleGlazingValuesKnown, objRdData.pDoubleGlazingUValue, objRdData.pDoubleGlazingGValue,
