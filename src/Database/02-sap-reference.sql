@@ -25,10 +25,10 @@ INSERT INTO [991 RdSAP2009-SAP_MonthlyValues] ([Month], [NoOfDays], [WeekEndDays
 -- temperature (Table U1), horizontal solar radiation W/m2 (Table U3) and latitude (Table U4) for Appendix P overheating.
 CREATE TABLE [991 RdSAP2009-SAP_MET] ([RegionCode] INT NOT NULL DEFAULT 0, [Region] NVARCHAR(255) NOT NULL DEFAULT '', [RdRegionCode] INT NOT NULL DEFAULT 0, [MET_Jun] FLOAT NOT NULL DEFAULT 0, [MET_Jul] FLOAT NOT NULL DEFAULT 0, [MET_Aug] FLOAT NOT NULL DEFAULT 0, [SR_Jun] FLOAT NOT NULL DEFAULT 0, [SR_Jul] FLOAT NOT NULL DEFAULT 0, [SR_Aug] FLOAT NOT NULL DEFAULT 0, [Latitude] FLOAT NOT NULL DEFAULT 0);
 INSERT INTO [991 RdSAP2009-SAP_MET] ([RegionCode], [Region], [RdRegionCode], [MET_Jun], [MET_Jul], [MET_Aug], [SR_Jun], [SR_Jul], [SR_Aug], [Latitude]) VALUES
-(0, 'UK average', 0, 14.6, 16.9, 16.9, 201, 194, 164, 1),
-(1, 'Thames', 1, 16, 17.9, 17.8, 217, 203, 173, 1),
-(2, 'South East England', 2, 15.4, 17.4, 17.5, 231, 216, 182, 1),
-(3, 'Southern England', 3, 15.4, 17.3, 17.3, 235, 217, 185, 0.94),
+(0, 'UK average', 0, 14.6, 16.9, 16.9, 201, 194, 164, 53.4),
+(1, 'Thames', 1, 16, 17.9, 17.8, 217, 203, 173, 51.5),
+(2, 'South East England', 2, 15.4, 17.4, 17.5, 231, 216, 182, 51),
+(3, 'Southern England', 3, 15.4, 17.3, 17.3, 235, 217, 185, 50.8),
 (4, 'South West England', 4, 14.5, 16.2, 16.3, 233, 204, 182, 50.6),
 (5, 'Severn Valley', 5, 15, 16.7, 16.7, 226, 206, 175, 51.5),
 (6, 'Midlands', 6, 14.8, 16.6, 16.5, 208, 194, 163, 52.6),
