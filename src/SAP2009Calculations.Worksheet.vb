@@ -103,9 +103,16 @@ Partial Public Class SAP2009Calculations
     ''' <summary>
     ''' The copy of pData the worksheet runs on, so that nothing but its results reaches the
     ''' caller's data: no envelopes or openings count as none, unset community heat sources as
-    ''' "None".
+    ''' "None". Electric storage heaters and off-peak electric underfloor heating always have a
+    ''' secondary system: portable electric heaters (Table 4a 693) if none is given.
     ''' </summary>
     Private Function GetWorksheetData(ByVal pData As SAP2009Data) As SAP2009Data
+        If IsMH_Individual(pData.PrimaryHeatingType) And (pData.SecondaryHeatingType = Nothing Or pData.SecondaryHeatingType = "None") And
+           (Contains(pData.BoilerType, "Storage") Or (Contains(pData.BoilerType, "Electric underfloor") And pData.ElectricityTariff <> Tariff_Standard)) Then
+            pData.SecondaryHeatingType = "Electricity"
+            pData.HeatingCodeSecondary = 693
+            pData.GasFireEfficiency = 0
+        End If
         If pData.Envelopes Is Nothing Then pData.Envelopes = New SAP2009Data_Envelopes() {}
         If pData.Openings Is Nothing Then pData.Openings = New SAP2009Data_Openings() {}
         If pData.CommunityHeatingSource2 = Nothing Then pData.CommunityHeatingSource2 = HeatSource_None
@@ -591,20 +598,23 @@ Partial Public Class SAP2009Calculations
 
     ''' <summary>
     ''' The U-value of an opening: Tables 6b/6c/6e through GetWindowUValue for list windows and
-    ''' glazed doors, else the value given.
+    ''' glazed doors, else (and for a construction the table does not hold) the value given.
     ''' </summary>
     Private Function GetOpeningUValue(ByVal objOpening As SAP2009Data_Openings) As Double
+        Dim dblU As Double
+
         If objOpening.SourceCode <> lngWindowSourceList Or objOpening.OpeningTypeCode = sapOpeningType.sapOpeningType_DoorSolidWooden Then
             Return objOpening.UValue
         End If
         Select Case objOpening.OpeningTypeCode
             Case sapOpeningType.sapOpeningType_DoorHalfGlazed
-                Return GetWindowUValue("Half glazed door", objOpening.ConstructionCode)
+                dblU = GetWindowUValue("Half glazed door", objOpening.ConstructionCode)
             Case sapOpeningType.sapOpeningType_RooflightLessThan70, sapOpeningType.sapOpeningType_RooflightGreaterThan70
-                Return GetWindowUValue("Rooflight", objOpening.ConstructionCode)
+                dblU = GetWindowUValue("Rooflight", objOpening.ConstructionCode)
             Case Else
-                Return GetWindowUValue("Window", objOpening.ConstructionCode)
+                dblU = GetWindowUValue("Window", objOpening.ConstructionCode)
         End Select
+        Return If(dblU > 0, dblU, objOpening.UValue)
     End Function
 
     ''' <summary>

@@ -19,13 +19,15 @@ Partial Public Class SAP2009Calculations
 
     ''' <summary>
     ''' A main heating system: winter (space) and summer (water) efficiency, and for micro-CHP the
-    ''' electricity it generates per kWh of space and of water heat.
+    ''' electricity it generates per kWh of space and of water heat. A heat pump heats water at its
+    ''' water heating efficiency all year.
     ''' </summary>
     Private Structure WorksheetSystem
         Dim dblWinter As Double
         Dim dblSummer As Double
         Dim fGasOilBoiler As Boolean
         Dim fCondensing As Boolean
+        Dim fHeatPump As Boolean
         Dim dblElectricity As Double
         Dim dblElectricityWater As Double
     End Structure
@@ -161,7 +163,7 @@ Partial Public Class SAP2009Calculations
                 dblWaterWinter = objWaterSystem.dblWinter
                 dblWaterSummer = objWaterSystem.dblSummer
                 ' A heat pump or micro-CHP heats water at its own water heating efficiency.
-                If IsBoilerEfficiencySourcePackage(If(fWaterFromMain2, pData.BoilerSelect2, pData.BoilerSelect)) Then dblWaterWinter = dblWaterSummer
+                If IsBoilerEfficiencySourcePackage(If(fWaterFromMain2, pData.BoilerSelect2, pData.BoilerSelect)) Or objWaterSystem.fHeatPump Then dblWaterWinter = dblWaterSummer
             ElseIf IsWH_FromSecondaryHeating(strType) Or IsWH_FromGasBackBoilerSecondary(strType) Then
                 dblWaterWinter = GetMainEfficiency(pData.GasFireEfficiency, pData.HeatingCodeSecondary)
                 dblWaterSummer = dblWaterWinter
@@ -234,8 +236,10 @@ Partial Public Class SAP2009Calculations
                                                    pData.BoilerType, pData.BoilerOptions, pCalc, dblHighRate)
             If IsMH_Fuel_ElectricOffPeak(pData.ElectricityTariff, pData.PrimaryHeatingFuel) Then
                 ._fOffPeak = True
+                If IsMH_ElectricCPSU(pData.BoilerOptions) Then SetElectricCPSUHighRate(pData, pCalc)
                 For T As Integer = 0 To 11
-                    .aOnPeakFraction(T) = dblHighRate
+                    If Not IsMH_ElectricCPSU(pData.BoilerOptions) Then .aOnPeakFraction(T) = dblHighRate
+                    dblHighRate = .aOnPeakFraction(T)
                     .aField211OnPeak(T) = .aField211(T) * dblHighRate
                     .aField211OffPeak(T) = .aField211(T) * (1 - dblHighRate)
                 Next
@@ -243,6 +247,9 @@ Partial Public Class SAP2009Calculations
                 .dblField211OffPeak = .aField211OffPeak.Sum()
                 .dblField240OnPeak = .dblField211OnPeak * .dblFuelPriceOnPeak / 100
                 .dblField240OffPeak = .dblField211OffPeak * .dblFuelPriceOffPeak / 100
+                If IsMH_ElectricCPSU(pData.BoilerOptions) And .dblField211 > 0 Then
+                    .dblFuelPriceMH = (.dblField240OnPeak + .dblField240OffPeak) * 100 / .dblField211
+                End If
             End If
             If fTwoSystems Then
                 .dblFuelPriceMH2 = GetSpaceHeatingPrice(pData.ElectricityTariff, pData.PrimaryHeatingFuel2, pData.BoilerSelect2, pData.BoilerCode2,
@@ -268,6 +275,13 @@ Partial Public Class SAP2009Calculations
                                                                        (fWaterFromMain And IsMH_Fuel_Electric(strWaterFuel))) Then
                 .dblField243 = GetOffPeakFraction(strType, GetLowRateFuel(pData.ElectricityTariff), .dblField50, .dblField42,
                                                   If(fWaterFromMain2, pData.BoilerOptions2, pData.BoilerOptions))
+                ' An electric CPSU heats water at the monthly high-rate fractions of Appendix F.
+                If IsWH_FromElectricCPSU(strType) And .dblField219 > 0 Then
+                    .dblField243 = 0
+                    For T As Integer = 0 To 11
+                        .dblField243 += .aField219(T) * .aOnPeakFraction(T) / .dblField219
+                    Next
+                End If
                 .dblField244 = 1 - .dblField243
                 .dblField219OnPeak = .dblField219 * .dblField243
                 .dblField219OffPeak = .dblField219 * .dblField244
@@ -353,6 +367,7 @@ Partial Public Class SAP2009Calculations
         Dim dblGiven As Double = If(intSystem = 1, pData.BoilerEfficiency, pData.BoilerEfficiency2)
         Dim fHetas As Boolean = If(intSystem = 1, pData.HetasApproved, CBool(Val(pData.HetasApproved2)))
         Dim fInterlock As Boolean = If(intSystem = 1, pData.BoilerInterlock, pData.BoilerInterlock2)
+        Dim strEmitter As String = If(intSystem = 1, pData.EmitterType, pData.EmitterType2)
         Dim fConverted As Boolean
 
         If lngHeatingCode > 0 AndAlso sqlFindFields("991 RdSAP2009-SAP_HeatingSystems", astrFlags, aValues, "HeatingCode = " & lngHeatingCode, Nothing) Then
@@ -392,6 +407,19 @@ Partial Public Class SAP2009Calculations
             objSystem.dblSummer = dblGiven
         End If
 
+        ' Table 4c(4), a heat pump of Table 4a: space heating with radiators at 0.7 of its
+        ' efficiency (0.75 with a load or weather compensator), with fan coils 0.85, underfloor
+        ' alone or warm air 1; water heating at 0.7.
+        If Contains(strBoilerType, "Heat Pump") And Not IsBoilerEfficiencySourcePackage(strSelect) Then
+            objSystem.fHeatPump = True
+            If IsMH_Emitter_Radiators(strEmitter) Then
+                objSystem.dblWinter *= If(IsMH_CompensatorPresent(If(intSystem = 1, pData.CompensatorType, pData.CompensatorType2)), 0.75, 0.7)
+            ElseIf IsMH_Emitter_FanCoil(strEmitter) Then
+                objSystem.dblWinter *= 0.85
+            End If
+            objSystem.dblSummer *= 0.7
+        End If
+
         If objSystem.fGasOilBoiler And Not fInterlock Then
             objSystem.dblWinter -= 5
             objSystem.dblSummer -= 5
@@ -403,22 +431,26 @@ Partial Public Class SAP2009Calculations
     ''' <summary>
     ''' Appendix N for a heat pump or micro-CHP of the product database: design heat loss (39)
     ''' x 24.2 K, plant size ratio of the maximum output to it, and at that PSR the space
-    ''' efficiency (interpolated in 1 / efficiency), the running hours and the electricity per
-    ''' unit of heat, from the tests for the heating duration (1: 24 hours or variable, 2: 16, 3: 11),
-    ''' else the first; the water heating efficiency and the heating duration, service provision
-    ''' and vessel of the product. False if the product or its tests are missing.
+    ''' efficiency, the running hours and the electricity per unit of heat. An exhaust air heat
+    ''' pump is tested at up to three air flow rates: its results are weighted between the two
+    ''' either side of the dwelling's flow at 0.5 air changes an hour. A heat pump's efficiencies
+    ''' take the in-use factors: space heating 0.95, water heating 0.95 with an integral vessel or
+    ''' a specified one that the cylinder matches (volume, heat exchanger and loss), else 0.6, at
+    ''' least 100 %. Also the heating duration, service provision and vessel of the product.
+    ''' False if the product or its tests are missing.
     ''' </summary>
     Private Function GetPackageEfficiency(ByVal pData As SAP2009Data, ByRef pCalc As SAP2009XMLresults, ByVal strSelect As String,
                                           ByVal lngBoilerCode As Long, ByRef objSystem As WorksheetSystem) As Boolean
         Dim dr As SqlClient.SqlDataReader = Nothing
         Dim fHeatPump As Boolean = IsBoilerEfficiencySourceDatabase_HeatPump(strSelect)
-        Dim lstPSR As New List(Of Double)
-        Dim lstEfficiency As New List(Of Double)
-        Dim lstElectricity As New List(Of Double)
-        Dim lstHours As New List(Of Double)
-        Dim strSet As String = Nothing
+        Dim astrSets() As String = {If(fHeatPump, "1", Nothing)}
+        Dim adblTest(2) As Double
+        Dim adblTest2(2) As Double
         Dim dblFraction As Double
-        Dim i As Integer
+        Dim dblFlow As Double
+        Dim dblInUse As Double = 0.6
+        Dim intSet As Integer
+        Dim fFound As Boolean
 
         If Not sqlOpenDR(dr, GetBoilerDatabaseTableName(strSelect), Nothing, "BoilerCode = " & lngBoilerCode, Nothing, 0, 1) Then
             sqlCloseDR(dr)
@@ -434,47 +466,82 @@ Partial Public Class SAP2009Calculations
             objSystem.dblSummer = NullToDouble(dr("EfficiencyWaterHeating_2"), 0)
             If Not fHeatPump Then
                 objSystem.dblElectricityWater = NullToDouble(dr("ElectricityUsed_2"), 0)
-            ElseIf .strHeatingDuration = "16" Then
-                strSet = "2"
-            ElseIf .strHeatingDuration = "11" Then
-                strSet = "3"
-            Else
-                strSet = "1"
+            ElseIf IsHeatPumpExhaustAir(NullToZLS(dr("HeatSource"), Nothing)) And NullToInt(dr("TotalAirFlowRates"), 0) >= 2 Then
+                dblFlow = 0.5 * .dblField5 / 3.6
+                intSet = If(NullToInt(dr("TotalAirFlowRates"), 0) >= 3 And dblFlow >= NullToDouble(dr("AirFlowRate_2"), 0), 2, 1)
+                astrSets = {CStr(intSet), CStr(intSet + 1)}
+                dblFraction = (dblFlow - NullToDouble(dr("AirFlowRate_" & intSet), 0)) /
+                              (NullToDouble(dr("AirFlowRate_" & intSet + 1), 0) - NullToDouble(dr("AirFlowRate_" & intSet), 0))
+                dblFraction = Max(Min(dblFraction, 1), 0)
             End If
-            For Each strTest As String In {strSet, "1"}
-                For Each strLetter As String In {"A", "B", "C", "D", "E", "F", "G"}
-                    If NullToDouble(dr("PlantSizeRatio_" & strLetter & strTest), 0) > 0 And NullToDouble(dr("Efficiency_" & strLetter & strTest), 0) > 0 Then
-                        lstPSR.Add(NullToDouble(dr("PlantSizeRatio_" & strLetter & strTest), 0))
-                        lstEfficiency.Add(NullToDouble(dr("Efficiency_" & strLetter & strTest), 0))
-                        lstElectricity.Add(NullToDouble(dr("Electricity_" & strLetter & strTest), 0))
-                        lstHours.Add(If(fHeatPump, NullToDouble(dr("Hours_" & strLetter & strTest), 0), 0))
-                    End If
-                Next
-                If lstPSR.Count > 0 Or Not fHeatPump Then Exit For
-            Next
+            fFound = InterpolatePackageTests(dr, astrSets(0), .dblPSR, fHeatPump, adblTest)
+            If astrSets.Length > 1 Then fFound = fFound And InterpolatePackageTests(dr, astrSets(1), .dblPSR, fHeatPump, adblTest2)
+            If fHeatPump And .strHWVessel = "Integral" Then
+                dblInUse = 0.95
+            ElseIf fHeatPump And .strHWVessel = "Separate, specified" Then
+                If If(pData.HotWaterVolume = TB_SOURCE_OTHER, pData.OtherHotWaterVolume, Val(pData.HotWaterVolume)) >= NullToDouble(dr("VesselVolume"), 0) And pData.HeatExchangerArea >= NullToDouble(dr("VesselHeatExchangerArea"), 0) And
+                   If(pData.HotWaterStorageLossKnown, .dblField47, .dblField50 * .dblField51 * .dblField52) <= NullToDouble(dr("VesselHeatLoss"), 0) Then dblInUse = 0.95
+            End If
             sqlCloseDR(dr)
-            If lstPSR.Count = 0 Then Return False
+            If Not fFound Then Return False
 
-            ' The tested ratios either side of the PSR (in the order tested); outside them the
-            ' nearest test.
-            Dim j As Integer = lstPSR.Count - 1
-            i = 0
-            For k As Integer = 0 To lstPSR.Count - 1
-                If lstPSR(k) <= .dblPSR Then i = k
+            For i As Integer = 0 To 2
+                adblTest(i) = (1 - dblFraction) * adblTest(i) + dblFraction * adblTest2(i)
             Next
-            If .dblPSR <= lstPSR(0) Then
-                j = 0
-            ElseIf i < lstPSR.Count - 1 Then
-                j = i + 1
-            Else
-                i = j
-            End If
-            dblFraction = If(j > i, (.dblPSR - lstPSR(i)) / (lstPSR(j) - lstPSR(i)), 0)
-            objSystem.dblWinter = 1 / ((1 - dblFraction) / lstEfficiency(i) + dblFraction / lstEfficiency(j))
-            objSystem.dblElectricity = (1 - dblFraction) * lstElectricity(i) + dblFraction * lstElectricity(j)
-            .dblHhp = (1 - dblFraction) * lstHours(i) + dblFraction * lstHours(j)
+            objSystem.dblWinter = adblTest(0)
+            objSystem.dblElectricity = adblTest(1)
+            .dblHhp = adblTest(2)
             If objSystem.dblSummer <= 0 Then objSystem.dblSummer = objSystem.dblWinter
+            If fHeatPump Then
+                objSystem.dblWinter *= 0.95
+                objSystem.dblSummer = Max(objSystem.dblSummer * dblInUse, 100)
+            End If
         End With
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' The space efficiency (interpolated in 1 / efficiency), the electricity per unit of heat
+    ''' and the running hours at dblPSR from the product's tests of one set (columns
+    ''' PlantSizeRatio_A1 to _G1 for set "1"), in the order tested; outside them the nearest
+    ''' test. False if the set has no test.
+    ''' </summary>
+    Private Function InterpolatePackageTests(ByVal dr As SqlClient.SqlDataReader, ByVal strSet As String, ByVal dblPSR As Double,
+                                             ByVal fHeatPump As Boolean, ByRef adblResult() As Double) As Boolean
+        Dim lstPSR As New List(Of Double)
+        Dim lstEfficiency As New List(Of Double)
+        Dim lstElectricity As New List(Of Double)
+        Dim lstHours As New List(Of Double)
+        Dim dblFraction As Double
+        Dim i As Integer
+        Dim j As Integer
+
+        For Each strLetter As String In {"A", "B", "C", "D", "E", "F", "G"}
+            If NullToDouble(dr("PlantSizeRatio_" & strLetter & strSet), 0) > 0 And NullToDouble(dr("Efficiency_" & strLetter & strSet), 0) > 0 Then
+                lstPSR.Add(NullToDouble(dr("PlantSizeRatio_" & strLetter & strSet), 0))
+                lstEfficiency.Add(NullToDouble(dr("Efficiency_" & strLetter & strSet), 0))
+                lstElectricity.Add(NullToDouble(dr("Electricity_" & strLetter & strSet), 0))
+                lstHours.Add(If(fHeatPump, NullToDouble(dr("Hours_" & strLetter & strSet), 0), 0))
+            End If
+        Next
+        If lstPSR.Count = 0 Then Return False
+
+        ' The tested ratios either side of the PSR; outside them the nearest test.
+        j = lstPSR.Count - 1
+        For k As Integer = 0 To lstPSR.Count - 1
+            If lstPSR(k) <= dblPSR Then i = k
+        Next
+        If dblPSR <= lstPSR(0) Then
+            j = 0
+        ElseIf i < lstPSR.Count - 1 Then
+            j = i + 1
+        Else
+            i = j
+        End If
+        dblFraction = If(j > i, (dblPSR - lstPSR(i)) / (lstPSR(j) - lstPSR(i)), 0)
+        adblResult(0) = 1 / ((1 - dblFraction) / lstEfficiency(i) + dblFraction / lstEfficiency(j))
+        adblResult(1) = (1 - dblFraction) * lstElectricity(i) + dblFraction * lstElectricity(j)
+        adblResult(2) = (1 - dblFraction) * lstHours(i) + dblFraction * lstHours(j)
         Return True
     End Function
 
@@ -529,15 +596,40 @@ Partial Public Class SAP2009Calculations
     End Function
 
     ''' <summary>
-    ''' (252MC) and (269MC): micro-CHP electricity (235) credited at half the dwelling's own
-    ''' electricity price and half the export price, and at the factors of grid electricity it
-    ''' displaces.
+    ''' Appendix F, an electric CPSU on an off-peak tariff: the low-rate heat available Cmax =
+    ''' 0.1456 Vcs (Tw - 48) from the store volume and winter operating temperature (85 °C if not
+    ''' given), and for each heating month the temperature Tmin = [(39)m (93)m - Cmax + 1000
+    ''' (45)m / (24 nm) - (95)m] / (39)m down to which the low-rate heat suffices; the high-rate
+    ''' energy 0.024 (39)m nm (Tmin - Te) / (1 - exp(Te - Tmin)) over (45)m + (98)m is the month's
+    ''' high-rate fraction, none from June to September.
+    ''' </summary>
+    Private Sub SetElectricCPSUHighRate(ByVal pData As SAP2009Data, ByRef pCalc As SAP2009XMLresults)
+        Dim dblVolume As Double = If(pData.HotWaterVolume = TB_SOURCE_OTHER, pData.OtherHotWaterVolume, Val(pData.HotWaterVolume))
+        Dim dblTemperature As Double = If(pData.WinterOperatingTemperature > 0, pData.WinterOperatingTemperature, 85)
+        Dim dblDifference As Double
+        Dim dblHighRate As Double
+
+        With pCalc
+            .dblCmax = 0.1456 * dblVolume * (dblTemperature - 48)
+            For T As Integer = 0 To 11
+                .aTmin(T) = (.aField39(T) * .aField93(T) - .dblCmax + 1000 * .aField45(T) / (24 * .aField41(T)) - .aField95(T)) / .aField39(T)
+                dblDifference = .aTmin(T) - .aField96(T)
+                dblHighRate = 0.024 * .aField39(T) * .aField41(T) * If(dblDifference = 0, 1, dblDifference / (1 - Exp(-dblDifference)))
+                .aOnPeakFraction(T) = If(T >= 5 And T <= 8, 0, Min(dblHighRate / (.aField45(T) + .aField98(T)), 1))
+            Next
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' (252MC) and (269MC): micro-CHP electricity (235) credited at the dwelling's own
+    ''' electricity price for the 40 % used in the dwelling and the export price for the rest, and
+    ''' at the factors of grid electricity it displaces.
     ''' </summary>
     Private Sub CalculateSAP_MicroCHP(ByRef pCalc As SAP2009XMLresults)
         Dim objDisplaced As WorksheetFuel = GetWorksheetFuel("Electricity (displaced from grid)")
 
         With pCalc
-            .dblProducedPriceMC = 0.5 * .dblFuelPricePumpsAndFans + 0.5 * GetWorksheetFuel("Electricity (sold to grid)").dblPrice
+            .dblProducedPriceMC = 0.4 * .dblFuelPricePumpsAndFans + 0.6 * GetWorksheetFuel("Electricity (sold to grid)").dblPrice
             .dblSavedEmissionsMC = objDisplaced.dblEmissions
             .dblSavedPrimaryEnergyMC = objDisplaced.dblPrimaryEnergy
             .dblField252MC = .dblField235 * .dblProducedPriceMC / 100

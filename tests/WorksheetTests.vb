@@ -363,19 +363,66 @@ Public Class WorksheetTests
     <Fact>
     Public Sub HeatPumpFromTheProductDatabaseUsesAppendixN()
         objCalc.sqlExecuteCommand("DELETE FROM [991 RdSAP2009-Product_MH_HeatPump] WHERE BoilerCode = 990001")
-        objCalc.sqlAppend("991 RdSAP2009-Product_MH_HeatPump", "BoilerCode, Fuel, EmitterType, HeatSource, ServiceProvision, HWVessel, EfficiencyWaterHeating_2, MaximumOutput, HeatingDuration, TotalPlantSizeRatios, PlantSizeRatio_A1, Efficiency_A1, Hours_A1, PlantSizeRatio_B1, Efficiency_B1, Hours_B1",
-                          "990001, 'Electricity', 'Radiators', 'Air', 'Space and water heating all year', 'Separate, specified', 170, 2, '24', 2, 0.5, 300, 3000, 1.0, 250, 2000")
+        objCalc.sqlAppend("991 RdSAP2009-Product_MH_HeatPump", "BoilerCode, Fuel, EmitterType, HeatSource, ServiceProvision, HWVessel, VesselVolume, VesselHeatLoss, EfficiencyWaterHeating_2, MaximumOutput, HeatingDuration, TotalPlantSizeRatios, PlantSizeRatio_A1, Efficiency_A1, Hours_A1, PlantSizeRatio_B1, Efficiency_B1, Hours_B1",
+                          "990001, 'Electricity', 'Radiators', 'Air', 'Space and water heating all year', 'Separate, specified', 150, 2.5, 170, 2, '24', 2, 0.5, 300, 3000, 1.0, 250, 2000")
         ' Design heat loss 157.553 x 24.2 = 3812.8 W, PSR 2 kW / 3.8128 = 0.5246; 1/efficiency
-        ' interpolated between PSR 0.5 (300 %) and 1.0 (250 %): 297.08 %; water heating 170 %:
-        ' (219) = 2424.71 / 1.7 = 1426.30.
+        ' interpolated between PSR 0.5 (300 %) and 1.0 (250 %): 297.08 %, in use x 0.95 =
+        ' 282.23 %; the 150 litre cylinder losing 150 x 0.015185 x 0.928318 = 2.115 kWh/day meets
+        ' the specified vessel (150 litres, 2.5 kWh/day): water heating 170 % x 0.95 = 161.5 %,
+        ' (219) = 2424.71 / 1.615 = 1501.37.
         Dim objData As SAP2009Calculations.SAP2009Data = House()
         objData.PrimaryHeatingFuel = "Electricity" : objData.BoilerSelect = "Product Database (Heat Pumps)" : objData.BoilerCode = 990001
         objData.HeatingCodePrimary = 0 : objData.PrimaryHeatingGroup = 2 : objData.BoilerType = Nothing : objData.BoilerOptions = Nothing
         objData.HotWaterHeatingType = "From heat pump"
         Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
         Assert.Equal(0.5246, objResults.dblPSR, 4)
-        Assert.Equal(297.08, objResults.dblField206, 2)
-        Assert.Equal(1426.3, objResults.dblField219, 2)
+        Assert.Equal(282.23, objResults.dblField206, 2)
+        Assert.Equal(1501.37, objResults.dblField219, 2)
+
+        ' A cylinder too small for the specified vessel takes the in-use factor 0.6: 102 %.
+        objData.OtherHotWaterVolume = 120
+        Assert.Equal(102.0, Calculate(objData).dblField216, 6)
+    End Sub
+
+    <Fact>
+    Public Sub ElectricSystemsFollowTables4cAnd11AndAppendixF()
+        ' Storage heaters with no secondary system given: portable electric heaters take the
+        ' Table 11 share 0.15 at 100 %.
+        Dim objData As SAP2009Calculations.SAP2009Data = Flat()
+        objData.SecondaryHeatingType = "None" : objData.HeatingCodeSecondary = 0
+        Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
+        Assert.Equal(0.15, objResults.dblField201, 6)
+        Assert.Equal(objResults.dblField98 * 0.15, objResults.dblField215, 6)
+
+        ' An air-to-water heat pump of Table 4a (250 %) with radiators: space heating x 0.7 =
+        ' 175 %, water heating x 0.7 = 175 % in every month.
+        objData = House()
+        objData.PrimaryHeatingFuel = "Electricity" : objData.BoilerSelect = "SAP 2009 Table 4b" : objData.BoilerEfficiency = 0
+        objData.BoilerType = "Heat Pump" : objData.BoilerOptions = "Air-to-water heat pump" : objData.HeatingCodePrimary = 214 : objData.PrimaryHeatingGroup = 2
+        objResults = Calculate(objData)
+        Assert.Equal(175.0, objResults.dblField206, 6)
+        Assert.Equal(175.0, objResults.aField217(0), 6)
+        Assert.Equal(175.0, objResults.aField217(6), 6)
+
+        ' Appendix F, an electric CPSU of 210 litres at 85 degrees on the 10-hour tariff: Cmax =
+        ' 0.1456 x 210 x 37 = 1131.31 W; January Tmin = [(39) (93) - Cmax + 1000 (45) / 744 -
+        ' (95)] / (39), high-rate energy 0.024 (39) 31 (Tmin - Te) / (1 - e^(Te - Tmin)) over
+        ' (45) + (98); none from June to September; the space heating units split by month.
+        objData = House()
+        objData.ElectricityTariff = "10-hour" : objData.PrimaryHeatingFuel = "Electricity" : objData.BoilerSelect = "SAP 2009 Table 4b"
+        objData.BoilerEfficiency = 0 : objData.BoilerType = "Boiler" : objData.BoilerOptions = "Electric CPSU" : objData.HeatingCodePrimary = 192
+        objData.HotWaterHeatingType = "From electric CPSU" : objData.OtherHotWaterVolume = 210 : objData.WinterOperatingTemperature = 85
+        objResults = Calculate(objData)
+        With objResults
+            Assert.Equal(1131.312, .dblCmax, 6)
+            Dim dblTmin As Double = (.aField39(0) * .aField93(0) - 1131.312 + 1000 * .aField45(0) / 744 - .aField95(0)) / .aField39(0)
+            Assert.Equal(dblTmin, .aTmin(0), 6)
+            Dim dblHighRate As Double = 0.024 * .aField39(0) * 31 * (dblTmin - .aField96(0)) / (1 - Math.Exp(.aField96(0) - dblTmin))
+            Assert.Equal(dblHighRate / (.aField45(0) + .aField98(0)), .aOnPeakFraction(0), 6)
+            Assert.Equal(0.0, .aOnPeakFraction(6), 6)
+            Assert.Equal(.aField211(0) * .aOnPeakFraction(0), .aField211OnPeak(0), 6)
+            Assert.Equal(.dblField211OnPeak * .dblFuelPriceOnPeak / 100 + .dblField211OffPeak * .dblFuelPriceOffPeak / 100, .dblField240, 6)
+        End With
     End Sub
 
     <Fact>
