@@ -143,6 +143,7 @@ Partial Public Class SAP2009Calculations
         Dim dblEmissionsLighting As Double
         Dim dblEFA_fuel As Double
         Dim dblEFA_Standard As Double
+        Dim fOpen As Boolean
 
         dblWallArea = 0
         dblWindowDoorArea = 0
@@ -163,14 +164,61 @@ Partial Public Class SAP2009Calculations
             ' calculation last filled pCalc.
             dblTotalExposedArea = pCalc.dblField31
 
-            ' The original heating fields must be captured here, before the reference settings
-            ' below overwrite them, because the fuel lookup after the reset depends on them.
+            ' The original heating fields are captured here, before the reference settings below
+            ' overwrite them.
             strMainHeatingType = pData.PrimaryHeatingType
             strMainHeatingFuel = pData.PrimaryHeatingFuel
             strMainHeatingFuel2 = pData.PrimaryHeatingFuel2
             strSecondaryHeatingType = pData.SecondaryHeatingType
             strHotWaterHeatingType = pData.HotWaterHeatingType
             strSecondaryFuel = pData.WaterHeatingFuel
+
+            ' The fuel of the actual dwelling's heating, before the reference settings below
+            ' replace it.
+            If IsMH_Individual(strMainHeatingType) Then
+                ' The captured original heating values decide the fuel. Gas is chosen when EqualsPA
+                ' matches it among them.
+                If EqualsPA("Gas", strMainHeatingFuel, strMainHeatingFuel2, strSecondaryHeatingType, strSecondaryFuel) Then
+                    strSecondaryFuelCode = "Gas"
+
+                ElseIf (1 - .BoilerFraction2 >= 0.5) Then
+                    strSecondaryFuelCode = strMainHeatingFuel
+                Else
+
+                    strSecondaryFuelCode = strMainHeatingFuel2
+                End If
+
+
+                strSecondaryFuelCode = GetCO2Fuel_MH_Individual(strSecondaryFuelCode)
+
+            Else
+                If EqualsPA("Gas", .CommunityHeatingFuel1, .CommunityHeatingFuel2, .CommunityHeatingFuel3, .CommunityHeatingFuel3, .CommunityHeatingFuel4, .CommunityHeatingFuel5) Then
+                    strSecondaryFuelCode = "Gas"
+
+                Else
+                    ' dblFuelCost holds the largest community fraction here, not a cost. Select
+                    ' Case takes the first fraction equal to it, so a tie goes to the
+                    ' lower-numbered source, and source 5 is the fallback when none match.
+                    dblFuelCost = Maximum(.CommunityHeatingFraction1, .CommunityHeatingFraction2, .CommunityHeatingFraction3, .CommunityHeatingFraction4, .CommunityHeatingFraction5)
+                    Select Case dblFuelCost
+                        Case .CommunityHeatingFraction1
+                            strSecondaryFuelCode = .CommunityHeatingFuel1
+                        Case .CommunityHeatingFraction2
+                            strSecondaryFuelCode = .CommunityHeatingFuel2
+                        Case .CommunityHeatingFraction3
+                            strSecondaryFuelCode = .CommunityHeatingFuel3
+                        Case .CommunityHeatingFraction4
+                            strSecondaryFuelCode = .CommunityHeatingFuel4
+                        Case Else
+                            strSecondaryFuelCode = .CommunityHeatingFuel5
+                    End Select
+
+                End If
+
+                strSecondaryFuelCode = GetFuel_MH_Community(pData.ElectricityTariff, strSecondaryFuelCode)
+
+            End If
+
 
             ' This area sets the glazing size and fan count. The calculation's own floor area
             ' replaces it after the run.
@@ -553,54 +601,10 @@ Partial Public Class SAP2009Calculations
             pData.NTPresent6 = False
             pData.NTACRPresent = False
 
-            If IsMH_Individual(strMainHeatingType) Then
-                ' The captured original heating values decide the fuel, not the reference values
-                ' set above. Gas is chosen when EqualsPA matches it among them.
-                If EqualsPA("Gas", strMainHeatingFuel, strMainHeatingFuel2, strSecondaryHeatingType, strSecondaryFuel) Then
-                    strSecondaryFuelCode = "Gas"
-
-                ElseIf (1 - .BoilerFraction2 >= 0.5) Then
-                    strSecondaryFuelCode = strMainHeatingFuel
-                Else
-
-                    strSecondaryFuelCode = strMainHeatingFuel2
-                End If
-
-
-                strSecondaryFuelCode = GetCO2Fuel_MH_Individual(strSecondaryFuelCode)
-
-            Else
-                ' The community fuels checked here are the ones still in pData, so this branch
-                ' sees the values after the reset above.
-                If EqualsPA("Gas", .CommunityHeatingFuel1, .CommunityHeatingFuel2, .CommunityHeatingFuel3, .CommunityHeatingFuel3, .CommunityHeatingFuel4, .CommunityHeatingFuel5) Then
-                    strSecondaryFuelCode = "Gas"
-
-                Else
-                    ' dblFuelCost holds the largest community fraction here, not a cost. Select
-                    ' Case takes the first fraction equal to it, so a tie goes to the
-                    ' lower-numbered source, and source 5 is the fallback when none match.
-                    dblFuelCost = Maximum(.CommunityHeatingFraction1, .CommunityHeatingFraction2, .CommunityHeatingFraction3, .CommunityHeatingFraction4, .CommunityHeatingFraction5)
-                    Select Case dblFuelCost
-                        Case .CommunityHeatingFraction1
-                            strSecondaryFuelCode = .CommunityHeatingFuel1
-                        Case .CommunityHeatingFraction2
-                            strSecondaryFuelCode = .CommunityHeatingFuel2
-                        Case .CommunityHeatingFraction3
-                            strSecondaryFuelCode = .CommunityHeatingFuel3
-                        Case .CommunityHeatingFraction4
-                            strSecondaryFuelCode = .CommunityHeatingFuel4
-                        Case Else
-                            strSecondaryFuelCode = .CommunityHeatingFuel5
-                    End Select
-
-                End If
-
-                strSecondaryFuelCode = GetFuel_MH_Community(pData.ElectricityTariff, strSecondaryFuelCode)
-
-            End If
-
-            ' One connection serves both fuel lookups and is closed before the calculation runs.
-            sqlOpenConnection()
+            ' One connection serves both fuel lookups; it is closed before the calculation runs if
+            ' this call opened it, and the caller's open connection stays open.
+            fOpen = sqlIsConnectionOpen()
+            If Not fOpen Then sqlOpenConnection()
 
             'Get fuel factor for actual fuel from DB (in case used in makeup heating)
             strTable = "991 RdSAP2009-Product_FuelPrices"
@@ -622,7 +626,7 @@ Partial Public Class SAP2009Calculations
             End If
 
 
-            sqlCloseConnection()
+            If Not fOpen Then sqlCloseConnection()
 
             ' This runs on the rebuilt reference dwelling. bolOK is returned but is not checked
             ' before the results below are read.

@@ -9,8 +9,8 @@ Partial Public Class SAP2009Calculations
 
     ''' <summary>
     ''' Maps the percentage cut of DER below TER to a sustainable-homes level (0-6) and a credit
-    ''' count (0-15). Only England is scored; elsewhere all three outputs are written as 0. Always
-    ''' returns True.
+    ''' count (0-15). Only England and Wales is scored; elsewhere all three outputs are written as
+    ''' 0. Always returns True.
     ''' </summary>
     Function CalculateSAP_CSH(ByRef Energy As SAP2009Data, ByRef Calculations As SAP2009XMLresults) As Boolean
         Dim Output As Boolean = True
@@ -21,7 +21,7 @@ Partial Public Class SAP2009Calculations
         intCSH = 0
         intSHcredits = 0
 
-        If Energy.Region = "England" Then
+        If Energy.Region = "England and Wales" Then
             If (Energy.DERValue <> 0) And (Energy.TERValue <> 0) Then
                 ' Int rounds down, so a 9.9% cut counts as 9 and scores nothing, and a negative
                 ' cut (DER above TER) also falls below 10. Example: DER 15, TER 20 gives (1 -

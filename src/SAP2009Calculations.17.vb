@@ -297,7 +297,7 @@ Partial Public Class SAP2009Calculations
                     strFrameType = CStr(rdrOpening.Item("FrameType"))
                     sqlCloseDR(rdrOpening)
                 End If
-                dblSolarTransmittanceFactor = opening.GValue
+                dblSolarTransmittanceFactor = If(opening.GValue <> 0, opening.GValue, GetSolarTransmittanceFactor(opening.ConstructionCode))
                 dblArea = opening.Area
                 strWhere = "SourceCode = " & opening.SourceCode
 
@@ -565,8 +565,7 @@ Partial Public Class SAP2009Calculations
         If dblSolarTransmittanceFactor <> 0 Then
             dblG = dblSolarTransmittanceFactor
         Else
-            ' A GValue of 0 means the table value is used. The construction text must then convert
-            ' with CLng, or a cast exception is raised.
+            ' CalculateSAP_Overheating_P7 passes the table's g for an opening without a GValue.
             dblG = GetSolarTransmittanceFactor(CLng(strConstruction))
         End If
 

@@ -211,7 +211,9 @@ Partial Public Class SAP2009Calculations
             End If
         Next j
 
-        pCalc.SHemissionsAppliances = pCalc.dblEmissionsElectricity / dblFloorArea
+        ' Appliance CO2 per m2 for the zero carbon check: the year's appliance energy, from the
+        ' heating pass only, at the electricity factor.
+        If Not fCalculateCooling Then pCalc.SHemissionsAppliances = ea * pCalc.dblEmissionsElectricity / dblFloorArea
 
         ' Section 3 - Heat from Cooking
         For j = 1 To 12

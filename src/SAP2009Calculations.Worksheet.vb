@@ -37,6 +37,16 @@ Partial Public Class SAP2009Calculations
 
         InitSAP2009Results(objData, pCalc)
 
+        ' The fuel price table in use, and the electricity factors that section 5 already needs
+        ' for the emissions of appliances.
+        strTableNameFuelPrices = "991 RdSAP2009-Product_FuelPrices"
+        strFieldNameUnitPrice = If(UseLatestFuelPrices, "UnitPriceLatest", "UnitPrice")
+        strFieldNameAdditionalPrice = If(UseLatestFuelPrices, "AdditionalPriceLatest", "AdditionalPrice")
+        strFieldNameCO2Emissions = "CO2Emissions"
+        SetFuelFactors(Fuel_Standard, pCalc.dblEmissionsElectricity, pCalc.dblPrimaryEnergyElectricity)
+        pCalc.dblEmissionsCooling = pCalc.dblEmissionsElectricity
+        pCalc.dblPrimaryEnergyCooling = pCalc.dblPrimaryEnergyElectricity
+
         CalculateSAP_Dimensions(objData, pCalc)
         If pCalc.dblField4 <= 0 Then
             strErrorMessage = "The total floor area is zero"
@@ -281,49 +291,32 @@ Partial Public Class SAP2009Calculations
 #Region " Calculations - Section 1, dimensions"
 
     ''' <summary>
-    ''' (1) to (5): one row per storey, from the floors of pData.Envelopes; a storey's area is the
-    ''' sum of its floors and its height that of its first floor.
+    ''' (1) to (5): one row per floor element of pData.Envelopes, storey by storey, with its area,
+    ''' its own height and their product; (4) and (5) their sums.
     ''' </summary>
     Private Sub CalculateSAP_Dimensions(ByVal pData As SAP2009Data, ByRef pCalc As SAP2009XMLresults)
-        Dim lstStoreys As New List(Of Integer)
-        Dim dblArea As Double
-        Dim dblHeight As Double
-        Dim strName As String
+        Dim lstFloors As New List(Of SAP2009Data_Envelopes)
         Dim i As Integer
 
-        If pData.Envelopes IsNot Nothing Then
-            For Each objEnvelope As SAP2009Data_Envelopes In pData.Envelopes
-                If IsEnvelopeTypeFloor(objEnvelope.EnvelopeTypeCode) And Not lstStoreys.Contains(objEnvelope.Storey) Then
-                    lstStoreys.Add(objEnvelope.Storey)
-                End If
-            Next
-        End If
-        lstStoreys.Sort()
+        For Each objEnvelope As SAP2009Data_Envelopes In pData.Envelopes
+            If IsEnvelopeTypeFloor(objEnvelope.EnvelopeTypeCode) Then lstFloors.Add(objEnvelope)
+        Next
+        lstFloors = lstFloors.OrderBy(Function(objFloor) objFloor.Storey).ToList()
 
-        ReDim pCalc.aFieldFloorName(lstStoreys.Count - 1)
-        ReDim pCalc.aField1(lstStoreys.Count - 1)
-        ReDim pCalc.aField2(lstStoreys.Count - 1)
-        ReDim pCalc.aField3(lstStoreys.Count - 1)
+        ReDim pCalc.aFieldFloorName(lstFloors.Count - 1)
+        ReDim pCalc.aField1(lstFloors.Count - 1)
+        ReDim pCalc.aField2(lstFloors.Count - 1)
+        ReDim pCalc.aField3(lstFloors.Count - 1)
         pCalc.dblField4 = 0
         pCalc.dblField5 = 0
 
-        For i = 0 To lstStoreys.Count - 1
-            dblArea = 0
-            dblHeight = 0
-            strName = Nothing
-            For Each objEnvelope As SAP2009Data_Envelopes In pData.Envelopes
-                If IsEnvelopeTypeFloor(objEnvelope.EnvelopeTypeCode) And objEnvelope.Storey = lstStoreys(i) Then
-                    dblArea += objEnvelope.Area
-                    If dblHeight = 0 Then dblHeight = objEnvelope.Height
-                    If strName = Nothing Then strName = objEnvelope.Name
-                End If
-            Next
-            pCalc.aFieldFloorName(i) = strName
-            pCalc.aField1(i) = dblArea
-            pCalc.aField2(i) = dblHeight
-            pCalc.aField3(i) = dblArea * dblHeight
-            pCalc.dblField4 += dblArea
-            pCalc.dblField5 += dblArea * dblHeight
+        For i = 0 To lstFloors.Count - 1
+            pCalc.aFieldFloorName(i) = lstFloors(i).Name
+            pCalc.aField1(i) = lstFloors(i).Area
+            pCalc.aField2(i) = lstFloors(i).Height
+            pCalc.aField3(i) = lstFloors(i).Area * lstFloors(i).Height
+            pCalc.dblField4 += pCalc.aField1(i)
+            pCalc.dblField5 += pCalc.aField3(i)
         Next
     End Sub
 
@@ -358,7 +351,7 @@ Partial Public Class SAP2009Calculations
                 End If
                 .dblField18 = .dblField17 / 20 + .dblField8
             Else
-                .intField9 = If(pData.NoOfStoreys > 0, pData.NoOfStoreys, .aField1.Length)
+                .intField9 = If(pData.NoOfStoreys > 0, pData.NoOfStoreys, pData.Envelopes.Where(Function(objEnvelope) IsEnvelopeTypeFloor(objEnvelope.EnvelopeTypeCode)).Select(Function(objEnvelope) objEnvelope.Storey).Distinct().Count())
                 .dblField10 = (.intField9 - 1) * 0.1
                 ' Steel or timber frame 0.25, masonry 0.35
                 .dblField11 = If(Contains(pData.WallStructure, "timber") Or Contains(pData.WallStructure, "steel"), 0.25, 0.35)

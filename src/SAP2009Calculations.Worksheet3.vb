@@ -40,20 +40,9 @@ Partial Public Class SAP2009Calculations
     ''' </summary>
     Private Sub CalculateSAP_EnergyRequirements(ByRef pData As SAP2009Data, ByRef pCalc As SAP2009XMLresults, ByRef CO2 As CO2Record,
                                                 ByVal intCalculationType As sapCalculationType)
-        Dim objElectricity As WorksheetFuel
         Dim fCommunity As Boolean = IsMH_Community(pData.PrimaryHeatingType)
 
-        strTableNameFuelPrices = "991 RdSAP2009-Product_FuelPrices"
-        strFieldNameUnitPrice = If(UseLatestFuelPrices, "UnitPriceLatest", "UnitPrice")
-        strFieldNameAdditionalPrice = If(UseLatestFuelPrices, "AdditionalPriceLatest", "AdditionalPrice")
-        strFieldNameCO2Emissions = "CO2Emissions"
-
-        objElectricity = GetWorksheetFuel(Fuel_Standard)
         With pCalc
-            .dblEmissionsElectricity = objElectricity.dblEmissions
-            .dblPrimaryEnergyElectricity = objElectricity.dblPrimaryEnergy
-            .dblEmissionsCooling = objElectricity.dblEmissions
-            .dblPrimaryEnergyCooling = objElectricity.dblPrimaryEnergy
             .dblFuelPriceOnPeak = GetWorksheetFuel(GetHighRateFuel(pData.ElectricityTariff)).dblPrice
             .dblFuelPriceOffPeak = GetWorksheetFuel(GetLowRateFuel(pData.ElectricityTariff)).dblPrice
             .dblFuelPricePumpsAndFans = GetTariffPrice(pData.ElectricityTariff, pCalc, 0.9, 0.8)

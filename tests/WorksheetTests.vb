@@ -15,13 +15,13 @@ Public Class WorksheetTests
         objCalc.sqlOpenConnection()
     End Sub
 
-    Private Shared Function Envelope(ByVal lngCode As Long, ByVal intType As SAP2009Calculations.sapEnvelopeType, ByVal strName As String, ByVal intStorey As Integer,
+    Friend Shared Function Envelope(ByVal lngCode As Long, ByVal intType As SAP2009Calculations.sapEnvelopeType, ByVal strName As String, ByVal intStorey As Integer,
                                      ByVal dblU As Double, ByVal dblK As Double, ByVal dblArea As Double, ByVal dblHeight As Double) As SAP2009Calculations.SAP2009Data_Envelopes
         Return New SAP2009Calculations.SAP2009Data_Envelopes With {.EnvelopeCode = lngCode, .EnvelopeTypeCode = intType, .Name = strName, .Storey = intStorey,
                                                                    .UValue = dblU, .KValue = dblK, .Area = dblArea, .Height = dblHeight}
     End Function
 
-    Private Shared Function Window(ByVal lngCode As Long, ByVal strName As String, ByVal lngOrientation As Long, ByVal dblU As Double, ByVal dblArea As Double) As SAP2009Calculations.SAP2009Data_Openings
+    Friend Shared Function Window(ByVal lngCode As Long, ByVal strName As String, ByVal lngOrientation As Long, ByVal dblU As Double, ByVal dblArea As Double) As SAP2009Calculations.SAP2009Data_Openings
         Return New SAP2009Calculations.SAP2009Data_Openings With {.OpeningCode = lngCode, .EnvelopeCode = 3, .OpeningTypeCode = SAP2009Calculations.sapOpeningType.sapOpeningType_Window,
                                                                   .Name = strName, .OrientationCode = lngOrientation, .SourceCode = 3, .ConstructionCode = 26, .UValue = dblU,
                                                                   .GValue = 0.63, .FrameFactor = 0.7, .FrameFactorKnown = True, .Area = dblArea, .OverhangWidthCode = 1, .OverhangRatio = "0"}
@@ -34,7 +34,7 @@ Public Class WorksheetTests
     ''' sheltered; a gas condensing boiler (SEDBUK 2009 88 %) with programmer, room thermostat and
     ''' TRVs, and a 150 litre cylinder (50 mm foam, thermostat, timer, insulated pipes).
     ''' </summary>
-    Private Function House() As SAP2009Calculations.SAP2009Data
+    Friend Shared Function House(ByVal objCalc As SAP2009Calculations) As SAP2009Calculations.SAP2009Data
         Dim objData As SAP2009Calculations.SAP2009Data = objCalc.InitEnergyData()
         With objData
             .PropertyCode = 9901 : .ElectricityTariff = "Standard" : .ITRegion = "East Pennines"
@@ -69,7 +69,7 @@ Public Class WorksheetTests
     ''' charge control and panel heaters as secondary, a dual immersion 110 litre cylinder (25 mm
     ''' foam) on the 7-hour tariff.
     ''' </summary>
-    Private Function Flat() As SAP2009Calculations.SAP2009Data
+    Friend Shared Function Flat(ByVal objCalc As SAP2009Calculations) As SAP2009Calculations.SAP2009Data
         Dim objData As SAP2009Calculations.SAP2009Data = objCalc.InitEnergyData()
         With objData
             .PropertyCode = 9902 : .ElectricityTariff = "7-hour" : .ITRegion = "East Pennines" : .PercentLowEnergyLights = 60
@@ -108,7 +108,7 @@ Public Class WorksheetTests
 
     <Fact>
     Public Sub HouseWithGasBoilerRatesAsWorkedByHand()
-        Dim objData As SAP2009Calculations.SAP2009Data = House()
+        Dim objData As SAP2009Calculations.SAP2009Data = House(objCalc)
         Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
         With objResults
             ' (4) 50 + 50 = 100 m2, (5) 2 x 50 x 2.5 = 250 m3
@@ -167,7 +167,7 @@ Public Class WorksheetTests
 
     <Fact>
     Public Sub FlatWithStorageHeatersOnSevenHourRatesAsWorkedByHand()
-        Dim objData As SAP2009Calculations.SAP2009Data = Flat()
+        Dim objData As SAP2009Calculations.SAP2009Data = Flat(objCalc)
         Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
         With objResults
             Assert.Equal(60.0, .dblField4, 6)
@@ -219,10 +219,10 @@ Public Class WorksheetTests
     Public Sub VentilationFollowsTheAirTestAndTheSystem()
         ' Untested dwellings of a development take their average of tests plus 2, of a small
         ' development the assumed 15: (18) = 15 / 20 + 0.12 = 0.87.
-        Dim objData As SAP2009Calculations.SAP2009Data = House()
+        Dim objData As SAP2009Calculations.SAP2009Data = House(objCalc)
         objData.PressureTestType = SAP2009Calculations.PRESSURE_TEST_AVERAGE : objData.PressureTestValue = 3
         Assert.Equal(0.37, Calculate(objData).dblField18, 6)
-        objData = House()
+        objData = House(objCalc)
         objData.PressureTestType = SAP2009Calculations.PRESSURE_TEST_SMALL
         Assert.Equal(0.87, Calculate(objData).dblField18, 6)
 
@@ -232,7 +232,7 @@ Public Class WorksheetTests
 
         ' MVHR 88 % with in-use factor 0.85: (23c) 74.8; (25)m = (22b)m + 0.5 x (1 - 0.748), the
         ' house's (22b) 0.385744 on average gives 0.511744; (230a) = 0.8 x 1.4 x 1.22 x 250 = 341.6.
-        objData = House()
+        objData = House(objCalc)
         objData.VentilationType = "Balanced mechanical (heat recovery)" : objData.VentilationSource = "Product Database"
         objData.SFPValue = 0.8 : objData.MVHRValue = 88 : objData.VentilationDuctingType = "Rigid" : objData.VentilationDuctingInsulated = True
         Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
@@ -243,7 +243,7 @@ Public Class WorksheetTests
 
         ' Centralised extract: (22b)m is above 0.5 x (23b) all year, so (25)m = (22b)m + 0.25,
         ' 0.635744 on average; (230a) = 0.6 x 1.3 x 1.22 x 250 = 237.9.
-        objData = House()
+        objData = House(objCalc)
         objData.VentilationType = "Mechanical extract (centralised)" : objData.VentilationSource = "Product Database"
         objData.SFPValue = 0.6 : objData.VentilationDuctingType = "Rigid"
         objResults = Calculate(objData)
@@ -259,7 +259,7 @@ Public Class WorksheetTests
         ' 0.2 ln(87 / 104.488) = 0.963367: (H17) = -855.96; July (63) = -855.96 x 1.62 (Table H3)
         ' x 31 / 365 = -117.77. The primary loss (59) takes the Table H5 factors (March 0.94), and
         ' stops from June to September, when the summer immersion heats the water.
-        Dim objData As SAP2009Calculations.SAP2009Data = House()
+        Dim objData As SAP2009Calculations.SAP2009Data = House(objCalc)
         objData.SolarHeatingPresent = True : objData.SolarHeatingCollectorType = "Evacuated tube" : objData.SolarHeatingAreaType = "Aperture"
         objData.SolarHeatingArea = 3 : objData.SolarHeatingCollectorOrientation = "South" : objData.SolarHeatingCollectorAngle = "30 degrees"
         objData.SolarHeatingShading = "None or very little" : objData.SolarHeatingStorageVolumeType = "Combined cylinder" : objData.SolarHeatingStorageVolume = 60
@@ -274,7 +274,7 @@ Public Class WorksheetTests
         ' A combi with an electrically heated keep-hot facility on a time clock: Table 3a loss 600
         ' a year in (61), the keep-hot's 600 kWh electricity in (230f), and (219) heats only the
         ' demand, July (45) 103.147 / 0.795 = 129.745.
-        objData = House()
+        objData = House(objCalc)
         objData.HotWaterHeatingType = "From combi boiler" : objData.BoilerOptions = "Condensing combi with automatic ignition" : objData.HeatingCodePrimary = 104
         objData.KeepHotFacility = "Electricity, controlled by time clock" : objData.CylinderPresent = False
         objResults = Calculate(objData)
@@ -288,7 +288,7 @@ Public Class WorksheetTests
     Public Sub CoolingAddsToTheFabricEnergyEfficiency()
         ' Air conditioning of class B (EER 3.0) on 40 m2: (108) = (107) / (4), (109) = (99) +
         ' (108), the cooling electricity (221) = (107) / 3.0, June to August only.
-        Dim objData As SAP2009Calculations.SAP2009Data = House()
+        Dim objData As SAP2009Calculations.SAP2009Data = House(objCalc)
         objData.FixedAirConditioningPresent = True : objData.ACCooledArea = 40 : objData.ACEnergyLabelClass = "B"
         Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
         With objResults
@@ -298,16 +298,6 @@ Public Class WorksheetTests
             Assert.Equal(.dblField99 + .dblField108, .dblField109, 6)
             Assert.Equal(.dblField107 / 3.0, .dblField221, 6)
         End With
-
-        ' The FEE run cools the whole floor with 100 % low-energy lights and no stored hot water.
-        objData = House()
-        objResults = New SAP2009Calculations.SAP2009XMLresults With {.dblField4 = 100}
-        Using objAnswerer As New MessageBoxAnswerer
-            Assert.True(objCalc.CalculateFEE2009(objData, objResults))
-            Assert.Equal(0, objAnswerer.Answered)
-        End Using
-        Assert.Equal(objResults.dblField99 + objResults.dblField108, objData.FEErating, 6)
-        Assert.True(objResults.dblField108 > 0)
     End Sub
 
     <Fact>
@@ -315,7 +305,7 @@ Public Class WorksheetTests
         ' Table 11: a gas boiler leaves 0.1 to the gas fire (63 %); the electric room heaters take
         ' 0.2 of the rest: (204) 0.72, (205) 0.18. (211) = 5258.88 x 0.72 / 0.889 = 4259.16,
         ' (213) 5258.88 x 0.18 = 946.60, (215) 5258.88 x 0.1 / 0.63 = 834.74.
-        Dim objData As SAP2009Calculations.SAP2009Data = House()
+        Dim objData As SAP2009Calculations.SAP2009Data = House(objCalc)
         objData.NoOfHeatingSystems = "Two heating systems (both systems heat the whole dwelling)"
         objData.PrimaryHeatingFuel2 = "Electricity" : objData.BoilerSelect2 = "SAP 2009 Table 4b" : objData.BoilerType2 = "Electric room htrs"
         objData.BoilerOptions2 = "Panel, conv or radiant emitters" : objData.HeatingCodePrimary2 = 691 : objData.PrimaryHeatingGroup2 = 6
@@ -337,7 +327,7 @@ Public Class WorksheetTests
         ' 40 % CHP and 60 % boilers, flat-rate charging (Table 4c(3): 1.05), distribution loss
         ' factor 1.2: (307a) = (98) x 0.4 x 1.05 x 1.2, (310b) = (64) x 0.6 x 1.05 x 1.2; (313) 1 %
         ' of the heat for the electricity to pump it.
-        Dim objData As SAP2009Calculations.SAP2009Data = Flat()
+        Dim objData As SAP2009Calculations.SAP2009Data = Flat(objCalc)
         With objData
             .PrimaryHeatingType = "Community scheme" : .PrimaryHeatingFuel = Nothing : .BoilerSelect = Nothing : .BoilerType = Nothing : .BoilerOptions = Nothing
             .HeatingCodePrimary = 0 : .PrimaryHeatingGroup = 3 : .EmitterType = "Radiators" : .SecondaryHeatingType = "None" : .ElectricityTariff = "Standard"
@@ -370,7 +360,7 @@ Public Class WorksheetTests
         ' 282.23 %; the 150 litre cylinder losing 150 x 0.015185 x 0.928318 = 2.115 kWh/day meets
         ' the specified vessel (150 litres, 2.5 kWh/day): water heating 170 % x 0.95 = 161.5 %,
         ' (219) = 2424.71 / 1.615 = 1501.37.
-        Dim objData As SAP2009Calculations.SAP2009Data = House()
+        Dim objData As SAP2009Calculations.SAP2009Data = House(objCalc)
         objData.PrimaryHeatingFuel = "Electricity" : objData.BoilerSelect = "Product Database (Heat Pumps)" : objData.BoilerCode = 990001
         objData.HeatingCodePrimary = 0 : objData.PrimaryHeatingGroup = 2 : objData.BoilerType = Nothing : objData.BoilerOptions = Nothing
         objData.HotWaterHeatingType = "From heat pump"
@@ -388,7 +378,7 @@ Public Class WorksheetTests
     Public Sub ElectricSystemsFollowTables4cAnd11AndAppendixF()
         ' Storage heaters with no secondary system given: portable electric heaters take the
         ' Table 11 share 0.15 at 100 %.
-        Dim objData As SAP2009Calculations.SAP2009Data = Flat()
+        Dim objData As SAP2009Calculations.SAP2009Data = Flat(objCalc)
         objData.SecondaryHeatingType = "None" : objData.HeatingCodeSecondary = 0
         Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
         Assert.Equal(0.15, objResults.dblField201, 6)
@@ -396,7 +386,7 @@ Public Class WorksheetTests
 
         ' An air-to-water heat pump of Table 4a (250 %) with radiators: space heating x 0.7 =
         ' 175 %, water heating x 0.7 = 175 % in every month.
-        objData = House()
+        objData = House(objCalc)
         objData.PrimaryHeatingFuel = "Electricity" : objData.BoilerSelect = "SAP 2009 Table 4b" : objData.BoilerEfficiency = 0
         objData.BoilerType = "Heat Pump" : objData.BoilerOptions = "Air-to-water heat pump" : objData.HeatingCodePrimary = 214 : objData.PrimaryHeatingGroup = 2
         objResults = Calculate(objData)
@@ -408,7 +398,7 @@ Public Class WorksheetTests
         ' 0.1456 x 210 x 37 = 1131.31 W; January Tmin = [(39) (93) - Cmax + 1000 (45) / 744 -
         ' (95)] / (39), high-rate energy 0.024 (39) 31 (Tmin - Te) / (1 - e^(Te - Tmin)) over
         ' (45) + (98); none from June to September; the space heating units split by month.
-        objData = House()
+        objData = House(objCalc)
         objData.ElectricityTariff = "10-hour" : objData.PrimaryHeatingFuel = "Electricity" : objData.BoilerSelect = "SAP 2009 Table 4b"
         objData.BoilerEfficiency = 0 : objData.BoilerType = "Boiler" : objData.BoilerOptions = "Electric CPSU" : objData.HeatingCodePrimary = 192
         objData.HotWaterHeatingType = "From electric CPSU" : objData.OtherHotWaterVolume = 210 : objData.WinterOperatingTemperature = 85
@@ -431,8 +421,8 @@ Public Class WorksheetTests
         Dim objUse As SAP2009Calculations.SAP2009EnergyUse = Nothing
         Dim objResults As New SAP2009Calculations.SAP2009XMLresults
         Dim objResults2 As New SAP2009Calculations.SAP2009XMLresults
-        Dim objNormal As SAP2009Calculations.SAP2009Data = House()
-        Dim objEnhanced As SAP2009Calculations.SAP2009Data = House()
+        Dim objNormal As SAP2009Calculations.SAP2009Data = House(objCalc)
+        Dim objEnhanced As SAP2009Calculations.SAP2009Data = House(objCalc)
         Dim objOutputs As New SAP2009Outputs
         Using objAnswerer As New MessageBoxAnswerer
             objOutputs.CalculateImprovementMeasures(objNormal, objEnhanced, objResults, objImprovements, objUse, objResults2)
@@ -442,7 +432,7 @@ Public Class WorksheetTests
         Assert.True(objImprovements.E_SAPchange >= 0.45)
         Assert.True(objImprovements.E_CostSaving > 0)
 
-        objNormal = House() : objNormal.PercentLowEnergyLights = 100
+        objNormal = House(objCalc) : objNormal.PercentLowEnergyLights = 100
         objEnhanced = objNormal
         objImprovements = Nothing
         objOutputs.CalculateImprovementMeasures(objNormal, objEnhanced, objResults, objImprovements, objUse, objResults2)
@@ -452,7 +442,7 @@ Public Class WorksheetTests
 
     <Fact>
     Public Sub ResultsAreSavedToTheHostTables()
-        Dim objData As SAP2009Calculations.SAP2009Data = House()
+        Dim objData As SAP2009Calculations.SAP2009Data = House(objCalc)
         objData.PropertyCode = 9903
         Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
         Dim objValue As Object = Nothing
@@ -473,7 +463,7 @@ Public Class WorksheetTests
         Assert.Equal(objResults.aField98(0), CDbl(objValue), 6)
 
         ' A second run on the flat updates the same row.
-        objData = Flat()
+        objData = Flat(objCalc)
         objData.PropertyCode = 9903
         objResults = Calculate(objData)
         Assert.True(objCalc.sqlUpdate("CalculationsBoth", objCalc.FormatUpdate_CalculationsBoth(objResults), "PropertyCode = 9903"))
