@@ -6,7 +6,8 @@ Imports RdSAP2009_991
 ''' The library's example host: it does the assessor application's part and no more. It writes the
 ''' registry settings the library reads, then reads one property from the host tables (Project,
 ''' Energy with its envelopes and openings, RdSAP1) through the library and prints what it read;
-''' a SAP dwelling is rated, and its results saved to the host tables.
+''' a SAP dwelling is rated, its results saved to the host tables, and its DER, TER, FEE and
+''' heat demand printed.
 ''' Usage: Host PropertyCode OutputFolder [SQLServer [SQLDatabase]]
 ''' The set-up jobs take a sample file in place of the property and folder: "Host products
 ''' pcdf2009.dat" updates the product tables, "Host definitions ExternalDefinitions.xml" imports
@@ -99,6 +100,33 @@ Module Program
         For intMonth As Integer = 0 To 11
             objCalc.sqlAppend("CalculationsBothMonthly", objCalc.FormatAppend1_CalculationsBothMonthly(), objCalc.FormatAppend2_CalculationsBothMonthly(objResults, intMonth))
         Next
+        CalculateCompliance(objCalc, objEnergy, objResults)
+    End Sub
+
+    ''' <summary>
+    ''' The compliance and heat demand variants, each on its own copy of the rated dwelling: the
+    ''' TER and FEE start from the SAP results (the reference dwelling and the fans take its floor
+    ''' area), the DER then checks the Code level against that TER; prints DER, TER, FEE and the
+    ''' RHI heat demand.
+    ''' </summary>
+    Sub CalculateCompliance(ByVal objCalc As SAP2009Calculations, ByVal objEnergy As SAP2009Calculations.SAP2009Data, ByVal objResults As SAP2009Calculations.SAP2009XMLresults)
+        Dim objTER As SAP2009Calculations.SAP2009Data = objEnergy, objDER As SAP2009Calculations.SAP2009Data = objEnergy
+        Dim objFEE As SAP2009Calculations.SAP2009Data = objEnergy, objRHI As SAP2009Calculations.SAP2009Data = objEnergy
+        Dim resTER As SAP2009Calculations.SAP2009XMLresults = objResults, resFEE As SAP2009Calculations.SAP2009XMLresults = objResults
+        Dim resDER As New SAP2009Calculations.SAP2009XMLresults, resRHI As New SAP2009Calculations.SAP2009XMLresults
+        If Not (objCalc.CalculateTER2009(objTER, resTER) And objCalc.CalculateFEE2009(objFEE, resFEE) And objCalc.CalculateRHI2009(objRHI, resRHI)) Then
+            Console.WriteLine("Compliance calculation failed: {0}", objCalc.ErrorMessage)
+            Return
+        End If
+        objDER.TERValue = objTER.TERValue
+        objDER.TERRating = objTER.TERRating
+        If Not objCalc.CalculateDER2009(objDER, resDER) Then
+            Console.WriteLine("DER calculation failed: {0}", objCalc.ErrorMessage)
+            Return
+        End If
+        Console.WriteLine("DER {0:0.00} kg/m2, TER {1:0.00} kg/m2: {2}; Code level {3}; FEE {4:0.0} kWh/m2",
+                          objDER.DERrating, objTER.TERRating, If(objDER.DERrating <= objTER.TERRating, "meets the target", "misses the target"), objDER.CSH, objFEE.FEErating)
+        Console.WriteLine("Heat demand (RHI): space heating {0:0} kWh, water heating {1:0} kWh a year", objRHI.RHISpaceHeating, objRHI.RHIWaterHeating)
     End Sub
 
     ''' <summary>
