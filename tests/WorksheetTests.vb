@@ -372,6 +372,17 @@ Public Class WorksheetTests
         ' A cylinder too small for the specified vessel takes the in-use factor 0.6: 102 %.
         objData.OtherHotWaterVolume = 120
         Assert.Equal(102.0, Calculate(objData).dblField216, 6)
+
+        ' An exhaust air heat pump tested at 20 l/s (300 %) and 40 l/s (200 %): at the dwelling's
+        ' 0.5 x 250 / 3.6 = 34.722 l/s the results weigh 0.736 of the second: 226.39 % x 0.95 =
+        ' 215.07 %.
+        objCalc.sqlExecuteCommand("DELETE FROM [991 RdSAP2009-Product_MH_HeatPump] WHERE BoilerCode = 990002")
+        objCalc.sqlAppend("991 RdSAP2009-Product_MH_HeatPump", "BoilerCode, Fuel, HeatSource, HWVessel, MaximumOutput, HeatingDuration, TotalAirFlowRates, AirFlowRate_1, AirFlowRate_2, PlantSizeRatio_A1, Efficiency_A1, PlantSizeRatio_A2, Efficiency_A2",
+                          "990002, 'Electricity', 'Exhaust air MEV', 'Integral', 2, '24', 2, 20, 40, 0.5, 300, 0.5, 200")
+        objData = House(objCalc)
+        objData.PrimaryHeatingFuel = "Electricity" : objData.BoilerSelect = "Product Database (Heat Pumps)" : objData.BoilerCode = 990002
+        objData.HeatingCodePrimary = 0 : objData.PrimaryHeatingGroup = 2 : objData.BoilerType = Nothing : objData.BoilerOptions = Nothing
+        Assert.Equal(215.07, Calculate(objData).dblField206, 2)
     End Sub
 
     <Fact>
