@@ -727,7 +727,7 @@ INSERT INTO [SAP_CurtainsBlinds] ([Type], [ShadingFactor]) VALUES
 -- SAP 2009 Appendix P Table P2: likelihood of high internal temperature in summer by threshold temperature (degC).
 CREATE TABLE [991 RdSAP2009-SAP_HIT] ([MinimumTemperature] FLOAT NOT NULL DEFAULT 0, [MaximumTemperature] FLOAT NOT NULL DEFAULT 0, [Band] NVARCHAR(255) NOT NULL DEFAULT '');
 INSERT INTO [991 RdSAP2009-SAP_HIT] ([MinimumTemperature], [MaximumTemperature], [Band]) VALUES
-(-100, 20.5, 'Not significant'),
+(-100, 20.5, 'Not Significant'),
 (20.5, 22, 'Slight'),
 (22, 23.5, 'Medium'),
 (23.5, 100, 'High');
