@@ -985,20 +985,23 @@ Partial Public Class SAP2009Calculations
     End Function
 
     ''' <summary>
-    ''' (209) energy efficiency ratio of fixed air conditioning: the value given, else Table 10c by
-    ''' energy label class.
+    ''' (209) seasonal energy efficiency ratio of fixed air conditioning: its energy efficiency
+    ''' ratio (the value given, else Table 10c by energy label class) times 1.35 for a variable
+    ''' speed compressor, else 1.25 for on/off control.
     ''' </summary>
     Private Function GetCoolingEER(ByVal pData As SAP2009Data) As Double
-        If pData.ACEERKnown And pData.ACEERValue > 0 Then Return pData.ACEERValue
+        Dim dblFactor As Double = If(pData.ACControlType = "Variable speed compressor", 1.35, 1.25)
+
+        If pData.ACEERKnown And pData.ACEERValue > 0 Then Return pData.ACEERValue * dblFactor
         Select Case pData.ACEnergyLabelClass
-            Case "A" : Return 3.2
-            Case "B" : Return 3.0
-            Case "C" : Return 2.8
-            Case "D" : Return 2.6
-            Case "E" : Return 2.4
-            Case "F" : Return 2.2
-            Case "G" : Return 2.0
-            Case Else : Return 2.5
+            Case "A" : Return 3.2 * dblFactor
+            Case "B" : Return 3.0 * dblFactor
+            Case "C" : Return 2.8 * dblFactor
+            Case "D" : Return 2.6 * dblFactor
+            Case "E" : Return 2.4 * dblFactor
+            Case "F" : Return 2.2 * dblFactor
+            Case "G" : Return 2.0 * dblFactor
+            Case Else : Return 2.5 * dblFactor
         End Select
     End Function
 

@@ -286,17 +286,18 @@ Public Class WorksheetTests
 
     <Fact>
     Public Sub CoolingAddsToTheFabricEnergyEfficiency()
-        ' Air conditioning of class B (EER 3.0) on 40 m2: (108) = (107) / (4), (109) = (99) +
-        ' (108), the cooling electricity (221) = (107) / 3.0, June to August only.
+        ' Air conditioning of class B (EER 3.0) with a variable speed compressor (SEER 3.0 x 1.35 =
+        ' 4.05) on 40 m2: (108) = (107) / (4), (109) = (99) + (108), the cooling electricity (221)
+        ' = (107) / 4.05, June to August only.
         Dim objData As SAP2009Calculations.SAP2009Data = House(objCalc)
-        objData.FixedAirConditioningPresent = True : objData.ACCooledArea = 40 : objData.ACEnergyLabelClass = "B"
+        objData.FixedAirConditioningPresent = True : objData.ACCooledArea = 40 : objData.ACEnergyLabelClass = "B" : objData.ACControlType = "Variable speed compressor"
         Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
         With objResults
             Assert.True(.dblField107 > 0)
             Assert.Equal(.dblField107, .aField107(5) + .aField107(6) + .aField107(7), 6)
             Assert.Equal(.dblField107 / 100, .dblField108, 6)
             Assert.Equal(.dblField99 + .dblField108, .dblField109, 6)
-            Assert.Equal(.dblField107 / 3.0, .dblField221, 6)
+            Assert.Equal(.dblField107 / 4.05, .dblField221, 6)
         End With
     End Sub
 
