@@ -151,8 +151,9 @@ Partial Public Class SAP2009Calculations
             If fWaterFromMain Then
                 dblWaterWinter = objWaterSystem.dblWinter
                 dblWaterSummer = objWaterSystem.dblSummer
-                ' A heat pump or micro-CHP heats water at its own water heating efficiency.
-                If IsBoilerEfficiencySourcePackage(If(fWaterFromMain2, pData.BoilerSelect2, pData.BoilerSelect)) Or objWaterSystem.fHeatPump Then dblWaterWinter = dblWaterSummer
+                ' A heat pump heats water at its own water heating efficiency; micro-CHP, like a
+                ' boiler, by the monthly blend of (217).
+                If objWaterSystem.fHeatPump Then dblWaterWinter = dblWaterSummer
             ElseIf IsWH_FromSecondaryHeating(strType) Or IsWH_FromGasBackBoilerSecondary(strType) Then
                 dblWaterWinter = GetMainEfficiency(pData.GasFireEfficiency, pData.HeatingCodeSecondary)
                 dblWaterSummer = dblWaterWinter
@@ -437,6 +438,7 @@ Partial Public Class SAP2009Calculations
         Dim adblTest2(2) As Double
         Dim dblFraction As Double
         Dim dblFlow As Double
+        Dim dblSchedule As Double
         Dim dblInUse As Double = 0.6
         Dim intSet As Integer
         Dim fFound As Boolean
@@ -452,9 +454,17 @@ Partial Public Class SAP2009Calculations
             .dblMaximumOutput = NullToDouble(dr(If(fHeatPump, "MaximumOutput", "CogenPowerTopOfRange")), 0)
             .dblDesignHeatLoss = .dblField39 * 24.2
             .dblPSR = If(.dblDesignHeatLoss > 0, .dblMaximumOutput * 1000 / .dblDesignHeatLoss, 0)
+            objSystem.fHeatPump = fHeatPump
             objSystem.dblSummer = NullToDouble(dr("EfficiencyWaterHeating_2"), 0)
             If Not fHeatPump Then
+                ' Micro-CHP tested on hot water schedules 2 (100.2 litres a day) and 3 (199.8):
+                ' interpolated at the dwelling's (43).
                 objSystem.dblElectricityWater = NullToDouble(dr("ElectricityUsed_2"), 0)
+                If NullToDouble(dr("EfficiencyWaterHeating_3"), 0) > 0 Then
+                    dblSchedule = (.dblField43 - 100.2) / 99.6
+                    objSystem.dblSummer += dblSchedule * (NullToDouble(dr("EfficiencyWaterHeating_3"), 0) - objSystem.dblSummer)
+                    objSystem.dblElectricityWater += dblSchedule * (NullToDouble(dr("ElectricityUsed_3"), 0) - objSystem.dblElectricityWater)
+                End If
             ElseIf IsHeatPumpExhaustAir(NullToZLS(dr("HeatSource"), Nothing)) And NullToInt(dr("TotalAirFlowRates"), 0) >= 2 Then
                 dblFlow = 0.5 * .dblField5 / 3.6
                 intSet = If(NullToInt(dr("TotalAirFlowRates"), 0) >= 3 And dblFlow >= NullToDouble(dr("AirFlowRate_2"), 0), 2, 1)

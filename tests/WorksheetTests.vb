@@ -384,6 +384,22 @@ Public Class WorksheetTests
         objData.PrimaryHeatingFuel = "Electricity" : objData.BoilerSelect = "Product Database (Heat Pumps)" : objData.BoilerCode = 990002
         objData.HeatingCodePrimary = 0 : objData.PrimaryHeatingGroup = 2 : objData.BoilerType = Nothing : objData.BoilerOptions = Nothing
         Assert.Equal(215.07, Calculate(objData).dblField206, 2)
+
+        ' Micro-CHP (90 % at its one test, 0.15 kWh of electricity a kWh of space heat) with hot
+        ' water tests on schedules 2 and 3 (80 and 84 %, 0.10 and 0.12 kWh/kWh): at (43) 104.488
+        ' litres a day 0.043052 of the way, 80.172 % and 0.100861; July heats water only at 80.172
+        ' %; (235) = -(0.15 (98) (204) + 0.100861 (64)).
+        objCalc.sqlExecuteCommand("DELETE FROM [991 RdSAP2009-Product_MH_Cogen] WHERE BoilerCode = 990003")
+        objCalc.sqlAppend("991 RdSAP2009-Product_MH_Cogen", "BoilerCode, Fuel, HWVessel, EfficiencyWaterHeating_2, ElectricityUsed_2, EfficiencyWaterHeating_3, ElectricityUsed_3, CogenPowerTopOfRange, HeatingDuration, PlantSizeRatio_A, Efficiency_A, Electricity_A",
+                          "990003, 'Gas', 'None', 80, 0.1, 84, 0.12, 6, '24', 1.0, 90, 0.15")
+        objData = House(objCalc)
+        objData.BoilerSelect = "Product Database (Micro-Cogeneration)" : objData.BoilerCode = 990003 : objData.HeatingCodePrimary = 0
+        objResults = Calculate(objData)
+        With objResults
+            Assert.Equal(90.0, .dblField206, 6)
+            Assert.Equal(80.1722, .aField217(6), 4)
+            Assert.Equal(-(0.15 * .dblField98 * .dblField204 + 0.100861 * .dblField64Winter), .dblField235, 2)
+        End With
     End Sub
 
     <Fact>
