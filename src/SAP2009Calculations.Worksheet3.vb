@@ -340,7 +340,7 @@ Partial Public Class SAP2009Calculations
     ''' value through the Appendix D conversions, the product database's boiler, or its heat pump
     ''' or micro-CHP by Appendix N; else the Table 4a/4b value (the HETAS one if approved), with a
     ''' gas or oil boiler's summer value by the Appendix D difference. A gas or oil boiler without
-    ''' interlock loses 5 points (Table 4c), and the control adjustment of pData is added to winter.
+    ''' interlock loses 5 points (Table 4c(1)), and the control adjustment of pData is added to winter.
     ''' </summary>
     Private Function GetMainSystem(ByVal pData As SAP2009Data, ByRef pCalc As SAP2009XMLresults, ByVal intSystem As Integer) As WorksheetSystem
         Dim objSystem As New WorksheetSystem
@@ -410,9 +410,11 @@ Partial Public Class SAP2009Calculations
             objSystem.dblSummer *= 0.7
         End If
 
+        ' Hot water from a combi or CPSU, with no cylinder thermostat to interlock, keeps its
+        ' efficiency.
         If objSystem.fGasOilBoiler And Not fInterlock Then
             objSystem.dblWinter -= 5
-            objSystem.dblSummer -= 5
+            If Not (IsWH_FromCombi(pData.HotWaterHeatingType) Or IsWH_FromStorageCombi(pData.HotWaterHeatingType) Or IsWH_FromCPSU(pData.HotWaterHeatingType)) Then objSystem.dblSummer -= 5
         End If
         objSystem.dblWinter += If(intSystem = 1, pData._ControlEfficiencyAdjustment, pData._ControlEfficiencyAdjustment2)
         Return objSystem

@@ -282,6 +282,14 @@ Public Class WorksheetTests
         Assert.Equal(objResults.dblField45 + 600, objResults.dblField64, 6)
         Assert.Equal(600.0, objResults.dblField230f, 6)
         Assert.Equal(129.745, objResults.aField219(6), 3)
+
+        ' Without boiler interlock (Table 4c(1)) the space heating loses 5 points; the combi's hot
+        ' water, with no cylinder thermostat to interlock, does not.
+        Dim dblWinter As Double = objResults.dblField206
+        objData.BoilerInterlock = False
+        objResults = Calculate(objData)
+        Assert.Equal(dblWinter - 5, objResults.dblField206, 6)
+        Assert.Equal(129.745, objResults.aField219(6), 3)
     End Sub
 
     <Fact>
