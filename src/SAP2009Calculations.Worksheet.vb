@@ -78,7 +78,8 @@ Partial Public Class SAP2009Calculations
         If fOkToContinue Then
             pCalc.ElementalCompliance = IsElementalCompliant(objData)
             ' A new dwelling's compliance extras: Appendix P overheating, zero carbon and the Code
-            ' for Sustainable Homes level.
+            ' for Sustainable Homes level against the TER the dwelling holds (0 until the caller has
+            ' run the TER and copied it in; CalculateSAP_CSH can score it again later).
             If intCalculationType = sapCalculationType.sapCalculationType_DER Then
                 If Not IsProjectTypeExisting(objData.SAPSystem) And objData.ITPresent Then
                     CalculateSAP_Overheating(objData, pCalc)
