@@ -15,13 +15,13 @@ Public Class WorksheetTests
         objCalc.sqlOpenConnection()
     End Sub
 
-    Private Shared Function Envelope(ByVal lngCode As Long, ByVal intType As SAP2009Calculations.sapEnvelopeType, ByVal strName As String, ByVal intStorey As Integer,
+    Friend Shared Function Envelope(ByVal lngCode As Long, ByVal intType As SAP2009Calculations.sapEnvelopeType, ByVal strName As String, ByVal intStorey As Integer,
                                      ByVal dblU As Double, ByVal dblK As Double, ByVal dblArea As Double, ByVal dblHeight As Double) As SAP2009Calculations.SAP2009Data_Envelopes
         Return New SAP2009Calculations.SAP2009Data_Envelopes With {.EnvelopeCode = lngCode, .EnvelopeTypeCode = intType, .Name = strName, .Storey = intStorey,
                                                                    .UValue = dblU, .KValue = dblK, .Area = dblArea, .Height = dblHeight}
     End Function
 
-    Private Shared Function Window(ByVal lngCode As Long, ByVal strName As String, ByVal lngOrientation As Long, ByVal dblU As Double, ByVal dblArea As Double) As SAP2009Calculations.SAP2009Data_Openings
+    Friend Shared Function Window(ByVal lngCode As Long, ByVal strName As String, ByVal lngOrientation As Long, ByVal dblU As Double, ByVal dblArea As Double) As SAP2009Calculations.SAP2009Data_Openings
         Return New SAP2009Calculations.SAP2009Data_Openings With {.OpeningCode = lngCode, .EnvelopeCode = 3, .OpeningTypeCode = SAP2009Calculations.sapOpeningType.sapOpeningType_Window,
                                                                   .Name = strName, .OrientationCode = lngOrientation, .SourceCode = 3, .ConstructionCode = 26, .UValue = dblU,
                                                                   .GValue = 0.63, .FrameFactor = 0.7, .FrameFactorKnown = True, .Area = dblArea, .OverhangWidthCode = 1, .OverhangRatio = "0"}
@@ -34,7 +34,7 @@ Public Class WorksheetTests
     ''' sheltered; a gas condensing boiler (SEDBUK 2009 88 %) with programmer, room thermostat and
     ''' TRVs, and a 150 litre cylinder (50 mm foam, thermostat, timer, insulated pipes).
     ''' </summary>
-    Private Function House() As SAP2009Calculations.SAP2009Data
+    Friend Shared Function House(ByVal objCalc As SAP2009Calculations) As SAP2009Calculations.SAP2009Data
         Dim objData As SAP2009Calculations.SAP2009Data = objCalc.InitEnergyData()
         With objData
             .PropertyCode = 9901 : .ElectricityTariff = "Standard" : .ITRegion = "East Pennines"
@@ -69,7 +69,7 @@ Public Class WorksheetTests
     ''' charge control and panel heaters as secondary, a dual immersion 110 litre cylinder (25 mm
     ''' foam) on the 7-hour tariff.
     ''' </summary>
-    Private Function Flat() As SAP2009Calculations.SAP2009Data
+    Friend Shared Function Flat(ByVal objCalc As SAP2009Calculations) As SAP2009Calculations.SAP2009Data
         Dim objData As SAP2009Calculations.SAP2009Data = objCalc.InitEnergyData()
         With objData
             .PropertyCode = 9902 : .ElectricityTariff = "7-hour" : .ITRegion = "East Pennines" : .PercentLowEnergyLights = 60
@@ -108,7 +108,7 @@ Public Class WorksheetTests
 
     <Fact>
     Public Sub HouseWithGasBoilerRatesAsWorkedByHand()
-        Dim objData As SAP2009Calculations.SAP2009Data = House()
+        Dim objData As SAP2009Calculations.SAP2009Data = House(objCalc)
         Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
         With objResults
             ' (4) 50 + 50 = 100 m2, (5) 2 x 50 x 2.5 = 250 m3
@@ -167,7 +167,7 @@ Public Class WorksheetTests
 
     <Fact>
     Public Sub FlatWithStorageHeatersOnSevenHourRatesAsWorkedByHand()
-        Dim objData As SAP2009Calculations.SAP2009Data = Flat()
+        Dim objData As SAP2009Calculations.SAP2009Data = Flat(objCalc)
         Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
         With objResults
             Assert.Equal(60.0, .dblField4, 6)
@@ -219,10 +219,10 @@ Public Class WorksheetTests
     Public Sub VentilationFollowsTheAirTestAndTheSystem()
         ' Untested dwellings of a development take their average of tests plus 2, of a small
         ' development the assumed 15: (18) = 15 / 20 + 0.12 = 0.87.
-        Dim objData As SAP2009Calculations.SAP2009Data = House()
+        Dim objData As SAP2009Calculations.SAP2009Data = House(objCalc)
         objData.PressureTestType = SAP2009Calculations.PRESSURE_TEST_AVERAGE : objData.PressureTestValue = 3
         Assert.Equal(0.37, Calculate(objData).dblField18, 6)
-        objData = House()
+        objData = House(objCalc)
         objData.PressureTestType = SAP2009Calculations.PRESSURE_TEST_SMALL
         Assert.Equal(0.87, Calculate(objData).dblField18, 6)
 
@@ -232,7 +232,7 @@ Public Class WorksheetTests
 
         ' MVHR 88 % with in-use factor 0.85: (23c) 74.8; (25)m = (22b)m + 0.5 x (1 - 0.748), the
         ' house's (22b) 0.385744 on average gives 0.511744; (230a) = 0.8 x 1.4 x 1.22 x 250 = 341.6.
-        objData = House()
+        objData = House(objCalc)
         objData.VentilationType = "Balanced mechanical (heat recovery)" : objData.VentilationSource = "Product Database"
         objData.SFPValue = 0.8 : objData.MVHRValue = 88 : objData.VentilationDuctingType = "Rigid" : objData.VentilationDuctingInsulated = True
         Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
@@ -243,7 +243,7 @@ Public Class WorksheetTests
 
         ' Centralised extract: (22b)m is above 0.5 x (23b) all year, so (25)m = (22b)m + 0.25,
         ' 0.635744 on average; (230a) = 0.6 x 1.3 x 1.22 x 250 = 237.9.
-        objData = House()
+        objData = House(objCalc)
         objData.VentilationType = "Mechanical extract (centralised)" : objData.VentilationSource = "Product Database"
         objData.SFPValue = 0.6 : objData.VentilationDuctingType = "Rigid"
         objResults = Calculate(objData)
@@ -259,7 +259,7 @@ Public Class WorksheetTests
         ' 0.2 ln(87 / 104.488) = 0.963367: (H17) = -855.96; July (63) = -855.96 x 1.62 (Table H3)
         ' x 31 / 365 = -117.77. The primary loss (59) takes the Table H5 factors (March 0.94), and
         ' stops from June to September, when the summer immersion heats the water.
-        Dim objData As SAP2009Calculations.SAP2009Data = House()
+        Dim objData As SAP2009Calculations.SAP2009Data = House(objCalc)
         objData.SolarHeatingPresent = True : objData.SolarHeatingCollectorType = "Evacuated tube" : objData.SolarHeatingAreaType = "Aperture"
         objData.SolarHeatingArea = 3 : objData.SolarHeatingCollectorOrientation = "South" : objData.SolarHeatingCollectorAngle = "30 degrees"
         objData.SolarHeatingShading = "None or very little" : objData.SolarHeatingStorageVolumeType = "Combined cylinder" : objData.SolarHeatingStorageVolume = 60
@@ -274,7 +274,7 @@ Public Class WorksheetTests
         ' A combi with an electrically heated keep-hot facility on a time clock: Table 3a loss 600
         ' a year in (61), the keep-hot's 600 kWh electricity in (230f), and (219) heats only the
         ' demand, July (45) 103.147 / 0.795 = 129.745.
-        objData = House()
+        objData = House(objCalc)
         objData.HotWaterHeatingType = "From combi boiler" : objData.BoilerOptions = "Condensing combi with automatic ignition" : objData.HeatingCodePrimary = 104
         objData.KeepHotFacility = "Electricity, controlled by time clock" : objData.CylinderPresent = False
         objResults = Calculate(objData)
@@ -282,32 +282,31 @@ Public Class WorksheetTests
         Assert.Equal(objResults.dblField45 + 600, objResults.dblField64, 6)
         Assert.Equal(600.0, objResults.dblField230f, 6)
         Assert.Equal(129.745, objResults.aField219(6), 3)
+
+        ' Without boiler interlock (Table 4c(1)) the space heating loses 5 points; the combi's hot
+        ' water, with no cylinder thermostat to interlock, does not.
+        Dim dblWinter As Double = objResults.dblField206
+        objData.BoilerInterlock = False
+        objResults = Calculate(objData)
+        Assert.Equal(dblWinter - 5, objResults.dblField206, 6)
+        Assert.Equal(129.745, objResults.aField219(6), 3)
     End Sub
 
     <Fact>
     Public Sub CoolingAddsToTheFabricEnergyEfficiency()
-        ' Air conditioning of class B (EER 3.0) on 40 m2: (108) = (107) / (4), (109) = (99) +
-        ' (108), the cooling electricity (221) = (107) / 3.0, June to August only.
-        Dim objData As SAP2009Calculations.SAP2009Data = House()
-        objData.FixedAirConditioningPresent = True : objData.ACCooledArea = 40 : objData.ACEnergyLabelClass = "B"
+        ' Air conditioning of class B (EER 3.0) with a variable speed compressor (SEER 3.0 x 1.35 =
+        ' 4.05) on 40 m2: (108) = (107) / (4), (109) = (99) + (108), the cooling electricity (221)
+        ' = (107) / 4.05, June to August only.
+        Dim objData As SAP2009Calculations.SAP2009Data = House(objCalc)
+        objData.FixedAirConditioningPresent = True : objData.ACCooledArea = 40 : objData.ACEnergyLabelClass = "B" : objData.ACControlType = "Variable speed compressor"
         Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
         With objResults
             Assert.True(.dblField107 > 0)
             Assert.Equal(.dblField107, .aField107(5) + .aField107(6) + .aField107(7), 6)
             Assert.Equal(.dblField107 / 100, .dblField108, 6)
             Assert.Equal(.dblField99 + .dblField108, .dblField109, 6)
-            Assert.Equal(.dblField107 / 3.0, .dblField221, 6)
+            Assert.Equal(.dblField107 / 4.05, .dblField221, 6)
         End With
-
-        ' The FEE run cools the whole floor with 100 % low-energy lights and no stored hot water.
-        objData = House()
-        objResults = New SAP2009Calculations.SAP2009XMLresults With {.dblField4 = 100}
-        Using objAnswerer As New MessageBoxAnswerer
-            Assert.True(objCalc.CalculateFEE2009(objData, objResults))
-            Assert.Equal(0, objAnswerer.Answered)
-        End Using
-        Assert.Equal(objResults.dblField99 + objResults.dblField108, objData.FEErating, 6)
-        Assert.True(objResults.dblField108 > 0)
     End Sub
 
     <Fact>
@@ -315,7 +314,7 @@ Public Class WorksheetTests
         ' Table 11: a gas boiler leaves 0.1 to the gas fire (63 %); the electric room heaters take
         ' 0.2 of the rest: (204) 0.72, (205) 0.18. (211) = 5258.88 x 0.72 / 0.889 = 4259.16,
         ' (213) 5258.88 x 0.18 = 946.60, (215) 5258.88 x 0.1 / 0.63 = 834.74.
-        Dim objData As SAP2009Calculations.SAP2009Data = House()
+        Dim objData As SAP2009Calculations.SAP2009Data = House(objCalc)
         objData.NoOfHeatingSystems = "Two heating systems (both systems heat the whole dwelling)"
         objData.PrimaryHeatingFuel2 = "Electricity" : objData.BoilerSelect2 = "SAP 2009 Table 4b" : objData.BoilerType2 = "Electric room htrs"
         objData.BoilerOptions2 = "Panel, conv or radiant emitters" : objData.HeatingCodePrimary2 = 691 : objData.PrimaryHeatingGroup2 = 6
@@ -337,7 +336,7 @@ Public Class WorksheetTests
         ' 40 % CHP and 60 % boilers, flat-rate charging (Table 4c(3): 1.05), distribution loss
         ' factor 1.2: (307a) = (98) x 0.4 x 1.05 x 1.2, (310b) = (64) x 0.6 x 1.05 x 1.2; (313) 1 %
         ' of the heat for the electricity to pump it.
-        Dim objData As SAP2009Calculations.SAP2009Data = Flat()
+        Dim objData As SAP2009Calculations.SAP2009Data = Flat(objCalc)
         With objData
             .PrimaryHeatingType = "Community scheme" : .PrimaryHeatingFuel = Nothing : .BoilerSelect = Nothing : .BoilerType = Nothing : .BoilerOptions = Nothing
             .HeatingCodePrimary = 0 : .PrimaryHeatingGroup = 3 : .EmitterType = "Radiators" : .SecondaryHeatingType = "None" : .ElectricityTariff = "Standard"
@@ -363,19 +362,93 @@ Public Class WorksheetTests
     <Fact>
     Public Sub HeatPumpFromTheProductDatabaseUsesAppendixN()
         objCalc.sqlExecuteCommand("DELETE FROM [991 RdSAP2009-Product_MH_HeatPump] WHERE BoilerCode = 990001")
-        objCalc.sqlAppend("991 RdSAP2009-Product_MH_HeatPump", "BoilerCode, Fuel, EmitterType, HeatSource, ServiceProvision, HWVessel, EfficiencyWaterHeating_2, MaximumOutput, HeatingDuration, TotalPlantSizeRatios, PlantSizeRatio_A1, Efficiency_A1, Hours_A1, PlantSizeRatio_B1, Efficiency_B1, Hours_B1",
-                          "990001, 'Electricity', 'Radiators', 'Air', 'Space and water heating all year', 'Separate, specified', 170, 2, '24', 2, 0.5, 300, 3000, 1.0, 250, 2000")
+        objCalc.sqlAppend("991 RdSAP2009-Product_MH_HeatPump", "BoilerCode, Fuel, EmitterType, HeatSource, ServiceProvision, HWVessel, VesselVolume, VesselHeatLoss, EfficiencyWaterHeating_2, MaximumOutput, HeatingDuration, TotalPlantSizeRatios, PlantSizeRatio_A1, Efficiency_A1, Hours_A1, PlantSizeRatio_B1, Efficiency_B1, Hours_B1",
+                          "990001, 'Electricity', 'Radiators', 'Air', 'Space and water heating all year', 'Separate, specified', 150, 2.5, 170, 2, '24', 2, 0.5, 300, 3000, 1.0, 250, 2000")
         ' Design heat loss 157.553 x 24.2 = 3812.8 W, PSR 2 kW / 3.8128 = 0.5246; 1/efficiency
-        ' interpolated between PSR 0.5 (300 %) and 1.0 (250 %): 297.08 %; water heating 170 %:
-        ' (219) = 2424.71 / 1.7 = 1426.30.
-        Dim objData As SAP2009Calculations.SAP2009Data = House()
+        ' interpolated between PSR 0.5 (300 %) and 1.0 (250 %): 297.08 %, in use x 0.95 =
+        ' 282.23 %; the 150 litre cylinder losing 150 x 0.015185 x 0.928318 = 2.115 kWh/day meets
+        ' the specified vessel (150 litres, 2.5 kWh/day): water heating 170 % x 0.95 = 161.5 %,
+        ' (219) = 2424.71 / 1.615 = 1501.37.
+        Dim objData As SAP2009Calculations.SAP2009Data = House(objCalc)
         objData.PrimaryHeatingFuel = "Electricity" : objData.BoilerSelect = "Product Database (Heat Pumps)" : objData.BoilerCode = 990001
         objData.HeatingCodePrimary = 0 : objData.PrimaryHeatingGroup = 2 : objData.BoilerType = Nothing : objData.BoilerOptions = Nothing
         objData.HotWaterHeatingType = "From heat pump"
         Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
         Assert.Equal(0.5246, objResults.dblPSR, 4)
-        Assert.Equal(297.08, objResults.dblField206, 2)
-        Assert.Equal(1426.3, objResults.dblField219, 2)
+        Assert.Equal(282.23, objResults.dblField206, 2)
+        Assert.Equal(1501.37, objResults.dblField219, 2)
+
+        ' A cylinder too small for the specified vessel takes the in-use factor 0.6: 102 %.
+        objData.OtherHotWaterVolume = 120
+        Assert.Equal(102.0, Calculate(objData).dblField216, 6)
+
+        ' An exhaust air heat pump tested at 20 l/s (300 %) and 40 l/s (200 %): at the dwelling's
+        ' 0.5 x 250 / 3.6 = 34.722 l/s the results weigh 0.736 of the second: 226.39 % x 0.95 =
+        ' 215.07 %.
+        objCalc.sqlExecuteCommand("DELETE FROM [991 RdSAP2009-Product_MH_HeatPump] WHERE BoilerCode = 990002")
+        objCalc.sqlAppend("991 RdSAP2009-Product_MH_HeatPump", "BoilerCode, Fuel, HeatSource, HWVessel, MaximumOutput, HeatingDuration, TotalAirFlowRates, AirFlowRate_1, AirFlowRate_2, PlantSizeRatio_A1, Efficiency_A1, PlantSizeRatio_A2, Efficiency_A2",
+                          "990002, 'Electricity', 'Exhaust air MEV', 'Integral', 2, '24', 2, 20, 40, 0.5, 300, 0.5, 200")
+        objData = House(objCalc)
+        objData.PrimaryHeatingFuel = "Electricity" : objData.BoilerSelect = "Product Database (Heat Pumps)" : objData.BoilerCode = 990002
+        objData.HeatingCodePrimary = 0 : objData.PrimaryHeatingGroup = 2 : objData.BoilerType = Nothing : objData.BoilerOptions = Nothing
+        Assert.Equal(215.07, Calculate(objData).dblField206, 2)
+
+        ' Micro-CHP (90 % at its one test, 0.15 kWh of electricity a kWh of space heat) with hot
+        ' water tests on schedules 2 and 3 (80 and 84 %, 0.10 and 0.12 kWh/kWh): at (43) 104.488
+        ' litres a day 0.043052 of the way, 80.172 % and 0.100861; July heats water only at 80.172
+        ' %; (235) = -(0.15 (98) (204) + 0.100861 (64)).
+        objCalc.sqlExecuteCommand("DELETE FROM [991 RdSAP2009-Product_MH_Cogen] WHERE BoilerCode = 990003")
+        objCalc.sqlAppend("991 RdSAP2009-Product_MH_Cogen", "BoilerCode, Fuel, HWVessel, EfficiencyWaterHeating_2, ElectricityUsed_2, EfficiencyWaterHeating_3, ElectricityUsed_3, CogenPowerTopOfRange, HeatingDuration, PlantSizeRatio_A, Efficiency_A, Electricity_A",
+                          "990003, 'Gas', 'None', 80, 0.1, 84, 0.12, 6, '24', 1.0, 90, 0.15")
+        objData = House(objCalc)
+        objData.BoilerSelect = "Product Database (Micro-Cogeneration)" : objData.BoilerCode = 990003 : objData.HeatingCodePrimary = 0
+        objResults = Calculate(objData)
+        With objResults
+            Assert.Equal(90.0, .dblField206, 6)
+            Assert.Equal(80.1722, .aField217(6), 4)
+            Assert.Equal(-(0.15 * .dblField98 * .dblField204 + 0.100861 * .dblField64Winter), .dblField235, 2)
+        End With
+    End Sub
+
+    <Fact>
+    Public Sub ElectricSystemsFollowTables4cAnd11AndAppendixF()
+        ' Storage heaters with no secondary system given: portable electric heaters take the
+        ' Table 11 share 0.15 at 100 %.
+        Dim objData As SAP2009Calculations.SAP2009Data = Flat(objCalc)
+        objData.SecondaryHeatingType = "None" : objData.HeatingCodeSecondary = 0
+        Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
+        Assert.Equal(0.15, objResults.dblField201, 6)
+        Assert.Equal(objResults.dblField98 * 0.15, objResults.dblField215, 6)
+
+        ' An air-to-water heat pump of Table 4a (250 %) with radiators: space heating x 0.7 =
+        ' 175 %, water heating x 0.7 = 175 % in every month.
+        objData = House(objCalc)
+        objData.PrimaryHeatingFuel = "Electricity" : objData.BoilerSelect = "SAP 2009 Table 4b" : objData.BoilerEfficiency = 0
+        objData.BoilerType = "Heat Pump" : objData.BoilerOptions = "Air-to-water heat pump" : objData.HeatingCodePrimary = 214 : objData.PrimaryHeatingGroup = 2
+        objResults = Calculate(objData)
+        Assert.Equal(175.0, objResults.dblField206, 6)
+        Assert.Equal(175.0, objResults.aField217(0), 6)
+        Assert.Equal(175.0, objResults.aField217(6), 6)
+
+        ' Appendix F, an electric CPSU of 210 litres at 85 degrees on the 10-hour tariff: Cmax =
+        ' 0.1456 x 210 x 37 = 1131.31 W; January Tmin = [(39) (93) - Cmax + 1000 (45) / 744 -
+        ' (95)] / (39), high-rate energy 0.024 (39) 31 (Tmin - Te) / (1 - e^(Te - Tmin)) over
+        ' (45) + (98); none from June to September; the space heating units split by month.
+        objData = House(objCalc)
+        objData.ElectricityTariff = "10-hour" : objData.PrimaryHeatingFuel = "Electricity" : objData.BoilerSelect = "SAP 2009 Table 4b"
+        objData.BoilerEfficiency = 0 : objData.BoilerType = "Boiler" : objData.BoilerOptions = "Electric CPSU" : objData.HeatingCodePrimary = 192
+        objData.HotWaterHeatingType = "From electric CPSU" : objData.OtherHotWaterVolume = 210 : objData.WinterOperatingTemperature = 85
+        objResults = Calculate(objData)
+        With objResults
+            Assert.Equal(1131.312, .dblCmax, 6)
+            Dim dblTmin As Double = (.aField39(0) * .aField93(0) - 1131.312 + 1000 * .aField45(0) / 744 - .aField95(0)) / .aField39(0)
+            Assert.Equal(dblTmin, .aTmin(0), 6)
+            Dim dblHighRate As Double = 0.024 * .aField39(0) * 31 * (dblTmin - .aField96(0)) / (1 - Math.Exp(.aField96(0) - dblTmin))
+            Assert.Equal(dblHighRate / (.aField45(0) + .aField98(0)), .aOnPeakFraction(0), 6)
+            Assert.Equal(0.0, .aOnPeakFraction(6), 6)
+            Assert.Equal(.aField211(0) * .aOnPeakFraction(0), .aField211OnPeak(0), 6)
+            Assert.Equal(.dblField211OnPeak * .dblFuelPriceOnPeak / 100 + .dblField211OffPeak * .dblFuelPriceOffPeak / 100, .dblField240, 6)
+        End With
     End Sub
 
     <Fact>
@@ -384,8 +457,8 @@ Public Class WorksheetTests
         Dim objUse As SAP2009Calculations.SAP2009EnergyUse = Nothing
         Dim objResults As New SAP2009Calculations.SAP2009XMLresults
         Dim objResults2 As New SAP2009Calculations.SAP2009XMLresults
-        Dim objNormal As SAP2009Calculations.SAP2009Data = House()
-        Dim objEnhanced As SAP2009Calculations.SAP2009Data = House()
+        Dim objNormal As SAP2009Calculations.SAP2009Data = House(objCalc)
+        Dim objEnhanced As SAP2009Calculations.SAP2009Data = House(objCalc)
         Dim objOutputs As New SAP2009Outputs
         Using objAnswerer As New MessageBoxAnswerer
             objOutputs.CalculateImprovementMeasures(objNormal, objEnhanced, objResults, objImprovements, objUse, objResults2)
@@ -395,7 +468,7 @@ Public Class WorksheetTests
         Assert.True(objImprovements.E_SAPchange >= 0.45)
         Assert.True(objImprovements.E_CostSaving > 0)
 
-        objNormal = House() : objNormal.PercentLowEnergyLights = 100
+        objNormal = House(objCalc) : objNormal.PercentLowEnergyLights = 100
         objEnhanced = objNormal
         objImprovements = Nothing
         objOutputs.CalculateImprovementMeasures(objNormal, objEnhanced, objResults, objImprovements, objUse, objResults2)
@@ -405,7 +478,7 @@ Public Class WorksheetTests
 
     <Fact>
     Public Sub ResultsAreSavedToTheHostTables()
-        Dim objData As SAP2009Calculations.SAP2009Data = House()
+        Dim objData As SAP2009Calculations.SAP2009Data = House(objCalc)
         objData.PropertyCode = 9903
         Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
         Dim objValue As Object = Nothing
@@ -426,7 +499,7 @@ Public Class WorksheetTests
         Assert.Equal(objResults.aField98(0), CDbl(objValue), 6)
 
         ' A second run on the flat updates the same row.
-        objData = Flat()
+        objData = Flat(objCalc)
         objData.PropertyCode = 9903
         objResults = Calculate(objData)
         Assert.True(objCalc.sqlUpdate("CalculationsBoth", objCalc.FormatUpdate_CalculationsBoth(objResults), "PropertyCode = 9903"))
