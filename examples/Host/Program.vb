@@ -134,6 +134,7 @@ Module Program
 
         objCalc.sqlUpdate("Energy", objCalc.FormatEnergyFields(objEnergy), strWhere)
         SaveResults(objCalc, objEnergy, objResults, strWhere)
+        CalculateCompliance(objCalc, objEnergy, objResults)
     End Sub
 
     ''' <summary>
@@ -153,7 +154,6 @@ Module Program
         For intMonth As Integer = 0 To 11
             objCalc.sqlAppend("CalculationsBothMonthly", objCalc.FormatAppend1_CalculationsBothMonthly(), objCalc.FormatAppend2_CalculationsBothMonthly(objResults, intMonth))
         Next
-        CalculateCompliance(objCalc, objEnergy, objResults)
     End Sub
 
     ''' <summary>
