@@ -37,6 +37,16 @@ Partial Public Class SAP2009Calculations
 
         InitSAP2009Results(objData, pCalc)
 
+        ' The fuel price table in use, and the electricity factors that section 5 already needs
+        ' for the emissions of appliances.
+        strTableNameFuelPrices = "991 RdSAP2009-Product_FuelPrices"
+        strFieldNameUnitPrice = If(UseLatestFuelPrices, "UnitPriceLatest", "UnitPrice")
+        strFieldNameAdditionalPrice = If(UseLatestFuelPrices, "AdditionalPriceLatest", "AdditionalPrice")
+        strFieldNameCO2Emissions = "CO2Emissions"
+        SetFuelFactors(Fuel_Standard, pCalc.dblEmissionsElectricity, pCalc.dblPrimaryEnergyElectricity)
+        pCalc.dblEmissionsCooling = pCalc.dblEmissionsElectricity
+        pCalc.dblPrimaryEnergyCooling = pCalc.dblPrimaryEnergyElectricity
+
         CalculateSAP_Dimensions(objData, pCalc)
         If pCalc.dblField4 <= 0 Then
             strErrorMessage = "The total floor area is zero"
@@ -68,7 +78,8 @@ Partial Public Class SAP2009Calculations
         If fOkToContinue Then
             pCalc.ElementalCompliance = IsElementalCompliant(objData)
             ' A new dwelling's compliance extras: Appendix P overheating, zero carbon and the Code
-            ' for Sustainable Homes level.
+            ' for Sustainable Homes level against the TER the dwelling holds (0 until the caller has
+            ' run the TER and copied it in; CalculateSAP_CSH can score it again later).
             If intCalculationType = sapCalculationType.sapCalculationType_DER Then
                 If Not IsProjectTypeExisting(objData.SAPSystem) And objData.ITPresent Then
                     CalculateSAP_Overheating(objData, pCalc)
@@ -103,9 +114,16 @@ Partial Public Class SAP2009Calculations
     ''' <summary>
     ''' The copy of pData the worksheet runs on, so that nothing but its results reaches the
     ''' caller's data: no envelopes or openings count as none, unset community heat sources as
-    ''' "None".
+    ''' "None". Electric storage heaters and off-peak electric underfloor heating always have a
+    ''' secondary system: portable electric heaters (Table 4a 693) if none is given.
     ''' </summary>
     Private Function GetWorksheetData(ByVal pData As SAP2009Data) As SAP2009Data
+        If IsMH_Individual(pData.PrimaryHeatingType) And (pData.SecondaryHeatingType = Nothing Or pData.SecondaryHeatingType = "None") And
+           (Contains(pData.BoilerType, "Storage") Or (Contains(pData.BoilerType, "Electric underfloor") And pData.ElectricityTariff <> Tariff_Standard)) Then
+            pData.SecondaryHeatingType = "Electricity"
+            pData.HeatingCodeSecondary = 693
+            pData.GasFireEfficiency = 0
+        End If
         If pData.Envelopes Is Nothing Then pData.Envelopes = New SAP2009Data_Envelopes() {}
         If pData.Openings Is Nothing Then pData.Openings = New SAP2009Data_Openings() {}
         If pData.CommunityHeatingSource2 = Nothing Then pData.CommunityHeatingSource2 = HeatSource_None
@@ -274,49 +292,32 @@ Partial Public Class SAP2009Calculations
 #Region " Calculations - Section 1, dimensions"
 
     ''' <summary>
-    ''' (1) to (5): one row per storey, from the floors of pData.Envelopes; a storey's area is the
-    ''' sum of its floors and its height that of its first floor.
+    ''' (1) to (5): one row per floor element of pData.Envelopes, storey by storey, with its area,
+    ''' its own height and their product; (4) and (5) their sums.
     ''' </summary>
     Private Sub CalculateSAP_Dimensions(ByVal pData As SAP2009Data, ByRef pCalc As SAP2009XMLresults)
-        Dim lstStoreys As New List(Of Integer)
-        Dim dblArea As Double
-        Dim dblHeight As Double
-        Dim strName As String
+        Dim lstFloors As New List(Of SAP2009Data_Envelopes)
         Dim i As Integer
 
-        If pData.Envelopes IsNot Nothing Then
-            For Each objEnvelope As SAP2009Data_Envelopes In pData.Envelopes
-                If IsEnvelopeTypeFloor(objEnvelope.EnvelopeTypeCode) And Not lstStoreys.Contains(objEnvelope.Storey) Then
-                    lstStoreys.Add(objEnvelope.Storey)
-                End If
-            Next
-        End If
-        lstStoreys.Sort()
+        For Each objEnvelope As SAP2009Data_Envelopes In pData.Envelopes
+            If IsEnvelopeTypeFloor(objEnvelope.EnvelopeTypeCode) Then lstFloors.Add(objEnvelope)
+        Next
+        lstFloors = lstFloors.OrderBy(Function(objFloor) objFloor.Storey).ToList()
 
-        ReDim pCalc.aFieldFloorName(lstStoreys.Count - 1)
-        ReDim pCalc.aField1(lstStoreys.Count - 1)
-        ReDim pCalc.aField2(lstStoreys.Count - 1)
-        ReDim pCalc.aField3(lstStoreys.Count - 1)
+        ReDim pCalc.aFieldFloorName(lstFloors.Count - 1)
+        ReDim pCalc.aField1(lstFloors.Count - 1)
+        ReDim pCalc.aField2(lstFloors.Count - 1)
+        ReDim pCalc.aField3(lstFloors.Count - 1)
         pCalc.dblField4 = 0
         pCalc.dblField5 = 0
 
-        For i = 0 To lstStoreys.Count - 1
-            dblArea = 0
-            dblHeight = 0
-            strName = Nothing
-            For Each objEnvelope As SAP2009Data_Envelopes In pData.Envelopes
-                If IsEnvelopeTypeFloor(objEnvelope.EnvelopeTypeCode) And objEnvelope.Storey = lstStoreys(i) Then
-                    dblArea += objEnvelope.Area
-                    If dblHeight = 0 Then dblHeight = objEnvelope.Height
-                    If strName = Nothing Then strName = objEnvelope.Name
-                End If
-            Next
-            pCalc.aFieldFloorName(i) = strName
-            pCalc.aField1(i) = dblArea
-            pCalc.aField2(i) = dblHeight
-            pCalc.aField3(i) = dblArea * dblHeight
-            pCalc.dblField4 += dblArea
-            pCalc.dblField5 += dblArea * dblHeight
+        For i = 0 To lstFloors.Count - 1
+            pCalc.aFieldFloorName(i) = lstFloors(i).Name
+            pCalc.aField1(i) = lstFloors(i).Area
+            pCalc.aField2(i) = lstFloors(i).Height
+            pCalc.aField3(i) = lstFloors(i).Area * lstFloors(i).Height
+            pCalc.dblField4 += pCalc.aField1(i)
+            pCalc.dblField5 += pCalc.aField3(i)
         Next
     End Sub
 
@@ -351,7 +352,7 @@ Partial Public Class SAP2009Calculations
                 End If
                 .dblField18 = .dblField17 / 20 + .dblField8
             Else
-                .intField9 = If(pData.NoOfStoreys > 0, pData.NoOfStoreys, .aField1.Length)
+                .intField9 = If(pData.NoOfStoreys > 0, pData.NoOfStoreys, pData.Envelopes.Where(Function(objEnvelope) IsEnvelopeTypeFloor(objEnvelope.EnvelopeTypeCode)).Select(Function(objEnvelope) objEnvelope.Storey).Distinct().Count())
                 .dblField10 = (.intField9 - 1) * 0.1
                 ' Steel or timber frame 0.25, masonry 0.35
                 .dblField11 = If(Contains(pData.WallStructure, "timber") Or Contains(pData.WallStructure, "steel"), 0.25, 0.35)
@@ -591,20 +592,23 @@ Partial Public Class SAP2009Calculations
 
     ''' <summary>
     ''' The U-value of an opening: Tables 6b/6c/6e through GetWindowUValue for list windows and
-    ''' glazed doors, else the value given.
+    ''' glazed doors, else (and for a construction the table does not hold) the value given.
     ''' </summary>
     Private Function GetOpeningUValue(ByVal objOpening As SAP2009Data_Openings) As Double
+        Dim dblU As Double
+
         If objOpening.SourceCode <> lngWindowSourceList Or objOpening.OpeningTypeCode = sapOpeningType.sapOpeningType_DoorSolidWooden Then
             Return objOpening.UValue
         End If
         Select Case objOpening.OpeningTypeCode
             Case sapOpeningType.sapOpeningType_DoorHalfGlazed
-                Return GetWindowUValue("Half glazed door", objOpening.ConstructionCode)
+                dblU = GetWindowUValue("Half glazed door", objOpening.ConstructionCode)
             Case sapOpeningType.sapOpeningType_RooflightLessThan70, sapOpeningType.sapOpeningType_RooflightGreaterThan70
-                Return GetWindowUValue("Rooflight", objOpening.ConstructionCode)
+                dblU = GetWindowUValue("Rooflight", objOpening.ConstructionCode)
             Case Else
-                Return GetWindowUValue("Window", objOpening.ConstructionCode)
+                dblU = GetWindowUValue("Window", objOpening.ConstructionCode)
         End Select
+        Return If(dblU > 0, dblU, objOpening.UValue)
     End Function
 
     ''' <summary>
