@@ -394,7 +394,13 @@ Partial Public Class RdSAP2009Calculations
                     If IsMeasureRecommended_R(RE_Normal) Then strStatus = RDIllustrativeStatus(InstallOilCondensingBoiler(RE, Energy_Normal))
                 Case "S"
                     intRecNumber = 23
-                    If IsMeasureRecommended_S(RE_Normal) Or fImprovementMeasureS Then strStatus = RDIllustrativeStatus(InstallGasLPGCondensingBoiler(RE, Energy_Normal))
+                    If IsMeasureRecommended_S(RE_Normal) Or fImprovementMeasureS Then
+                        ' The room heaters' own fuel, also where the switch of heating systems
+                        ' made them the secondary heating.
+                        .PrimaryHeatingType2 = RE_Normal.PrimaryHeatingType2
+                        .FuelCodePrimary = RE_Normal.FuelCodePrimary
+                        strStatus = RDIllustrativeStatus(InstallGasLPGCondensingBoiler(RE, Energy_Normal))
+                    End If
                 Case "T"
                     ' To mains gas; an electric system leaves its off-peak meter.
                     intRecNumber = 24

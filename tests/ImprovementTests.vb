@@ -310,6 +310,17 @@ Public Class ImprovementTests
         Assert.Equal(SAP2009Calculations.s_NA, IM.T_Status)
         Assert.Equal(SAP2009Calculations.s_R, IM.I_Status)
         Assert.Equal(SAP2009Calculations.s_R, IM.G_Status)
+
+        ' Gas fires heating one room of five, with panel heaters: the panel heaters count as the
+        ' main heating, and a condensing gas boiler replaces the gas fires (S).
+        re = OldHouse()
+        re.PrimaryHeatingGroup = 6 : re.PrimaryHeatingType3 = "Gas fired room htrs" : re.PrimaryHeatingType4 = "Gas fire, open flue"
+        re.PrimaryHeatingControlType = "No thermostatic control of room temperature" : re.PrimaryHeatingEmitterType = SAP2009Calculations.s_NA
+        re.NoOfHeatedRooms = 1 : re.SecondaryHeatingType1 = "Electricity" : re.SecondaryHeatingType2 = "Panel, conv or radiant emitters"
+        re.WaterHeatingType = "Electric immersion" : re.WaterHeatingFuel = "Electricity"
+        IM = Improved(re)
+        Assert.Equal(SAP2009Calculations.s_R, IM.S_Status)
+        Assert.True(IM.S_SAPchange > 10)
     End Sub
 
 End Class
