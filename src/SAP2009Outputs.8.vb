@@ -199,7 +199,7 @@ Partial Public Class SAP2009Outputs
             DrawStringY("Electricity for Pumps and Fans", aCol(1), XFontStyle.Underline, conPointSizeA)
             If objCalc.dblField330a > 0 Then DrawValueC2("   Mechanical Ventilation Fans", objCalc.dblField330a, "330a")
             If objCalc.dblField330b > 0 Then DrawValueC2("   Warm Air Heating System Fans", objCalc.dblField330b, "330b")
-            If objCalc.dblField330g > 0 Then DrawValueC2("   Solar Water Heating Pump", objCalc.dblField330g, "230g")
+            If objCalc.dblField330g > 0 Then DrawValueC2("   Solar Water Heating Pump", objCalc.dblField330g, "330g")
             DrawValueC2("Total Electricity for the Above", objCalc.dblField331, "331")
         End If
         DrawValueC2("Electricity for Lighting", objCalc.dblField332, "332")
@@ -853,7 +853,7 @@ Partial Public Class SAP2009Outputs
 
         ' The community total 373 is read whole from objCalc. The secondary and immersion rows
         ' that follow are drawn after it, so they are not part of it.
-        DrawValueC2("Total CO2 Associated with Community Systems", objCalc.dblField373, "373")
+        DrawValueC4("Total CO2 Associated with Community Systems", objCalc.dblField373, "373")
 
         If objData.SecondaryHeatingType <> "None" Then
             DrawString("Space Heating (Secondary)", aCol(1), XFontStyle.Regular, conPointSizeA)
@@ -875,7 +875,7 @@ Partial Public Class SAP2009Outputs
 
 
         ' The space and water total 376 is read from objCalc, as 373 is.
-        DrawValueC2("Total CO2 Associated with Space and Water Heating", objCalc.dblField376, "376")
+        DrawValueC4("Total CO2 Associated with Space and Water Heating", objCalc.dblField376, "376")
 
         If objData.FixedAirConditioningPresent Then
             DrawString("Space Cooling", aCol(1), XFontStyle.Regular, conPointSizeA)
@@ -1249,7 +1249,7 @@ Partial Public Class SAP2009Outputs
             DrawStringYBlue("(372)", aCol(5), , conPointSizeA)
 
             ' 373PrimaryEnergy is read from objCalc and is not summed from the rows above.
-            DrawValueC2("Total Primary Energy for Community Systems", objCalc.dblField373PrimaryEnergy, "373")
+            DrawValueC4("Total Primary Energy for Community Systems", objCalc.dblField373PrimaryEnergy, "373")
 
             If objData.SecondaryHeatingType <> "None" Then
                 DrawString("Space Heating (Secondary)", aCol(1), XFontStyle.Regular, conPointSizeA)
@@ -1270,7 +1270,7 @@ Partial Public Class SAP2009Outputs
             End If
 
 
-            DrawValueC2("Total Primary Energy for Space and Water Heating", objCalc.dblField376PrimaryEnergy, "376")
+            DrawValueC4("Total Primary Energy for Space and Water Heating", objCalc.dblField376PrimaryEnergy, "376")
 
             If objData.FixedAirConditioningPresent Then
                 DrawString("Space Cooling", aCol(1), XFontStyle.Regular, conPointSizeA)
