@@ -419,8 +419,58 @@ Partial Public Class SAP2009Outputs
 
 #Region "Save Existing Heat Cost Certificate"
 
+    ''' <summary>
+    ''' Writes the zero carbon home worksheet from the DER results in objCalc: the net CO2
+    ''' emissions (ZC1 to ZC8) and the three tests the calculation made on them, the heat loss
+    ''' parameter, the DER and the net emissions, then the overall result. A dwelling entered
+    ''' without the zero carbon assessment gets a single row saying so.
+    ''' </summary>
     Private Sub SaveZCHCertificate(ByVal objData As SAP2009Data, ByVal objCalc As SAP2009XMLresults)
+        DrawSectionHeading("1. Net CO2 Emissions (kg/m²/year)")
+        If Not objData.ZCpresent Then
+            DrawStringC2("Zero Carbon Home", "Not Assessed", Nothing)
+            Exit Sub
+        End If
 
+        DrawValueC2("Dwelling CO2 Emission Rate (DER)", objCalc.ZC1, "ZC1")
+        DrawValueC2("CO2 Emissions from Appliances", objCalc.ZC2, "ZC2")
+        DrawValueC2("CO2 Emissions from Cooking", objCalc.ZC3, "ZC3")
+        DrawValueC2("Total CO2 Emissions", objCalc.ZC4, "ZC4")
+        DrawValueC2("Offset from Biofuel CHP", objCalc.ZC5, "ZC5")
+        DrawValueC2("Additional Electricity Generation (kWh/m²)", objCalc.ZC6, "ZC6")
+        DrawValueC2("Emission Factor of Displaced Electricity", objCalc.ZCfactor, Nothing)
+        DrawValueC2("Offset from Additional Generation", objCalc.ZC7, "ZC7")
+        DrawValueC2("Net CO2 Emissions", objCalc.ZC8, "ZC8")
+        NewLine()
+
+        DrawSectionHeading("2. Zero Carbon Home Tests")
+        DrawString("Test", aCol(1), XFontStyle.Underline, 8, False)
+        DrawString("Value", aCol(2), CType(-1, XFontStyle), 8, False)
+        DrawString("Maximum", aCol(4), CType(-1, XFontStyle), 8, False)
+        DrawStringY("Passed", aCol(6), CType(-1, XFontStyle), 8, False)
+
+        DrawString("Heat Loss Parameter (HLP)", aCol(1), XFontStyle.Regular, 8, False)
+        DrawString(RoundSAP(objCalc.dblField40), aCol(2), CType(-1, XFontStyle), 8, False)
+        DrawString("0.8", aCol(4), CType(-1, XFontStyle), 8, False)
+        DrawStringY(BooleanToYesNo(objCalc.ZCpassHLP), aCol(6), CType(-1, XFontStyle), 8, False)
+
+        DrawString("Dwelling CO2 Emission Rate (DER)", aCol(1), CType(-1, XFontStyle), 8, False)
+        DrawString(RoundSAP(objCalc.DERValue), aCol(2), CType(-1, XFontStyle), 8, False)
+        DrawString("0", aCol(4), CType(-1, XFontStyle), 8, False)
+        DrawStringY(BooleanToYesNo(objCalc.ZCpassDER), aCol(6), CType(-1, XFontStyle), 8, False)
+
+        DrawString("Net CO2 Emissions", aCol(1), CType(-1, XFontStyle), 8, False)
+        DrawString(RoundSAP(objCalc.ZC8), aCol(2), CType(-1, XFontStyle), 8, False)
+        DrawString("0", aCol(4), CType(-1, XFontStyle), 8, False)
+        DrawStringY(BooleanToYesNo(objCalc.ZCpassCO2), aCol(6), CType(-1, XFontStyle), 8, False)
+
+        NewLine()
+        objXPen = New XPen(XColor.FromKnownColor(XKnownColor.Gainsboro), 0.5)
+        objGFX.DrawLine(objXPen, New Point(intX, intY), New Point(intX2, intY))
+        NewLine()
+
+        DrawStringRed("Zero Carbon Home", aCol(1), XFontStyle.Bold, 8, False)
+        DrawStringRed(BooleanToYesNo(objCalc.ZCpass), aCol(2), CType(-1, XFontStyle), 8, False)
     End Sub
 
 #End Region

@@ -34,7 +34,7 @@ Public Class WorksheetTests
     ''' sheltered; a gas condensing boiler (SEDBUK 2009 88 %) with programmer, room thermostat and
     ''' TRVs, and a 150 litre cylinder (50 mm foam, thermostat, timer, insulated pipes).
     ''' </summary>
-    Private Function House() As SAP2009Calculations.SAP2009Data
+    Friend Function House() As SAP2009Calculations.SAP2009Data
         Dim objData As SAP2009Calculations.SAP2009Data = objCalc.InitEnergyData()
         With objData
             .PropertyCode = 9901 : .ElectricityTariff = "Standard" : .ITRegion = "East Pennines"
@@ -69,7 +69,7 @@ Public Class WorksheetTests
     ''' charge control and panel heaters as secondary, a dual immersion 110 litre cylinder (25 mm
     ''' foam) on the 7-hour tariff.
     ''' </summary>
-    Private Function Flat() As SAP2009Calculations.SAP2009Data
+    Friend Function Flat() As SAP2009Calculations.SAP2009Data
         Dim objData As SAP2009Calculations.SAP2009Data = objCalc.InitEnergyData()
         With objData
             .PropertyCode = 9902 : .ElectricityTariff = "7-hour" : .ITRegion = "East Pennines" : .PercentLowEnergyLights = 60
