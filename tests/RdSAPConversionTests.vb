@@ -21,7 +21,7 @@ Public Class RdSAPConversionTests
     ''' 80% double glazing of before 2002, two doors and one open chimney; a pre-1998 open-flued gas
     ''' boiler with radiators, programmer, room thermostat and TRVs, and a 110 litre cylinder.
     ''' </summary>
-    Private Function House() As SAP2009Calculations.RdSAP2009Data
+    Friend Function House() As SAP2009Calculations.RdSAP2009Data
         Dim re As SAP2009Calculations.RdSAP2009Data = objCalc.InitReducedEnergyData()
         re.PropertyCode = 1001
         re.Region2 = "Thames"
@@ -58,7 +58,7 @@ Public Class RdSAPConversionTests
     ''' corridor on the third floor; slimline storage heaters on a dual meter, panel heaters as
     ''' secondary heating and an off-peak dual immersion in a 160 litre cylinder.
     ''' </summary>
-    Private Function Flat() As SAP2009Calculations.RdSAP2009Data
+    Friend Function Flat() As SAP2009Calculations.RdSAP2009Data
         Dim re As SAP2009Calculations.RdSAP2009Data = objCalc.InitReducedEnergyData()
         re.PropertyCode = 1002
         re.Region2 = "Midlands"

@@ -3,19 +3,22 @@ Imports Xunit
 
 ''' <summary>
 ''' Job J14: the PDF reports of SAP2009Outputs.Save, one test a writer, on the results of real
-''' calculations of the worksheet tests' house. Each report is read back with pdftotext
-''' (poppler-utils): it opens, every page holds more than its header, and it shows the figures the
-''' calculation produced. A correct run shows no message box.
+''' calculations: of the worksheet tests' house for the SAP reports, of the conversion tests' survey
+''' for the RdSAP ones. Each report is read back with pdftotext (poppler-utils): it opens, every
+''' page holds more than its header, and it shows the figures the calculation produced. A correct
+''' run shows no message box.
 ''' </summary>
 <Collection("Database")>
 Public Class ReportTests
 
     Private ReadOnly objWorksheet As WorksheetTests
+    Private ReadOnly objConversion As RdSAPConversionTests
     Private ReadOnly objCalc As New SAP2009Calculations
     Private ReadOnly objProject As New SAP2009Calculations.SAP2009Project With {.Address1 = "1 Test Street", .Town = "Leeds", .PostCode = "LS1 1AA", .SurveyDate = "15/03/2012"}
 
     Public Sub New(ByVal objDatabase As DatabaseFixture)
         objWorksheet = New WorksheetTests(objDatabase)
+        objConversion = New RdSAPConversionTests(objDatabase)
     End Sub
 
     ''' <summary>
@@ -32,8 +35,49 @@ Public Class ReportTests
         Return objData
     End Function
 
+    ' The rated survey and what its reports take besides.
+    Private objSurvey As SAP2009Calculations.RdSAP2009Data
+    Private objSurveyData As SAP2009Calculations.SAP2009Data
+    Private objSurveyResults As New SAP2009Calculations.SAP2009XMLresults
+    Private objBanding As SAP2009Calculations.SAP2009EnergyBanding
+    Private objHeatDemand As SAP2009Calculations.SAP2009HeatDemand
+    Private objSurveyIM As SAP2009Calculations.SAP2009Improvements
+    Private objEnergyUse As SAP2009Calculations.SAP2009EnergyUse
+
+    ''' <summary>
+    ''' Rates an RdSAP survey as the host does for its certificate: expanded and rated by
+    ''' CalculateRDSAP2009, then its element descriptions (RDCalculateEnergyBanding), heat demand
+    ''' (RDCalculateHeatDemand) and improvement measures with the energy use
+    ''' (CalculateImprovementMeasures).
+    ''' </summary>
+    Private Sub RateSurvey(ByVal objRdData As SAP2009Calculations.RdSAP2009Data)
+        Dim objRdCalc As New RdSAP2009Calculations
+        objSurvey = objRdData
+        Using objAnswerer As New MessageBoxAnswerer
+            Assert.True(objRdCalc.CalculateRDSAP2009(objSurvey, objSurveyData, objSurveyResults, SAP2009Calculations.sapCalculationType.sapCalculationType_SAP, False, 0, Nothing, False, True))
+            objRdCalc.RDCalculateEnergyBanding(objSurvey, objSurveyData, objSurveyResults, objBanding)
+            Assert.True(objRdCalc.RDCalculateHeatDemand(objSurvey, Nothing, Nothing, New SAP2009Calculations.SAP2009XMLresults, objSurveyIM, objHeatDemand))
+            Dim objImproved As SAP2009Calculations.SAP2009Data = objSurveyData
+            objRdCalc.CalculateImprovementMeasures(objSurveyData, objImproved, New SAP2009Calculations.SAP2009XMLresults, objSurveyIM, objEnergyUse, New SAP2009Calculations.SAP2009XMLresults)
+            Assert.Equal(0, objAnswerer.Answered)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The sample product characteristics file in the product tables, through UpdateProductTables,
+    ''' which asks whether to use the local file and reports the import.
+    ''' </summary>
+    Private Sub ImportProducts()
+        IO.File.Copy("data/pcdf2009.dat", objCalc.GetApplicationPath() & "auto_pcdf2009.dat", True)
+        Using objAnswerer As New MessageBoxAnswerer
+            Assert.True(objCalc.UpdateProductTables())
+            Assert.Equal(2, objAnswerer.Answered)
+        End Using
+    End Sub
+
     ''' <summary>One run of the worksheet through the given library call; no message box may open.</summary>
     Private Function Calculated(ByRef objData As SAP2009Calculations.SAP2009Data, ByVal intType As SAP2009Calculations.sapCalculationType) As SAP2009Calculations.SAP2009XMLresults
+        ' The FEE run takes its number of fans from the floor area the caller's results hold.
         Dim objResults As New SAP2009Calculations.SAP2009XMLresults With {.dblField4 = 100}
         Using objAnswerer As New MessageBoxAnswerer
             Select Case intType
@@ -49,15 +93,17 @@ Public Class ReportTests
     End Function
 
     ''' <summary>
-    ''' Saves one report through Save, as the host does, and returns its text as pdftotext lays it
-    ''' out; every page must hold more than the page header.
+    ''' Saves one report through Save, as the host does, with the rated survey's energy use,
+    ''' element descriptions and heat demand, and returns its text as pdftotext lays it out; every
+    ''' page must hold more than the page header.
     ''' </summary>
     Private Function Report(ByVal intType As SAP2009Outputs.sapOutputType, ByVal objData As SAP2009Calculations.SAP2009Data, ByVal objResults As SAP2009Calculations.SAP2009XMLresults,
                             Optional ByVal objResultsDER As SAP2009Calculations.SAP2009XMLresults = Nothing, Optional ByVal objDataImproved As SAP2009Calculations.SAP2009Data = Nothing,
-                            Optional ByVal objIM As SAP2009Calculations.SAP2009Improvements = Nothing) As String
+                            Optional ByVal objIM As SAP2009Calculations.SAP2009Improvements = Nothing, Optional ByVal objRdData As SAP2009Calculations.RdSAP2009Data = Nothing,
+                            Optional ByVal fRdSAP As Boolean = False) As String
         Dim strFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "RdSAP2009991-report" & CInt(intType) & ".pdf")
         Using objAnswerer As New MessageBoxAnswerer
-            Call New SAP2009Outputs().Save(strFile, intType, objProject, objData, objResults, objResultsDER, objDataImproved, objIM, Nothing, Nothing, Nothing, Nothing)
+            Call New SAP2009Outputs().Save(strFile, intType, objProject, objData, objResults, objResultsDER, objDataImproved, objIM, objEnergyUse, objBanding, objHeatDemand, objRdData, fRdSAP)
             Assert.Equal(0, objAnswerer.Answered)
         End Using
 
@@ -179,7 +225,7 @@ Public Class ReportTests
         objImproved.PercentLowEnergyLights = 100
         Calculated(objImproved, SAP2009Calculations.sapCalculationType.sapCalculationType_SAP)
 
-        Dim strText As String = Report(SAP2009Outputs.sapOutputType.Summary, objData, Nothing, Nothing, objImproved)
+        Dim strText As String = Report(SAP2009Outputs.sapOutputType.Summary, objData, Nothing, objDataImproved:=objImproved)
         AssertRow(strText, "Fabric Energy Efficiency", Shown(objData.FEErating))
         AssertRow(strText, "Dwelling CO2 Emission Rate (DER)", CStr(objData.DERrating))
         AssertRow(strText, "Energy Ratings" & vbLf & "SAP Value", Shown(objData.SAPValue), "SAP Rating", "79", "SAP Band", "C")
@@ -237,10 +283,87 @@ Public Class ReportTests
         Dim objImproved As SAP2009Calculations.SAP2009Data = House()
         Dim objIM As SAP2009Calculations.SAP2009Improvements = Nothing
         Call New SAP2009Outputs().CalculateImprovementMeasures(House(), objImproved, New SAP2009Calculations.SAP2009XMLresults, objIM, Nothing, New SAP2009Calculations.SAP2009XMLresults)
-        Dim strText As String = Report(SAP2009Outputs.sapOutputType.Improvements, House(), Nothing, Nothing, Nothing, objIM)
+        Dim strText As String = Report(SAP2009Outputs.sapOutputType.Improvements, House(), Nothing, objIM:=objIM)
         AssertRow(strText, "E. Low energy lighting for all fixed outlets", "Recommended", If(objIM.E_IndicativeCost, ""), CStr(objIM.E_CostSaving), CStr(objIM.E_SAPchange), CStr(objIM.E_EIchange))
         AssertRow(strText, "Potential SAP Rating", CStr(objIM.Potential_SAPrating))
         AssertRow(strText, "Enhanced EI Rating", CStr(objIM.Enhanced_EIrating))
+    End Sub
+
+    <Fact>
+    Public Sub ReducedInputDataReportsShowTheSurvey()
+        RateSurvey(objConversion.House())
+        For Each intType As SAP2009Outputs.sapOutputType In {SAP2009Outputs.sapOutputType.inputRDSAP, SAP2009Outputs.sapOutputType.inputRDSAPApplied}
+            Dim strText As String = Report(intType, objSurveyData, objSurveyResults, objRdData:=objSurvey, fRdSAP:=True)
+            Assert.Contains("Reduced Input Data" & If(intType = SAP2009Outputs.sapOutputType.inputRDSAPApplied, " with Improvements Applied", ""), strText)
+            AssertRow(strText, "Region", "Thames")
+            AssertRow(strText, "Ground", "45", "2.5", "18")
+            AssertRow(strText, "Construction Type", "Pitched (Slates or Tiles)")
+            AssertRow(strText, "Insulation Thickness", "100mm")
+            AssertRow(strText, "Heating Type", "Gas boilers Pre 1998, balanced or open flue")
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub EPCDataReportShowsTheCertificateFigures()
+        RateSurvey(objConversion.House())
+        Dim strText As String = Report(SAP2009Outputs.sapOutputType.EPCData, objSurveyData, objSurveyResults, objIM:=objSurveyIM, objRdData:=objSurvey, fRdSAP:=True)
+        AssertRow(strText, "Energy Efficiency Rating", CStr(objSurveyIM.Current_SAPrating), CStr(objSurveyIM.Potential_SAPrating))
+        Assert.Equal(objSurvey.SAPrating, objSurveyIM.Current_SAPrating)
+        AssertRow(strText, "Energy use", CStr(objEnergyUse.Current_EnergyUse), CStr(objEnergyUse.Potential_EnergyUse))
+        AssertRow(strText, "Walls" & vbLf & objBanding._RdWallsName(0), objBanding.RdWallsDescription(0), CStr(objBanding.RdWallsCostRating(0)), CStr(objBanding.RdWallsCO2Rating(0)))
+        AssertRow(strText, "Space heating (kWh per year)", CStr(objHeatDemand.RHISpaceHeating), CStr(objHeatDemand.RHISpaceHeating_LoftOnly), CStr(objHeatDemand.RHISpaceHeating_CavityOnly))
+    End Sub
+
+    <Fact>
+    Public Sub ImprovementMeasuresReportsOfASurveyListTheirMeasures()
+        ' Two writers, one with the measures of England, Wales and Scotland, one with those of
+        ' Northern Ireland in its own groups.
+        RateSurvey(objConversion.House())
+        For Each intType As SAP2009Outputs.sapOutputType In {SAP2009Outputs.sapOutputType.Improvements2RDSAP, SAP2009Outputs.sapOutputType.Improvements2RDSAPNI}
+            Dim strText As String = Report(intType, objSurveyData, objSurveyResults, objIM:=objSurveyIM, objRdData:=objSurvey, fRdSAP:=True)
+            AssertRow(strText, "Current SAP Rating", CStr(objSurvey.SAPrating))
+            AssertRow(strText, "E. Low energy lighting for all fixed outlets", "Recommended", If(objSurveyIM.E_IndicativeCost, ""), CStr(objSurveyIM.E_CostSaving), CStr(objSurveyIM.E_SAPchange))
+            AssertRow(strText, "Potential SAP Rating", CStr(objSurveyIM.Potential_SAPrating))
+            Assert.Contains(If(intType = SAP2009Outputs.sapOutputType.Improvements2RDSAP, "Z3. Replace Heating with Micro CHP", "Higher Cost Measures"), strText)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub BoilerDetailsReportShowsTheSurveyedBoiler()
+        ImportProducts()
+        Dim objRdData As SAP2009Calculations.RdSAP2009Data = objConversion.House()
+        objRdData.BoilerSelect = SAP2009Calculations.BOILER_SOURCE_DATABASE_GAS : objRdData.BoilerCode = 10001
+        RateSurvey(objRdData)
+        ' The worksheet took the boiler's SAP 2009 winter efficiency from the product tables.
+        Assert.Equal(89.9, objSurveyResults.dblField206, 6)
+        Dim strText As String = Report(SAP2009Outputs.sapOutputType.BoilerDetailsRDSAP, objSurveyData, objSurveyResults, objRdData:=objSurvey, fRdSAP:=True)
+        AssertRow(strText, "Manufacturer", "Acme Heating Ltd")
+        AssertRow(strText, "Internet", "www.acme-heating.example")
+        AssertRow(strText, "Product Index Number", "010001")
+        AssertRow(strText, "Model Name", "Condens 24c")
+        AssertRow(strText, "SAP 2009 Winter Seasonal Efficiency (%)", "89.9")
+    End Sub
+
+    <Fact>
+    Public Sub HeatRecoveryReportsShowTheProducts()
+        ' The worksheet tests' house with the sample combi boiler, its flue gas heat recovery and a
+        ' waste water heat recovery system on the shower over the bath.
+        ImportProducts()
+        Dim objData As SAP2009Calculations.SAP2009Data = House()
+        objData.BoilerSelect = SAP2009Calculations.BOILER_SOURCE_DATABASE_GAS : objData.BoilerCode = 10001
+        objData.FGHRSPresent1 = True : objData.FGHRSCode1 = 80001
+        objData.WWHRSPresent1 = True : objData.WWHRSCode1 = 70001 : objData.WWHRSShowersBath1 = 1 : objData.WWHRSRooms = 1
+        Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculated(objData, SAP2009Calculations.sapCalculationType.sapCalculationType_SAP)
+        Assert.True(objResults.aWWHRSsavings.Sum() < 0)
+
+        Dim strText As String = Report(SAP2009Outputs.sapOutputType.FGHRSDetailsRDSAP, objData, objResults)
+        AssertRow(strText, "Manufacturer", "Acme Heating Ltd")
+        AssertRow(strText, "Model Name", "Recoup 1")
+        AssertRow(strText, "Coefficient A (Instantaneous Combi Boiler)", "1.2")
+        strText = Report(SAP2009Outputs.sapOutputType.WWHRSDetailsRDSAP, objData, objResults)
+        AssertRow(strText, "Manufacturer", "Drain Heat Ltd")
+        AssertRow(strText, "Model Name", "Showersave 1")
+        AssertRow(strText, "Mixer Shower Efficiency (%)", "58.2")
     End Sub
 
 End Class
