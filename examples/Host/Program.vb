@@ -6,8 +6,8 @@ Imports RdSAP2009_991
 ''' The library's example host: it does the assessor application's part and no more. It writes the
 ''' registry settings the library reads, then reads one property from the host tables (Project,
 ''' Energy with its envelopes and openings, or the RdSAP survey in RdSAP1-3) through the library and
-''' prints what it read; a SAP dwelling or an RdSAP survey is rated, and its results saved to the
-''' host tables.
+''' prints what it read; a SAP dwelling or an RdSAP survey is rated, its results saved to the host
+''' tables and its PDF reports written into the output folder.
 ''' Usage: Host PropertyCode OutputFolder [SQLServer [SQLDatabase]]
 ''' The set-up jobs take a sample file in place of the property and folder: "Host products
 ''' pcdf2009.dat" updates the product tables, "Host definitions ExternalDefinitions.xml" imports
@@ -63,11 +63,11 @@ Module Program
             For Each objOpening As SAP2009Calculations.SAP2009Data_Openings In objEnergy.Openings
                 Console.WriteLine("  opening {0} '{1}' in envelope {2}: {3} m2, U {4}, g {5}", objOpening.OpeningCode, objOpening.Name, objOpening.EnvelopeCode, objOpening.Area, objOpening.UValue, objOpening.GValue)
             Next
-            CalculateAndSave(objCalc, objEnergy, strWhere)
+            CalculateAndSave(objCalc, objEnergy, strWhere, objProject, strOutputFolder)
         ElseIf objCalc.sqlCount("RdSAP1", strWhere) > 0 Then
             ' The reader on Energy found no row but is still open on connection 2.
             objCalc.sqlCloseDR(dr)
-            intResult = RateSurvey(objCalc, strWhere)
+            intResult = RateSurvey(objCalc, strWhere, objProject, strOutputFolder)
         End If
 
         objCalc.sqlCloseConnection2()
@@ -79,8 +79,9 @@ Module Program
     ''' Reads the RdSAP survey from RdSAP1, RdSAP2 and RdSAP3 (a reader each, open at once), rates
     ''' it with CalculateRDSAP2009, prints the rating and the main elements, and saves the survey
     ''' (with its results and derived values) and the calculation back with the Format* output.
+    ''' Its reports take the element descriptions, heat demand and improvement measures as well.
     ''' </summary>
-    Function RateSurvey(ByVal objCalc As RdSAP2009Calculations, ByVal strWhere As String) As Integer
+    Function RateSurvey(ByVal objCalc As RdSAP2009Calculations, ByVal strWhere As String, ByVal objProject As SAP2009Calculations.SAP2009Project, ByVal strFolder As String) As Integer
         Dim objHost As New SAP2009sqlInterface
         Dim dr As SqlDataReader = Nothing
         Dim dr2 As SqlDataReader = Nothing
@@ -112,14 +113,28 @@ Module Program
         objHost.sqlCloseConnection2()
         objHost.sqlCloseConnection()
         SaveResults(objCalc, objEnergy, objResults, strWhere)
+
+        Dim objBanding As SAP2009Calculations.SAP2009EnergyBanding = Nothing
+        Dim objHeatDemand As SAP2009Calculations.SAP2009HeatDemand = Nothing
+        Dim objIM As SAP2009Calculations.SAP2009Improvements = Nothing
+        Dim objUse As SAP2009Calculations.SAP2009EnergyUse = Nothing
+        Dim objImproved As SAP2009Calculations.SAP2009Data = objEnergy
+        objCalc.RDCalculateEnergyBanding(objSurvey, objEnergy, objResults, objBanding)
+        objCalc.RDCalculateHeatDemand(objSurvey, Nothing, Nothing, New SAP2009Calculations.SAP2009XMLresults, objIM, objHeatDemand)
+        objCalc.CalculateImprovementMeasures(objEnergy, objImproved, New SAP2009Calculations.SAP2009XMLresults, objIM, objUse, New SAP2009Calculations.SAP2009XMLresults)
+        SaveReports(strFolder, {("ReducedInputData", SAP2009Outputs.sapOutputType.inputRDSAP), ("ExpandedData", SAP2009Outputs.sapOutputType.InputOnly),
+                                ("EnergyRatings", SAP2009Outputs.sapOutputType.EnergyRatingsOnly), ("EPCData", SAP2009Outputs.sapOutputType.EPCData),
+                                ("Improvements", SAP2009Outputs.sapOutputType.Improvements2RDSAP)}, objProject, objEnergy, objResults, objIM, objUse, objBanding, objHeatDemand, objSurvey, True)
         Return 0
     End Function
 
     ''' <summary>
-    ''' The SAP 2009 worksheet on the dwelling: prints its ratings, CO2 and fuel costs, and saves the
-    ''' dwelling with its results to the Energy and Calculations* tables.
+    ''' The SAP 2009 worksheet on the dwelling: prints its ratings, CO2 and fuel costs, saves the
+    ''' dwelling with its results to the Energy and Calculations* tables, and writes its reports
+    ''' with the improvement measures.
     ''' </summary>
-    Sub CalculateAndSave(ByVal objCalc As SAP2009Calculations, ByVal objEnergy As SAP2009Calculations.SAP2009Data, ByVal strWhere As String)
+    Sub CalculateAndSave(ByVal objCalc As SAP2009Outputs, ByVal objEnergy As SAP2009Calculations.SAP2009Data, ByVal strWhere As String,
+                         ByVal objProject As SAP2009Calculations.SAP2009Project, ByVal strFolder As String)
         Dim objResults As New SAP2009Calculations.SAP2009XMLresults
         If Not objCalc.CalculateSAP2009(objEnergy, objResults, SAP2009Calculations.sapCalculationType.sapCalculationType_SAP, True) Then
             Console.WriteLine("SAP calculation failed: {0}", objCalc.ErrorMessage)
@@ -132,6 +147,29 @@ Module Program
 
         objCalc.sqlUpdate("Energy", objCalc.FormatEnergyFields(objEnergy), strWhere)
         SaveResults(objCalc, objEnergy, objResults, strWhere)
+
+        Dim objIM As SAP2009Calculations.SAP2009Improvements = Nothing
+        Dim objImproved As SAP2009Calculations.SAP2009Data = objEnergy
+        objCalc.CalculateImprovementMeasures(objEnergy, objImproved, New SAP2009Calculations.SAP2009XMLresults, objIM, Nothing, New SAP2009Calculations.SAP2009XMLresults)
+        SaveReports(strFolder, {("InputData", SAP2009Outputs.sapOutputType.InputOnly), ("EnergyRatings", SAP2009Outputs.sapOutputType.EnergyRatingsOnly),
+                                ("Costs", SAP2009Outputs.sapOutputType.EnergyRatingsSummary), ("Improvements", SAP2009Outputs.sapOutputType.Improvements)},
+                    objProject, objEnergy, objResults, objIM)
+    End Sub
+
+    ''' <summary>
+    ''' Writes reports of the property with SAP2009Outputs.Save into the output folder, one PDF a
+    ''' report under the name given, and prints their names. A survey's reports take its RdSAP data.
+    ''' </summary>
+    Sub SaveReports(ByVal strFolder As String, ByVal aReports() As (strName As String, intType As SAP2009Outputs.sapOutputType),
+                    ByVal objProject As SAP2009Calculations.SAP2009Project, ByVal objEnergy As SAP2009Calculations.SAP2009Data,
+                    ByVal objResults As SAP2009Calculations.SAP2009XMLresults, ByVal objIM As SAP2009Calculations.SAP2009Improvements,
+                    Optional ByVal objUse As SAP2009Calculations.SAP2009EnergyUse = Nothing, Optional ByVal objBanding As SAP2009Calculations.SAP2009EnergyBanding = Nothing,
+                    Optional ByVal objHeatDemand As SAP2009Calculations.SAP2009HeatDemand = Nothing, Optional ByVal objSurvey As SAP2009Calculations.RdSAP2009Data = Nothing, Optional ByVal fRdSAP As Boolean = False)
+        For Each objReport In aReports
+            Call New SAP2009Outputs().Save(IO.Path.Combine(strFolder, objReport.strName & ".pdf"), objReport.intType, objProject, objEnergy, objResults, objResults,
+                                           objEnergy, objIM, objUse, objBanding, objHeatDemand, objSurvey, fRdSAP)
+        Next
+        Console.WriteLine("Reports in {0}: {1}", strFolder, String.Join(", ", aReports.Select(Function(objReport) objReport.strName & ".pdf")))
     End Sub
 
     ''' <summary>
