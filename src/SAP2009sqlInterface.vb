@@ -188,6 +188,9 @@ Public Class SAP2009sqlInterface
         End If
 
         If lbFound Then lbFound = dr.Read
+        ' A reader without a row is closed, as sqlFindField closes its own: left open, it would hold
+        ' the connection and the caller's next command on it would fail.
+        If Not lbFound Then sqlCloseDR(dr)
 
         Return lbFound
 

@@ -146,6 +146,10 @@ Public Class ReportTests
             AssertRow(strText, "Heating Efficiency (%)", "88")
             AssertRow(strText, "Cylinder Volume (litres)", "150")
         Next
+
+        ' A boiler no longer in the product tables leaves its details blank; the report goes on.
+        objData.BoilerSelect = SAP2009Calculations.BOILER_SOURCE_DATABASE_GAS : objData.BoilerCode = 999999
+        AssertRow(Report(SAP2009Outputs.sapOutputType.InputOnly, objData, Nothing), "Efficiency Source", objData.BoilerSelect, "Brand Name", "Model Name")
     End Sub
 
     <Fact>
