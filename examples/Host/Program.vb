@@ -65,8 +65,6 @@ Module Program
             Next
             CalculateAndSave(objCalc, objEnergy, strWhere, objProject, strOutputFolder)
         ElseIf objCalc.sqlCount("RdSAP1", strWhere) > 0 Then
-            ' The reader on Energy found no row but is still open on connection 2.
-            objCalc.sqlCloseDR(dr)
             intResult = RateSurvey(objCalc, strWhere, objProject, strOutputFolder)
         End If
 
