@@ -11,13 +11,12 @@ Imports Xunit
 <Collection("Database")>
 Public Class ReportTests
 
-    Private ReadOnly objWorksheet As WorksheetTests
     Private ReadOnly objConversion As RdSAPConversionTests
     Private ReadOnly objCalc As New SAP2009Calculations
     Private ReadOnly objProject As New SAP2009Calculations.SAP2009Project With {.Address1 = "1 Test Street", .Town = "Leeds", .PostCode = "LS1 1AA", .SurveyDate = "15/03/2012"}
 
     Public Sub New(ByVal objDatabase As DatabaseFixture)
-        objWorksheet = New WorksheetTests(objDatabase)
+        objCalc.sqlOpenConnection()
         objConversion = New RdSAPConversionTests(objDatabase)
     End Sub
 
@@ -27,7 +26,7 @@ Public Class ReportTests
     ''' electricity.
     ''' </summary>
     Private Function House() As SAP2009Calculations.SAP2009Data
-        Dim objData As SAP2009Calculations.SAP2009Data = objWorksheet.House()
+        Dim objData As SAP2009Calculations.SAP2009Data = WorksheetTests.House(objCalc)
         objData.Region = "England and Wales"
         objData.ITPresent = True : objData.ITOrientation = "South" : objData.ITACHKnown = True : objData.ITACHValue = 4
         objData.ITCurtains = "Net curtain (covering whole window)" : objData.ITPercentage = 100
@@ -67,25 +66,30 @@ Public Class ReportTests
     ''' The sample product characteristics file in the product tables, through UpdateProductTables,
     ''' which asks whether to use the local file and reports the import.
     ''' </summary>
-    Private Sub ImportProducts()
-        IO.File.Copy("data/pcdf2009.dat", objCalc.GetApplicationPath() & "auto_pcdf2009.dat", True)
+    Private Shared Sub ImportProducts()
+        Dim objProducts As New SAP2009Calculations
+        IO.File.Copy("data/pcdf2009.dat", objProducts.GetApplicationPath() & "auto_pcdf2009.dat", True)
         Using objAnswerer As New MessageBoxAnswerer
-            Assert.True(objCalc.UpdateProductTables())
+            Assert.True(objProducts.UpdateProductTables())
             Assert.Equal(2, objAnswerer.Answered)
         End Using
     End Sub
 
-    ''' <summary>One run of the worksheet through the given library call; no message box may open.</summary>
+    ''' <summary>
+    ''' One run of the worksheet through the given library call, after the SAP rating that the TER
+    ''' and FEE runs start from, as the host's do; no message box may open.
+    ''' </summary>
     Private Function Calculated(ByRef objData As SAP2009Calculations.SAP2009Data, ByVal intType As SAP2009Calculations.sapCalculationType) As SAP2009Calculations.SAP2009XMLresults
-        ' The FEE run takes its number of fans from the floor area the caller's results hold.
-        Dim objResults As New SAP2009Calculations.SAP2009XMLresults With {.dblField4 = 100}
+        Dim objResults As New SAP2009Calculations.SAP2009XMLresults
+        Dim objRated As SAP2009Calculations.SAP2009Data = objData
         Using objAnswerer As New MessageBoxAnswerer
+            Assert.True(objCalc.CalculateSAP2009(objRated, objResults, SAP2009Calculations.sapCalculationType.sapCalculationType_SAP, True))
             Select Case intType
                 Case SAP2009Calculations.sapCalculationType.sapCalculationType_DER : Assert.True(objCalc.CalculateDER2009(objData, objResults))
                 Case SAP2009Calculations.sapCalculationType.sapCalculationType_TER : Assert.True(objCalc.CalculateTER2009(objData, objResults))
                 Case SAP2009Calculations.sapCalculationType.sapCalculationType_FEE : Assert.True(objCalc.CalculateFEE2009(objData, objResults))
                 Case SAP2009Calculations.sapCalculationType.sapCalculationType_RHI : Assert.True(objCalc.CalculateRHI2009(objData, objResults))
-                Case Else : Assert.True(objCalc.CalculateSAP2009(objData, objResults, intType, True))
+                Case Else : objData = objRated
             End Select
             Assert.Equal(0, objAnswerer.Answered)
         End Using
@@ -200,7 +204,7 @@ Public Class ReportTests
     Public Sub CommunityHeatingReportShowsTheScheme()
         ' The worksheet tests' flat on a community scheme of CHP (35 %, heat 55 %, electricity 25 %)
         ' and gas boilers (90 %), charged by the heat used, with hot water from the scheme.
-        Dim objData As SAP2009Calculations.SAP2009Data = objWorksheet.Flat()
+        Dim objData As SAP2009Calculations.SAP2009Data = WorksheetTests.Flat(objCalc)
         With objData
             .PrimaryHeatingType = "Community scheme" : .PrimaryHeatingGroup = 3 : .HeatingCodePrimary = 0 : .SecondaryHeatingType = "None"
             .CommunityHeatingSource1 = "CHP" : .CommunityHeatingFuel1 = "Gas" : .CommunityHeatingFraction1 = 0.35 : .CommunityHeatingEfficiency1 = 55 : .CHPElectricalEfficiency1 = 25
