@@ -2,9 +2,12 @@ Imports RdSAP2009_991.SAP2009Calculations
 Imports RdSAP2009_991.SAP2009Outputs
 Imports RdSAP2009_991.SAP2009General
 Imports Aspose.Pdf
+Imports System.IO
+Imports PdfSharp.Drawing
+Imports PdfSharp.Pdf
 
 ''' <summary>
-''' Draws certificate rating charts into metafiles and formats the element list, dwelling type and
+''' Draws certificate rating charts into PNG images and formats the element list, dwelling type and
 ''' date text, switching to Welsh when WelshEPC is set.
 ''' </summary>
 Public Class RdSAP2009EPC
@@ -48,8 +51,131 @@ Public Class RdSAP2009EPC
     End Sub
 #End Region
 
+    ''' <summary>
+    ''' The certificate as a PDF: the dwelling and certificate details, the estimated energy use
+    ''' and costs, the rating charts of the dwelling's country (in Welsh when WelshEPC is set) on
+    ''' their templates EPCTemplate.png and EPCTemplateScotland.png beside the library, the property
+    ''' elements with their star ratings, the heat demand, the recommended measures, the assessor,
+    ''' scheme and certificate details, the addenda and the related-party disclosure. The stream
+    ''' is returned at its start.
+    ''' </summary>
     Public Function GenerateReport() As System.IO.MemoryStream
-        Return Nothing
+        Dim strFolder As String = Path.GetDirectoryName(GetType(RdSAP2009EPC).Assembly.Location)
+        Dim strRegion As String = SAP2005DataReducedData.Region
+        Dim objReport As New MemoryStream
+        Dim aWidths() As Double
+
+        objDoc = New PdfDocument
+        NewPage()
+        DrawRow({"Energy Performance Certificate"}, {conWidth}, 16, XFontStyle.Bold)
+        With EnergyPerformanceCertificateData
+            DrawRow({JoinLines(vbLf, .Address1, .Address2, .Address3, .Town, .County, .PostCode),
+                     "Dwelling type: " & FormatDwellingType(SAP2005DataReducedData.DwellingType1, SAP2005DataReducedData.DwellingType2, SAP2005DataReducedData.DwellingType3) & vbLf &
+                     "Date of assessment: " & If(IsDate(.SurveyDate), FormatDate(CDate(.SurveyDate)), "") & vbLf &
+                     "Date of certificate: " & If(IsDate(.CertificateDate), FormatDate(CDate(.CertificateDate)), "") & vbLf &
+                     "Reference number: " & RRN & vbLf & "Type of assessment: RdSAP, existing dwelling" & vbLf &
+                     "Total floor area: " & Format(SAP2005CalculationsData.dblField4, "0") & " m²"}, {240, 275}, 10)
+        End With
+
+        DrawHeading("Estimated energy use, carbon dioxide (CO2) emissions and fuel costs of this home")
+        aWidths = {215, 150, 150}
+        DrawRow({"", "Current", "Potential"}, aWidths, 9, XFontStyle.Bold)
+        With EstimatesData
+            DrawRow({"Energy use", Format(.Current_EnergyUse, "0") & " kWh/m² per year", Format(.Potential_EnergyUse, "0") & " kWh/m² per year"}, aWidths)
+            DrawRow({"Carbon dioxide emissions", Format(.Current_CO2Emissions, "0.0") & " tonnes per year", Format(.Potential_CO2Emissions, "0.0") & " tonnes per year"}, aWidths)
+            DrawRow({"Lighting", FormatCurrency(.Current_LightingCost, 0) & " per year", FormatCurrency(.Potential_LightingCost, 0) & " per year"}, aWidths)
+            DrawRow({"Heating", FormatCurrency(.Current_HeatingCost, 0) & " per year", FormatCurrency(.Potential_HeatingCost, 0) & " per year"}, aWidths)
+            DrawRow({"Hot water", FormatCurrency(.Current_HWCost, 0) & " per year", FormatCurrency(.Potential_HWCost, 0) & " per year"}, aWidths)
+        End With
+
+        DrawHeading("Energy Efficiency Rating and Environmental Impact (CO2) Rating")
+        If strRegion = "Northern Ireland" Then
+            DrawChart(Sub(strFile) NorthernIreland_DrawEPC(False, objIM.Current_SAPrating, objIM.Potential_SAPrating, strFile), conLeft, 250, 241)
+            DrawChart(Sub(strFile) NorthernIreland_DrawEPC(True, objIM.Current_EIrating, objIM.Potential_EIrating, strFile), conLeft + 265, 250, 241)
+            dblY += 246
+        ElseIf SAP2005DataReducedData.WelshEPC Then
+            DrawChart(Sub(strFile) Welsh_DrawEPC(Path.Combine(strFolder, "EPCTemplate.png"), objIM.Current_SAPrating, objIM.Potential_SAPrating, objIM.Current_EIrating, objIM.Potential_EIrating, strFile), conLeft, conWidth, conWidth * 340 / 776)
+            dblY += conWidth * 340 / 776 + 5
+        Else
+            DrawChart(Sub(strFile) DrawEPC(Path.Combine(strFolder, "EPCTemplate.png"), objIM.Current_SAPrating, objIM.Potential_SAPrating, objIM.Current_EIrating, objIM.Potential_EIrating, strFile), conLeft, conWidth, conWidth * 340 / 776)
+            dblY += conWidth * 340 / 776 + 5
+        End If
+        DrawRatings("Energy Efficiency Rating", True, objIM.Current_SAPrating, objIM.Current_SAPband, objIM.Potential_SAPrating, objIM.Potential_SAPband)
+        DrawRatings("Environmental Impact (CO2) Rating", False, objIM.Current_EIrating, objIM.Current_EIband, objIM.Potential_EIrating, objIM.Potential_EIband)
+
+        NewPage()
+        DrawHeading("Summary of this home's energy performance related features")
+        aWidths = {90, 265, 80, 80}
+        DrawRow({"Element", "Description", "Energy efficiency", "Environmental"}, aWidths, 9, XFontStyle.Bold)
+        Dim astrElements() As String = GetPropertyElements()
+        For n = 0 To astrElements.Length - 1 Step 4
+            DrawRow(astrElements.Skip(n).Take(4).ToArray, aWidths)
+        Next
+
+        ' The register takes no heat demand in Northern Ireland.
+        If strRegion <> "Northern Ireland" Then
+            DrawHeading("Heat demand")
+            aWidths = {155, 90, 90, 90, 90}
+            DrawRow({"", "Existing dwelling", "Impact of loft insulation", "Impact of cavity wall insulation", "Impact of solid wall insulation"}, aWidths, 9, XFontStyle.Bold)
+            With HeatDemand
+                DrawRow({"Space heating (kWh per year)", Format(.RHISpaceHeating, "#,##0"), Format(.RHISpaceHeating_LoftOnly, "#,##0"), Format(.RHISpaceHeating_CavityOnly, "#,##0"), Format(.RHISpaceHeating_SolidOnly, "#,##0")}, aWidths)
+                DrawRow({"Water heating (kWh per year)", Format(.RHIWaterHeating, "#,##0")}, aWidths)
+            End With
+        End If
+
+        DrawHeading("Recommendations")
+        aWidths = {25, 230, 85, 75, 50, 50}
+        If SAP2009Recommendations.StatusCount(s_R) = 0 Then DrawRow({"No measures are recommended for this home."}, {conWidth})
+        For Each objLevel In {(RecommendationCost.Normal, "Recommended measures"), (RecommendationCost.Lower, "Lower cost measures"),
+                              (RecommendationCost.Higher, "Higher cost measures"), (RecommendationCost.Further, "Further measures")}
+            Dim aMeasures() As CalcRecommendations = SAP2009Recommendations.GetCostMeasures(objLevel.Item1)
+            If aMeasures.Length = 0 Then Continue For
+            DrawRow({"", objLevel.Item2, "Indicative cost", "Typical savings per year", "Rating after improvement"}, {25, 230, 85, 75, 100}, 9, XFontStyle.Bold)
+            For Each objRec As CalcRecommendations In aMeasures
+                DrawRow({CStr(objRec.Counter), objRec.RecAction, objRec.IndicativeCost, FormatCurrency(objRec.CostSaving, 0), objRec.SAPband & " " & objRec.SAPrating, objRec.EIband & " " & objRec.EIrating}, aWidths)
+            Next
+            DrawRow({"", "Total", "", FormatCurrency(SAP2009Recommendations.FigureOutTotalCost(objLevel.Item1), 0)}, aWidths, 9, XFontStyle.Bold)
+        Next
+        For Each objRec As CalcRecommendations In SAP2009Recommendations.Recommendations
+            If objRec.Counter = 1 Then DrawHeading("About the recommended measures")
+            If objRec.Status <> s_R Then Continue For
+            DrawRow({objRec.Counter & " " & objRec.RecTitle}, {conWidth}, 9, XFontStyle.Bold)
+            DrawRow({objRec.RecText}, {conWidth})
+        Next
+
+        If strRegion = "Scotland" Then
+            DrawHeading("Environmental Impact (CO2) Rating")
+            DrawChart(Sub(strFile) Scotland_DrawEPC(Path.Combine(strFolder, "EPCTemplateScotland.png"), objIM.Current_EIrating, objIM.Potential_EIrating, strFile), conLeft, 255, 234)
+            dblY += 239
+        End If
+
+        DrawHeading("Assessor, scheme and certificate details")
+        aWidths = {170, 345}
+        With SurveyorDetailsData
+            DrawRow({"Assessor's name", .FirstName & " " & .LastName}, aWidths)
+            DrawRow({"Assessor's accreditation number", If(strRegion = "Scotland", .CertificateNumberScotland, .CertificateNumber)}, aWidths)
+            DrawRow({"Company", .CompanyName}, aWidths)
+            DrawRow({"Address", JoinLines(", ", .Address1, .Address2, .Address3, .Town, .Postcode)}, aWidths)
+            DrawRow({"Phone number", .Telephone}, aWidths)
+            DrawRow({"Email address", .Email}, aWidths)
+        End With
+        With AccrediticationScheme
+            DrawRow({"Accreditation scheme", .SchemeName}, aWidths)
+            DrawRow({"Scheme website", .Website}, aWidths)
+            DrawRow({"Scheme phone number", .Telephone}, aWidths)
+        End With
+        DrawRow({"Reference number", RRN}, aWidths)
+        DrawRow({"Related party disclosure", RPDText}, aWidths)
+
+        If AddendaItemText IsNot Nothing AndAlso JoinLines("", AddendaItemText) <> "" Then
+            DrawHeading("Addendum")
+            DrawRow({JoinLines(vbLf, AddendaItemText)}, {conWidth})
+        End If
+
+        objGFX.Dispose()
+        objDoc.Save(objReport, False)
+        objReport.Position = 0
+        Return objReport
     End Function
     ''' <summary>
     ''' Picks the text colour to contrast with a band fill: white on energy bands A and B and on
@@ -252,19 +378,10 @@ Public Class RdSAP2009EPC
     End Sub
     Private Sub DrawEPC(ByVal template_epc As String, ByVal sap_current As Integer, ByVal sap_potential As Integer, ByVal carbon_current As Integer, ByVal carbon_potential As Integer, ByVal SaveAs As String)
 
-        Dim small As New Bitmap(20, 20)
-        Dim g As Graphics = Graphics.FromImage(small)
-        ' Metafile(String, IntPtr) needs a reference device context, and the throwaway 20x20
-        ' bitmap supplies it. The HDC has to be released before g is disposed and before any
-        ' further drawing.
-        Dim hdc As IntPtr = g.GetHdc()
-        Dim m As New Imaging.Metafile(SaveAs, hdc)
-        g.ReleaseHdc(hdc)
-        g.Dispose()
-
-        ' From here on, every call is recorded into the metafile at SaveAs. The file is only
-        ' complete once m is disposed at the end.
-        g = Graphics.FromImage(m)
+        ' The chart is drawn into a bitmap of the template's size (libgdiplus writes GDI+
+        ' metafiles empty) and saved at SaveAs as a PNG image once complete.
+        Dim m As New Bitmap(776, 340)
+        Dim g As Graphics = Graphics.FromImage(m)
         g.Clear(Color.White)
         Dim img As Image = Image.FromFile(template_epc)
         ' The template supplies the bars, headings and frame. Everything below is painted over it
@@ -399,6 +516,7 @@ Public Class RdSAP2009EPC
         End If
 
         g.Dispose()
+        m.Save(SaveAs, Imaging.ImageFormat.Png)
         m.Dispose()
     End Sub
     ''' <summary>
@@ -710,14 +828,8 @@ Public Class RdSAP2009EPC
     ''' </summary>
     Private Sub Scotland_DrawEPC(ByVal template_epc As String, ByVal carbon_current As Integer, ByVal carbon_potential As Integer, ByVal SaveAs As String)
 
-        Dim small As New Bitmap(20, 20)
-        Dim g As Graphics = Graphics.FromImage(small)
-        Dim hdc As IntPtr = g.GetHdc()
-        Dim m As New Imaging.Metafile(SaveAs, hdc)
-        g.ReleaseHdc(hdc)
-        g.Dispose()
-
-        g = Graphics.FromImage(m)
+        Dim m As New Bitmap(371, 340)
+        Dim g As Graphics = Graphics.FromImage(m)
         g.Clear(Color.White)
         Dim img As Image = Image.FromFile(template_epc)
         g.DrawImage(img, 0, 0, 371, 340)
@@ -808,6 +920,7 @@ Public Class RdSAP2009EPC
 
 
         g.Dispose()
+        m.Save(SaveAs, Imaging.ImageFormat.Png)
         m.Dispose()
 
     End Sub
@@ -890,7 +1003,7 @@ Public Class RdSAP2009EPC
     End Sub
     ''' <summary>
     ''' Draws one complete chart without a template, at 511x492; isCarbon chooses energy or
-    ''' environmental. The bitmap only serves as the reference for the metafile's device context. No
+    ''' environmental, into a bitmap saved at SaveAs as a PNG image. No
     ''' range check is made here; NorthernIreland_ScaleHeight clamps out-of-range ratings to the
     ''' chart ends.
     ''' </summary>
@@ -907,10 +1020,6 @@ Public Class RdSAP2009EPC
         Dim eval7path As Drawing2D.GraphicsPath
         Dim FontLetter As Font
         Dim g As Graphics = Graphics.FromImage(small)
-        Dim hdc As IntPtr = g.GetHdc()
-        Dim m As New Imaging.Metafile(SaveAs, hdc)
-        g.ReleaseHdc(hdc)
-        g.Dispose()
         Dim path1 As Drawing2D.GraphicsPath
         Dim path2 As Drawing2D.GraphicsPath
         Dim path3 As Drawing2D.GraphicsPath
@@ -919,7 +1028,6 @@ Public Class RdSAP2009EPC
         Dim path6 As Drawing2D.GraphicsPath
         Dim path7 As Drawing2D.GraphicsPath
 
-        g = Graphics.FromImage(m)
         g.Clear(Color.White)
 
 
@@ -1145,7 +1253,8 @@ Public Class RdSAP2009EPC
         End If
 
         g.Dispose()
-        m.Dispose()
+        small.Save(SaveAs, Imaging.ImageFormat.Png)
+        small.Dispose()
 
     End Sub
     ''' <summary>
@@ -1289,14 +1398,8 @@ Public Class RdSAP2009EPC
     ''' </summary>
     Private Sub Welsh_DrawEPC(ByVal template_epc As String, ByVal sap_current As Integer, ByVal sap_potential As Integer, ByVal carbon_current As Integer, ByVal carbon_potential As Integer, ByVal SaveAs As String)
 
-        Dim small As New Bitmap(20, 20)
-        Dim g As Graphics = Graphics.FromImage(small)
-        Dim hdc As IntPtr = g.GetHdc()
-        Dim m As New Imaging.Metafile(SaveAs, hdc)
-        g.ReleaseHdc(hdc)
-        g.Dispose()
-
-        g = Graphics.FromImage(m)
+        Dim m As New Bitmap(776, 340)
+        Dim g As Graphics = Graphics.FromImage(m)
         g.Clear(Color.White)
         Dim img As Image = Image.FromFile(template_epc)
         g.DrawImage(img, 0, 0, 776, 340)
@@ -1447,6 +1550,7 @@ Public Class RdSAP2009EPC
         End If
 
         g.Dispose()
+        m.Save(SaveAs, Imaging.ImageFormat.Png)
         m.Dispose()
     End Sub
 

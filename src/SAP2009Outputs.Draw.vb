@@ -90,15 +90,18 @@ Partial Public Class SAP2009Outputs
 
     ''' <summary>
     ''' The reports ask only for Arial (strFontName). Every request gets Liberation Sans, which has
-    ''' Arial's metrics, in the asked weight and slant, from Debian's fonts-liberation2.
+    ''' Arial's metrics, in the asked weight and slant, from Debian's fonts-liberation2; only the
+    ''' certificate's star ratings, which Liberation Sans lacks, ask for DejaVu Sans
+    ''' (fonts-dejavu-core).
     ''' </summary>
     Private Class LiberationSansFontResolver
         Implements IFontResolver
-        Private Const strFontFolder As String = "/usr/share/fonts/truetype/liberation2/"
+        Private Const strFontFolder As String = "/usr/share/fonts/truetype/"
 
         Public Function ResolveTypeface(ByVal familyName As String, ByVal isBold As Boolean, ByVal isItalic As Boolean) As FontResolverInfo Implements IFontResolver.ResolveTypeface
+            If familyName = "DejaVu Sans" Then Return New FontResolverInfo("dejavu/DejaVuSans")
             Dim strFace As String = If(isBold, "Bold", "") & If(isItalic, "Italic", "")
-            Return New FontResolverInfo("LiberationSans-" & If(strFace = "", "Regular", strFace))
+            Return New FontResolverInfo("liberation2/LiberationSans-" & If(strFace = "", "Regular", strFace))
         End Function
         Public Function GetFont(ByVal faceName As String) As Byte() Implements IFontResolver.GetFont
             Return File.ReadAllBytes(strFontFolder & faceName & ".ttf")

@@ -5,7 +5,7 @@ set -euo pipefail
 cd "$(dirname "$0")/.."
 
 need=()
-for pkg in mono-complete libgdiplus xvfb xauth fonts-liberation2 poppler-utils; do
+for pkg in mono-complete libgdiplus xvfb xauth fonts-liberation2 fonts-dejavu-core poppler-utils; do
   dpkg -s "$pkg" >/dev/null 2>&1 || need+=("$pkg")
 done
 if [ ${#need[@]} -gt 0 ]; then
