@@ -7,8 +7,8 @@ Imports RdSAP2009_991
 ''' registry settings the library reads, then reads one property from the host tables (Project,
 ''' Energy with its envelopes and openings, or the RdSAP survey in RdSAP1-3) through the library and
 ''' prints what it read; a SAP dwelling or an RdSAP survey is rated, its results saved to the host
-''' tables and its PDF reports written into the output folder, and for a SAP dwelling its DER, TER,
-''' FEE and heat demand are printed.
+''' tables and its PDF reports (a survey's certificate too) written into the output folder, and
+''' for a SAP dwelling its DER, TER, FEE and heat demand are printed.
 ''' Usage: Host PropertyCode OutputFolder [SQLServer [SQLDatabase]]
 ''' The set-up jobs take a sample file in place of the property and folder: "Host products
 ''' pcdf2009.dat" updates the product tables, "Host definitions ExternalDefinitions.xml" imports
@@ -125,8 +125,42 @@ Module Program
         SaveReports(strFolder, {("ReducedInputData", SAP2009Outputs.sapOutputType.inputRDSAP), ("ExpandedData", SAP2009Outputs.sapOutputType.InputOnly),
                                 ("EnergyRatings", SAP2009Outputs.sapOutputType.EnergyRatingsOnly), ("EPCData", SAP2009Outputs.sapOutputType.EPCData),
                                 ("Improvements", SAP2009Outputs.sapOutputType.Improvements2RDSAP)}, objProject, objEnergy, objResults, objIM, objUse, objBanding, objHeatDemand, objSurvey, True)
+        SaveCertificate(strFolder, objProject, objSurvey, objEnergy, objResults, objIM, objUse, objBanding, objHeatDemand)
         Return 0
     End Function
+
+    ''' <summary>
+    ''' Writes the survey's energy performance certificate (SaveEPC) into the output folder as
+    ''' Certificate.pdf: with the assessor and scheme details the library holds, the related-party
+    ''' disclosure as the rating worded it, the texts of the survey's addenda from the External
+    ''' Definitions, and the report reference number of the property and survey date.
+    ''' </summary>
+    Sub SaveCertificate(ByVal strFolder As String, ByVal objProject As SAP2009Calculations.SAP2009Project, ByVal objSurvey As SAP2009Calculations.RdSAP2009Data,
+                        ByVal objEnergy As SAP2009Calculations.SAP2009Data, ByVal objResults As SAP2009Calculations.SAP2009XMLresults,
+                        ByVal objIM As SAP2009Calculations.SAP2009Improvements, ByVal objUse As SAP2009Calculations.SAP2009EnergyUse,
+                        ByVal objBanding As SAP2009Calculations.SAP2009EnergyBanding, ByVal objHeatDemand As SAP2009Calculations.SAP2009HeatDemand)
+        Dim objOutputs As New SAP2009Outputs
+        Dim objUD As SAP2009General.UserDetails = objOutputs.GetUserDetails()
+        Dim strRRN As String = RdSAP2009EPCHelper.ConstructRRN.Generate(objProject.UPRN, objSurvey.SurveyDate, RdSAP2009EPCHelper.ConstructRRN.ReportTypes.EnergyPerformanceCertificate)
+        Dim aAddenda() As Long = {objSurvey.Addenda1, objSurvey.Addenda2, objSurvey.Addenda3, objSurvey.Addenda4, objSurvey.Addenda5,
+                                  objSurvey.Addenda6, objSurvey.Addenda7, objSurvey.Addenda8, objSurvey.Addenda9, objSurvey.Addenda10}
+        Dim lstAddenda As New List(Of String)
+        Dim dr As SqlDataReader = Nothing
+        objOutputs.sqlOpenConnection()
+        If objOutputs.sqlOpenDR(dr, "991 RdSAP2009-ED_Addenda", Nothing, Nothing, "Code", 0, 1) Then
+            Do
+                If aAddenda.Contains(CLng(dr("Code"))) Then lstAddenda.Add(CStr(dr(If(objSurvey.WelshEPC, "WelshText", "EnglishText"))))
+            Loop While dr.Read()
+            objOutputs.sqlCloseDR(dr)
+        End If
+        objOutputs.sqlCloseConnection()
+
+        Using objCertificate As IO.MemoryStream = objOutputs.SaveEPC(objHeatDemand, objIM, objUse, objBanding, New SAP2009Outputs.SAP2009Recommendations(objIM, objSurvey), objProject,
+                                                                     objUD, objOutputs.GetSchemeDetails(objUD.CertificateNumber), objSurvey, objResults, objEnergy, lstAddenda.ToArray(), strRRN, objEnergy.RPD)
+            IO.File.WriteAllBytes(IO.Path.Combine(strFolder, "Certificate.pdf"), objCertificate.ToArray())
+        End Using
+        Console.WriteLine("Certificate {0} in {1}: Certificate.pdf", strRRN, strFolder)
+    End Sub
 
     ''' <summary>
     ''' The improvement measures of the survey (SAP 2009 Appendix T) into objIM and objEnergyUse:
