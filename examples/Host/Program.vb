@@ -54,6 +54,8 @@ Module Program
             Dim objEnergy As SAP2009Calculations.SAP2009Data = objCalc.InitEnergyData()
             objCalc.ReadEnergyData(dr, objEnergy)
             objCalc.sqlCloseDR(dr)
+            ' The dwelling's key is the host's own; the reader leaves it.
+            objEnergy.PropertyCode = lngPropertyCode
             objCalc.ReadEnergyData_Envelopes(lngPropertyCode, objEnergy)
             objCalc.ReadEnergyData_Openings(lngPropertyCode, objEnergy)
             Console.WriteLine("SAP dwelling: {0} {1}, {2}, {3} ({4})", objEnergy.DwellingType2, objEnergy.DwellingType1, objEnergy.YearOfConstruction, objEnergy.Region, objEnergy.ITRegion)
