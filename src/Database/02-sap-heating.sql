@@ -3,7 +3,8 @@
 -- SAP 2009 Table 4a (heating systems, default seasonal efficiency %, HETAS-approved efficiency for solid fuel) and Table 4b
 -- (gas and oil boilers), one row per fuel. PrimaryHeatingType / PrimaryHeatingFuel / BoilerType / BoilerOptions are the four
 -- levels the library selects a system by; Group: 1 boilers, 2 heat pumps (wet), 3 community, 4 storage heaters, 5 warm air,
--- 6 room heaters, 7 other electric systems. The flags say what the system is and which further inputs it takes.
+-- 6 room heaters, 7 other electric systems; the water heaters of Table 4a (907-913, Group 0) by the water heating code
+-- (HeatingCodeWater) give their efficiency only. The flags say what the system is and which further inputs it takes.
 -- Responsiveness: Table 4a responsiveness of the systems whose emitters are not radiators or underfloor pipes (Table 4d).
 CREATE TABLE [991 RdSAP2009-SAP_HeatingSystems] ([HeatingCode] INT NOT NULL DEFAULT 0, [PrimaryHeatingType] NVARCHAR(255) NOT NULL DEFAULT '', [PrimaryHeatingFuel] NVARCHAR(255) NOT NULL DEFAULT '', [BoilerType] NVARCHAR(255) NOT NULL DEFAULT '', [BoilerOptions] NVARCHAR(255) NOT NULL DEFAULT '', [Group] INT NOT NULL DEFAULT 0, [HETASEfficiency] FLOAT NOT NULL DEFAULT 0, [EfficiencyWinter] FLOAT NOT NULL DEFAULT 0, [FlueType] NVARCHAR(255) NOT NULL DEFAULT '', [WetSystem] BIT NOT NULL DEFAULT 0, [Condensing] BIT NOT NULL DEFAULT 0, [Combi] BIT NOT NULL DEFAULT 0, [StorageCombi] BIT NOT NULL DEFAULT 0, [GasOilBoiler] BIT NOT NULL DEFAULT 0, [AutoFanAssisted] BIT NOT NULL DEFAULT 0, [FanAssisted] BIT NOT NULL DEFAULT 0, [WarmAir] BIT NOT NULL DEFAULT 0, [FGHRS] BIT NOT NULL DEFAULT 0, [OilPump] BIT NOT NULL DEFAULT 0, [Flue] BIT NOT NULL DEFAULT 0, [EmitterType] BIT NOT NULL DEFAULT 0, [ElectricBoiler] BIT NOT NULL DEFAULT 0, [SolidFuelBoiler] BIT NOT NULL DEFAULT 0, [SystemTypeThermalStore] BIT NOT NULL DEFAULT 0, [ExcludeRDSAP] BIT NOT NULL DEFAULT 0, [Responsiveness] FLOAT NOT NULL DEFAULT 1);
 INSERT INTO [991 RdSAP2009-SAP_HeatingSystems] ([HeatingCode], [PrimaryHeatingType], [PrimaryHeatingFuel], [BoilerType], [BoilerOptions], [Group], [HETASEfficiency], [EfficiencyWinter], [FlueType], [WetSystem], [Condensing], [Combi], [StorageCombi], [GasOilBoiler], [AutoFanAssisted], [FanAssisted], [WarmAir], [FGHRS], [OilPump], [Flue], [EmitterType], [ElectricBoiler], [SolidFuelBoiler], [SystemTypeThermalStore], [ExcludeRDSAP]) VALUES
@@ -266,7 +267,12 @@ INSERT INTO [991 RdSAP2009-SAP_HeatingSystems] ([HeatingCode], [PrimaryHeatingTy
 (302, 'Community scheme', 'Gas', 'CHP', 'N/A', 3, 0, 100, 'None', 1, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1, 0, 0, 0, 0),
 (303, 'Community scheme', 'Electricity', 'Heat pump', 'N/A', 3, 0, 320, 'None', 1, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1, 0, 0, 0, 0),
 (304, 'Community scheme', 'Waste heat', 'Waste heat', 'N/A', 3, 0, 100, 'None', 1, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1, 0, 0, 0, 0),
-(305, 'Community scheme', 'Geothermal', 'Geothermal', 'N/A', 3, 0, 100, 'None', 1, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1, 0, 0, 0, 0);
+(305, 'Community scheme', 'Geothermal', 'Geothermal', 'N/A', 3, 0, 100, 'None', 1, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1, 0, 0, 0, 0),
+(907, 'Water heating only', 'Gas', 'Water heater', 'Single-point gas water heater', 0, 0, 70, 'None', 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1),
+(908, 'Water heating only', 'Gas', 'Water heater', 'Multi-point gas water heater', 0, 0, 65, 'None', 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1),
+(911, 'Water heating only', 'Gas', 'Boiler/circulator', 'Gas boiler/circulator for water heating only', 0, 0, 65, 'None', 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1),
+(912, 'Water heating only', 'Oil', 'Boiler/circulator', 'Oil boiler/circulator for water heating only', 0, 0, 70, 'None', 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1),
+(913, 'Water heating only', 'House coal', 'Boiler/circulator', 'Solid fuel boiler/circulator for water heating only', 0, 0, 55, 'None', 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1);
 UPDATE [991 RdSAP2009-SAP_HeatingSystems] SET [Responsiveness] = 0 WHERE [BoilerOptions] = 'Old (large volume) storage htrs';
 UPDATE [991 RdSAP2009-SAP_HeatingSystems] SET [Responsiveness] = 0.2 WHERE [BoilerOptions] = 'Slimline storage htrs';
 UPDATE [991 RdSAP2009-SAP_HeatingSystems] SET [Responsiveness] = 0.2 WHERE [BoilerOptions] = 'Convector storage htrs';
