@@ -7,7 +7,8 @@ Imports RdSAP2009_991
 ''' registry settings the library reads, then reads one property from the host tables (Project,
 ''' Energy with its envelopes and openings, or the RdSAP survey in RdSAP1-3) through the library and
 ''' prints what it read; a SAP dwelling or an RdSAP survey is rated and its results saved to the
-''' host tables, and for a SAP dwelling its DER, TER, FEE and heat demand are printed.
+''' host tables, and for a SAP dwelling its DER, TER, FEE and heat demand are printed, for a survey
+''' its energy banding and heat demand.
 ''' Usage: Host PropertyCode OutputFolder [SQLServer [SQLDatabase]]
 ''' The set-up jobs take a sample file in place of the property and folder: "Host products
 ''' pcdf2009.dat" updates the product tables, "Host definitions ExternalDefinitions.xml" imports
@@ -77,8 +78,9 @@ Module Program
 
     ''' <summary>
     ''' Reads the RdSAP survey from RdSAP1, RdSAP2 and RdSAP3 (a reader each, open at once), rates
-    ''' it with CalculateRDSAP2009, prints the rating and the main elements, and saves the survey
-    ''' (with its results and derived values) and the calculation back with the Format* output.
+    ''' it with CalculateRDSAP2009, prints the rating and the main elements, saves the survey (with
+    ''' its results and derived values) and the calculation back with the Format* output, then
+    ''' prints its energy banding and heat demand.
     ''' </summary>
     Function RateSurvey(ByVal objCalc As RdSAP2009Calculations, ByVal lngPropertyCode As Long, ByVal strWhere As String) As Integer
         Dim objHost As New SAP2009sqlInterface
@@ -114,6 +116,18 @@ Module Program
         objHost.sqlCloseConnection2()
         objHost.sqlCloseConnection()
         SaveResults(objCalc, objEnergy, objResults, strWhere)
+
+        ' The EPC's element descriptions and ratings, and the RHI heat demand with the savings of
+        ' loft, cavity and solid wall insulation.
+        Dim objBanding As New SAP2009Calculations.SAP2009EnergyBanding
+        objCalc.RDCalculateEnergyBanding(objSurvey, objEnergy, objResults, objBanding)
+        Console.WriteLine("Walls: {0} ({1}/5); roof: {2} ({3}/5); windows: {4} ({5}/5)", objBanding.RdWallsDescription(0), objBanding.RdWallsCostRating(0),
+                          objBanding.RdRoofDescription(0), objBanding.RdRoofCostRating(0), objBanding.WindowsDescription, objBanding.WindowsCostRating)
+        Console.WriteLine("Main heating: {0} ({1}/5); hot water: {2} ({3}/5)", objBanding.MHDescription, objBanding.MHCostRating, objBanding.HWDescription, objBanding.HWCostRating)
+        Dim objDemand As New SAP2009Calculations.SAP2009HeatDemand
+        objCalc.RDCalculateHeatDemand(objSurvey, Nothing, Nothing, Nothing, New SAP2009Calculations.SAP2009Improvements, objDemand)
+        Console.WriteLine("Heat demand: space {0:0} kWh, water {1:0} kWh a year; saved by loft {2:0}, cavity {3:0}, solid wall insulation {4:0}",
+                          objDemand.RHISpaceHeating, objDemand.RHIWaterHeating, objDemand.RHISpaceHeating_LoftOnly, objDemand.RHISpaceHeating_CavityOnly, objDemand.RHISpaceHeating_SolidOnly)
         Return 0
     End Function
 
