@@ -707,6 +707,19 @@ Partial Public Class RdSAPConversionTests
         Assert.Equal(100.0, objData.SolarHeatingStorageVolume)
         Assert.True(objData.SolarHeatingHeatPumpPresent)
 
+        ' A log boiler put in by the improvements in place of storage heaters and a dual immersion
+        ' heats the water in winter; the dual immersion stays for the summer.
+        objCalc.sqlOpenConnection()
+        objCalc.sqlExecuteCommand("DELETE FROM [991 RdSAP2009-Product_MH_SolidFuel_I] WHERE BoilerCode = 691001")
+        objCalc.sqlAppend("991 RdSAP2009-Product_MH_SolidFuel_I", "BoilerCode, Brand, Model, Version, Efficiency, FanAssistance, MainType", "691001, 'Log', 'Boiler', '1', 65, 'No', 'Regular'")
+        objCalc.sqlCloseConnection()
+        re = Flat()
+        Assert.True(objCalc.InstallBiomassBoiler(re, True))
+        objData = Converted(re)
+        Assert.Equal("From main heating system", objData.HotWaterHeatingType)
+        Assert.True(objData.SummerImmersionPresent)
+        Assert.Equal("Dual", objData.SummerImmersionType)
+
         ' Waste water heat recovery with the rooms that have a mixer shower; flue gas heat recovery
         ' of the main boiler.
         re = House()
