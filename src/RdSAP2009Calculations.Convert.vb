@@ -34,10 +34,15 @@ Partial Public Class RdSAP2009Calculations
         If fOK Then
             objData = InitEnergyData()
             RDConvertGeneral(objRdData, objData)
-            RDConvertMainProperty(objRdData, objData)
+            RDConvertBuildingParts(objRdData, objData)
             RDConvertMainHeating(objRdData, objData)
             RDConvertWaterHeating(objRdData, objData)
             RDConvertVentilation(objRdData, objData)
+            RDConvertRenewables(objRdData, objData)
+            ' The energy banding reads the net areas of roofs and floors too.
+            For i As Integer = 1 To intEnvCount
+                If objData.Envelopes(i).AreaNet = 0 Then objData.Envelopes(i).AreaNet = objData.Envelopes(i).Area
+            Next
             ' Slot 0 was never filled. The index fields keep counting from 1 until RDAdjustIndexes.
             RDDeleteEnvelope(objData, 0)
         End If
@@ -147,225 +152,134 @@ Partial Public Class RdSAP2009Calculations
     End Sub
 
     ''' <summary>
-    ''' The main building part: its storeys (converted to internal dimensions if measured
-    ''' externally), walls, roof, ground and exposed floors, typical windows and the doors, with the
-    ''' living area from the room count (Table S16).
-    ''' </summary>
-    Private Sub RDConvertMainProperty(ByRef objRdData As RdSAP2009Data, ByRef objData As SAP2009Data)
-        Dim astrStorey() As String = {"Ground Floor", "First Floor", "Second Floor", "Third Floor", "Fourth Floor", "Fifth Floor", "Sixth Floor", "Seventh Floor"}
-        Dim aintFloorIndex(7) As Integer
-        Dim adblLivingAreaFraction() As Double = {0.75, 0.5, 0.3, 0.25, 0.21, 0.18, 0.16, 0.14, 0.13, 0.12, 0.11, 0.1, 0.1, 0.09, 0.09}
-        Dim dblTFA As Double = 0
-        Dim dblPratio As Double
-        Dim dblAratio As Double
-        Dim dblWallThickness As Double
-        Dim dblGrossWallArea As Double = 0
-        Dim dblRoofArea As Double = 0
-        Dim dblWindowArea As Double
-        Dim dblWindowArea1 As Double
-        Dim dblWindowArea2 As Double
-        Dim dblDoorArea As Double
-        Dim dblU As Double
-        Dim strFloorType As String = Nothing
-        Dim i As Integer
-
-        With objRdData
-            Dim adblArea() As Double = {.GroundFloorArea, .FirstFloorArea, .SecondFloorArea, .ThirdFloorArea, .FourthFloorArea, .FifthFloorArea, .SixthFloorArea, .SeventhFloorArea}
-            Dim adblHeight() As Double = {.GroundFloorHeight, .FirstFloorHeight, .SecondFloorHeight, .ThirdFloorHeight, .FourthFloorHeight, .FifthFloorHeight, .SixthFloorHeight, .SeventhFloorHeight}
-            Dim adblPerimeter() As Double = {.GroundFloorPerimeter, .FirstFloorPerimeter, .SecondFloorPerimeter, .ThirdFloorPerimeter, .FourthFloorPerimeter, .FifthFloorPerimeter, .SixthFloorPerimeter, .SeventhFloorPerimeter}
-
-            ' Table S3 when the thickness was not measured.
-            dblWallThickness = CDbl(IIf(.WallThicknessKnownMain, .WallThicknessMain, RDCalculateWallThickness(.Region, .AgeBandMain, .WallConstructionMain, .WallInsulationMain)))
-
-            ' S3.6: the storey height is the room height, plus 0.25 m above the lowest storey. The
-            ' gross wall area is the internal heat loss perimeter times the storey height.
-            For i = 0 To 7
-                RDAddInternalFloor(objData, aintFloorIndex(i), astrStorey(i) & " (Main Property)", i, .NoOfStoreys, adblArea(i), adblHeight(i) + CDbl(IIf(i = 0, 0, 0.25)), adblPerimeter(i))
-                RDConvertToInternalDimensions(objData, objRdData, i, .NoOfStoreys, dblTFA, dblPratio, dblAratio, dblWallThickness, adblPerimeter(i), adblArea(i))
-                If aintFloorIndex(i) > 0 Then
-                    dblGrossWallArea += objData.Envelopes(aintFloorIndex(i)).Perimeter * objData.Envelopes(aintFloorIndex(i)).Height
-                    ' S3.8: the roof area is the greatest of the floor areas.
-                    dblRoofArea = Math.Max(dblRoofArea, objData.Envelopes(aintFloorIndex(i)).Area)
-                End If
-            Next
-        End With
-        intGroundFloorIndex = aintFloorIndex(0)
-        intFirstFloorIndex = aintFloorIndex(1)
-        intSecondFloorIndex = aintFloorIndex(2)
-        intThirdFloorIndex = aintFloorIndex(3)
-        intFourthFloorIndex = aintFloorIndex(4)
-        intFifthFloorIndex = aintFloorIndex(5)
-        intSixthFloorIndex = aintFloorIndex(6)
-        intSeventhFloorIndex = aintFloorIndex(7)
-
-        ' The lowest floor: its U-value (BS EN ISO 13370 on the internal area and perimeter, or
-        ' Table S12), the suspended floor type the infiltration reads, and its envelope type.
-        With objData.Envelopes(intGroundFloorIndex)
-            RDCalculateGroundFloorValues(objRdData.Region, objRdData.AgeBandMain, objRdData.GroundFloorType, objRdData.GroundFloorConstruction, objRdData.GroundFloorInsulation,
-                                         objRdData.GroundFloorInsulationThickness, .Area, .Perimeter, dblWallThickness, dblU, strFloorType, objRdData._GroundFloorInsulationThicknessAssumed)
-            If objRdData.GroundFloorUValueKnown Then dblU = objRdData.GroundFloorUValue
-            objRdData.GroundFloorUValue = dblU
-            objData.FloorType = strFloorType
-            .UValue = dblU
-            .EnvelopeTypeCode = RDGetFloorEnvelopeType(objRdData.GroundFloorType)
-        End With
-
-        ' S3.11: an upper storey larger than the one below has the difference as exposed floor.
-        If objRdData.ExposedFloorLevel >= 1 And objRdData.ExposedFloorLevel <= 7 And objRdData.ExposedFloorType <> s_NA Then
-            Dim objEnv As New SAP2009Data_Envelopes
-            objEnv.Area = objData.Envelopes(aintFloorIndex(objRdData.ExposedFloorLevel)).Area - objData.Envelopes(aintFloorIndex(objRdData.ExposedFloorLevel - 1)).Area
-            If objEnv.Area > 0 Then
-                RDCalculateGroundFloorValues(objRdData.Region, objRdData.AgeBandMain, objRdData.ExposedFloorType, Nothing, objRdData.ExposedFloorInsulation, Nothing, objEnv.Area, 0, dblWallThickness, dblU, Nothing, Nothing)
-                If Not objRdData.ExposedFloorUValueKnown Then objRdData.ExposedFloorUValue = dblU
-                objEnv.EnvelopeTypeCode = sapEnvelopeType.sapEnvelopeType_ExposedFloor
-                objEnv.Name = "Exposed Floor (Main Property)"
-                objEnv.Storey = objRdData.ExposedFloorLevel
-                objEnv.UValue = objRdData.ExposedFloorUValue
-                RDAddEnvelope(objData, objEnv)
-                intExposedFloorIndex = intEnvCount
-            End If
-        End If
-
-        RDAddExternalWall(objData, intWall1Index, "Walls (Main Property)", objRdData.Region, objRdData.AgeBandMain, objRdData.WallConstructionMain, objRdData.WallInsulationMain,
-                          objRdData.WallUValueKnownMain, objRdData.WallUValueMain, objRdData.WallInsulationThicknessMain, dblWallThickness, objRdData.WallDryLiningPresentMain)
-        objRdData.WallUValueMain = objData.Envelopes(intWall1Index).UValue
-
-        ' The roof U-value is kept in the survey for the energy banding, also with a dwelling above.
-        objRdData._RoofArea = dblRoofArea
-        If Not objRdData.RoofUValueKnownMain Then
-            objRdData.RoofUValueMain = RDCalculateRoofUValue(False, Nothing, objRdData.RoofConstructionMain, objRdData.RoofInsulationTypeMain, objRdData.RoofInsulationThicknessMain,
-                                                             objRdData.AgeBandMain, objRdData.Region, objRdData.RoofInsulationExtraMain)
-        End If
-        If RDIsRoofExposed(objRdData.RoofConstructionMain) Then RdAddRoof(objData, intRoof1Index, "Roof (Main Property)", dblRoofArea, objRdData.RoofUValueMain)
-
-        ' S3.7: doors of 1.85 m² in the main part; windows from Table S4 (25% less or more than
-        ' typical), split by the multiple glazed percentage and limited to 90% of the facade.
-        dblDoorArea = objRdData.NoOfDoors * 1.85
-        If objRdData.WindowAreaMain = "Typical" Or objRdData.WindowAreaMain = "Less than Typical" Or objRdData.WindowAreaMain = "Greater than Typical" Then
-            dblWindowArea = RDCalculateWindowArea(objRdData.DwellingType1, objRdData.AgeBandMain, dblTFA)
-            If objRdData.WindowAreaMain = "Less than Typical" Then dblWindowArea *= 0.75
-            If objRdData.WindowAreaMain = "Greater than Typical" Then dblWindowArea *= 1.25
-            dblWindowArea1 = dblWindowArea * CDbl(IIf(objRdData.DoubleGlazingPercentageMain > 0, objRdData.DoubleGlazingPercentageMain, 100)) / 100
-            dblWindowArea2 = dblWindowArea - dblWindowArea1
-            RDAdjustWindowArea(dblWindowArea, dblGrossWallArea - dblDoorArea, objRdData.DoubleGlazingPercentageMain, dblWindowArea1, dblWindowArea2)
-
-            If objRdData.DoubleGlazingPercentageMain > 0 Then
-                RDAddTypicalWindow(objData, intWindow1Index, "Windows (Main Property)", RDGetMultipleGlazingType(objRdData), objRdData, dblWindowArea1)
-            Else
-                RDAddTypicalWindow(objData, intWindow1Index, "Windows (Main Property)", RDGetSingleGlazingType(objRdData), objRdData, dblWindowArea1)
-            End If
-            If dblWindowArea2 > 0 Then RDAddTypicalWindow(objData, intWindow2Index, "Single Glazed Windows (Main Property)", RDGetSingleGlazingType(objRdData), objRdData, dblWindowArea2)
-        End If
-
-        ' Table S15: uninsulated doors 3.0 (2.0 in age band K), insulated doors as given.
-        If objRdData.NoOfDoors > objRdData.NoOfInsulatedDoors Then
-            RDAddWindowConservatory(objData, intDoorIndex, sapOpeningType.sapOpeningType_DoorSolidWooden, "Doors (Main Property)", lngOrientationUnknown, lngGlazingCodeWoodenDoor,
-                                    CDbl(IIf(objRdData.AgeBandMain = "K", 2.0, 3.0)), 0, (objRdData.NoOfDoors - objRdData.NoOfInsulatedDoors) * 1.85)
-        End If
-        If objRdData.NoOfInsulatedDoors > 0 Then
-            RDAddWindowConservatory(objData, intInsulatedDoorIndex, sapOpeningType.sapOpeningType_DoorSolidWooden, "Insulated Doors (Main Property)", lngOrientationUnknown, lngGlazingCodeWoodenDoor,
-                                    objRdData.DoorsUValue, 0, objRdData.NoOfInsulatedDoors * 1.85)
-        End If
-
-        ' Openings are not attached to an envelope, so the wall carries its net area itself.
-        With objData.Envelopes(intWall1Index)
-            .AreaGross = dblGrossWallArea
-            .AreaNet = dblGrossWallArea - dblWindowArea1 - dblWindowArea2 - dblDoorArea
-            .Area = .AreaNet
-        End With
-
-        objData.LivingRoomArea = dblTFA * adblLivingAreaFraction(Math.Min(Math.Max(objRdData.NoOfRooms, 1), 15) - 1)
-    End Sub
-
-    ''' <summary>
-    ''' The envelope type of the lowest floor of a building part by its RdSAP floor type.
-    ''' </summary>
-    Private Function RDGetFloorEnvelopeType(ByVal strGroundFloorType As String) As sapEnvelopeType
-        Select Case strGroundFloorType
-            Case "Ground Floor" : Return sapEnvelopeType.sapEnvelopeType_GroundFloor
-            Case "Another Dwelling Below" : Return sapEnvelopeType.sapEnvelopeType_PartyFloor
-            Case "Same Dwelling Below" : Return sapEnvelopeType.sapEnvelopeType_InternalFloor
-            Case Else : Return sapEnvelopeType.sapEnvelopeType_ExposedFloor
-        End Select
-    End Function
-
-    ''' <summary>
-    ''' The window type letter (as RDAddWindowNonTypical reads them) of the multiple glazing: the
-    ''' installation date band of double glazing, D for secondary and F for triple glazing.
-    ''' </summary>
-    Private Function RDGetMultipleGlazingType(ByVal objRdData As RdSAP2009Data) As String
-        Select Case objRdData.DoubleGlazingTypeMain
-            Case "Secondary" : Return "D"
-            Case "Triple" : Return "F"
-            Case Else : Return Left(objRdData.DoubleGlazingInstalledMain, 1)
-        End Select
-    End Function
-
-    ''' <summary>
-    ''' Single glazing, or secondary glazing where the improvement applies it.
-    ''' </summary>
-    Private Function RDGetSingleGlazingType(ByVal objRdData As RdSAP2009Data) As String
-        Return CStr(IIf(objRdData.ApplySecondaryGlazing, "D", "E"))
-    End Function
-
-    ''' <summary>
-    ''' A typical window with the Table S14 U- and g-values of its type letter, or the known values
-    ''' of the multiple glazing.
-    ''' </summary>
-    Private Sub RDAddTypicalWindow(ByRef objData As SAP2009Data, ByRef intWindowIndex As Integer, ByVal strName As String, ByVal strWindowType As String,
-                                   ByVal objRdData As RdSAP2009Data, ByVal dblArea As Double)
-        Dim lngGlazingCode As Long = lngGlazingCodeDoubleGlazedUPVC
-        Dim dblUValue As Double = 3.1
-        Dim dblGValue As Double = 0.76
-
-        Select Case strWindowType
-            Case "B" : dblUValue = 2.0 : dblGValue = REFERENCE_WINDOW_GVALUE
-            Case "D" : lngGlazingCode = lngGlazingCodeSecondaryGlazedUPVC : dblUValue = 2.4
-            Case "E" : lngGlazingCode = lngGlazingCodeSingleGlazedWood : dblUValue = 4.8 : dblGValue = 0.85
-            Case "F" : lngGlazingCode = lngGlazingCodeTripleGlazedUPVC : dblUValue = 1.8 : dblGValue = 0.68
-        End Select
-        If objRdData.DoubleGlazingValuesKnown And strWindowType = RDGetMultipleGlazingType(objRdData) And objRdData.DoubleGlazingPercentageMain > 0 Then
-            dblUValue = objRdData.DoubleGlazingUValue
-            dblGValue = objRdData.DoubleGlazingGValue
-        End If
-        RDAddWindowTypical(objData, intWindowIndex, strName, lngGlazingCode, dblUValue, dblGValue, objRdData.DoubleGlazingSource, dblArea)
-    End Sub
-
-    ''' <summary>
-    ''' Main heating system 1 from the Table 4a/4b system the survey names (its row gives the group,
-    ''' wet system and oil pump) or a product database boiler, with its controls, pump and boiler
-    ''' interlock, and the electricity tariff. No main heating is taken as portable electric heaters.
+    ''' Main heating: system 1 and, where the survey has one, system 2 (heating the whole dwelling
+    ''' with system 1 or separate parts of it, its fraction the share of the floor area it serves, or
+    ''' hot water only), or a community scheme; the electricity tariff (S12, unless an improvement
+    ''' run sets it); the secondary system as recorded, or assumed as portable electric heaters where
+    ''' habitable rooms are unheated or the main system is off-peak storage or slab underfloor
+    ''' heating.
     ''' </summary>
     Private Sub RDConvertMainHeating(ByVal objRdData As RdSAP2009Data, ByRef objData As SAP2009Data)
+        Dim objSystem2 As New SAP2009Data
+        Dim objValue As Object = Nothing
+
+        With objData
+            .NoOfHeatingSystems = HeatingSystem_Single
+            RDConvertHeatingSystem(objRdData, 1, objData)
+            If RDIsCommunity(objRdData.PrimaryHeatingType1) Then
+                RDConvertCommunityHeating(objRdData, objData)
+            ElseIf objRdData.PrimaryHeatingType1_2 <> Nothing And objRdData.PrimaryHeatingType1_2 <> "None" Then
+                RDConvertHeatingSystem(objRdData, 2, objSystem2)
+                .NoOfHeatingSystems = If(objRdData.HeatingSeparate, HeatingSystem_Separate, HeatingSystem_WholeHouse)
+                .BoilerFraction2 = If(objRdData.BoilerDHWOnly_2, 0, objRdData.BoilerFraction_2)
+                .BoilerDHWOnly2 = objRdData.BoilerDHWOnly_2
+                .PrimaryHeatingFuel2 = objSystem2.PrimaryHeatingFuel
+                .FuelCodePrimary2 = objSystem2.FuelCodePrimary
+                .BoilerSelect2 = objSystem2.BoilerSelect
+                .BoilerCode2 = objSystem2.BoilerCode
+                .BoilerMainType2 = objSystem2.BoilerMainType
+                .BoilerType2 = objSystem2.BoilerType
+                .BoilerOptions2 = objSystem2.BoilerOptions
+                .HeatingCodePrimary2 = objSystem2.HeatingCodePrimary
+                .BoilerEfficiency2 = objSystem2.BoilerEfficiency
+                .BoilerEfficiencySummer2 = objSystem2.BoilerEfficiencySummer
+                .BoilerECase2 = objSystem2.BoilerECase
+                .BoilerEWater2 = objSystem2.BoilerEWater
+                .PrimaryHeatingGroup2 = objSystem2.PrimaryHeatingGroup
+                .HeatingSystemControlType2 = objSystem2.HeatingSystemControlType
+                .HeatingCodeControls2 = objSystem2.HeatingCodeControls
+                .EmitterType2 = objSystem2.EmitterType
+                .FlueType2 = objSystem2.FlueType
+                .FanAssistedPresent2 = objSystem2.FanAssistedPresent
+                .WarmAirPresent2 = objSystem2.WarmAirPresent
+                .PumpType2 = objSystem2.PumpType
+                .OilPumpType2 = objSystem2.OilPumpType
+                .FGHRSPresent2 = objSystem2.FGHRSPresent1
+                .FGHRSCode2 = objSystem2.FGHRSCode1
+                .FGHRSCloseCoupledStore2 = objSystem2.FGHRSCloseCoupledStore1
+                .FGHRSPVPresent2 = objSystem2.FGHRSPVPresent1
+                .FGHRSPVPower2 = objSystem2.FGHRSPVPower1
+                .FGHRSPVOrientation2 = objSystem2.FGHRSPVOrientation1
+                .FGHRSPVAngle2 = objSystem2.FGHRSPVAngle1
+                .FGHRSPVShading2 = objSystem2.FGHRSPVShading1
+                ._FGHRSIllustrative2 = objRdData._FGHRSIllustrative2
+            End If
+            ._FGHRSIllustrative1 = objRdData._FGHRSIllustrative1
+
+            ' Improvement runs may set the tariff themselves.
+            If strElectricityTariff <> Nothing Then
+                .ElectricityTariff = strElectricityTariff
+            Else
+                .ElectricityTariff = RDGetElectricityTariff(objRdData.MeterType, objRdData.BoilerSelect, objRdData.PrimaryHeatingType3, objRdData.PrimaryHeatingType4,
+                                                           objRdData.BoilerSelect_2, objRdData.PrimaryHeatingType3_2, objRdData.PrimaryHeatingType4_2, RDGetHeatSource(objRdData))
+            End If
+            If .FuelCodePrimary = 0 Then .FuelCodePrimary = RDGetFuelCodePrimary(objRdData.MeterType, .PrimaryHeatingFuel)
+
+            ' The secondary system as recorded; its efficiency comes from Table 4a by its code.
+            .SecondaryHeatingType = objRdData.SecondaryHeatingType1
+            .SecondaryHeatingSubType = objRdData.SecondaryHeatingType2
+            .HeatingCodeSecondary = objRdData.HeatingCodeSecondary
+            .FuelCodeSecondary = objRdData.FuelCodeSecondary
+            .GasFireSelect = "SAP 2009 Table 4a"
+            If IsSecondaryHeatingAssumed(objRdData.NoOfRooms, objRdData.NoOfHeatedRooms, objRdData.PrimaryHeatingType1, objRdData.PrimaryHeatingType3,
+                                         objRdData.PrimaryHeatingType4, objRdData.SecondaryHeatingType1) Then
+                .SecondaryHeatingType = "Electricity"
+                .SecondaryHeatingSubType = "Portable electric htrs"
+                .HeatingCodeSecondary = 693
+                .FuelCodeSecondary = 30
+            End If
+            If .HeatingCodeSecondary = 0 And .SecondaryHeatingType <> Nothing And .SecondaryHeatingType <> "None" AndAlso
+               sqlFindField("991 RdSAP2009-SAP_HeatingSystems", "HeatingCode", objValue, "PrimaryHeatingFuel = " & sqlText(.SecondaryHeatingType) &
+                            " AND BoilerOptions = " & sqlText(.SecondaryHeatingSubType) & " AND [Group] = 6", Nothing) Then
+                .HeatingCodeSecondary = NullToLong(objValue, 0)
+            End If
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' Main heating system intSystem (1 or 2) into the system 1 fields of objSystem: the Table
+    ''' 4a/4b system the survey names (its row gives the code, group, wet system and oil pump) or a
+    ''' product database boiler, heat pump or micro-CHP, with its controls, emitters, flue, pump and
+    ''' flue gas heat recovery. No main heating is taken as portable electric heaters.
+    ''' </summary>
+    Private Sub RDConvertHeatingSystem(ByVal objRdData As RdSAP2009Data, ByVal intSystem As Integer, ByRef objSystem As SAP2009Data)
         Dim dr As SqlDataReader = Nothing
         Dim objValue As Object = Nothing
         Dim strWhere As String
         Dim fWetSystem As Boolean = False
         Dim fOilPump As Boolean = False
 
-        With objData
-            .NoOfHeatingSystems = HeatingSystem_Single
-            .PrimaryHeatingType = objRdData.PrimaryHeatingType1
-            .PrimaryHeatingFuel = objRdData.PrimaryHeatingType2
-            .FuelCodePrimary = objRdData.FuelCodePrimary
-            .BoilerSelect = objRdData.BoilerSelect
-            .BoilerCode = objRdData.BoilerCode
-            .BoilerMainType = objRdData._MainType
-            .BoilerType = objRdData.PrimaryHeatingType3
-            .BoilerOptions = objRdData.PrimaryHeatingType4
-            .HeatingCodePrimary = objRdData.HeatingCodePrimary
-            .BoilerEfficiency = objRdData.BoilerEfficiency
-            .BoilerECase = objRdData._BoilerECase
-            .BoilerEWater = objRdData._BoilerEWater
-            .PrimaryHeatingGroup = objRdData.PrimaryHeatingGroup
-            .HeatingSystemControlType = objRdData.PrimaryHeatingControlType
-            .HeatingCodeControls = objRdData.HeatingCodeControls
-            .EmitterType = objRdData.PrimaryHeatingEmitterType
-            .FlueType = objRdData.FlueType
-            .FanAssistedPresent = objRdData.FanAssistedPresent Or objRdData.AutoFanAssisted
-            .WarmAirPresent = objRdData.NoOfWarmAir > 0
+        objRdData.pSelectedIndex = intSystem
+        With objSystem
+            .PrimaryHeatingType = objRdData.pPrimaryHeatingType1
+            .PrimaryHeatingFuel = objRdData.pPrimaryHeatingType2
+            .FuelCodePrimary = objRdData.pFuelCodePrimary
+            .BoilerSelect = objRdData.pBoilerSelect
+            .BoilerCode = objRdData.pBoilerCode
+            .BoilerMainType = objRdData.p_MainType
+            .BoilerType = objRdData.pPrimaryHeatingType3
+            .BoilerOptions = objRdData.pPrimaryHeatingType4
+            .HeatingCodePrimary = objRdData.pHeatingCodePrimary
+            .BoilerEfficiency = objRdData.pBoilerEfficiency
+            .BoilerECase = objRdData.p_BoilerECase
+            .BoilerEWater = objRdData.p_BoilerEWater
+            .PrimaryHeatingGroup = objRdData.pPrimaryHeatingGroup
+            .HeatingSystemControlType = objRdData.pPrimaryHeatingControlType
+            .HeatingCodeControls = objRdData.pHeatingCodeControls
+            .EmitterType = objRdData.pPrimaryHeatingEmitterType
+            .FlueType = objRdData.pFlueType
+            .FanAssistedPresent = objRdData.pFanAssistedPresent Or objRdData.pAutoFanAssisted
+            .WarmAirPresent = objRdData.pNoOfWarmAir > 0
+            .FGHRSPresent1 = objRdData.pFGHRSPresent
+            .FGHRSCode1 = objRdData.pFGHRSCode
+            .FGHRSCloseCoupledStore1 = objRdData.pFGHRSCloseCoupledStore
+            .FGHRSPVPresent1 = objRdData.pFGHRSPVPresent
+            .FGHRSPVPower1 = objRdData.pFGHRSPVPower
+            .FGHRSPVOrientation1 = objRdData.pFGHRSPVOrientation
+            .FGHRSPVAngle1 = objRdData.pFGHRSPVAngle
+            .FGHRSPVShading1 = objRdData.pFGHRSPVShading
 
-            If objRdData.PrimaryHeatingType1 = "None" Then
+            If objRdData.pPrimaryHeatingType1 = "None" Then
                 ' No main heating: portable electric heaters without thermostatic control.
                 .PrimaryHeatingType = "Individual heating system"
                 .PrimaryHeatingFuel = "Electricity"
@@ -379,6 +293,7 @@ Partial Public Class RdSAP2009Calculations
                 .HeatingSystemControlType = "No thermostatic control of room temperature"
                 .HeatingCodeControls = 2601
             End If
+            If RDIsCommunity(objRdData.pPrimaryHeatingType1) Then Exit Sub
 
             If IsBoilerEfficiencySourceDatabase(.BoilerSelect) Then
                 ' A product database boiler heats water through radiators; an oil one has its pump.
@@ -398,6 +313,8 @@ Partial Public Class RdSAP2009Calculations
                 If sqlOpenDR(dr, "991 RdSAP2009-SAP_HeatingSystems", Nothing, strWhere, Nothing, 0, 1) Then
                     .HeatingCodePrimary = NullToLong(dr("HeatingCode"), 0)
                     .PrimaryHeatingGroup = NullToInt(dr("Group"), .PrimaryHeatingGroup)
+                    ' The energy banding rates the system on its efficiency.
+                    If .BoilerEfficiency <= 0 Then .BoilerEfficiency = NullToDouble(dr("EfficiencyWinter"), 0)
                     fWetSystem = CBool(dr("WetSystem"))
                     fOilPump = CBool(dr("OilPump"))
                 End If
@@ -407,51 +324,124 @@ Partial Public Class RdSAP2009Calculations
             ' Table 5a/4f: the central heating pump (and an oil boiler's pump) in heated space.
             If fWetSystem Then .PumpType = "Heated Space"
             If fOilPump Then .OilPumpType = "Heated Space"
+        End With
+    End Sub
 
-            ' Improvement runs may set the tariff themselves.
-            If strElectricityTariff <> Nothing Then
-                .ElectricityTariff = strElectricityTariff
-            Else
-                .ElectricityTariff = RDGetElectricityTariff(objRdData.MeterType, objRdData.BoilerSelect, objRdData.PrimaryHeatingType3, objRdData.PrimaryHeatingType4,
-                                                           objRdData.BoilerSelect_2, objRdData.PrimaryHeatingType3_2, objRdData.PrimaryHeatingType4_2, objRdData._HeatSource)
+    ''' <summary>
+    ''' A community scheme (S10): its heat from boilers of the scheme's fuel, from CHP (its fuel,
+    ''' efficiencies and fraction as surveyed) with boilers for the rest, from a heat pump, waste heat
+    ''' or geothermal heat, at the Table 4a efficiencies where the survey gives none (boilers 80%,
+    ''' heat pump 300%, CHP 50% heat and 25% electricity on 35% of the heat); its charging and
+    ''' controls (Table 4c(3)), and the loss of its distribution system (Table 12c, unknown if not
+    ''' surveyed).
+    ''' </summary>
+    Private Sub RDConvertCommunityHeating(ByVal objRdData As RdSAP2009Data, ByRef objData As SAP2009Data)
+        Dim objValue As Object = Nothing
+        Dim dblCHPFraction As Double = CDbl(IIf(objRdData.CHPfraction > 0, objRdData.CHPfraction, 0.35))
+
+        With objData
+            .PrimaryHeatingType = "Community scheme"
+            .PrimaryHeatingGroup = 3
+            .BoilerSelect = BOILER_SOURCE_LIST
+            .CommunityHeatingControlType = objRdData.PrimaryHeatingControlType
+            .CommunityHeatingControlCode = objRdData.HeatingCodeControls
+            .MainsDistributionType = CStr(IIf(objRdData.MainsDistributionType = Nothing Or objRdData.MainsDistributionType = s_NA, DistributionLossSource_Unknown, objRdData.MainsDistributionType))
+            RDSetCommunitySource(objData, 2, HeatSource_None, Nothing, 0, 0)
+            Select Case objRdData.PrimaryHeatingType1
+                Case "Community scheme - CHP"
+                    RDSetCommunitySource(objData, 1, HeatSource_CHP, objRdData.CHPFuel, CDbl(IIf(objRdData.CHPHeatEfficiency > 0, objRdData.CHPHeatEfficiency, 50)), dblCHPFraction)
+                    .CHPElectricalEfficiency1 = CDbl(IIf(objRdData.CHPElectricalEfficiency > 0, objRdData.CHPElectricalEfficiency, 25))
+                    RDSetCommunitySource(objData, 2, HeatSource_Boilers, objRdData.PrimaryHeatingType2, 80, 1 - dblCHPFraction)
+                Case "Community scheme - heat pump"
+                    RDSetCommunitySource(objData, 1, HeatSource_HeatPump, "Electricity", 300, 1)
+                Case "Community scheme - waste heat"
+                    RDSetCommunitySource(objData, 1, HeatSource_WasteHeat, "Waste heat from power stations", 100, 1)
+                Case "Community scheme - geothermal"
+                    RDSetCommunitySource(objData, 1, HeatSource_Geothermal, "Geothermal heat source", 100, 1)
+                Case Else
+                    RDSetCommunitySource(objData, 1, HeatSource_Boilers, objRdData.PrimaryHeatingType2, 80, 1)
+            End Select
+            .BoilerType = .CommunityHeatingSource1
+            .BoilerOptions = s_NA
+            .PrimaryHeatingFuel = .CommunityHeatingFuel1
+            .FuelCodePrimary = .CommunityFuelCode1
+            If sqlFindField("991 RdSAP2009-SAP_HeatingSystems", "HeatingCode", objValue, "PrimaryHeatingType = " & sqlText(.PrimaryHeatingType) &
+                            " AND BoilerType = " & sqlText(.BoilerType), Nothing) Then
+                .HeatingCodePrimary = NullToLong(objValue, 0)
             End If
-            If .FuelCodePrimary = 0 Then .FuelCodePrimary = RDGetFuelCodePrimary(objRdData.MeterType, .PrimaryHeatingFuel)
+        End With
+    End Sub
 
-            ' The secondary system as recorded; its efficiency comes from Table 4a by its code.
-            .SecondaryHeatingType = objRdData.SecondaryHeatingType1
-            .SecondaryHeatingSubType = objRdData.SecondaryHeatingType2
-            .HeatingCodeSecondary = objRdData.HeatingCodeSecondary
-            .FuelCodeSecondary = objRdData.FuelCodeSecondary
-            .GasFireSelect = "SAP 2009 Table 4a"
-            If .HeatingCodeSecondary = 0 And .SecondaryHeatingType <> Nothing And .SecondaryHeatingType <> "None" AndAlso
-               sqlFindField("991 RdSAP2009-SAP_HeatingSystems", "HeatingCode", objValue, "PrimaryHeatingFuel = " & sqlText(.SecondaryHeatingType) &
-                            " AND BoilerOptions = " & sqlText(.SecondaryHeatingSubType) & " AND [Group] = 6", Nothing) Then
-                .HeatingCodeSecondary = NullToLong(objValue, 0)
+    Private Sub RDSetCommunitySource(ByRef objData As SAP2009Data, ByVal intSource As Integer, ByVal strSource As String, ByVal strFuel As String,
+                                     ByVal dblEfficiency As Double, ByVal dblFraction As Double)
+        With objData
+            If intSource = 1 Then
+                .CommunityHeatingSource1 = strSource : .CommunityHeatingFuel1 = strFuel : .CommunityFuelCode1 = GetFuelCodeCommunity(strFuel)
+                .CommunityHeatingEfficiency1 = dblEfficiency : .CommunityHeatingFraction1 = dblFraction
+            Else
+                .CommunityHeatingSource2 = strSource : .CommunityHeatingFuel2 = strFuel : .CommunityFuelCode2 = GetFuelCodeCommunity(strFuel)
+                .CommunityHeatingEfficiency2 = dblEfficiency : .CommunityHeatingFraction2 = dblFraction
             End If
         End With
     End Sub
 
     ''' <summary>
-    ''' Water heating as surveyed: from the main system (a combi, storage combi or CPSU by its
-    ''' type), an immersion (standard tariff unless the meter is off-peak) or none, which is taken
-    ''' as an electric immersion. The cylinder takes its Table S17 size and the surveyed insulation,
-    ''' or the Table S18 defaults when it could not be inspected. Then the boiler interlock.
+    ''' The heat source (Ground, Water or Air) of a product database heat pump among the main
+    ''' systems, which decides the tariff of an unknown meter.
+    ''' </summary>
+    Private Function RDGetHeatSource(ByVal objRdData As RdSAP2009Data) As String
+        Dim objValue As Object = Nothing
+
+        For intSystem As Integer = 1 To 2
+            objRdData.pSelectedIndex = intSystem
+            If IsBoilerEfficiencySourceDatabase_HeatPump(objRdData.pBoilerSelect) AndAlso
+               sqlFindField(GetBoilerDatabaseTableName(objRdData.pBoilerSelect), "HeatSource", objValue, "BoilerCode = " & objRdData.pBoilerCode, Nothing) Then
+                Return NullToZLS(objValue, Nothing)
+            End If
+        Next
+        Return objRdData._HeatSource
+    End Function
+
+    ''' <summary>
+    ''' Water heating as surveyed: from the main system (system 2 where it supplies hot water only;
+    ''' by its kind: a community scheme, heat pump or micro-CHP of the product database, a combi,
+    ''' storage combi, CPSU or electric CPSU, else through a cylinder; electric systems without a
+    ''' boiler by an immersion), an immersion (standard tariff unless the meter is off-peak), a
+    ''' community scheme for hot water only, any other heater as it is, or none, which is taken as
+    ''' an electric immersion. The cylinder takes its Table S17 size and the surveyed insulation, or
+    ''' the Table S18 defaults when it could not be inspected; a CPSU or storage combi its store.
+    ''' A dual immersion a solid fuel boiler replaced stays for the summer. Then solar water heating,
+    ''' waste water heat recovery and the boiler interlock.
     ''' </summary>
     Private Sub RDConvertWaterHeating(ByVal objRdData As RdSAP2009Data, ByRef objData As SAP2009Data)
         Dim strType As String = objRdData.WaterHeatingType
         Dim strInsulationType As String = objRdData.CylinderInsulationType
         Dim strInsulationThickness As String = objRdData.CylinderInsulationThickness
+        Dim fSecond As Boolean = IsMH_TwoHeatingSystems(objData.NoOfHeatingSystems) And objRdData.BoilerDHWOnly_2
         Dim dblVolume As Double
-        Dim fRoomThermostat As Boolean
 
         With objData
             If strType = "From main heating system" Then
-                If IsMH_Combi(.BoilerOptions) Or objRdData._Combi Then strType = "From combi boiler"
-                If objRdData._StorageCombi Then strType = "From storage combi boiler"
-                If IsMH_CPSU(.BoilerType) Then strType = "From CPSU"
-                If IsMH_ElectricCPSU(.BoilerOptions) Then strType = "From electric CPSU"
-                ' Electric systems without a boiler heat the water with an immersion.
-                If .PumpType = Nothing And IsMH_Fuel_Electric(.PrimaryHeatingFuel) And Not IsMH_ElectricCPSU(.BoilerOptions) Then strType = "Electric immersion"
+                objRdData.pSelectedIndex = If(fSecond, 2, 1)
+                If IsMH_Community(.PrimaryHeatingType) Then
+                    strType = "From community scheme"
+                ElseIf IsBoilerEfficiencySourceDatabase_HeatPump(objRdData.pBoilerSelect) Then
+                    strType = "From heat pump"
+                ElseIf IsBoilerEfficiencySourceDatabase_Cogen(objRdData.pBoilerSelect) Then
+                    strType = "From micro-cogeneration"
+                ElseIf objRdData.p_StorageCombi Then
+                    strType = "From storage combi boiler"
+                ElseIf IsMH_Combi(objRdData.pPrimaryHeatingType4) Or objRdData.p_Combi Then
+                    strType = "From combi boiler"
+                ElseIf IsMH_ElectricCPSU(objRdData.pPrimaryHeatingType4) Then
+                    strType = "From electric CPSU"
+                ElseIf IsMH_CPSU(objRdData.pPrimaryHeatingType3) Or objRdData.p_MainType = "CPSU" Then
+                    strType = "From CPSU"
+                ElseIf If(fSecond, .PumpType2, .PumpType) = Nothing And IsMH_Fuel_Electric(objRdData.pPrimaryHeatingType2) Then
+                    ' Electric systems without a boiler heat the water with an immersion.
+                    strType = "Electric immersion"
+                End If
+                If fSecond And Left(strType, 5) = "From " Then strType &= " (second)"
             ElseIf strType = "None" Then
                 strType = "Electric immersion"
             End If
@@ -484,6 +474,12 @@ Partial Public Class RdSAP2009Calculations
                     Case Else : strInsulationType = "Jacket" : strInsulationThickness = "12mm"
                 End Select
             End If
+            ' The store of a product database CPSU or storage combi.
+            If dblVolume = 0 And objRdData.p_StoreVolume > 0 And (IsWH_FromCPSU(strType) Or IsWH_FromStorageCombi(strType)) Then
+                dblVolume = objRdData.p_StoreVolume
+                strInsulationType = CStr(IIf(Contains(objRdData.p_StoreInsulationType, "Foam"), "Foam", "Jacket"))
+                strInsulationThickness = objRdData.p_StoreInsulationThickness
+            End If
             ' Volume and thickness go in as "Other" values. Foam is SAP's factory insulation, and a
             ' jacket (or none, of no thickness) a loose jacket.
             .HotWaterVolume = TB_SOURCE_OTHER
@@ -497,28 +493,110 @@ Partial Public Class RdSAP2009Calculations
             .TimerPresent = objRdData._TimerPresent
             ' Table S18: primary pipework insulated in age band K only.
             .PipeInsulationPresent = objRdData.AgeBandMain = "K"
+            If fSummerImmersionDual And IsWH_FromMainHeatingSystem(strType) Then
+                .SummerImmersionPresent = True
+                .SummerImmersionType = "Dual"
+            End If
+
+            If objRdData.WaterHeatingType = "Community scheme - hot water only" Then
+                .DHWonlySource = objRdData.DHWOnlySource
+                .DHWonlyFuel = objRdData.DHWOnlyFuel
+                .DHWonlyHeatEfficiencyKnown = objRdData.DHWOnlyHeatEfficiency > 0
+                .DHWonlyHeatEfficiency = objRdData.DHWOnlyHeatEfficiency
+                .DHWonlyFraction = CDbl(IIf(objRdData.DHWOnlyFraction > 0, objRdData.DHWOnlyFraction, 1))
+                .DHWonlyElectricalEfficiency = objRdData.DHWOnlyElectricalEfficiency
+                .DHWonlyHeatingCode = objRdData.DHWOnlyHeatingCode
+                .DHWonlyFuelCode = objRdData.DHWOnlyFuelCode
+                .DHWOnlyCharging = objRdData.DHWOnlyCharging
+                .DHWonlyMainsDistributionType = CStr(IIf(objRdData.DHWOnlyMainsDistributionType = Nothing Or objRdData.DHWOnlyMainsDistributionType = s_NA,
+                                                         DistributionLossSource_Unknown, objRdData.DHWOnlyMainsDistributionType))
+            End If
 
             ' Interlock: a room thermostat, and a cylinder thermostat where the boiler heats a
             ' cylinder.
-            fRoomThermostat = (Contains(.HeatingSystemControlType, "room thermostat") And Not Contains(.HeatingSystemControlType, "no room thermostat")) Or
-                              Contains(.HeatingSystemControlType, "zone control") Or Contains(.HeatingSystemControlType, "flow switch") Or
-                              Contains(.HeatingSystemControlType, "boiler energy manager")
-            .BoilerInterlock = fRoomThermostat And (.CylinderStatPresent Or Not (IsWH_FromMainHeating(strType) And .CylinderPresent))
+            .BoilerInterlock = RDIsRoomThermostat(.HeatingSystemControlType) And (.CylinderStatPresent Or Not (IsWH_FromMainHeating(strType) And Not fSecond And .CylinderPresent))
+            .BoilerInterlock2 = RDIsRoomThermostat(.HeatingSystemControlType2) And (.CylinderStatPresent Or Not (IsWH_FromMainHeating(strType) And fSecond And .CylinderPresent))
+        End With
+        RDConvertSolarWaterHeating(objRdData, objData)
+    End Sub
+
+    Private Function RDIsRoomThermostat(ByVal strControlType As String) As Boolean
+        Return (Contains(strControlType, "room thermostat") And Not Contains(strControlType, "no room thermostat")) Or
+               Contains(strControlType, "zone control") Or Contains(strControlType, "flow switch") Or Contains(strControlType, "boiler energy manager")
+    End Function
+
+    ''' <summary>
+    ''' Solar water heating with its collector as surveyed, or where its details are not known a
+    ''' flat plate collector of 3 m² facing south at 30° with modest overshading and the Table H1
+    ''' efficiency and heat loss; its store as surveyed, else 75 litres of solar storage in the
+    ''' cylinder. Waste water heat recovery systems of the product database with the showers they
+    ''' serve and the rooms with a mixer shower.
+    ''' </summary>
+    Private Sub RDConvertSolarWaterHeating(ByVal objRdData As RdSAP2009Data, ByRef objData As SAP2009Data)
+        With objData
+            .SolarHeatingPresent = objRdData.SolarHeatingPresent
+            If objRdData.SolarHeatingPresent Then
+                .SolarHeatingCollectorType = CStr(IIf(objRdData.SolarHeatingKnown And objRdData.SolarHeatingCollectorType <> "Flat plate", objRdData.SolarHeatingCollectorType, "Flat plate - glazed"))
+                .SolarHeatingAreaType = "Aperture"
+                .SolarHeatingArea = CDbl(IIf(objRdData.SolarHeatingKnown, objRdData.SolarHeatingArea, 3))
+                .SolarHeatingZLCEfficiencyKnown = objRdData.SolarHeatingKnown And objRdData.SolarHeatingCollectorSource = "Declared value"
+                .SolarHeatingZLCEfficiency = objRdData.SolarHeatingZLCEfficiency
+                .SolarHeatingCollectorHeatLossKnown = .SolarHeatingZLCEfficiencyKnown
+                .SolarHeatingCollectorHeatLoss = objRdData.SolarHeatingAreaCollectorHeatLoss
+                .SolarHeatingCollectorOrientation = CStr(IIf(objRdData.SolarHeatingKnown, objRdData.SolarHeatingCollectorOrientation, "South"))
+                .SolarHeatingCollectorAngle = CStr(IIf(objRdData.SolarHeatingKnown, objRdData.SolarHeatingCollectorAngle, "30 degrees"))
+                .SolarHeatingShading = CStr(IIf(objRdData.SolarHeatingKnown, objRdData.SolarHeatingShading, "Modest"))
+                .SolarHeatingHeatPumpPresent = objRdData.SolarHeatingPumpType = "PV powered"
+                If objRdData.SolarHeatingStorageKnown Then
+                    .SolarHeatingStorageVolumeType = CStr(IIf(objRdData.SolarHeatingStorageCombined, "Combined cylinder", "Separate solar cylinder"))
+                    .SolarHeatingStorageVolume = objRdData.SolarHeatingStorageVolume
+                Else
+                    .SolarHeatingStorageVolumeType = "Combined cylinder"
+                    .SolarHeatingStorageVolume = 75
+                End If
+            End If
+
+            .WWHRSRooms = CInt(IIf(objRdData.WWHRSRooms2 + objRdData.WWHRSRooms3 > 0, objRdData.WWHRSRooms2 + objRdData.WWHRSRooms3, objRdData.WWHRSRooms))
+            .WWHRSPresent1 = objRdData.WWHRSPresent1
+            .WWHRSCode1 = objRdData.WWHRSCode1
+            .WWHRSShowersBath1 = objRdData.WWHRSShowersBath1
+            .WWHRSShowersNoBath1 = objRdData.WWHRSShowersNoBath1
+            .WWHRSPresent2 = objRdData.WWHRSPresent2
+            .WWHRSCode2 = objRdData.WWHRSCode2
+            .WWHRSShowersBath2 = objRdData.WWHRSShowersBath2
+            .WWHRSShowersNoBath2 = objRdData.WWHRSShowersNoBath2
+            ._WWHRSIllustrative1 = objRdData._WWHRSIllustrative1
+            ._WWHRSIllustrative2 = objRdData._WWHRSIllustrative2
         End With
     End Sub
 
     ''' <summary>
     ''' Table S5: open chimneys and flues of the heating appliances, flueless gas fires, extract
     ''' fans by age band and room count, sheltered sides, draught lobby and the wall structure.
+    ''' Mechanical ventilation takes the Table 4g defaults: extract at 0.8 W/(l/s), balanced with
+    ''' heat recovery at 2.0 W/(l/s) and 66% efficiency.
     ''' </summary>
     Private Sub RDConvertVentilation(ByVal objRdData As RdSAP2009Data, ByRef objData As SAP2009Data)
         Dim objValue As Object = Nothing
         Dim fFlat As Boolean = objRdData.DwellingType1 = "Flat" Or objRdData.DwellingType1 = "Maisonette"
 
         With objData
-            .VentilationType = CStr(IIf(objRdData.VentilationType <> Nothing, objRdData.VentilationType, "Natural"))
+            Select Case objRdData.VentilationType
+                Case "Mechanical"
+                    .VentilationType = "Mechanical extract (centralised)"
+                    .VentilationSource = VENTILATION_SOURCE_LIST
+                    .SFPValue = 0.8
+                Case "Mechanical with Heat Recovery"
+                    .VentilationType = "Balanced mechanical (heat recovery)"
+                    .VentilationSource = VENTILATION_SOURCE_LIST
+                    .SFPValue = 2.0
+                    .MVHRValue = 66
+                Case Else
+                    .VentilationType = "Natural"
+            End Select
             .NoOfChimneysOther = objRdData.NoOfOpenChimneys
             If objRdData.FlueType = "Open" Then .NoOfFluesMH = 1
+            If IsMH_TwoHeatingSystems(.NoOfHeatingSystems) And objRdData.FlueType_2 = "Open" Then .NoOfFluesMH += 1
             If sqlFindField("991 RdSAP2009-SAP_SecondaryHeating", "FlueType", objValue, "HeatingType1 = " & sqlText(.SecondaryHeatingType) &
                             " AND HeatingType2 = " & sqlText(.SecondaryHeatingSubType), Nothing) AndAlso NullToZLS(objValue, Nothing) = "Open" Then
                 .NoOfFluesSH = 1
@@ -533,11 +611,55 @@ Partial Public Class RdSAP2009Calculations
                     .NoOfFans = CInt(IIf(objRdData.NoOfRooms <= 2, 1, IIf(objRdData.NoOfRooms <= 5, 2, IIf(objRdData.NoOfRooms <= 8, 3, 4))))
             End Select
             .NoOfVents = 0
+            .PressureTestType = PRESSURE_TEST_NONE
 
             ' Flats and maisonettes up to the third storey above ground have 4 sheltered sides.
             .NoOfShelteredSides = CDbl(IIf(fFlat And objRdData.BlockFloorLevel <= 3, 4, 2))
             .DraughtLobbyPresent = fFlat And (objRdData.BlockCorridorType = "Heated Corridor" Or objRdData.BlockCorridorType = "Unheated Corridor")
             .WallStructure = CStr(IIf(objRdData.WallConstructionMain = "Timber Frame", "Timber frame", "Masonry"))
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' S11: photovoltaics as surveyed (up to three arrays) or, where their details are not known,
+    ''' 0.12 kWp a m² of the surveyed share of the roof area, facing south at 30° with modest
+    ''' overshading (the peak power kept in the survey); a wind turbine as surveyed, else one of
+    ''' 2 m rotor diameter 2 m above the ridge; fixed air conditioning cooling the whole dwelling at
+    ''' the Table 10c default efficiency.
+    ''' </summary>
+    Private Sub RDConvertRenewables(ByRef objRdData As RdSAP2009Data, ByRef objData As SAP2009Data)
+        Dim dblRoofArea As Double = objRdData._RoofArea + objRdData._RoofAreaExtension + objRdData._RoofAreaExtension2 + objRdData._RoofAreaExtension3 + objRdData._RoofAreaExtension4 +
+                                    objRdData.RoofFloorArea + objRdData.RoofFloorAreaExtension + objRdData.RoofFloorAreaExtension2 + objRdData.RoofFloorAreaExtension3 + objRdData.RoofFloorAreaExtension4
+
+        With objData
+            .PVPresent = objRdData.PVPresent
+            If objRdData.PVPresent And objRdData.PVKnown Then
+                .PVPower = objRdData.PVPower : .PVOrientation = objRdData.PVOrientation : .PVAngle = objRdData.PVAngle : .PVShading = objRdData.PVShading
+                .PVPresent2 = objRdData.PVPower2 > 0
+                .PVPower2 = objRdData.PVPower2 : .PVOrientation2 = objRdData.PVOrientation2 : .PVAngle2 = objRdData.PVAngle2 : .PVShading2 = objRdData.PVShading2
+                .PVPresent3 = objRdData.PVPower3 > 0
+                .PVPower3 = objRdData.PVPower3 : .PVOrientation3 = objRdData.PVOrientation3 : .PVAngle3 = objRdData.PVAngle3 : .PVShading3 = objRdData.PVShading3
+            ElseIf objRdData.PVPresent Then
+                .PVPower = 0.12 * dblRoofArea * objRdData.PVPercentage / 100
+                .PVOrientation = "South"
+                .PVAngle = "30 degrees"
+                .PVShading = "Modest"
+            End If
+            objRdData._PVPower = .PVPower + .PVPower2 + .PVPower3
+
+            .MWT_Present = objRdData.WTPresent
+            If objRdData.WTPresent Then
+                .MWT_NoOfTurbines = CInt(IIf(objRdData.WTKnown, objRdData.WTNoOfTurbines, 1))
+                .MWT_RotorDiameter = CDbl(IIf(objRdData.WTKnown, objRdData.WTRotorDiameter, 2))
+                .MWT_TurbineHeight = CDbl(IIf(objRdData.WTKnown, objRdData.WTTurbineHeight, 2))
+            End If
+
+            .FixedAirConditioningPresent = objRdData.FixedAirConditioningPresent
+            If .FixedAirConditioningPresent Then
+                .ACFuel = "Electricity"
+                .ACEERKnown = False
+                .ACCooledArea = .Envelopes.Where(Function(objEnvelope) IsEnvelopeTypeFloor(objEnvelope.EnvelopeTypeCode)).Sum(Function(objEnvelope) objEnvelope.Area)
+            End If
         End With
     End Sub
 

@@ -8,7 +8,7 @@ Imports RdSAP2009_991
 ''' Energy with its envelopes and openings, or the RdSAP survey in RdSAP1-3) through the library and
 ''' prints what it read; a SAP dwelling or an RdSAP survey is rated, its results saved to the host
 ''' tables and its PDF reports written into the output folder, and for a SAP dwelling its DER, TER,
-''' FEE and heat demand are printed.
+''' FEE and heat demand are printed, for a survey its energy banding and heat demand.
 ''' Usage: Host PropertyCode OutputFolder [SQLServer [SQLDatabase]]
 ''' The set-up jobs take a sample file in place of the property and folder: "Host products
 ''' pcdf2009.dat" updates the product tables, "Host definitions ExternalDefinitions.xml" imports
@@ -80,7 +80,8 @@ Module Program
     ''' Reads the RdSAP survey from RdSAP1, RdSAP2 and RdSAP3 (a reader each, open at once), rates
     ''' it with CalculateRDSAP2009, prints the rating and the main elements, and saves the survey
     ''' (with its results and derived values) and the calculation back with the Format* output.
-    ''' Its reports take the element descriptions, heat demand and improvement measures as well.
+    ''' It prints the element descriptions and heat demand, which its reports take with the
+    ''' improvement measures as well.
     ''' </summary>
     Function RateSurvey(ByVal objCalc As RdSAP2009Calculations, ByVal lngPropertyCode As Long, ByVal strWhere As String,
                         ByVal objProject As SAP2009Calculations.SAP2009Project, ByVal strFolder As String) As Integer
@@ -125,6 +126,11 @@ Module Program
         Dim objImproved As SAP2009Calculations.SAP2009Data = objEnergy
         objCalc.RDCalculateEnergyBanding(objSurvey, objEnergy, objResults, objBanding)
         objCalc.RDCalculateHeatDemand(objSurvey, Nothing, Nothing, New SAP2009Calculations.SAP2009XMLresults, objIM, objHeatDemand)
+        Console.WriteLine("Walls: {0} ({1}/5); roof: {2} ({3}/5); windows: {4} ({5}/5)", objBanding.RdWallsDescription(0), objBanding.RdWallsCostRating(0),
+                          objBanding.RdRoofDescription(0), objBanding.RdRoofCostRating(0), objBanding.WindowsDescription, objBanding.WindowsCostRating)
+        Console.WriteLine("Main heating: {0} ({1}/5); hot water: {2} ({3}/5)", objBanding.MHDescription, objBanding.MHCostRating, objBanding.HWDescription, objBanding.HWCostRating)
+        Console.WriteLine("Heat demand: space {0:0} kWh, water {1:0} kWh a year; saved by loft {2:0}, cavity {3:0}, solid wall insulation {4:0}", objHeatDemand.RHISpaceHeating,
+                          objHeatDemand.RHIWaterHeating, objHeatDemand.RHISpaceHeating_LoftOnly, objHeatDemand.RHISpaceHeating_CavityOnly, objHeatDemand.RHISpaceHeating_SolidOnly)
         objCalc.CalculateImprovementMeasures(objEnergy, objImproved, New SAP2009Calculations.SAP2009XMLresults, objIM, objUse, New SAP2009Calculations.SAP2009XMLresults)
         SaveReports(strFolder, {("ReducedInputData", SAP2009Outputs.sapOutputType.inputRDSAP), ("ExpandedData", SAP2009Outputs.sapOutputType.InputOnly),
                                 ("EnergyRatings", SAP2009Outputs.sapOutputType.EnergyRatingsOnly), ("EPCData", SAP2009Outputs.sapOutputType.EPCData),
