@@ -225,11 +225,11 @@ Partial Public Class RdSAP2009Calculations
     ''' <summary>
     ''' Appendix T's test of one measure: applies it to RE, the survey as improved so far, and
     ''' returns Recommended when it applies, or why not (Already Installed, Equivalent Already
-    ''' Installed, Existing Unknown, Superseded by a new heating system, Not Applicable, or Not
-    ''' Considered when its illustrative product is missing). The fabric, hot water, lighting and
-    ''' renewables measures test RE; the heating systems are judged as surveyed (RE_Normal).
-    ''' strAffects names the building parts a fabric measure treats; intRecNumber is its improvement
-    ''' number in the External Definitions.
+    ''' Installed, Existing Unknown, Superseded by a new heating system or glazing, Not Applicable,
+    ''' or Not Considered when its illustrative product is missing). A new heating system replaces
+    ''' the one surveyed (RE_Normal); the other measures look at RE. strAffects names the building
+    ''' parts a fabric measure treats; intRecNumber is its improvement number in the External
+    ''' Definitions.
     ''' </summary>
     Private Function RDInstallImprovement(ByVal strLetter As String, ByRef RE As SAP2009Calculations.RdSAP2009Data, ByVal RE_Normal As SAP2009Calculations.RdSAP2009Data,
                                           ByVal Energy_Normal As SAP2009Calculations.SAP2009Data, ByVal Calculations_Normal As SAP2009Calculations.SAP2009XMLresults,
