@@ -300,6 +300,7 @@ Partial Public Class RdSAP2009Calculations
         strImprovementMeasure = s_NA
         fSecondaryHeatingAssumed = False
         fHeatingSystemsSwitched = False
+        fImprovementMeasureS = False
         dblBoilerFraction2 = 0
         strElectricityTariff = Nothing
         fCalculateImprovements = False
@@ -592,8 +593,6 @@ Partial Public Class RdSAP2009Calculations
         strWhere = "FuelType = " & sqlText(strFuelType)
         If sqlFindField(strTable, strField, objValue, strWhere, Nothing) Then lngFuelCode = CLng(objValue)
 
-        ' Logs the name after remapping, which is the name actually used in the lookup.
-        InfoMessage("FuelType = " & strFuelType)
         Return lngFuelCode
     End Function
 

@@ -80,8 +80,8 @@ Module Program
     ''' Reads the RdSAP survey from RdSAP1, RdSAP2 and RdSAP3 (a reader each, open at once), rates
     ''' it with CalculateRDSAP2009, prints the rating and the main elements, and saves the survey
     ''' (with its results and derived values) and the calculation back with the Format* output.
-    ''' It prints the element descriptions and heat demand, which its reports take with the
-    ''' improvement measures as well.
+    ''' It prints the element descriptions, the improvement measures kept and the heat demand,
+    ''' which its reports take as well.
     ''' </summary>
     Function RateSurvey(ByVal objCalc As RdSAP2009Calculations, ByVal lngPropertyCode As Long, ByVal strWhere As String,
                         ByVal objProject As SAP2009Calculations.SAP2009Project, ByVal strFolder As String) As Integer
@@ -123,20 +123,41 @@ Module Program
         Dim objHeatDemand As SAP2009Calculations.SAP2009HeatDemand = Nothing
         Dim objIM As SAP2009Calculations.SAP2009Improvements = Nothing
         Dim objUse As SAP2009Calculations.SAP2009EnergyUse = Nothing
-        Dim objImproved As SAP2009Calculations.SAP2009Data = objEnergy
         objCalc.RDCalculateEnergyBanding(objSurvey, objEnergy, objResults, objBanding)
-        objCalc.RDCalculateHeatDemand(objSurvey, Nothing, Nothing, New SAP2009Calculations.SAP2009XMLresults, objIM, objHeatDemand)
         Console.WriteLine("Walls: {0} ({1}/5); roof: {2} ({3}/5); windows: {4} ({5}/5)", objBanding.RdWallsDescription(0), objBanding.RdWallsCostRating(0),
                           objBanding.RdRoofDescription(0), objBanding.RdRoofCostRating(0), objBanding.WindowsDescription, objBanding.WindowsCostRating)
         Console.WriteLine("Main heating: {0} ({1}/5); hot water: {2} ({3}/5)", objBanding.MHDescription, objBanding.MHCostRating, objBanding.HWDescription, objBanding.HWCostRating)
+        RecommendImprovements(objCalc, objSurvey, strWhere, objIM, objUse)
+        objCalc.RDCalculateHeatDemand(objSurvey, Nothing, Nothing, New SAP2009Calculations.SAP2009XMLresults, objIM, objHeatDemand)
         Console.WriteLine("Heat demand: space {0:0} kWh, water {1:0} kWh a year; saved by loft {2:0}, cavity {3:0}, solid wall insulation {4:0}", objHeatDemand.RHISpaceHeating,
                           objHeatDemand.RHIWaterHeating, objHeatDemand.RHISpaceHeating_LoftOnly, objHeatDemand.RHISpaceHeating_CavityOnly, objHeatDemand.RHISpaceHeating_SolidOnly)
-        objCalc.CalculateImprovementMeasures(objEnergy, objImproved, New SAP2009Calculations.SAP2009XMLresults, objIM, objUse, New SAP2009Calculations.SAP2009XMLresults)
         SaveReports(strFolder, {("ReducedInputData", SAP2009Outputs.sapOutputType.inputRDSAP), ("ExpandedData", SAP2009Outputs.sapOutputType.InputOnly),
                                 ("EnergyRatings", SAP2009Outputs.sapOutputType.EnergyRatingsOnly), ("EPCData", SAP2009Outputs.sapOutputType.EPCData),
                                 ("Improvements", SAP2009Outputs.sapOutputType.Improvements2RDSAP)}, objProject, objEnergy, objResults, objIM, objUse, objBanding, objHeatDemand, objSurvey, True)
         Return 0
     End Function
+
+    ''' <summary>
+    ''' The improvement measures of the survey (SAP 2009 Appendix T): prints those kept, with their
+    ''' SAP gains, and the potential rating, and saves them to RdSAPImprovements.
+    ''' </summary>
+    Sub RecommendImprovements(ByVal objCalc As RdSAP2009Calculations, ByVal objSurvey As SAP2009Calculations.RdSAP2009Data, ByVal strWhere As String,
+                              ByRef objIM As SAP2009Calculations.SAP2009Improvements, ByRef objEnergyUse As SAP2009Calculations.SAP2009EnergyUse)
+        Dim objImproved As SAP2009Calculations.RdSAP2009Data = Nothing
+        Dim objImprovedEnergy As SAP2009Calculations.SAP2009Data = Nothing
+        Dim objImprovedResults As New SAP2009Calculations.SAP2009XMLresults
+
+        If Not objCalc.RDCalculateImprovementMeasures(objSurvey, objImproved, objImprovedEnergy, objImprovedResults, objIM, objEnergyUse) Then Return
+        For Each objMeasure As SAP2009Outputs.CalcRecommendations In New SAP2009Outputs.SAP2009Recommendations(objIM, objSurvey).Recommendations
+            If objMeasure.Status = SAP2009Calculations.s_R Then
+                Console.WriteLine("  {0,-2} improvement {1,2}: SAP +{2:0.00}, saves {3} a year", objMeasure.Letter, objMeasure.RecNumber, objMeasure.SAPchange, objMeasure.CostSaving)
+            End If
+        Next
+        Console.WriteLine("Potential SAP rating {0} ({1}), environmental impact rating {2} ({3})", objIM.Potential_SAPrating, objIM.Potential_SAPband, objIM.Potential_EIrating, objIM.Potential_EIband)
+        If Not objCalc.sqlIsConnectionOpen() Then objCalc.sqlOpenConnection()
+        objCalc.sqlDelete("RdSAPImprovements", strWhere)
+        objCalc.sqlAppend("RdSAPImprovements", objCalc.FormatReducedImprovementFieldNames(), objCalc.FormatReducedImprovementFieldValues(objIM))
+    End Sub
 
     ''' <summary>
     ''' The SAP 2009 worksheet on the dwelling: prints its ratings, CO2 and fuel costs, saves the
