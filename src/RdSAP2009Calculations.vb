@@ -593,6 +593,8 @@ Partial Public Class RdSAP2009Calculations
         strWhere = "FuelType = " & sqlText(strFuelType)
         If sqlFindField(strTable, strField, objValue, strWhere, Nothing) Then lngFuelCode = CLng(objValue)
 
+        ' Logs the name after remapping, which is the name actually used in the lookup.
+        NLog.LogManager.GetCurrentClassLogger.Info("FuelType = " & strFuelType)
         Return lngFuelCode
     End Function
 
