@@ -57,6 +57,9 @@ Public Class ProductDatabaseTests
         ' A solid fuel boiler listed without an efficiency gets the mean of its full and part load tests.
         Assert.Equal(77.5, FindField("991 RdSAP2009-Product_MH_SolidFuel", "Efficiency", "BoilerCode = 20001"))
         Assert.Equal(250.0, FindField("991 RdSAP2009-Product_MH_HeatPump", "Efficiency_B1", "BoilerCode = 60001"))
+        ' Heating durations as the worksheet's Appendix N look-ups name their columns (24, 16, 11, V).
+        Assert.Equal("24", FindField("991 RdSAP2009-Product_MH_HeatPump", "HeatingDuration", "BoilerCode = 60001"))
+        Assert.Equal("16", FindField("991 RdSAP2009-Product_MH_Cogen", "HeatingDuration", "BoilerCode = 40001"))
         Assert.Equal(58.2, FindField("991 RdSAP2009-Product_WWHRS", "Efficiency", "ProductCode = 70001"))
         Assert.Equal("United Kingdom", FindField("991 RdSAP2009-Product_Manufacturer1", "Country", "ManufacturerCode = 500002"))
         Assert.Equal("Scotland", FindField("991 RdSAP2009-Product_Postcodes", "Country", "Postcode = 'AB10'"))
