@@ -363,6 +363,14 @@ Public Class ReportTests
         objData.WWHRSPresent1 = True : objData.WWHRSCode1 = 70001 : objData.WWHRSShowersBath1 = 1 : objData.WWHRSRooms = 1
         Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculated(objData, SAP2009Calculations.sapCalculationType.sapCalculationType_SAP)
         Assert.True(objResults.aWWHRSsavings.Sum() < 0)
+        ' Appendix G, the FGHRS with its heat store: in July, with no space heating, the equation of
+        ' 0 kWh saves 0.9 ln Q + 0.08 Q - 4 at the hot water demand Q = (45) less the WWHRS saving;
+        ' in April (98) x (204) = 461.7 kWh lies between the equations of 400 and 600 kWh, whose
+        ' constants -6 and -7 give -4 - 461.7 / 200.
+        Dim dblQ As Double = objResults.aField45(6) + objResults.aWWHRSsavings(6)
+        Assert.Equal(-(0.9 * Math.Log(dblQ) + 0.08 * dblQ - 4), objResults.aFGHRSsavings(6), 6)
+        dblQ = objResults.aField45(3) + objResults.aWWHRSsavings(3)
+        Assert.Equal(-(0.9 * Math.Log(dblQ) + 0.08 * dblQ - 4 - objResults.aField98(3) * objResults.dblField204 / 200), objResults.aFGHRSsavings(3), 4)
 
         Dim strText As String = Report(SAP2009Outputs.sapOutputType.FGHRSDetailsRDSAP, objData, objResults)
         AssertRow(strText, "Manufacturer", "Acme Heating Ltd")
