@@ -293,6 +293,23 @@ Public Class WorksheetTests
     End Sub
 
     <Fact>
+    Public Sub RangeCookerBoilersHeatWaterAtTheirTable4aEfficiency()
+        ' A range cooker with a boiler for water heating only (Table 4a 921-931) heats the cylinder
+        ' at its own efficiency by its water heating code: (216) and (217), and (219) = (64) x 100
+        ' / (217), gas twin burner 1998 or later with automatic ignition 70, oil single burner 60,
+        ' solid fuel integral oven and boiler 45.
+        For Each objCase As Tuple(Of String, Long, Double) In {Tuple.Create("Range cooker, gas", 926L, 70.0), Tuple.Create("Range cooker, oil", 927L, 60.0),
+                                                               Tuple.Create("Range cooker, solid fuel", 930L, 45.0)}
+            Dim objData As SAP2009Calculations.SAP2009Data = House(objCalc)
+            objData.HotWaterHeatingType = objCase.Item1 : objData.HeatingCodeWater = objCase.Item2
+            Dim objResults As SAP2009Calculations.SAP2009XMLresults = Calculate(objData)
+            Assert.Equal(objCase.Item3, objResults.dblField216, 6)
+            Assert.Equal(objCase.Item3, objResults.aField217(0), 6)
+            Assert.Equal(objResults.aField64Winter(0) * 100 / objCase.Item3, objResults.aField219(0), 6)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub CoolingAddsToTheFabricEnergyEfficiency()
         ' Air conditioning of class B (EER 3.0) with a variable speed compressor (SEER 3.0 x 1.35 =
         ' 4.05) on 40 m2: (108) = (107) / (4), (109) = (99) + (108), the cooling electricity (221)

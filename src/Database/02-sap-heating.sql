@@ -4,7 +4,11 @@
 -- (gas and oil boilers), one row per fuel. PrimaryHeatingType / PrimaryHeatingFuel / BoilerType / BoilerOptions are the four
 -- levels the library selects a system by; Group: 1 boilers, 2 heat pumps (wet), 3 community, 4 storage heaters, 5 warm air,
 -- 6 room heaters, 7 other electric systems; the water heaters of Table 4a (907-913, Group 0) by the water heating code
--- (HeatingCodeWater) give their efficiency only. The flags say what the system is and which further inputs it takes.
+-- (HeatingCodeWater) give their efficiency only. The range cookers with a boiler for water heating only (921-931) take the
+-- SAP 2009 Table 4a water heating efficiencies: gas 46/50 single burner (permanent pilot/automatic ignition), 60/65 twin burner
+-- pre 1998, 65/70 twin burner 1998 or later; oil 60 single burner, 70/80 twin burner pre 1998/1998 or later; solid fuel as the
+-- same appliances' space heating rows 160/161 (45 and 60, HETAS-approved 50 and 65). Their fuel is the one GetWaterFuelType gives.
+-- The flags say what the system is and which further inputs it takes.
 -- Responsiveness: Table 4a responsiveness of the systems whose emitters are not radiators or underfloor pipes (Table 4d).
 CREATE TABLE [991 RdSAP2009-SAP_HeatingSystems] ([HeatingCode] INT NOT NULL DEFAULT 0, [PrimaryHeatingType] NVARCHAR(255) NOT NULL DEFAULT '', [PrimaryHeatingFuel] NVARCHAR(255) NOT NULL DEFAULT '', [BoilerType] NVARCHAR(255) NOT NULL DEFAULT '', [BoilerOptions] NVARCHAR(255) NOT NULL DEFAULT '', [Group] INT NOT NULL DEFAULT 0, [HETASEfficiency] FLOAT NOT NULL DEFAULT 0, [EfficiencyWinter] FLOAT NOT NULL DEFAULT 0, [FlueType] NVARCHAR(255) NOT NULL DEFAULT '', [WetSystem] BIT NOT NULL DEFAULT 0, [Condensing] BIT NOT NULL DEFAULT 0, [Combi] BIT NOT NULL DEFAULT 0, [StorageCombi] BIT NOT NULL DEFAULT 0, [GasOilBoiler] BIT NOT NULL DEFAULT 0, [AutoFanAssisted] BIT NOT NULL DEFAULT 0, [FanAssisted] BIT NOT NULL DEFAULT 0, [WarmAir] BIT NOT NULL DEFAULT 0, [FGHRS] BIT NOT NULL DEFAULT 0, [OilPump] BIT NOT NULL DEFAULT 0, [Flue] BIT NOT NULL DEFAULT 0, [EmitterType] BIT NOT NULL DEFAULT 0, [ElectricBoiler] BIT NOT NULL DEFAULT 0, [SolidFuelBoiler] BIT NOT NULL DEFAULT 0, [SystemTypeThermalStore] BIT NOT NULL DEFAULT 0, [ExcludeRDSAP] BIT NOT NULL DEFAULT 0, [Responsiveness] FLOAT NOT NULL DEFAULT 1);
 INSERT INTO [991 RdSAP2009-SAP_HeatingSystems] ([HeatingCode], [PrimaryHeatingType], [PrimaryHeatingFuel], [BoilerType], [BoilerOptions], [Group], [HETASEfficiency], [EfficiencyWinter], [FlueType], [WetSystem], [Condensing], [Combi], [StorageCombi], [GasOilBoiler], [AutoFanAssisted], [FanAssisted], [WarmAir], [FGHRS], [OilPump], [Flue], [EmitterType], [ElectricBoiler], [SolidFuelBoiler], [SystemTypeThermalStore], [ExcludeRDSAP]) VALUES
@@ -272,7 +276,18 @@ INSERT INTO [991 RdSAP2009-SAP_HeatingSystems] ([HeatingCode], [PrimaryHeatingTy
 (908, 'Water heating only', 'Gas', 'Water heater', 'Multi-point gas water heater', 0, 0, 65, 'None', 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1),
 (911, 'Water heating only', 'Gas', 'Boiler/circulator', 'Gas boiler/circulator for water heating only', 0, 0, 65, 'None', 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1),
 (912, 'Water heating only', 'Oil', 'Boiler/circulator', 'Oil boiler/circulator for water heating only', 0, 0, 70, 'None', 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1),
-(913, 'Water heating only', 'House coal', 'Boiler/circulator', 'Solid fuel boiler/circulator for water heating only', 0, 0, 55, 'None', 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1);
+(913, 'Water heating only', 'House coal', 'Boiler/circulator', 'Solid fuel boiler/circulator for water heating only', 0, 0, 55, 'None', 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1),
+(921, 'Water heating only', 'Gas', 'Gas range cooker boilers', 'Single burner with permanent pilot light', 0, 0, 46, 'Open', 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1),
+(922, 'Water heating only', 'Gas', 'Gas range cooker boilers', 'Single burner with automatic ignition', 0, 0, 50, 'Open', 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1),
+(923, 'Water heating only', 'Gas', 'Gas range cooker boilers', 'Twin burner with permanent pilot light, pre 1998', 0, 0, 60, 'Open', 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1),
+(924, 'Water heating only', 'Gas', 'Gas range cooker boilers', 'Twin burner with automatic ignition, pre 1998', 0, 0, 65, 'Open', 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1),
+(925, 'Water heating only', 'Gas', 'Gas range cooker boilers', 'Twin burner with permanent pilot light, 1998 or later', 0, 0, 65, 'Open', 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1),
+(926, 'Water heating only', 'Gas', 'Gas range cooker boilers', 'Twin burner with automatic ignition, 1998 or later', 0, 0, 70, 'Open', 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1),
+(927, 'Water heating only', 'Oil', 'Oil range cooker boilers', 'Single burner', 0, 0, 60, 'Open', 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1),
+(928, 'Water heating only', 'Oil', 'Oil range cooker boilers', 'Twin burner, pre 1998', 0, 0, 70, 'Open', 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1),
+(929, 'Water heating only', 'Oil', 'Oil range cooker boilers', 'Twin burner, 1998 or later', 0, 0, 80, 'Open', 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1),
+(930, 'Water heating only', 'Smokeless fuel', 'Solid fuel range cooker boilers', 'Integral oven and boiler', 0, 50, 45, 'Chimney', 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1),
+(931, 'Water heating only', 'Smokeless fuel', 'Solid fuel range cooker boilers', 'Independent oven and boiler', 0, 65, 60, 'Chimney', 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 0, 1);
 UPDATE [991 RdSAP2009-SAP_HeatingSystems] SET [Responsiveness] = 0 WHERE [BoilerOptions] = 'Old (large volume) storage htrs';
 UPDATE [991 RdSAP2009-SAP_HeatingSystems] SET [Responsiveness] = 0.2 WHERE [BoilerOptions] = 'Slimline storage htrs';
 UPDATE [991 RdSAP2009-SAP_HeatingSystems] SET [Responsiveness] = 0.2 WHERE [BoilerOptions] = 'Convector storage htrs';
