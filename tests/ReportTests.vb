@@ -380,6 +380,10 @@ Public Class ReportTests
         AssertRow(strText, "Manufacturer", "Drain Heat Ltd")
         AssertRow(strText, "Model Name", "Showersave 1")
         AssertRow(strText, "Mixer Shower Efficiency (%)", "58.2")
+
+        ' The generic FGHRS that the improvement measures install saves hot water energy too.
+        objData.FGHRSCode1 = 694001 : objData._FGHRSIllustrative1 = True
+        Assert.True(Calculated(objData, SAP2009Calculations.sapCalculationType.sapCalculationType_SAP).aFGHRSsavings.Sum() < 0)
     End Sub
 
 End Class
