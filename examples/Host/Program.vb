@@ -7,8 +7,9 @@ Imports RdSAP2009_991
 ''' registry settings the library reads, then reads one property from the host tables (Project,
 ''' Energy with its envelopes and openings, or the RdSAP survey in RdSAP1-3) through the library and
 ''' prints what it read; a SAP dwelling or an RdSAP survey is rated, its results saved to the host
-''' tables and its PDF reports (a survey's certificate too) written into the output folder, and
-''' for a SAP dwelling its DER, TER, FEE and heat demand are printed.
+''' tables and its PDF reports (a survey's certificate too) written into the output folder, and for
+''' a SAP dwelling its DER, TER, FEE and heat demand are printed, for a survey its energy banding and
+''' heat demand.
 ''' Usage: Host PropertyCode OutputFolder [SQLServer [SQLDatabase]]
 ''' The set-up jobs take a sample file in place of the property and folder: "Host products
 ''' pcdf2009.dat" updates the product tables, "Host definitions ExternalDefinitions.xml" imports
@@ -54,6 +55,8 @@ Module Program
             Dim objEnergy As SAP2009Calculations.SAP2009Data = objCalc.InitEnergyData()
             objCalc.ReadEnergyData(dr, objEnergy)
             objCalc.sqlCloseDR(dr)
+            ' The dwelling's key is the host's own; the reader leaves it.
+            objEnergy.PropertyCode = lngPropertyCode
             objCalc.ReadEnergyData_Envelopes(lngPropertyCode, objEnergy)
             objCalc.ReadEnergyData_Openings(lngPropertyCode, objEnergy)
             Console.WriteLine("SAP dwelling: {0} {1}, {2}, {3} ({4})", objEnergy.DwellingType2, objEnergy.DwellingType1, objEnergy.YearOfConstruction, objEnergy.Region, objEnergy.ITRegion)
@@ -78,7 +81,8 @@ Module Program
     ''' Reads the RdSAP survey from RdSAP1, RdSAP2 and RdSAP3 (a reader each, open at once), rates
     ''' it with CalculateRDSAP2009, prints the rating and the main elements, and saves the survey
     ''' (with its results and derived values) and the calculation back with the Format* output.
-    ''' Its reports take the element descriptions, heat demand and improvement measures as well.
+    ''' It prints the element descriptions, the improvement measures kept and the heat demand,
+    ''' which its reports take as well.
     ''' </summary>
     Function RateSurvey(ByVal objCalc As RdSAP2009Calculations, ByVal lngPropertyCode As Long, ByVal strWhere As String,
                         ByVal objProject As SAP2009Calculations.SAP2009Project, ByVal strFolder As String) As Integer
@@ -115,13 +119,19 @@ Module Program
         objHost.sqlCloseConnection2()
         objHost.sqlCloseConnection()
         SaveResults(objCalc, objEnergy, objResults, strWhere)
+
         Dim objBanding As SAP2009Calculations.SAP2009EnergyBanding = Nothing
         Dim objHeatDemand As SAP2009Calculations.SAP2009HeatDemand = Nothing
-        Dim objIM As New SAP2009Calculations.SAP2009Improvements
-        Dim objUse As New SAP2009Calculations.SAP2009EnergyUse
+        Dim objIM As SAP2009Calculations.SAP2009Improvements = Nothing
+        Dim objUse As SAP2009Calculations.SAP2009EnergyUse = Nothing
         objCalc.RDCalculateEnergyBanding(objSurvey, objEnergy, objResults, objBanding)
+        Console.WriteLine("Walls: {0} ({1}/5); roof: {2} ({3}/5); windows: {4} ({5}/5)", objBanding.RdWallsDescription(0), objBanding.RdWallsCostRating(0),
+                          objBanding.RdRoofDescription(0), objBanding.RdRoofCostRating(0), objBanding.WindowsDescription, objBanding.WindowsCostRating)
+        Console.WriteLine("Main heating: {0} ({1}/5); hot water: {2} ({3}/5)", objBanding.MHDescription, objBanding.MHCostRating, objBanding.HWDescription, objBanding.HWCostRating)
         RecommendImprovements(objCalc, objSurvey, strWhere, objIM, objUse)
         objCalc.RDCalculateHeatDemand(objSurvey, Nothing, Nothing, New SAP2009Calculations.SAP2009XMLresults, objIM, objHeatDemand)
+        Console.WriteLine("Heat demand: space {0:0} kWh, water {1:0} kWh a year; saved by loft {2:0}, cavity {3:0}, solid wall insulation {4:0}", objHeatDemand.RHISpaceHeating,
+                          objHeatDemand.RHIWaterHeating, objHeatDemand.RHISpaceHeating_LoftOnly, objHeatDemand.RHISpaceHeating_CavityOnly, objHeatDemand.RHISpaceHeating_SolidOnly)
         SaveReports(strFolder, {("ReducedInputData", SAP2009Outputs.sapOutputType.inputRDSAP), ("ExpandedData", SAP2009Outputs.sapOutputType.InputOnly),
                                 ("EnergyRatings", SAP2009Outputs.sapOutputType.EnergyRatingsOnly), ("EPCData", SAP2009Outputs.sapOutputType.EPCData),
                                 ("Improvements", SAP2009Outputs.sapOutputType.Improvements2RDSAP)}, objProject, objEnergy, objResults, objIM, objUse, objBanding, objHeatDemand, objSurvey, True)
@@ -163,9 +173,8 @@ Module Program
     End Sub
 
     ''' <summary>
-    ''' The improvement measures of the survey (SAP 2009 Appendix T) into objIM and objEnergyUse:
-    ''' prints those kept, with their SAP gains, and the potential rating, and saves them to
-    ''' RdSAPImprovements.
+    ''' The improvement measures of the survey (SAP 2009 Appendix T): prints those kept, with their
+    ''' SAP gains, and the potential rating, and saves them to RdSAPImprovements.
     ''' </summary>
     Sub RecommendImprovements(ByVal objCalc As RdSAP2009Calculations, ByVal objSurvey As SAP2009Calculations.RdSAP2009Data, ByVal strWhere As String,
                               ByRef objIM As SAP2009Calculations.SAP2009Improvements, ByRef objEnergyUse As SAP2009Calculations.SAP2009EnergyUse)
