@@ -125,9 +125,12 @@ Public Class ImprovementTests
         Assert.Equal("£100 - £350", IM.A_IndicativeCost)
         Assert.Equal("£50", IM.E_IndicativeCost)
         Assert.Equal(20, IM.I_RecNumber)
-        ' The potential rating is the rating after the last kept measure, above the current one.
-        Assert.Equal(IM.I_SAPrating, IM.Potential_SAPrating)
-        Assert.Equal("C", IM.Potential_SAPband)
+        ' Solar water heating and photovoltaics follow; the potential rating is the rating after
+        ' the last kept measure, above the current one.
+        Assert.Equal(SAP2009Calculations.s_R, IM.N_Status)
+        Assert.Equal(SAP2009Calculations.s_R, IM.U_Status)
+        Assert.Equal(IM.U_SAPrating, IM.Potential_SAPrating)
+        Assert.Equal("B", IM.Potential_SAPband)
         Assert.True(IM.Potential_SAPrating > IM.Current_SAPrating)
         Assert.Equal(IM.Potential_SAPrating, IM.Enhanced_SAPrating)
         ' Measures in place already, and those that gain too little, are kept out.
@@ -149,8 +152,8 @@ Public Class ImprovementTests
         Assert.Equal(SAP2009Calculations.s_AI, IM.B_Status)
         Assert.Equal(SAP2009Calculations.s_AI, IM.I_Status)
         Assert.Equal(SAP2009Calculations.s_AI, IM.E_Status)
-        Assert.Equal(0, New SAP2009Outputs.SAP2009Recommendations(IM, RecentHouse()).StatusCount(SAP2009Calculations.s_R))
-        Assert.Equal(IM.Current_SAPrating, IM.Potential_SAPrating)
+        ' Only photovoltaics are recommended.
+        Assert.Equal("U", Letters(New SAP2009Outputs.SAP2009Recommendations(IM, RecentHouse()).GetCostMeasures(SAP2009Outputs.RecommendationCost.Normal)))
     End Sub
 
     <Fact>
@@ -188,14 +191,15 @@ Public Class ImprovementTests
 
         ' One list in the certificate's order, numbered; the alternatives after it.
         Dim aRecommended() As SAP2009Outputs.CalcRecommendations = objList.GetCostMeasures(SAP2009Outputs.RecommendationCost.Normal)
-        Assert.Equal("A Q W E I", Letters(aRecommended))
-        Assert.Equal({1, 2, 3, 4, 5}, aRecommended.Select(Function(objRec) objRec.Counter))
+        Assert.Equal("A Q W E I N U", Letters(aRecommended))
+        Assert.Equal({1, 2, 3, 4, 5, 6, 7}, aRecommended.Select(Function(objRec) objRec.Counter))
         Assert.Equal("Loft insulation", aRecommended(0).RecTitle)
         Assert.Equal("Increase loft insulation to 270 mm", aRecommended(0).RecAction)
         Assert.Equal("Increase loft insulation to 270 mm", IM.A_Measure)
         Assert.Equal("Condensing boiler", aRecommended(4).RecTitle)
-        Assert.Equal(5, objList.StatusCount(SAP2009Calculations.s_R))
-        Assert.Equal(IM.A_CostSaving + IM.Q_CostSaving + IM.W_CostSaving + IM.E_CostSaving + IM.I_CostSaving, objList.FigureOutTotalCost(SAP2009Outputs.RecommendationCost.Normal))
+        Assert.Equal(7, objList.StatusCount(SAP2009Calculations.s_R))
+        Assert.Equal(IM.A_CostSaving + IM.Q_CostSaving + IM.W_CostSaving + IM.E_CostSaving + IM.I_CostSaving + IM.N_CostSaving + IM.U_CostSaving,
+                     objList.FigureOutTotalCost(SAP2009Outputs.RecommendationCost.Normal))
         Dim objAlternative As SAP2009Outputs.CalcRecommendations = objList.Recommendations.Last()
         Assert.Equal("Z3", objAlternative.Letter)
         Assert.Equal(SAP2009Outputs.RecommendationCost.Alternative, objAlternative.CostLevel)
@@ -215,8 +219,8 @@ Public Class ImprovementTests
         ' ones, and has no alternatives and no Green Deal.
         Assert.Equal("A E", Letters(objList.GetCostMeasures(SAP2009Outputs.RecommendationCost.Lower)))
         Assert.Equal("W I", Letters(objList.GetCostMeasures(SAP2009Outputs.RecommendationCost.Higher)))
-        Assert.Equal("Q", Letters(objList.GetCostMeasures(SAP2009Outputs.RecommendationCost.Further)))
-        Assert.Equal({1, 2, 3, 4, 5}, objList.Recommendations.Where(Function(objRec) objRec.Status = SAP2009Calculations.s_R).Select(Function(objRec) objRec.Counter))
+        Assert.Equal("N Q U", Letters(objList.GetCostMeasures(SAP2009Outputs.RecommendationCost.Further)))
+        Assert.Equal({1, 2, 3, 4, 5, 6, 7}, objList.Recommendations.Where(Function(objRec) objRec.Status = SAP2009Calculations.s_R).Select(Function(objRec) objRec.Counter))
         Assert.Equal(IM.A_CostSaving + IM.E_CostSaving, objList.FigureOutTotalCost(SAP2009Outputs.RecommendationCost.Lower))
         Assert.Equal("Loft insulation (Northern Ireland)", objList.GetCostMeasures(SAP2009Outputs.RecommendationCost.Lower)(0).RecTitle)
         Assert.DoesNotContain(objList.Recommendations, Function(objRec) objRec.Letter = "Z3")
@@ -224,7 +228,7 @@ Public Class ImprovementTests
         Assert.Equal(SAP2009Calculations.s_NA, IM.A_GDFinance)
         ' The potential rating leaves out the further measures, which the enhanced rating adds.
         Assert.Equal(IM.I_SAPrating, IM.Potential_SAPrating)
-        Assert.Equal(IM.Q_SAPrating, IM.Enhanced_SAPrating)
+        Assert.Equal(IM.U_SAPrating, IM.Enhanced_SAPrating)
         Assert.True(IM.Enhanced_SAPrating > IM.Potential_SAPrating)
     End Sub
 
@@ -306,6 +310,17 @@ Public Class ImprovementTests
         Assert.Equal(SAP2009Calculations.s_NA, IM.T_Status)
         Assert.Equal(SAP2009Calculations.s_R, IM.I_Status)
         Assert.Equal(SAP2009Calculations.s_R, IM.G_Status)
+
+        ' Gas fires heating one room of five, with panel heaters: the panel heaters count as the
+        ' main heating, and a condensing gas boiler replaces the gas fires (S).
+        re = OldHouse()
+        re.PrimaryHeatingGroup = 6 : re.PrimaryHeatingType3 = "Gas fired room htrs" : re.PrimaryHeatingType4 = "Gas fire, open flue"
+        re.PrimaryHeatingControlType = "No thermostatic control of room temperature" : re.PrimaryHeatingEmitterType = SAP2009Calculations.s_NA
+        re.NoOfHeatedRooms = 1 : re.SecondaryHeatingType1 = "Electricity" : re.SecondaryHeatingType2 = "Panel, conv or radiant emitters"
+        re.WaterHeatingType = "Electric immersion" : re.WaterHeatingFuel = "Electricity"
+        IM = Improved(re)
+        Assert.Equal(SAP2009Calculations.s_R, IM.S_Status)
+        Assert.True(IM.S_SAPchange > 10)
     End Sub
 
 End Class
