@@ -27,7 +27,7 @@ Public Class ImprovementTests
     ''' pre-1998 open-flued gas boiler with programmer, room thermostat and TRVs heating a 110
     ''' litre cylinder, and no low energy lights.
     ''' </summary>
-    Private Function OldHouse() As SAP2009Calculations.RdSAP2009Data
+    Friend Function OldHouse() As SAP2009Calculations.RdSAP2009Data
         Dim re As SAP2009Calculations.RdSAP2009Data = objCalc.InitReducedEnergyData()
         re.PropertyCode = 1201
         re.Region = "England and Wales" : re.Region2 = "Thames"

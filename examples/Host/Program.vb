@@ -79,7 +79,7 @@ Module Program
     ''' it with CalculateRDSAP2009, prints the rating and the main elements, and saves the survey
     ''' (with its results and derived values) and the calculation back with the Format* output.
     ''' It prints the element descriptions, the improvement measures kept and the heat demand,
-    ''' which its reports take as well.
+    ''' which its reports and its lodgement file take as well.
     ''' </summary>
     Function RateSurvey(ByVal objCalc As RdSAP2009Calculations, ByVal lngPropertyCode As Long, ByVal strWhere As String,
                         ByVal objProject As SAP2009Calculations.SAP2009Project, ByVal strFolder As String) As Integer
@@ -132,6 +132,11 @@ Module Program
         SaveReports(strFolder, {("ReducedInputData", SAP2009Outputs.sapOutputType.inputRDSAP), ("ExpandedData", SAP2009Outputs.sapOutputType.InputOnly),
                                 ("EnergyRatings", SAP2009Outputs.sapOutputType.EnergyRatingsOnly), ("EPCData", SAP2009Outputs.sapOutputType.EPCData),
                                 ("Improvements", SAP2009Outputs.sapOutputType.Improvements2RDSAP)}, objProject, objEnergy, objResults, objIM, objUse, objBanding, objHeatDemand, objSurvey, True)
+        ' The lodgement file for the register of the survey's country, with the assessor's and scheme's details.
+        Dim objUD As SAP2009General.UserDetails = objCalc.GetUserDetails()
+        objCalc.SaveXMLRDSAP(IO.Path.Combine(strFolder, "lodgement.xml"), objProject, objEnergy, objResults, objBanding, objUse, objIM, objHeatDemand, objSurvey,
+                             New SAP2009Outputs.SAP2009Recommendations(objIM, objSurvey), objCalc.GetSchemeDetails(objUD.CertificateNumber), objUD, "", New String() {})
+        Console.WriteLine("Lodgement file {0}", IO.Path.Combine(strFolder, "lodgement.xml"))
         Return 0
     End Function
 
