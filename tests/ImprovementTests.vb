@@ -77,8 +77,7 @@ Public Class ImprovementTests
 
     ''' <summary>The measures of the survey as the host runs them; no message box may open.</summary>
     Private Function Improved(ByVal re As SAP2009Calculations.RdSAP2009Data, Optional ByRef objEnergyUse As SAP2009Calculations.SAP2009EnergyUse = Nothing,
-                              Optional ByVal IM As SAP2009Calculations.SAP2009Improvements = Nothing) As SAP2009Calculations.SAP2009Improvements
-        Dim objImproved As SAP2009Calculations.RdSAP2009Data = Nothing
+                              Optional ByVal IM As SAP2009Calculations.SAP2009Improvements = Nothing, Optional ByRef objImproved As SAP2009Calculations.RdSAP2009Data = Nothing) As SAP2009Calculations.SAP2009Improvements
         Dim objData As SAP2009Calculations.SAP2009Data = Nothing
         Dim objResults As New SAP2009Calculations.SAP2009XMLresults
         Using objAnswerer As New MessageBoxAnswerer
@@ -105,7 +104,8 @@ Public Class ImprovementTests
 
     <Fact>
     Public Sub OldHouseGetsLoftWallBoilerAndLightingRecommended()
-        Dim IM As SAP2009Calculations.SAP2009Improvements = Improved(OldHouse())
+        Dim objImproved As SAP2009Calculations.RdSAP2009Data = Nothing
+        Dim IM As SAP2009Calculations.SAP2009Improvements = Improved(OldHouse(), Nothing, Nothing, objImproved)
 
         Assert.Equal(44, IM.Current_SAPrating)
         Assert.Equal("E", IM.Current_SAPband)
@@ -138,6 +138,13 @@ Public Class ImprovementTests
         Assert.Equal(SAP2009Calculations.s_AI, IM.G_Status)
         Assert.Equal(SAP2009Calculations.s_SITS, IM.X_Status)
         Assert.Equal(SAP2009Calculations.s_NA, IM.B_Status)
+        ' Flue gas heat recovery on the new condensing boiler is rated with the product it installs,
+        ' which saves, if too little to be kept.
+        Assert.Equal(SAP2009Calculations.s_SITS, IM.T2_Status)
+        Dim objData As SAP2009Calculations.SAP2009Data = Nothing
+        Assert.True(objCalc.InstallFGHRS(objImproved))
+        Assert.True(objCalc.CalculateRDSAP2009(objImproved, objData, New SAP2009Calculations.SAP2009XMLresults, SAP2009Calculations.sapCalculationType.sapCalculationType_SAP, False, 0, Nothing, False, False))
+        Assert.True(objData.SAPValue > IM.Enhanced_SAPvalue)
         ' The micro-CHP alternative is tried on the improved house on its own.
         Assert.Equal(SAP2009Calculations.s_Alt, IM.Z3_Status)
         Assert.True(IM.Z3_SAPrating > IM.Potential_SAPrating)
