@@ -223,6 +223,7 @@ Public Class SAP2009sqlInterface
         End If
 
         If lbFound Then lbFound = dr.Read
+        If Not lbFound Then sqlCloseDR(dr)
 
         Return lbFound
 

@@ -93,10 +93,15 @@ Public Class SqlInterfaceTests
         Assert.Equal(2, lv.Items(0).Tag)
         Assert.Equal("East", lv.Items(0).Text)
 
-        ' No rows: the list is emptied and disabled (this leaves its reader open, so it comes last).
+        ' No rows: the list is emptied and disabled, and the lists filled after it still fill.
         objSql.FillListDB(cb, "SELECT Orientation FROM [" & strTable & "] WHERE Orientation = 'West'")
         Assert.False(cb.Enabled)
         Assert.Empty(cb.Items)
+        objSql.FillListDB(cb, "SELECT Orientation FROM [" & strTable & "] WHERE Orientation = 'East'")
+        Assert.True(cb.Enabled)
+        Assert.Equal({"East"}, cb.Items.Cast(Of String)())
+        objSql.FillListViewDB(lv, "SELECT OrientationCode, Orientation FROM [" & strTable & "] WHERE OrientationCode > 2")
+        Assert.Equal("South", Assert.Single(lv.Items.Cast(Of ListViewItem)()).Text)
         objSql.sqlCloseConnection()
     End Sub
 
