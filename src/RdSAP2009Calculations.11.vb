@@ -29,6 +29,7 @@ Partial Public Class RdSAP2009Calculations
         ElseIf RE_Normal.PrimaryHeatingGroup = 6 And RE_Normal.PrimaryHeatingType2 = "LPG" And RE_Normal.PrimaryHeatingType3 = "Gas fired room htrs" And Not IsBoilerEfficiencySourceDatabase(RE_Normal.BoilerSelect) And RE_Normal.MainsGasAvailable Then 'Table 4a - Group 6 (LPG - Gas Room Heaters)
             IsMeasureRecommended_T = True
         ElseIf RE_Normal.PrimaryHeatingGroup = 5 And RE_Normal.PrimaryHeatingType2 = "Oil" And RE_Normal.PrimaryHeatingType3 = "Oil fired warm air" And Not IsBoilerEfficiencySourceDatabase(RE_Normal.BoilerSelect) And RE_Normal.MainsGasAvailable Then 'Table 4a - Group 5 (Oil - Warm Air Main Heating)
+            IsMeasureRecommended_T = True
         ElseIf RE_Normal.PrimaryHeatingGroup = 6 And IsMH_Fuel_Solid(RE_Normal.PrimaryHeatingType2) And Contains(RE_Normal.PrimaryHeatingType3, "room htrs") And Not IsBoilerEfficiencySourceDatabase(RE_Normal.BoilerSelect) And RE_Normal.MainsGasAvailable Then 'Table 4a - Group 6 ( Solid Fuel - Room Heaters)
             IsMeasureRecommended_T = True
         ElseIf RE_Normal.PrimaryHeatingGroup = 4 And IsMH_Fuel_Electric(RE_Normal.PrimaryHeatingType2) And (RE_Normal.PrimaryHeatingType3 = "Storage htrs 24 hour" Or RE_Normal.PrimaryHeatingType3 = "Storage rads off peak") And Not IsBoilerEfficiencySourceDatabase(RE_Normal.BoilerSelect) And RE_Normal.MainsGasAvailable Then 'Table 4a - Group 4 (Electric -Storage heaters)
