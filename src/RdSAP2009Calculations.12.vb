@@ -675,6 +675,7 @@ Partial Public Class RdSAP2009Calculations
                     Else
 
                         RE_Enhanced.WaterHeatingType = "From main heating system"
+                        RE_Enhanced.WaterHeatingFuel = "Oil"
                         If RE_Enhanced.SolarHeatingPresent Then
                             RE_Enhanced.CylinderSize = "Medium (131-170 litres)"
                         Else
