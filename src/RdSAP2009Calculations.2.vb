@@ -88,7 +88,7 @@ Partial Public Class RdSAP2009Calculations
             objEnv.Name = strName
             ' The room in the roof sits one storey above the top storey. Its fixed height is 2.45
             ' m.
-            objEnv.Storey = intNoOfStoreys + 1
+            objEnv.Storey = intNoOfStoreys
             objEnv.Area = dblFloorArea
             objEnv.Height = 2.45
             objEnv.Perimeter = 0.0#

@@ -130,7 +130,7 @@ Partial Public Class RdSAP2009Calculations
             Next
             If RDPartValue(objSurvey, "AgeBandRoof%", p) <> s_NA Then
                 intIndex = 0
-                RDAddRoofFloor(objData, intIndex, "Roof Room (" & astrRDPartName(p) & ")", RDPartValue(objSurvey, "AgeBandRoof%", p), aPart(p).intLevel + aPart(p).intStoreys - 1,
+                RDAddRoofFloor(objData, intIndex, "Roof Room (" & astrRDPartName(p) & ")", RDPartValue(objSurvey, "AgeBandRoof%", p), aPart(p).intLevel + aPart(p).intStoreys,
                                RDPartValue(objSurvey, "RoofFloorArea%", p), dblTFA)
                 RDSetIndex("intRoofFloor%Index", p, intIndex)
                 aPart(p).dblFloorArea += objData.Envelopes(intIndex).Area
