@@ -65,7 +65,7 @@ Partial Public Class RdSAP2009Calculations
 
         ' This must run before the next line. Once "mm" has been spaced out, the text "300mm" no
         ' longer exists to match. For example, "100mm" becomes "100 mm".
-        strInsulationThickness = Replace(strInsulationThickness, "300mm", "300+ mm")
+        strInsulationThickness = Replace(strInsulationThickness, "300mm", "300+mm")
         strInsulationThickness = Replace(strInsulationThickness, "mm", " mm")
 
         ' An unrecognised construction leaves strDescription as Nothing when it reaches
