@@ -419,7 +419,7 @@ Partial Public Class RdSAP2009Calculations
             'Water Heating (345)
             EnergyUse.GDCostSavingElectricity += (Calculations_Save.dblField345 - Calculations_Enhanced.dblField345) * dblGDInUseFactor
             EnergyUse.GDCostSavingElectricity += (Calculations_Save.dblField346 - Calculations_Enhanced.dblField346) * dblGDInUseFactor
-            dblCostSavingsFuel = (Calculations_Save.dblField346 - Calculations_Enhanced.dblField346) * dblGDInUseFactor
+            dblCostSavingsFuel = (Calculations_Save.dblField347 - Calculations_Enhanced.dblField347) * dblGDInUseFactor
             If Contains(RE_Normal.WaterHeatingFuel, "Electricity") Then
                 EnergyUse.GDCostSavingElectricity += dblCostSavingsFuel
             ElseIf IsMH_Fuel_Gas_GD(RE_Normal.WaterHeatingFuel) Then
