@@ -388,6 +388,7 @@ Public Class RdSAP2009EPC
         ' at fixed coordinates, so those coordinates depend on the template being drawn at exactly
         ' 776x340.
         g.DrawImage(img, 0, 0, 776, 340)
+        img.Dispose()
 
         g.DrawString("Not energy efficient - higher running costs", New Font("Arial", 7, FontStyle.Italic), New SolidBrush(Color.Black), New PointF(7, 280), StringFormat.GenericTypographic)
         g.DrawString("Very energy efficient - lower running costs", New Font("Arial", 7, FontStyle.Italic), New SolidBrush(Color.Black), New PointF(7, 58), StringFormat.GenericTypographic)
@@ -833,6 +834,7 @@ Public Class RdSAP2009EPC
         g.Clear(Color.White)
         Dim img As Image = Image.FromFile(template_epc)
         g.DrawImage(img, 0, 0, 371, 340)
+        img.Dispose()
 
 
         g.DrawString("Very environmentally friendly - lower CO   emissions", New Font("Arial", 7, FontStyle.Italic), New SolidBrush(Color.Black), New PointF(7, 58), StringFormat.GenericTypographic)
@@ -1403,6 +1405,7 @@ Public Class RdSAP2009EPC
         g.Clear(Color.White)
         Dim img As Image = Image.FromFile(template_epc)
         g.DrawImage(img, 0, 0, 776, 340)
+        img.Dispose()
 
         ' The header bars are refilled solid, 363x27 at x 3 and 410, so the Welsh titles replace
         ' the template's text.
