@@ -284,23 +284,23 @@ Partial Public Class SAP2009Calculations
                     values += sqlText(tb.FlueType) & ", "
                     values += sqlText(tb.FanAssistance) & ", "
                     values += sqlText(tb.FuelFeed) & ", "
-                    values += tb.BoilerPowerBottomOfRange & ", "
-                    values += tb.BoilerPowerTopOfRange & ", "
+                    values += Str(tb.BoilerPowerBottomOfRange) & ", "
+                    values += Str(tb.BoilerPowerTopOfRange) & ", "
                     values += sqlText(tb.EfficiencyClass) & ", "
-                    values += tb.Efficiency & ", "
+                    values += Str(tb.Efficiency) & ", "
                     values += sqlText(tb.EfficiencyCategory) & ", "
-                    values += tb.FuelInputFull & ", "
-                    values += tb.HeatOutputWaterFull & ", "
-                    values += tb.HeatOutputRoomFull & ", "
-                    values += tb.FuelInputPartial & ", "
-                    values += tb.HeatOutputWaterPartial & ", "
-                    values += tb.HeatOutputRoomPartial & ", "
+                    values += Str(tb.FuelInputFull) & ", "
+                    values += Str(tb.HeatOutputWaterFull) & ", "
+                    values += Str(tb.HeatOutputRoomFull) & ", "
+                    values += Str(tb.FuelInputPartial) & ", "
+                    values += Str(tb.HeatOutputWaterPartial) & ", "
+                    values += Str(tb.HeatOutputRoomPartial) & ", "
                     values += sqlText(tb.PLETestMethod) & ", "
                     values += sqlText(tb.BurnerControl) & ", "
-                    values += tb.ElectricalPowerBoilerFiring & ", "
-                    values += tb.ElectricalPowerBoilerNotFiring & ", "
+                    values += Str(tb.ElectricalPowerBoilerFiring) & ", "
+                    values += Str(tb.ElectricalPowerBoilerNotFiring) & ", "
                     ' The last value has no trailing separator, matching the last column.
-                    values &= tb.VentilationRate
+                    values &= Str(tb.VentilationRate)
 
                     ' This only queues the row. Nothing reaches the database until
                     ' sqlBatchExecute.
