@@ -184,7 +184,7 @@ Partial Public Class SAP2009Calculations
                 ElseIf rPB.FlueType = "2" Then
                     rPB.FlueType = "Room Sealed"
                 ElseIf rPB.FlueType = "3" Then
-                    rPB.FlueType = " Open or Room Sealed"
+                    rPB.FlueType = "Open or Room Sealed"
                 Else
                     rPB.FlueType = DistributionLossSource_Unknown
                 End If
@@ -352,9 +352,9 @@ Partial Public Class SAP2009Calculations
 
         fOK = sqlBatchExecute()
 
-        ' True once at least one data row has been queued. False if the header was never found or
-        ' no data line followed it.
-        Return fValid
+        ' True once at least one data row has been queued and the batch ran. False if the header
+        ' was never found, no data line followed it, or the batch failed.
+        Return fValid And fOK
 
     End Function
 
