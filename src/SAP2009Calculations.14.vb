@@ -80,6 +80,7 @@ Partial Public Class SAP2009Calculations
         strFileName = "c:\RdSAP2009_991\ProductDatabaseAndExternalDefinitions\ExternalDefinitions_3-9c.xml"
 
         'Use the XMLreader object
+        Try
         objXMLReader = XmlReader.Create(strFileName)
 
         'Read each element in the file until the end of the file has been reached.
@@ -204,6 +205,12 @@ Partial Public Class SAP2009Calculations
                 End If
             End If
         Loop
+        Catch
+            If objXMLReader IsNot Nothing Then objXMLReader.Close()
+            sqlCloseConnection()
+            ShowHourglass(False)
+            Throw
+        End Try
         objXMLReader.Close()
 
         ' The returned result depends only on the batch; the truncation results above are
