@@ -292,6 +292,8 @@ Partial Public Class SAP2009Calculations
                     pCalc.aZSummer(intWindowIndex))
 
                 strWhere = "ConstructionCode = " & opening.ConstructionCode
+                strWindowConstruction = Nothing
+                strFrameType = Nothing
                 If sqlOpenDR(rdrOpening, "991 RdSAP2009-SAP_Windows", Nothing, strWhere, Nothing, 0, 1) Then
                     strWindowConstruction = CStr(rdrOpening.Item("ConstructionType")) ' construction type
                     strFrameType = CStr(rdrOpening.Item("FrameType"))
