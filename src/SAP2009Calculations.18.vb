@@ -48,7 +48,7 @@ Partial Public Class SAP2009Calculations
                     If Energy.SolarHeatingCollectorType = "Evacuated tube" Then
                         Calculations.dblH1 = Calculations.dblH1 * REFERENCE_WINDOW_GVALUE
 
-                    ElseIf Energy.SolarHeatingCollectorType = "Flat plate, glazed" Then
+                    ElseIf Energy.SolarHeatingCollectorType = "Flat plate - glazed" Then
                         Calculations.dblH1 = Calculations.dblH1 * 0.9
 
                     ElseIf Energy.SolarHeatingCollectorType = "Unglazed" Then
