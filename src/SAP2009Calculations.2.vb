@@ -138,6 +138,7 @@ Partial Public Class SAP2009Calculations
                     If Not blnCogenBoiler Then strMessage += C_COGEN_BOILER_NOK & vbNewLine
                     If Not blnHeatPump Then strMessage += C_HEATPUMP_BOILER_NOK & vbNewLine
                 End If
+                InfoMessage(strMessage)
 
 
             End If
@@ -269,6 +270,7 @@ Partial Public Class SAP2009Calculations
 
         '----------- Open file
         fs = File.OpenText(strFilename)
+        Try
 
         '----------- Read first line of file
         blnEndOfFile = fs.EndOfStream
@@ -314,8 +316,10 @@ Partial Public Class SAP2009Calculations
 
         Loop
 
-        'close file
-        fs.Close()
+        Finally
+            'close file
+            fs.Close()
+        End Try
 
     End Function
 
@@ -345,6 +349,7 @@ Partial Public Class SAP2009Calculations
         ' The connection stays open across all imports and the version update, and is closed
         ' only at the end.
         sqlOpenConnection()
+        Try
 
         'Open file for import
         Try
@@ -353,6 +358,7 @@ Partial Public Class SAP2009Calculations
 
         Catch ex As Exception
             logger.ErrorException("Error opening text file for reading  ", ex)
+            Return False
         End Try
 
         'Truncate tables
@@ -511,7 +517,10 @@ Partial Public Class SAP2009Calculations
                     "ProductDatabaseDate = " & sqlTime(varNewDate)
         blnOK = sqlUpdate(strTable, strFields, Nothing, Nothing)
 
-        sqlCloseConnection()
+        Finally
+            If objReader IsNot Nothing Then objReader.Close()
+            sqlCloseConnection()
+        End Try
         ' Only the two manufacturer imports decide the result, so a failed fuel price,
         ' postcode, cost or product table import still returns True.
         Return blnManufacturer1 And blnManufacturer2

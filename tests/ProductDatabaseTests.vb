@@ -84,8 +84,8 @@ Public Class ProductDatabaseTests
             If Not fSkip Then aLines.Add(strLine)
         Next
         Dim fResult As Boolean = True
-        ' The question, then the notice that the file could not be imported.
-        Assert.Equal(2, UpdateProductTablesFrom(aLines, fResult))
+        ' The question, the missing table, then the notice that the file could not be imported.
+        Assert.Equal(3, UpdateProductTablesFrom(aLines, fResult))
         Assert.False(fResult)
 
         objCalc.sqlOpenConnection()
