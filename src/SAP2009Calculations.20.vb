@@ -241,8 +241,8 @@ Partial Public Class SAP2009Calculations
                         If sqlOpenDR(objDR, "991 RdSAP2009-SAP_KeepHotLosses", Nothing, StringB, Nothing, 0, 1) Then
 
                             ' Added support for 'CalculateKeepHotLoss'
-                            If (IsBoilerEfficiencySourceDatabase_Gas(pData.BoilerSelect) And IsWH_FromCombiOrStorageCombi1(pData.HotWaterHeatingType)) Or
-                                (IsBoilerEfficiencySourceDatabase_Gas(pData.BoilerSelect2) And IsWH_FromCombiOrStorageCombi2(pData.HotWaterHeatingType)) And
+                            If ((IsBoilerEfficiencySourceDatabase_Gas(pData.BoilerSelect) And IsWH_FromCombiOrStorageCombi1(pData.HotWaterHeatingType)) Or
+                                (IsBoilerEfficiencySourceDatabase_Gas(pData.BoilerSelect2) And IsWH_FromCombiOrStorageCombi2(pData.HotWaterHeatingType))) And
                                     objDR("CalculateKeepHotLoss") Then
                                 ' This is an annual value that is later spread evenly over
                                 ' months. For example, KeepHotElectric 100 gives 876 a year
