@@ -349,7 +349,7 @@ Partial Public Class SAP2009Calculations
                     If dblB24_9_Part6 >= intVariableDays24_9 Then
                         pCalc.a24_9(intArrayIndex) = intVariableDays24_9
                         intWeekDays_CrossOver24_9 = 0
-                        dblB24_9_Part6 = dblB24_9_Part6 - intWeekDays
+                        dblB24_9_Part6 = dblB24_9_Part6 - intVariableDays24_9
                     ElseIf dblB24_9_Part6 < intVariableDays24_9 And dblB24_9_Part6 > 0 Then
                         pCalc.a24_9(intArrayIndex) = dblB24_9_Part6
                         intWeekDays_CrossOver24_9 = CInt(intWeekDays - dblB24_9_Part6)
@@ -608,7 +608,7 @@ Partial Public Class SAP2009Calculations
                     dblGA_months = pCalc.aField89b(intArrayIndex)
                     dblGain = pCalc.aField84(intArrayIndex)
                 Else
-                    dblGA_months = pCalc.aField86c(intArrayIndex)
+                    dblGA_months = pCalc.aField89c(intArrayIndex)
                     dblGain = pCalc.aField103(intArrayIndex)
                 End If
                 dblGB_months = pCalc.aField39(intArrayIndex)
