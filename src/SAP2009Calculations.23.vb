@@ -634,7 +634,7 @@ Partial Public Class SAP2009Calculations
                 If IsMH_CPSU(strBoilerType) = True Then
                     strConversionBoilerType = "D7.7"
                 ElseIf blnStorageCombi = True Then
-                    strConversionBoilerType = "D7.6"
+                    strConversionBoilerType = "D7.5"
                 ElseIf blnCombi = True Then
                     strConversionBoilerType = "D7.3"
                 Else
