@@ -320,6 +320,10 @@ Partial Public Class SAP2009Calculations
             strResult = GetCO2Fuel_MH_Individual(strPrimaryHeatingFuel)
         ElseIf strHotWaterHeatingType = "From main heating system (second)" Then
             strResult = GetCO2Fuel_MH_Individual(strPrimaryHeatingFuel2)
+        ElseIf strHotWaterHeatingType = "From micro-cogeneration (second)" Then
+            strResult = strPrimaryHeatingFuel2
+        ElseIf strHotWaterHeatingType = "From heat pump (second)" Then
+            strResult = GetCO2Fuel_MH_Individual(strPrimaryHeatingFuel2)
         ElseIf strHotWaterHeatingType = "From combi boiler (second)" Then
             strResult = strPrimaryHeatingFuel2
         ElseIf strHotWaterHeatingType = "From storage combi boiler (second)" Then
