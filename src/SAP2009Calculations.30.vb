@@ -30,9 +30,9 @@ Partial Public Class SAP2009Calculations
         strWhere = "PropertyCode = " & CStr(lngPropertyCode)
         sqlIdMax = sqlCount.sqlCount(strFrom, strWhere)
         sqlId = 0
-        ' The array length comes from a separate count, so the count must select exactly the rows
-        ' the query below returns. A count of zero gives ReDim (-1), which is an empty array, and
-        ' the loop then never runs.
+        ' The count takes every envelope of the property, the query below only those of a known
+        ' type, so the array is cut to the rows read after the loop. A count of zero gives ReDim
+        ' (-1), which is an empty array, and the loop then never runs.
         ReDim Energy.Envelopes(sqlIdMax - 1)
         'set up SQL query
         strQuery = strQuery & "SELECT "
@@ -53,7 +53,9 @@ Partial Public Class SAP2009Calculations
         strQuery = strQuery & "ORDER BY [SAP_EnvelopeType].ReportOrder"
 
         'execute query
+        Try
         If sqlCount.sqlOpenDR2(dr_Envelopes, strQuery, 1) Then
+            Try
             ' The loop reads fields before it first calls Read, so it relies on sqlOpenDR2
             ' returning True only when the reader already sits on the first row.
             GotDR_Envelopes = True
@@ -75,12 +77,15 @@ Partial Public Class SAP2009Calculations
                 sqlId += 1
                 GotDR_Envelopes = dr_Envelopes.Read
             End While
-            ' The reader is closed only when it was opened. When sqlOpenDR2 fails, the array keeps
-            ' its counted length with default entries.
-            sqlCount.sqlCloseDR(dr_Envelopes)
+            ' The reader is closed only when it was opened.
+            Finally
+                sqlCount.sqlCloseDR(dr_Envelopes)
+            End Try
         End If
-
+        ReDim Preserve Energy.Envelopes(sqlId - 1)
+        Finally
         sqlCount.sqlCloseConnection()
+        End Try
 
     End Sub
     ''' <summary>
@@ -149,7 +154,9 @@ Partial Public Class SAP2009Calculations
         'execute query
         strFrom = strQuery & " " & strQueryA & " " & strQueryB & " " & strOrderBy
 
+        Try
         If sqlCount.sqlOpenDR2(dr_Openings, strFrom, 1) Then
+            Try
             GotDR_Envelopes = True
             'read extra Level Record Data
             While GotDR_Envelopes
@@ -175,10 +182,13 @@ Partial Public Class SAP2009Calculations
                 sqlId += 1
                 GotDR_Envelopes = dr_Openings.Read
             End While
-            sqlCount.sqlCloseDR(dr_Openings)
+            Finally
+                sqlCount.sqlCloseDR(dr_Openings)
+            End Try
         End If
-
+        Finally
         sqlCount.sqlCloseConnection()
+        End Try
 
     End Sub
 
