@@ -20,6 +20,9 @@ Partial Public Class SAP2009Calculations
         ' Starting from Nothing is harmless because VB's & operator treats Nothing as an empty
         ' string. The first append therefore yields text with no leading separator.
         Dim strsql As String = Nothing
+        Dim previousCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
+        System.Threading.Thread.CurrentThread.CurrentCulture = System.Globalization.CultureInfo.InvariantCulture
+        Try
 
         ' PropertyCode must stay the first assignment because it is the only one without a leading
         ' ", ". Any item moved ahead of it would start the list with a stray comma. For example,
@@ -272,6 +275,9 @@ Partial Public Class SAP2009Calculations
         strsql = strsql & ", UsedPrimaryEnergyNT5 = " & Calculations.dblUsedPrimaryEnergyNT5
         strsql = strsql & ", SavedPrimaryEnergyNT6 = " & Calculations.dblSavedPrimaryEnergyNT6
         strsql = strsql & ", UsedPrimaryEnergyNT6 = " & Calculations.dblUsedPrimaryEnergyNT6
+        Finally
+            System.Threading.Thread.CurrentThread.CurrentCulture = previousCulture
+        End Try
 
 
         ' The string is returned with no trailing separator, because the last assignment ends
