@@ -58,9 +58,9 @@ Partial Public Class SAP2009Calculations
 				Case (Not blnStarted) And (RecType = TypeMVC) And (RecFormat = FormatMVC)
 					blnStarted = True
 				' The line that switches blnInData on is also imported as a row on this same pass,
-				' because the If below runs after the Select. A blank line has an empty flag, so
-				' after the header it counts as a data row too.
-				Case blnStarted And (Not blnInData) And (PreDataFlag <> "$") And (PreDataFlag <> "#")
+				' because the If below runs after the Select. A blank line has an empty flag, and
+				' it is skipped rather than taken as a data row.
+				Case blnStarted And (Not blnInData) And (PreDataFlag <> "$") And (PreDataFlag <> "#") And (Len(strPreviousRecord) > 0)
 					blnInData = True
 				Case blnStarted And blnInData And (PreDataFlag = "$")
 					blnFinished = True
@@ -72,7 +72,7 @@ Partial Public Class SAP2009Calculations
 					blnFinished = True
 			End Select
             '
-            If (blnStarted) And (blnInData) And (PreDataFlag <> "$") And (PreDataFlag <> "#") Then
+            If (blnStarted) And (blnInData) And (PreDataFlag <> "$") And (PreDataFlag <> "#") And (Len(strPreviousRecord) > 0) Then
 				'
 				With MvcRecord
 					' Val reads leading digits and gives 0 when there are none, so a malformed
@@ -443,57 +443,57 @@ Partial Public Class SAP2009Calculations
                         strSqlValues = strSqlValues & sqlText(.DuctingType) & ", "
                         strSqlValues = strSqlValues & sqlText(.DuctSize) & ", "
                         strSqlValues = strSqlValues & sqlText(.SummerBypass) & ", "
-                        strSqlValues = strSqlValues & .NoOfTests & ", "
-                        strSqlValues = strSqlValues & .NoOfWetRooms_1 & ", "
-                        strSqlValues = strSqlValues & .TestFlowRate_1 & ", "
+                        strSqlValues = strSqlValues & Str(.NoOfTests) & ", "
+                        strSqlValues = strSqlValues & Str(.NoOfWetRooms_1) & ", "
+                        strSqlValues = strSqlValues & Str(.TestFlowRate_1) & ", "
                         strSqlValues = strSqlValues & sqlText(.FanSpeedSetting_1) & ", "
-                        strSqlValues = strSqlValues & .SFP_1 & ", "
-                        strSqlValues = strSqlValues & .HeatExchangerEfficiency_1 & ", "
-                        strSqlValues = strSqlValues & .NoOfWetRooms_2 & ", "
-                        strSqlValues = strSqlValues & .TestFlowRate_2 & ", "
+                        strSqlValues = strSqlValues & Str(.SFP_1) & ", "
+                        strSqlValues = strSqlValues & Str(.HeatExchangerEfficiency_1) & ", "
+                        strSqlValues = strSqlValues & Str(.NoOfWetRooms_2) & ", "
+                        strSqlValues = strSqlValues & Str(.TestFlowRate_2) & ", "
                         strSqlValues = strSqlValues & sqlText(.FanSpeedSetting_2) & ", "
-                        strSqlValues = strSqlValues & .SFP_2 & ", "
-                        strSqlValues = strSqlValues & .HeatExchangerEfficiency_2 & ", "
-                        strSqlValues = strSqlValues & .NoOfWetRooms_3 & ", "
-                        strSqlValues = strSqlValues & .TestFlowRate_3 & ", "
+                        strSqlValues = strSqlValues & Str(.SFP_2) & ", "
+                        strSqlValues = strSqlValues & Str(.HeatExchangerEfficiency_2) & ", "
+                        strSqlValues = strSqlValues & Str(.NoOfWetRooms_3) & ", "
+                        strSqlValues = strSqlValues & Str(.TestFlowRate_3) & ", "
                         strSqlValues = strSqlValues & sqlText(.FanSpeedSetting_3) & ", "
-                        strSqlValues = strSqlValues & .SFP_3 & ", "
-                        strSqlValues = strSqlValues & .HeatExchangerEfficiency_3 & ", "
-                        strSqlValues = strSqlValues & .NoOfWetRooms_4 & ", "
-                        strSqlValues = strSqlValues & .TestFlowRate_4 & ", "
+                        strSqlValues = strSqlValues & Str(.SFP_3) & ", "
+                        strSqlValues = strSqlValues & Str(.HeatExchangerEfficiency_3) & ", "
+                        strSqlValues = strSqlValues & Str(.NoOfWetRooms_4) & ", "
+                        strSqlValues = strSqlValues & Str(.TestFlowRate_4) & ", "
                         strSqlValues = strSqlValues & sqlText(.FanSpeedSetting_4) & ", "
-                        strSqlValues = strSqlValues & .SFP_4 & ", "
-                        strSqlValues = strSqlValues & .HeatExchangerEfficiency_4 & ", "
-                        strSqlValues = strSqlValues & .NoOfWetRooms_5 & ", "
-                        strSqlValues = strSqlValues & .TestFlowRate_5 & ", "
+                        strSqlValues = strSqlValues & Str(.SFP_4) & ", "
+                        strSqlValues = strSqlValues & Str(.HeatExchangerEfficiency_4) & ", "
+                        strSqlValues = strSqlValues & Str(.NoOfWetRooms_5) & ", "
+                        strSqlValues = strSqlValues & Str(.TestFlowRate_5) & ", "
                         strSqlValues = strSqlValues & sqlText(.FanSpeedSetting_5) & ", "
-                        strSqlValues = strSqlValues & .SFP_5 & ", "
-                        strSqlValues = strSqlValues & .HeatExchangerEfficiency_5 & ", "
-                        strSqlValues = strSqlValues & .NoOfWetRooms_6 & ", "
-                        strSqlValues = strSqlValues & .TestFlowRate_6 & ", "
+                        strSqlValues = strSqlValues & Str(.SFP_5) & ", "
+                        strSqlValues = strSqlValues & Str(.HeatExchangerEfficiency_5) & ", "
+                        strSqlValues = strSqlValues & Str(.NoOfWetRooms_6) & ", "
+                        strSqlValues = strSqlValues & Str(.TestFlowRate_6) & ", "
                         strSqlValues = strSqlValues & sqlText(.FanSpeedSetting_6) & ", "
-                        strSqlValues = strSqlValues & .SFP_6 & ", "
-                        strSqlValues = strSqlValues & .HeatExchangerEfficiency_6 & ", "
-                        strSqlValues = strSqlValues & .NoOfWetRooms_7 & ", "
-                        strSqlValues = strSqlValues & .TestFlowRate_7 & ", "
+                        strSqlValues = strSqlValues & Str(.SFP_6) & ", "
+                        strSqlValues = strSqlValues & Str(.HeatExchangerEfficiency_6) & ", "
+                        strSqlValues = strSqlValues & Str(.NoOfWetRooms_7) & ", "
+                        strSqlValues = strSqlValues & Str(.TestFlowRate_7) & ", "
                         strSqlValues = strSqlValues & sqlText(.FanSpeedSetting_7) & ", "
-                        strSqlValues = strSqlValues & .SFP_7 & ", "
-                        strSqlValues = strSqlValues & .HeatExchangerEfficiency_7 & ", "
-                        strSqlValues = strSqlValues & .NoOfWetRooms_8 & ", "
-                        strSqlValues = strSqlValues & .TestFlowRate_8 & ", "
+                        strSqlValues = strSqlValues & Str(.SFP_7) & ", "
+                        strSqlValues = strSqlValues & Str(.HeatExchangerEfficiency_7) & ", "
+                        strSqlValues = strSqlValues & Str(.NoOfWetRooms_8) & ", "
+                        strSqlValues = strSqlValues & Str(.TestFlowRate_8) & ", "
                         strSqlValues = strSqlValues & sqlText(.FanSpeedSetting_8) & ", "
-                        strSqlValues = strSqlValues & .SFP_8 & ", "
-                        strSqlValues = strSqlValues & .HeatExchangerEfficiency_8 & ", "
-                        strSqlValues = strSqlValues & .NoOfWetRooms_9 & ", "
-                        strSqlValues = strSqlValues & .TestFlowRate_9 & ", "
+                        strSqlValues = strSqlValues & Str(.SFP_8) & ", "
+                        strSqlValues = strSqlValues & Str(.HeatExchangerEfficiency_8) & ", "
+                        strSqlValues = strSqlValues & Str(.NoOfWetRooms_9) & ", "
+                        strSqlValues = strSqlValues & Str(.TestFlowRate_9) & ", "
                         strSqlValues = strSqlValues & sqlText(.FanSpeedSetting_9) & ", "
-                        strSqlValues = strSqlValues & .SFP_9 & ", "
-                        strSqlValues = strSqlValues & .HeatExchangerEfficiency_9 & ", "
-                        strSqlValues = strSqlValues & .NoOfWetRooms_10 & ", "
-                        strSqlValues = strSqlValues & .TestFlowRate_10 & ", "
+                        strSqlValues = strSqlValues & Str(.SFP_9) & ", "
+                        strSqlValues = strSqlValues & Str(.HeatExchangerEfficiency_9) & ", "
+                        strSqlValues = strSqlValues & Str(.NoOfWetRooms_10) & ", "
+                        strSqlValues = strSqlValues & Str(.TestFlowRate_10) & ", "
                         strSqlValues = strSqlValues & sqlText(.FanSpeedSetting_10) & ", "
-                        strSqlValues = strSqlValues & .SFP_10 & ", "
-                        strSqlValues = strSqlValues & .HeatExchangerEfficiency_10
+                        strSqlValues = strSqlValues & Str(.SFP_10) & ", "
+                        strSqlValues = strSqlValues & Str(.HeatExchangerEfficiency_10)
 
                         ' One append per accepted row. blnOK is overwritten on every pass and by
                         ' the execute after the loop.
