@@ -15,6 +15,9 @@ Partial Public Class SAP2009Calculations
         ' PropertyCode must stay the first item: every later line begins with ", ", and moving any
         ' of them to the front would leave a stray leading comma.
         Dim strSQL As String = Nothing
+        Dim savedCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
+        Try
+        System.Threading.Thread.CurrentThread.CurrentCulture = System.Globalization.CultureInfo.InvariantCulture
 
         'all the items on the Community Calculations interface worksheet
         strSQL = strSQL & "PropertyCode = " & Calculations.PropertyCode
@@ -322,6 +325,9 @@ Partial Public Class SAP2009Calculations
         ' item rather than after it. The result is never empty, since the PropertyCode item is
         ' always added.
         Return strSQL
+        Finally
+            System.Threading.Thread.CurrentThread.CurrentCulture = savedCulture
+        End Try
 
     End Function
 #End Region
