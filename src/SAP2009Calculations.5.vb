@@ -1,6 +1,7 @@
 Option Compare Text
 Imports System.IO
 Imports System.Math
+Imports System.Globalization
 Partial Public Class SAP2009Calculations
     Inherits SAP2009sqlInterface
 
@@ -492,45 +493,45 @@ Partial Public Class SAP2009Calculations
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.DuctingType) & ", "
                     ProductDBvals = ProductDBvals & ProductRecord.NoOfTests & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.Configuration_1) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_1 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_1.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.FanSpeedSetting_1) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.SFP_1 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.SFP_1.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.Configuration_2) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_2 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_2.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.FanSpeedSetting_2) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.SFP_2 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.SFP_2.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.Configuration_3) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_3 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_3.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.FanSpeedSetting_3) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.SFP_3 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.SFP_3.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.Configuration_4) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_4 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_4.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.FanSpeedSetting_4) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.SFP_4 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.SFP_4.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.Configuration_5) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_5 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_5.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.FanSpeedSetting_5) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.SFP_5 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.SFP_5.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.Configuration_6) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_6 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_6.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.FanSpeedSetting_6) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.SFP_6 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.SFP_6.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.Configuration_7) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_7 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_7.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.FanSpeedSetting_7) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.SFP_7 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.SFP_7.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.Configuration_8) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_8 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_8.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.FanSpeedSetting_8) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.SFP_8 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.SFP_8.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.Configuration_9) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_9 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_9.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.FanSpeedSetting_9) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.SFP_9 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.SFP_9.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.Configuration_10) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_10 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_10.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.FanSpeedSetting_10) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.SFP_10
+                    ProductDBvals = ProductDBvals & ProductRecord.SFP_10.ToString(CultureInfo.InvariantCulture)
 
                     ' Appending only queues the insert. It runs when sqlBatchExecute is called
                     ' after the loop.
