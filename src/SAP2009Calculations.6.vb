@@ -77,11 +77,10 @@ Partial Public Class SAP2009Calculations
                     Case Else : objMVFRecord.MainType = DistributionLossSource_Unknown
                 End Select
 
-                ' This runs before the Unknown filter, so an unparsable date field throws even on
-                ' rows that would be skipped.
-                objMVFRecord.DateUpdated = DateValue(CStr(objMVFRecord.DateUpdated))
-
                 If objMVFRecord.MainType <> DistributionLossSource_Unknown Then
+                    ' This runs after the Unknown filter, so the date field is only parsed on
+                    ' rows that are kept.
+                    objMVFRecord.DateUpdated = DateValue(CStr(objMVFRecord.DateUpdated))
                     'insert changes into SQL DB
                     strTableIDString = "991 RdSAP2009-Product_MV_Factors"
                     Dim strSQLfields As String = Nothing
@@ -125,9 +124,9 @@ Partial Public Class SAP2009Calculations
         ' The following line submits the record insertions to the database.
         success = sqlBatchExecute()
 
-        ' Returns True only if at least one data line followed the header, not merely if the
-        ' header was found.
-        Return blnTableStarted
+        ' Returns True only if at least one data line followed the header and the batch was
+        ' submitted, not merely if the header was found.
+        Return blnTableStarted And success
     End Function
 #End Region
 
