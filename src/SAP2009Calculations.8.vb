@@ -55,6 +55,7 @@ Partial Public Class SAP2009Calculations
         'Value equivalents of CELLS in record
         Dim WWHRSProduct As WWHRSRecord
         Dim ReturnValue As Boolean
+        Dim fBatchOK As Boolean = True
 
         Dim FieldOffset As Integer = 0 'offset to shift fields in WWCS and WWHRS tables to accommodate 'ProductType' for Ildus entries
 
@@ -190,11 +191,12 @@ Partial Public Class SAP2009Calculations
                 strValueList += sqlText(WWHRSProduct.Version) & ", "
                 strValueList += sqlText(WWHRSProduct.FirstYearOfManufacture) & ", "
                 strValueList += sqlText(WWHRSProduct.LastYearOfManufacture) & ", "
-                strValueList += WWHRSProduct.Efficiency & ", "
-                strValueList &= WWHRSProduct.Factor
+                strValueList += Str(WWHRSProduct.Efficiency) & ", "
+                strValueList &= Str(WWHRSProduct.Factor)
 
                 'append command to batch
                 ReturnValue = sqlBatchAppend(strName, strFieldList, strValueList)
+                If Not ReturnValue Then fBatchOK = False
             End If
             ' Tested after processing so the last line of the file is still handled.
             If objReader.EndOfStream Then fEndOfFile = True
@@ -203,8 +205,8 @@ Partial Public Class SAP2009Calculations
         'execute the batch to database
         'returning if no record found
         ReturnValue = sqlBatchExecute()
-        ' Reports whether any data line followed the header. The result of sqlBatchExecute is not
-        ' what is returned.
-        Return fTypeUnknown
+        ' Reports whether any data line followed the header and every append and the batch
+        ' execution succeeded.
+        Return fTypeUnknown And fBatchOK And ReturnValue
     End Function
 End Class
