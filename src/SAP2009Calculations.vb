@@ -406,7 +406,7 @@ Partial Public Class SAP2009Calculations
         xstrPCDFDatFilePath = GetApplicationPath() & "pcdf2009.dat"
         logger.Info("Boiler .dat file found at location " & xstrPCDFDatFilePath)
 
-        Dim xblnUseLocalFile As Boolean = File.Exists(xstrAutoDownloadPCDFDatFilePath) And MsgBox("A product database file was found locally, do you wish to use this instead of downloading the most recent version?" & System.Environment.NewLine & System.Environment.NewLine & "Select No to re-download the file, Yes to use the local file.", MsgBoxStyle.YesNo) = MsgBoxResult.Yes
+        Dim xblnUseLocalFile As Boolean = File.Exists(xstrAutoDownloadPCDFDatFilePath) AndAlso MsgBox("A product database file was found locally, do you wish to use this instead of downloading the most recent version?" & System.Environment.NewLine & System.Environment.NewLine & "Select No to re-download the file, Yes to use the local file.", MsgBoxStyle.YesNo) = MsgBoxResult.Yes
         If xblnUseLocalFile Then
             logger.Info("Boiler .dat file found at location " & xstrAutoDownloadPCDFDatFilePath)
             logger.Info("Local Boiler .dat file is being used.")
