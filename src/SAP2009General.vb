@@ -765,7 +765,7 @@ Public Class SAP2009General
   Public Function NullToDate(ByVal objValue As Object) As Object
     If Not IsDBNull(objValue) Then
       NullToDate = objValue
-    ElseIf Not IsNull(objValue) Then
+    ElseIf IsNull(objValue) Then
       NullToDate = objValue
     Else
       NullToDate = 0
