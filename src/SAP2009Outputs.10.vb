@@ -219,8 +219,7 @@ Partial Public Class SAP2009Outputs
         DrawSectionHeading("3. Design Air Permeability")
 
         ' An assumed permeability is always reported compliant. Otherwise the printed figure is
-        ' dblField17, but the test uses PressureTestValue. The comparison is strict, so exactly 10
-        ' fails.
+        ' dblField17, but the limit applies to PressureTestValue, and exactly 10 passes.
         If objData.PressureTestType = PRESSURE_TEST_ASSUMED Then
             DrawString("Design Air Permeability at 50 Pascals", aCol(1), XFontStyle.Regular, 8, False)
             DrawString(CStr(objCalc.dblField17) & " (Assumed)", aCol(2), CType(-1, XFontStyle), 8, False)
@@ -231,7 +230,7 @@ Partial Public Class SAP2009Outputs
 
             DrawString("Maximum Permitted", aCol(1), CType(-1, XFontStyle), 8, False)
             DrawString(CStr(10.0), aCol(2), CType(-1, XFontStyle), 8, False)
-            DrawStringY(BooleanToYesNo(objData.PressureTestValue < 10), aCol(9), CType(-1, XFontStyle), 8, False)
+            DrawStringY(BooleanToYesNo(objData.PressureTestValue <= 10), aCol(9), CType(-1, XFontStyle), 8, False)
         End If
 
 
@@ -359,7 +358,7 @@ Partial Public Class SAP2009Outputs
                 If strBoilerTextUsed <> Nothing Then
                     DrawStringY(strBoilerTextUsed, aCol(2), CType(-1, XFontStyle), 8, False)
                 End If
-                DrawString(strMH_Dom_Ind, aCol(2), CType(-1, XFontStyle), 8, False)
+                DrawStringY(strMH_Dom_Ind, aCol(2), CType(-1, XFontStyle), 8, False)
                 If strMH_Dom_Min <> Nothing Then
                     DrawStringY(strMH_Dom_Min, aCol(2), CType(-1, XFontStyle), 8, False)
                 End If
@@ -424,6 +423,7 @@ Partial Public Class SAP2009Outputs
         Else
             DrawStringY("Fuel = " & objData.SecondaryHeatingType, aCol(2), CType(-1, XFontStyle), 8, False)
 
+            dblDHUmin = -2
             If IsMH_Fuel_Electric(objData.SecondaryHeatingType) Then
                 ' Electric secondary heating gets the -2 marker, which skips the efficiency check
                 ' below.
@@ -447,10 +447,9 @@ Partial Public Class SAP2009Outputs
                     If IsMH_Fuel_Oil(objData.SecondaryHeatingType) Then
                         dblDHUmin = 60
                     Else    ' fuel in solid section
-                        ' Two cases never assign dblDHUmin: a solid-fuel subtype not listed here,
+                        ' Two cases never assign dblDHUmin here: a solid-fuel subtype not listed,
                         ' and a fuel that is not electric, gas, oil or solid. dblDHUmin then keeps
-                        ' the value from the last main-heating call, and that value is the minimum
-                        ' shown and tested below.
+                        ' the -2 marker set above, so no minimum is shown or tested below.
                         If IsMH_Fuel_Solid(objData.SecondaryHeatingType) Then
                             If objData.SecondaryHeatingSubType = "Open fire, grate" Then
                                 dblDHUmin = 37
@@ -492,7 +491,7 @@ Partial Public Class SAP2009Outputs
             Else
                 'output manufacturers details
                 If IsBoilerEfficiencySourceManufacturer(objData.GasFireSelect) Then
-                    If objData.BoilerSelect = "Manufacturers Data - SEDBUK 2005" Then
+                    If objData.GasFireSelect = "Manufacturers Data - SEDBUK 2005" Then
                         strBoilerTextUsed = "Data from Manufacturer (SEDBUK 2005)"
                     Else
                         strBoilerTextUsed = "Data from Manufacturer (SEDBUK 2009)"
@@ -500,6 +499,7 @@ Partial Public Class SAP2009Outputs
 
                     strMH_Dom_Ind = objData.GasFireManufacturer & ", " & objData.GasFireModel
                 Else    ' not manufacturer
+                    strBoilerTextUsed = Nothing
                     strMH_Dom_Ind = objData.SecondaryHeatingSubType
                 End If    ' end of manufacturer
 
@@ -778,6 +778,7 @@ Partial Public Class SAP2009Outputs
         ElseIf IsMEVdecentralised(objData.VentilationType) Then
             ' decentralised mech vents
             dblCrModel = 0.7
+            fPassElement = True
 
             If objData.KitchenSFP1 > 0 Then
                 ' Appending to a String that is Nothing gives just the appended text, so the first
