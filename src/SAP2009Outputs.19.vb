@@ -179,10 +179,13 @@ Partial Public Class SAP2009Outputs
         ' The connection opened here serves every sqlFindField, sqlOpenDR and sqlHasRecords
         ' call until it is closed after the mapping section. New lookups must go between the
         ' two calls.
+        Dim CurrentProductVersion As String = Nothing
+        Dim CurrentED_Version As String = Nothing
         sqlOpenConnection()
+        Try
 
-        Dim CurrentProductVersion As String = GetCurrentProductDatabaseVersion()
-        Dim CurrentED_Version As String = GetCurrentEDVersion()
+        CurrentProductVersion = GetCurrentProductDatabaseVersion()
+        CurrentED_Version = GetCurrentEDVersion()
 
 #End Region
 
@@ -1629,7 +1632,9 @@ Partial Public Class SAP2009Outputs
         ' All database lookups in this method are done by this point. The XML file is opened
         ' only after the connection is closed, so every mapped value must already be in a
         ' local variable.
-        sqlCloseConnection()
+        Finally
+            sqlCloseConnection()
+        End Try
 
 #End Region
 
@@ -1649,6 +1654,7 @@ Partial Public Class SAP2009Outputs
         ' an XML comment before the root. WriteComment throws ArgumentException if that text
         ' contains "--" or ends with "-".
         objXmlWriter = XmlWriter.Create(strFileName, objXmlWriterSettings)
+        Try
 
         ' xml comment added at start of document
         objXmlWriter.WriteComment(objProject.UPRN)
@@ -2422,7 +2428,9 @@ Partial Public Class SAP2009Outputs
         ' Close flushes any buffered output and releases the file. Until it runs the file on
         ' disk may be incomplete.
         objXmlWriter.Flush()
-        objXmlWriter.Close()
+        Finally
+            objXmlWriter.Close()
+        End Try
 
 #End Region
 
