@@ -918,7 +918,7 @@ Partial Public Class SAP2009Outputs
                 End If
             Else
                 If Not objData.RoomsInRoofInsulationTypeMain = "None" And Not objData.RoomsInRoofInsulationTypeMain = DistributionLossSource_Unknown Then
-                    DrawStringC2("Insulation Type", objData.RoomsInRoofConnectedMain, Nothing)
+                    DrawStringC2("Ceiling Insulation Thickness", objData.RoomsInRoofInsulationThicknessMain, Nothing)
                     If objData.RoomsInRoofInsulationTypeMain = "All Elements" Then DrawStringC2("Walls and Sloping Part Insulation Thickness", objData.RoomsInRoofWallInsulationThicknessMain, Nothing)
                     DrawStringC2("Roof Room Connected", BooleanToYesNo(objData.RoomsInRoofConnectedMain), Nothing)
                 End If
