@@ -208,7 +208,7 @@ Partial Public Class SAP2009Outputs
 
         Else
             objBanding.WallsUValue = 0
-            objBanding.WindowsCostRating = 0
+            objBanding.WallsCostRating = 0
             objBanding.WallsElement = vbNullString
             objBanding.WallsDescription = vbNullString
 
