@@ -11,9 +11,8 @@ Partial Public Class SAP2009Outputs
         ' RoundUp gives at most two decimals, so a value with a whole or one-digit fraction is
         ' padded here to always show two places, e.g. 0.3 becomes "0.30".
         Dim strUValue As String = RoundUp(dblUValue, 2)
-        Dim dblDecimals As Double = DecimalPart(dblUValue)
-        ' The fraction is taken from the unrounded input, so padding follows the original value
-        ' rather than the rounded string.
+        Dim dblDecimals As Double = DecimalPart(RoundUp(dblUValue, 2))
+        ' The fraction is taken from the rounded value, so padding follows the rounded string.
         If dblDecimals = 0 Then
             'add decimal places
             strUValue = strUValue & ".00"
@@ -59,10 +58,12 @@ Partial Public Class SAP2009Outputs
             strTable = "991 RdSAP2009-SAP_WelshText"
             strField = "WelshText"
             strCriteria = "Category = " & sqlText(strCategory) & " AND EnglishText = " & sqlText(strEnglishText)
-            ' If no row matches, Nothing is returned, not the English text.
+            ' If no row matches, the English text is returned.
             If sqlFindField(strTable, strField, objTranslation, strCriteria, Nothing) Then
                 strTranslation = NullToZLS(objTranslation, Nothing)
                 strTranslation = Trim$(strTranslation)
+            Else
+                strTranslation = strEnglishText
             End If
 
         Else
