@@ -56,7 +56,7 @@ Partial Public Class SAP2009Outputs
 
         Energy_Normal_XX = Energy_Normal
 
-        boolResult = Me.CalculateSAP2009(Energy_Normal_XX, Calculations_Normal, sapCalculationType.sapCalculationType_SAP, False)
+        boolCalcsWorked = Me.CalculateSAP2009(Energy_Normal_XX, Calculations_Normal, sapCalculationType.sapCalculationType_SAP, False)
 
 
         ' Current, Potential and Enhanced all start at the baseline, so they stay valid when no
@@ -217,9 +217,8 @@ Partial Public Class SAP2009Outputs
 
             sqlCloseConnection()
 
-            ' With this flag cleared, the storage choice below rests only on the hot water and
+            ' The storage choice below rests on this flag as well as the hot water and
             ' thermal store checks.
-            boolHasCombiB = False
 
             Energy_Enhanced_XX = Energy_Enhanced
             Energy_Normal2_XX = Energy_Normal2
