@@ -255,7 +255,7 @@ Partial Public Class SAP2009Outputs
     End Function
 
     Private Function FormatCurrentTimeXML() As String
-        Dim dtmDate As DateTime = Now
+        Dim dtmDate As DateTime = DateTime.UtcNow
         ' "T" and "Z" are copied literally, and "f" gives a single fractional-second digit.
         Dim strNewDate As String = Format(dtmDate, "yyyy-MM-ddTHH:mm:ss.fZ")
 
