@@ -308,9 +308,6 @@ Partial Public Class SAP2009Outputs
             If objRdData.WallThicknessKnownAlt Then
                 WriteStartElementString(objWriter, strPrefix, strNS, "Wall-Thickness", CStr(ConvertToMillimeters(objRdData.WallThicknessAlt)))
             End If
-            If objRdData.WallUValueKnownAlt Then
-                WriteStartElementString(objWriter, strPrefix, strNS, "Wall-U-Value", CStr(objRdData.WallUValueAlt))
-            End If
             If Not objRdData.WallInsulationThicknessAlt = s_NA Then
                 WriteStartElementString(objWriter, strPrefix, strNS, "Wall-Insulation-Thickness", Me.WallInsulationThicknessCode(objRdData.WallInsulationThicknessAlt))
             End If
@@ -563,9 +560,6 @@ Partial Public Class SAP2009Outputs
                 If objRdData.WallThicknessKnownExtensionAlt Then
                     WriteStartElementString(objWriter, strPrefix, strNS, "Wall-Thickness", CStr(ConvertToMillimeters(objRdData.WallThicknessExtensionAlt)))
                 End If
-                If objRdData.WallUValueKnownExtensionAlt Then
-                    WriteStartElementString(objWriter, strPrefix, strNS, "Wall-U-Value", CStr(objRdData.WallUValueExtensionAlt))
-                End If
                 If Not objRdData.WallInsulationThicknessExtensionAlt = s_NA Then
                     WriteStartElementString(objWriter, strPrefix, strNS, "Wall-Insulation-Thickness", Me.WallInsulationThicknessCode(objRdData.WallInsulationThicknessExtensionAlt))
                 End If
@@ -789,9 +783,6 @@ Partial Public Class SAP2009Outputs
                 If objRdData.WallThicknessKnownExtension2Alt Then
                     WriteStartElementString(objWriter, strPrefix, strNS, "Wall-Thickness", CStr(ConvertToMillimeters(objRdData.WallThicknessExtension2Alt)))
                 End If
-                If objRdData.WallUValueKnownExtension2Alt Then
-                    WriteStartElementString(objWriter, strPrefix, strNS, "Wall-U-Value", CStr(objRdData.WallUValueExtension2Alt))
-                End If
                 If Not objRdData.WallInsulationThicknessExtension2Alt = s_NA Then
                     WriteStartElementString(objWriter, strPrefix, strNS, "Wall-Insulation-Thickness", Me.WallInsulationThicknessCode(objRdData.WallInsulationThicknessExtension2Alt))
                 End If
@@ -1009,9 +1000,6 @@ Partial Public Class SAP2009Outputs
                 WriteStartElementString(objWriter, strPrefix, strNS, "Wall-Thickness-Measured", Me.BooleanToYN(objRdData.WallThicknessKnownExtension3Alt))
                 If objRdData.WallThicknessKnownExtension3Alt Then
                     WriteStartElementString(objWriter, strPrefix, strNS, "Wall-Thickness", CStr(ConvertToMillimeters(objRdData.WallThicknessExtension3Alt)))
-                End If
-                If objRdData.WallUValueKnownExtension3Alt Then
-                    WriteStartElementString(objWriter, strPrefix, strNS, "Wall-U-Value", CStr(objRdData.WallUValueExtension3Alt))
                 End If
                 If Not objRdData.WallInsulationThicknessExtension3Alt = s_NA Then
                     WriteStartElementString(objWriter, strPrefix, strNS, "Wall-Insulation-Thickness", Me.WallInsulationThicknessCode(objRdData.WallInsulationThicknessExtension3Alt))
@@ -1231,9 +1219,6 @@ Partial Public Class SAP2009Outputs
                 WriteStartElementString(objWriter, strPrefix, strNS, "Wall-Thickness-Measured", Me.BooleanToYN(objRdData.WallThicknessKnownExtension4Alt))
                 If objRdData.WallThicknessKnownExtension4Alt Then
                     WriteStartElementString(objWriter, strPrefix, strNS, "Wall-Thickness", CStr(ConvertToMillimeters(objRdData.WallThicknessExtension4Alt)))
-                End If
-                If objRdData.WallUValueKnownExtension4Alt Then
-                    WriteStartElementString(objWriter, strPrefix, strNS, "Wall-U-Value", CStr(objRdData.WallUValueExtension4Alt))
                 End If
                 If Not objRdData.WallInsulationThicknessExtension4Alt = s_NA Then
                     WriteStartElementString(objWriter, strPrefix, strNS, "Wall-Insulation-Thickness", Me.WallInsulationThicknessCode(objRdData.WallInsulationThicknessExtension4Alt))
