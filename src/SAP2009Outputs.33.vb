@@ -455,6 +455,7 @@ Partial Public Class SAP2009Outputs
             End If
             Dim objSql As New SAP2009sqlInterface()
             objSql.sqlOpenConnection()
+            Try
 
             Dim lngRecCounter As Integer = 1
             For Each strLetter As String In strLetters
@@ -549,7 +550,9 @@ Partial Public Class SAP2009Outputs
                     intNoOfFields += 1
                 End If
             Next
+            Finally
             objSql.sqlCloseConnection()
+            End Try
 
         End Sub
 
