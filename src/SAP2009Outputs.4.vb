@@ -146,6 +146,7 @@ Partial Public Class SAP2009Outputs
             ' Every cell in this row is drawn with DrawString, so the row is ended by moving intY
             ' down 10 by hand before the next envelope.
             intY += 10
+            PageHandler()
 
         Next
 
