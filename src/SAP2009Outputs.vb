@@ -238,6 +238,7 @@ Partial Public Class SAP2009Outputs
         ' The connection is opened before any section writer runs and closed after all of
         ' them, because the sections are filled from the assessment database.
         sqlOpenConnection()
+        Try
 
         Select Case intOutputType
             Case sapOutputType.InputOnly, sapOutputType.InputImprove
@@ -274,8 +275,10 @@ Partial Public Class SAP2009Outputs
                 SaveWWHRSDetails(objData)
         End Select
 
-        ' Closed before saving, so the file write does not depend on the database.
-        sqlCloseConnection()
+        Finally
+            ' Closed before saving, so the file write does not depend on the database.
+            sqlCloseConnection()
+        End Try
 
         objDoc.Save(strFileName)
     End Sub
