@@ -34,11 +34,12 @@ Public Class SAP2009sqlInterface
 
     Private Function ReadRegistry(ByVal parentKey As Microsoft.Win32.RegistryKey, ByVal subKey As String, ByVal valueName As String) As String
         Try
-            Dim objRegisteredPath As Microsoft.Win32.RegistryKey = parentKey.OpenSubKey(subKey, True)
-            If objRegisteredPath Is Nothing Then Return Nothing 'not set
-            Dim oPath As Object = objRegisteredPath.GetValue(valueName)
-            If oPath Is Nothing Then Return Nothing 'not set
-            Return oPath.ToString()
+            Using objRegisteredPath As Microsoft.Win32.RegistryKey = parentKey.OpenSubKey(subKey, False)
+                If objRegisteredPath Is Nothing Then Return Nothing 'not set
+                Dim oPath As Object = objRegisteredPath.GetValue(valueName)
+                If oPath Is Nothing Then Return Nothing 'not set
+                Return oPath.ToString()
+            End Using
         Catch e As Exception
             Throw New Exception("Error occurs in ReadRegistry" & e.Message)
         End Try
@@ -124,7 +125,9 @@ Public Class SAP2009sqlInterface
     Public Function sqlExecuteAggregate(ByVal strSQL As String) As Double
 
         Try
-            Return CType(sqlServer.ExecuteScalar(strSQL), Double)
+            Dim oResult As Object = sqlServer.ExecuteScalar(strSQL)
+            If oResult Is Nothing OrElse IsDBNull(oResult) Then Return 0
+            Return CType(oResult, Double)
         Catch ex As SqlException
             sqlError(ex)
             Return 0
@@ -648,8 +651,8 @@ Public Class SAP2009sqlInterface
 
         If strTransactionName = Nothing Then
 
-            Dim lngTransactionCount As Long = sqlCountTrans()
-            strTransactionName = lsTransactionName & lngTransactionCount
+            ' nested transactions can only be rolled back as a whole
+            strTransactionName = String.Empty
 
         End If
 
