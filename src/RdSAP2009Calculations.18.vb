@@ -9,28 +9,28 @@ Partial Public Class RdSAP2009Calculations
         ' Starting from Nothing works because & treats Nothing as an empty string.
         Dim s As String = Nothing
 
-        s &= "TERValue = " & Energy.TERValue
+        s &= "TERValue = " & Str(Energy.TERValue)
         ' Each later field starts with ", " to keep a comma-separated assignment list.
-        s &= ", TERRating = " & Energy.TERRating
-        s &= ", DERValue = " & Energy.DERValue
-        s &= ", DERRating = " & Energy.DERrating
-        s &= ", EIValue = " & Energy.EIValue
+        s &= ", TERRating = " & Str(Energy.TERRating)
+        s &= ", DERValue = " & Str(Energy.DERValue)
+        s &= ", DERRating = " & Str(Energy.DERrating)
+        s &= ", EIValue = " & Str(Energy.EIValue)
         s &= ", EIRating = " & Energy.EIRating
         ' Bands are text, so they go through sqlText for SQL quoting; numeric fields are appended
         ' unquoted.
         s &= ", EIBand = " & sqlText(Energy.EIBand)
-        s &= ", SAPValue = " & Energy.SAPValue
+        s &= ", SAPValue = " & Str(Energy.SAPValue)
         s &= ", SAPRating = " & Energy.SAPrating
         s &= ", SAPBand = " & sqlText(Energy.SAPBand)
-        s &= ", RHISpaceHeating = " & Energy.RHISpaceHeating
-        s &= ", RHIWaterHeating = " & Energy.RHIWaterHeating
-        s &= ", CO2emissions = " & Energy.CO2Emissions
-        s &= ", CO2emissionsM2 = " & Energy.CO2EmissionsM2
-        s &= ", CO2emissionsKG = " & Energy.CO2EmissionsKG
-        s &= ", PrimaryEnergy = " & Energy.PrimaryEnergy
-        s &= ", PrimaryEnergyM2 = " & Energy.PrimaryEnergyM2
-        s &= ", EnergyCost = " & Energy.EnergyCost
-        s &= ", EnergyCostM2 = " & Energy.EnergyCostM2
+        s &= ", RHISpaceHeating = " & Str(Energy.RHISpaceHeating)
+        s &= ", RHIWaterHeating = " & Str(Energy.RHIWaterHeating)
+        s &= ", CO2emissions = " & Str(Energy.CO2Emissions)
+        s &= ", CO2emissionsM2 = " & Str(Energy.CO2EmissionsM2)
+        s &= ", CO2emissionsKG = " & Str(Energy.CO2EmissionsKG)
+        s &= ", PrimaryEnergy = " & Str(Energy.PrimaryEnergy)
+        s &= ", PrimaryEnergyM2 = " & Str(Energy.PrimaryEnergyM2)
+        s &= ", EnergyCost = " & Str(Energy.EnergyCost)
+        s &= ", EnergyCostM2 = " & Str(Energy.EnergyCostM2)
 
         Return s
     End Function

@@ -19,27 +19,28 @@ Partial Public Class RdSAP2009Calculations
         ' a field is placed first, drop its comma and give the old first line one.
         If intTableNumber = 1 Then
             ' Conversion rule for every line: text goes through sqlText, Boolean flags through
-            ' BooleanToInt, dates through sqlTime, and numbers are appended with & as they stand.
+            ' BooleanToInt, dates through sqlTime, fractional numbers through Str, and whole numbers
+            ' are appended with & as they stand.
             ' A new field must use the wrapper that matches its column type.
-            strSQL = strSQL & "TERValue = " & Energy.TERValue
-            strSQL = strSQL & ", TERRating = " & Energy.TERRating
-            strSQL = strSQL & ", DERValue = " & Energy.DERValue
-            strSQL = strSQL & ", DERRating = " & Energy.DERrating
-            strSQL = strSQL & ", EIValue = " & Energy.EIValue
+            strSQL = strSQL & "TERValue = " & Str(Energy.TERValue)
+            strSQL = strSQL & ", TERRating = " & Str(Energy.TERRating)
+            strSQL = strSQL & ", DERValue = " & Str(Energy.DERValue)
+            strSQL = strSQL & ", DERRating = " & Str(Energy.DERrating)
+            strSQL = strSQL & ", EIValue = " & Str(Energy.EIValue)
             strSQL = strSQL & ", EIRating = " & Energy.EIRating
             strSQL = strSQL & ", EIBand = " & sqlText(Energy.EIBand)
-            strSQL = strSQL & ", SAPValue = " & Energy.SAPValue
+            strSQL = strSQL & ", SAPValue = " & Str(Energy.SAPValue)
             strSQL = strSQL & ", SAPRating = " & Energy.SAPrating
             strSQL = strSQL & ", SAPBand = " & sqlText(Energy.SAPBand)
-            strSQL = strSQL & ", RHISpaceHeating = " & Energy.RHISpaceHeating
-            strSQL = strSQL & ", RHIWaterHeating = " & Energy.RHIWaterHeating
-            strSQL = strSQL & ", CO2emissions = " & Energy.CO2Emissions
-            strSQL = strSQL & ", CO2emissionsM2 = " & Energy.CO2EmissionsM2
-            strSQL = strSQL & ", CO2emissionsKG = " & Energy.CO2EmissionsKG
-            strSQL = strSQL & ", PrimaryEnergy = " & Energy.PrimaryEnergy
-            strSQL = strSQL & ", PrimaryEnergyM2 = " & Energy.PrimaryEnergyM2
-            strSQL = strSQL & ", EnergyCost = " & Energy.EnergyCost
-            strSQL = strSQL & ", EnergyCostM2 = " & Energy.EnergyCostM2
+            strSQL = strSQL & ", RHISpaceHeating = " & Str(Energy.RHISpaceHeating)
+            strSQL = strSQL & ", RHIWaterHeating = " & Str(Energy.RHIWaterHeating)
+            strSQL = strSQL & ", CO2emissions = " & Str(Energy.CO2Emissions)
+            strSQL = strSQL & ", CO2emissionsM2 = " & Str(Energy.CO2EmissionsM2)
+            strSQL = strSQL & ", CO2emissionsKG = " & Str(Energy.CO2EmissionsKG)
+            strSQL = strSQL & ", PrimaryEnergy = " & Str(Energy.PrimaryEnergy)
+            strSQL = strSQL & ", PrimaryEnergyM2 = " & Str(Energy.PrimaryEnergyM2)
+            strSQL = strSQL & ", EnergyCost = " & Str(Energy.EnergyCost)
+            strSQL = strSQL & ", EnergyCostM2 = " & Str(Energy.EnergyCostM2)
             strSQL = strSQL & ", SAPversion = " & sqlText(Energy.SAPversion)
             strSQL = strSQL & ", SAPsystem = " & sqlText(Energy.SAPSystem)
             ' Dates go through sqlTime, as BoilerDatabaseDate and EDDate do later. Appending a
@@ -99,27 +100,27 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", WallConstructionMain = " & sqlText(Energy.WallConstructionMain)
             strSQL = strSQL & ", WallInsulationMain = " & sqlText(Energy.WallInsulationMain)
             strSQL = strSQL & ", WallUValueKnownMain = " & BooleanToInt(Energy.WallUValueKnownMain)
-            strSQL = strSQL & ", WallUValueMain = " & Energy.WallUValueMain
+            strSQL = strSQL & ", WallUValueMain = " & Str(Energy.WallUValueMain)
             strSQL = strSQL & ", WallUValueEvidenceMain = " & sqlText(Energy.WallUValueEvidenceMain)
             ' Insulation thickness goes through sqlText, while WallThicknessMain below is appended
             ' as a number. The same split repeats in every wall section.
             strSQL = strSQL & ", WallInsulationThicknessMain = " & sqlText(Energy.WallInsulationThicknessMain)
             strSQL = strSQL & ", WallInsulationEvidenceMain = " & sqlText(Energy.WallInsulationEvidenceMain)
             strSQL = strSQL & ", WallThicknessKnownMain = " & BooleanToInt(Energy.WallThicknessKnownMain)
-            strSQL = strSQL & ", WallThicknessMain = " & Energy.WallThicknessMain
+            strSQL = strSQL & ", WallThicknessMain = " & Str(Energy.WallThicknessMain)
             strSQL = strSQL & ", WallDryLiningPresentMain = " & BooleanToInt(Energy.WallDryLiningPresentMain)
             strSQL = strSQL & ", WallConstructionAlt = " & sqlText(Energy.WallConstructionAlt)
             strSQL = strSQL & ", WallInsulationAlt = " & sqlText(Energy.WallInsulationAlt)
             strSQL = strSQL & ", WallUValueKnownAlt = " & BooleanToInt(Energy.WallUValueKnownAlt)
-            strSQL = strSQL & ", WallUValueAlt = " & Energy.WallUValueAlt
+            strSQL = strSQL & ", WallUValueAlt = " & Str(Energy.WallUValueAlt)
             strSQL = strSQL & ", WallUValueEvidenceAlt = " & sqlText(Energy.WallUValueEvidenceAlt)
             strSQL = strSQL & ", WallInsulationThicknessAlt = " & sqlText(Energy.WallInsulationThicknessAlt)
             strSQL = strSQL & ", WallInsulationEvidenceAlt = " & sqlText(Energy.WallInsulationEvidenceAlt)
             strSQL = strSQL & ", WallThicknessKnownAlt = " & BooleanToInt(Energy.WallThicknessKnownAlt)
-            strSQL = strSQL & ", WallThicknessAlt = " & Energy.WallThicknessAlt
+            strSQL = strSQL & ", WallThicknessAlt = " & Str(Energy.WallThicknessAlt)
             ' Only the Alt sections carry a wall area column. The main and extension sections take
             ' no area here.
-            strSQL = strSQL & ", WallAreaAlt = " & Energy.WallAreaAlt
+            strSQL = strSQL & ", WallAreaAlt = " & Str(Energy.WallAreaAlt)
             strSQL = strSQL & ", WallDryLiningPresentAlt = " & BooleanToInt(Energy.WallDryLiningPresentAlt)
             ' WallShelteredAlt exists only for the main alternative wall. The extension Alt
             ' sections have no sheltered column, so adding this field to one section does not add
@@ -130,88 +131,88 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", WallConstructionExtension = " & sqlText(Energy.WallConstructionExtension)
             strSQL = strSQL & ", WallInsulationExtension = " & sqlText(Energy.WallInsulationExtension)
             strSQL = strSQL & ", WallUValueKnownExtension = " & BooleanToInt(Energy.WallUValueKnownExtension)
-            strSQL = strSQL & ", WallUValueExtension = " & Energy.WallUValueExtension
+            strSQL = strSQL & ", WallUValueExtension = " & Str(Energy.WallUValueExtension)
             strSQL = strSQL & ", WallUValueEvidenceExtension = " & sqlText(Energy.WallUValueEvidenceExtension)
             strSQL = strSQL & ", WallInsulationThicknessExtension = " & sqlText(Energy.WallInsulationThicknessExtension)
             strSQL = strSQL & ", WallInsulationEvidenceExtension = " & sqlText(Energy.WallInsulationEvidenceExtension)
             strSQL = strSQL & ", WallThicknessKnownExtension = " & BooleanToInt(Energy.WallThicknessKnownExtension)
-            strSQL = strSQL & ", WallThicknessExtension = " & Energy.WallThicknessExtension
+            strSQL = strSQL & ", WallThicknessExtension = " & Str(Energy.WallThicknessExtension)
             strSQL = strSQL & ", WallDryLiningPresentExtension = " & BooleanToInt(Energy.WallDryLiningPresentExtension)
             strSQL = strSQL & ", WallConstructionExtensionAlt = " & sqlText(Energy.WallConstructionExtensionAlt)
             strSQL = strSQL & ", WallInsulationExtensionAlt = " & sqlText(Energy.WallInsulationExtensionAlt)
             strSQL = strSQL & ", WallUValueKnownExtensionAlt = " & BooleanToInt(Energy.WallUValueKnownExtensionAlt)
-            strSQL = strSQL & ", WallUValueExtensionAlt = " & Energy.WallUValueExtensionAlt
+            strSQL = strSQL & ", WallUValueExtensionAlt = " & Str(Energy.WallUValueExtensionAlt)
             strSQL = strSQL & ", WallUValueEvidenceExtensionAlt = " & sqlText(Energy.WallUValueEvidenceExtensionAlt)
             strSQL = strSQL & ", WallInsulationThicknessExtensionAlt = " & sqlText(Energy.WallInsulationThicknessExtensionAlt)
             strSQL = strSQL & ", WallInsulationEvidenceExtensionAlt = " & sqlText(Energy.WallInsulationEvidenceExtensionAlt)
             strSQL = strSQL & ", WallThicknessKnownExtensionAlt = " & BooleanToInt(Energy.WallThicknessKnownExtensionAlt)
-            strSQL = strSQL & ", WallThicknessExtensionAlt = " & Energy.WallThicknessExtensionAlt
-            strSQL = strSQL & ", WallAreaExtensionAlt = " & Energy.WallAreaExtensionAlt
+            strSQL = strSQL & ", WallThicknessExtensionAlt = " & Str(Energy.WallThicknessExtensionAlt)
+            strSQL = strSQL & ", WallAreaExtensionAlt = " & Str(Energy.WallAreaExtensionAlt)
             strSQL = strSQL & ", WallDryLiningPresentExtensionAlt = " & BooleanToInt(Energy.WallDryLiningPresentExtensionAlt)
             ' Extensions 2, 3 and 4 follow the same pattern, with suffixes Extension2, Extension3
             ' and Extension4, each followed by its Alt section.
             strSQL = strSQL & ", WallConstructionExtension2 = " & sqlText(Energy.WallConstructionExtension2)
             strSQL = strSQL & ", WallInsulationExtension2 = " & sqlText(Energy.WallInsulationExtension2)
             strSQL = strSQL & ", WallUValueKnownExtension2 = " & BooleanToInt(Energy.WallUValueKnownExtension2)
-            strSQL = strSQL & ", WallUValueExtension2 = " & Energy.WallUValueExtension2
+            strSQL = strSQL & ", WallUValueExtension2 = " & Str(Energy.WallUValueExtension2)
             strSQL = strSQL & ", WallUValueEvidenceExtension2 = " & sqlText(Energy.WallUValueEvidenceExtension2)
             strSQL = strSQL & ", WallInsulationThicknessExtension2 = " & sqlText(Energy.WallInsulationThicknessExtension2)
             strSQL = strSQL & ", WallInsulationEvidenceExtension2 = " & sqlText(Energy.WallInsulationEvidenceExtension2)
             strSQL = strSQL & ", WallThicknessKnownExtension2 = " & BooleanToInt(Energy.WallThicknessKnownExtension2)
-            strSQL = strSQL & ", WallThicknessExtension2 = " & Energy.WallThicknessExtension2
+            strSQL = strSQL & ", WallThicknessExtension2 = " & Str(Energy.WallThicknessExtension2)
             strSQL = strSQL & ", WallDryLiningPresentExtension2 = " & BooleanToInt(Energy.WallDryLiningPresentExtension2)
             strSQL = strSQL & ", WallConstructionExtension2Alt = " & sqlText(Energy.WallConstructionExtension2Alt)
             strSQL = strSQL & ", WallInsulationExtension2Alt = " & sqlText(Energy.WallInsulationExtension2Alt)
             strSQL = strSQL & ", WallUValueKnownExtension2Alt = " & BooleanToInt(Energy.WallUValueKnownExtension2Alt)
-            strSQL = strSQL & ", WallUValueExtension2Alt = " & Energy.WallUValueExtension2Alt
+            strSQL = strSQL & ", WallUValueExtension2Alt = " & Str(Energy.WallUValueExtension2Alt)
             strSQL = strSQL & ", WallUValueEvidenceExtension2Alt = " & sqlText(Energy.WallUValueEvidenceExtension2Alt)
             strSQL = strSQL & ", WallInsulationThicknessExtension2Alt = " & sqlText(Energy.WallInsulationThicknessExtension2Alt)
             strSQL = strSQL & ", WallInsulationEvidenceExtension2Alt = " & sqlText(Energy.WallInsulationEvidenceExtension2Alt)
             strSQL = strSQL & ", WallThicknessKnownExtension2Alt = " & BooleanToInt(Energy.WallThicknessKnownExtension2Alt)
-            strSQL = strSQL & ", WallThicknessExtension2Alt = " & Energy.WallThicknessExtension2Alt
-            strSQL = strSQL & ", WallAreaExtension2Alt = " & Energy.WallAreaExtension2Alt
+            strSQL = strSQL & ", WallThicknessExtension2Alt = " & Str(Energy.WallThicknessExtension2Alt)
+            strSQL = strSQL & ", WallAreaExtension2Alt = " & Str(Energy.WallAreaExtension2Alt)
             strSQL = strSQL & ", WallDryLiningPresentExtension2Alt = " & BooleanToInt(Energy.WallDryLiningPresentExtension2Alt)
             strSQL = strSQL & ", WallConstructionExtension3 = " & sqlText(Energy.WallConstructionExtension3)
             strSQL = strSQL & ", WallInsulationExtension3 = " & sqlText(Energy.WallInsulationExtension3)
             strSQL = strSQL & ", WallUValueKnownExtension3 = " & BooleanToInt(Energy.WallUValueKnownExtension3)
-            strSQL = strSQL & ", WallUValueExtension3 = " & Energy.WallUValueExtension3
+            strSQL = strSQL & ", WallUValueExtension3 = " & Str(Energy.WallUValueExtension3)
             strSQL = strSQL & ", WallUValueEvidenceExtension3 = " & sqlText(Energy.WallUValueEvidenceExtension3)
             strSQL = strSQL & ", WallInsulationThicknessExtension3 = " & sqlText(Energy.WallInsulationThicknessExtension3)
             strSQL = strSQL & ", WallInsulationEvidenceExtension3 = " & sqlText(Energy.WallInsulationEvidenceExtension3)
             strSQL = strSQL & ", WallThicknessKnownExtension3 = " & BooleanToInt(Energy.WallThicknessKnownExtension3)
-            strSQL = strSQL & ", WallThicknessExtension3 = " & Energy.WallThicknessExtension3
+            strSQL = strSQL & ", WallThicknessExtension3 = " & Str(Energy.WallThicknessExtension3)
             strSQL = strSQL & ", WallDryLiningPresentExtension3 = " & BooleanToInt(Energy.WallDryLiningPresentExtension3)
             strSQL = strSQL & ", WallConstructionExtension3Alt = " & sqlText(Energy.WallConstructionExtension3Alt)
             strSQL = strSQL & ", WallInsulationExtension3Alt = " & sqlText(Energy.WallInsulationExtension3Alt)
             strSQL = strSQL & ", WallUValueKnownExtension3Alt = " & BooleanToInt(Energy.WallUValueKnownExtension3Alt)
-            strSQL = strSQL & ", WallUValueExtension3Alt = " & Energy.WallUValueExtension3Alt
+            strSQL = strSQL & ", WallUValueExtension3Alt = " & Str(Energy.WallUValueExtension3Alt)
             strSQL = strSQL & ", WallUValueEvidenceExtension3Alt = " & sqlText(Energy.WallUValueEvidenceExtension3Alt)
             strSQL = strSQL & ", WallInsulationThicknessExtension3Alt = " & sqlText(Energy.WallInsulationThicknessExtension3Alt)
             strSQL = strSQL & ", WallInsulationEvidenceExtension3Alt = " & sqlText(Energy.WallInsulationEvidenceExtension3Alt)
             strSQL = strSQL & ", WallThicknessKnownExtension3Alt = " & BooleanToInt(Energy.WallThicknessKnownExtension3Alt)
-            strSQL = strSQL & ", WallThicknessExtension3Alt = " & Energy.WallThicknessExtension3Alt
-            strSQL = strSQL & ", WallAreaExtension3Alt = " & Energy.WallAreaExtension3Alt
+            strSQL = strSQL & ", WallThicknessExtension3Alt = " & Str(Energy.WallThicknessExtension3Alt)
+            strSQL = strSQL & ", WallAreaExtension3Alt = " & Str(Energy.WallAreaExtension3Alt)
             strSQL = strSQL & ", WallDryLiningPresentExtension3Alt = " & BooleanToInt(Energy.WallDryLiningPresentExtension3Alt)
             strSQL = strSQL & ", WallConstructionExtension4 = " & sqlText(Energy.WallConstructionExtension4)
             strSQL = strSQL & ", WallInsulationExtension4 = " & sqlText(Energy.WallInsulationExtension4)
             strSQL = strSQL & ", WallUValueKnownExtension4 = " & BooleanToInt(Energy.WallUValueKnownExtension4)
-            strSQL = strSQL & ", WallUValueExtension4 = " & Energy.WallUValueExtension4
+            strSQL = strSQL & ", WallUValueExtension4 = " & Str(Energy.WallUValueExtension4)
             strSQL = strSQL & ", WallUValueEvidenceExtension4 = " & sqlText(Energy.WallUValueEvidenceExtension4)
             strSQL = strSQL & ", WallInsulationThicknessExtension4 = " & sqlText(Energy.WallInsulationThicknessExtension4)
             strSQL = strSQL & ", WallInsulationEvidenceExtension4 = " & sqlText(Energy.WallInsulationEvidenceExtension4)
             strSQL = strSQL & ", WallThicknessKnownExtension4 = " & BooleanToInt(Energy.WallThicknessKnownExtension4)
-            strSQL = strSQL & ", WallThicknessExtension4 = " & Energy.WallThicknessExtension4
+            strSQL = strSQL & ", WallThicknessExtension4 = " & Str(Energy.WallThicknessExtension4)
             strSQL = strSQL & ", WallDryLiningPresentExtension4 = " & BooleanToInt(Energy.WallDryLiningPresentExtension4)
             strSQL = strSQL & ", WallConstructionExtension4Alt = " & sqlText(Energy.WallConstructionExtension4Alt)
             strSQL = strSQL & ", WallInsulationExtension4Alt = " & sqlText(Energy.WallInsulationExtension4Alt)
             strSQL = strSQL & ", WallUValueKnownExtension4Alt = " & BooleanToInt(Energy.WallUValueKnownExtension4Alt)
-            strSQL = strSQL & ", WallUValueExtension4Alt = " & Energy.WallUValueExtension4Alt
+            strSQL = strSQL & ", WallUValueExtension4Alt = " & Str(Energy.WallUValueExtension4Alt)
             strSQL = strSQL & ", WallUValueEvidenceExtension4Alt = " & sqlText(Energy.WallUValueEvidenceExtension4Alt)
             strSQL = strSQL & ", WallInsulationThicknessExtension4Alt = " & sqlText(Energy.WallInsulationThicknessExtension4Alt)
             strSQL = strSQL & ", WallInsulationEvidenceExtension4Alt = " & sqlText(Energy.WallInsulationEvidenceExtension4Alt)
             strSQL = strSQL & ", WallThicknessKnownExtension4Alt = " & BooleanToInt(Energy.WallThicknessKnownExtension4Alt)
-            strSQL = strSQL & ", WallThicknessExtension4Alt = " & Energy.WallThicknessExtension4Alt
-            strSQL = strSQL & ", WallAreaExtension4Alt = " & Energy.WallAreaExtension4Alt
+            strSQL = strSQL & ", WallThicknessExtension4Alt = " & Str(Energy.WallThicknessExtension4Alt)
+            strSQL = strSQL & ", WallAreaExtension4Alt = " & Str(Energy.WallAreaExtension4Alt)
             strSQL = strSQL & ", WallDryLiningPresentExtension4Alt = " & BooleanToInt(Energy.WallDryLiningPresentExtension4Alt)
         End If
 
@@ -225,8 +226,8 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", DoubleGlazingMultipleMain = " & BooleanToInt(Energy.DoubleGlazingMultipleMain)
             strSQL = strSQL & ", DoubleGlazingPercentageMain = " & Energy.DoubleGlazingPercentageMain
             strSQL = strSQL & ", DoubleGlazingValuesKnown = " & BooleanToInt(Energy.DoubleGlazingValuesKnown)
-            strSQL = strSQL & ", DoubleGlazingUValue = " & Energy.DoubleGlazingUValue
-            strSQL = strSQL & ", DoubleGlazingGValue = " & Energy.DoubleGlazingGValue
+            strSQL = strSQL & ", DoubleGlazingUValue = " & Str(Energy.DoubleGlazingUValue)
+            strSQL = strSQL & ", DoubleGlazingGValue = " & Str(Energy.DoubleGlazingGValue)
             strSQL = strSQL & ", DoubleGlazingSource = " & sqlText(Energy.DoubleGlazingSource)
             strSQL = strSQL & ", DoubleGlazingTypeMain = " & sqlText(Energy.DoubleGlazingTypeMain)
             strSQL = strSQL & ", DoubleGlazingInstalledMain = " & sqlText(Energy.DoubleGlazingInstalledMain)
@@ -251,18 +252,18 @@ Partial Public Class RdSAP2009Calculations
                 ' without naming a column twice. The same applies to the U-value, G-value and
                 ' source columns.
                 strSQL = strSQL & ", DoubleGlazingValuesKnown" & Index & " = " & BooleanToInt(Energy.pDoubleGlazingValuesKnown)
-                strSQL = strSQL & ", DoubleGlazingUValue" & Index & " = " & Energy.pDoubleGlazingUValue
-                strSQL = strSQL & ", DoubleGlazingGValue" & Index & " = " & Energy.pDoubleGlazingGValue
+                strSQL = strSQL & ", DoubleGlazingUValue" & Index & " = " & Str(Energy.pDoubleGlazingUValue)
+                strSQL = strSQL & ", DoubleGlazingGValue" & Index & " = " & Str(Energy.pDoubleGlazingGValue)
                 strSQL = strSQL & ", DoubleGlazingSource" & Index & " = " & sqlText(Energy.pDoubleGlazingSource)
                 strSQL = strSQL & ", WindowType" & Index & " = " & sqlText(Energy.pWindowType)
-                strSQL = strSQL & ", WindowArea" & Index & " = " & Energy.pWindowArea
+                strSQL = strSQL & ", WindowArea" & Index & " = " & Str(Energy.pWindowArea)
                 strSQL = strSQL & ", Rooflight" & Index & " = " & BooleanToInt(Energy.pRooflight)
             Next
 
             strSQL = strSQL & ", PercentDraughtStripped = " & Energy.PercentDraughtStripped
             strSQL = strSQL & ", NoOfDoors = " & Energy.NoOfDoors
             strSQL = strSQL & ", NoOfInsulatedDoors = " & Energy.NoOfInsulatedDoors
-            strSQL = strSQL & ", DoorsUValue = " & Energy.DoorsUValue
+            strSQL = strSQL & ", DoorsUValue = " & Str(Energy.DoorsUValue)
             strSQL = strSQL & ", DoorsInsulationEvidence = " & sqlText(Energy.DoorsInsulationEvidence)
             ' The floor fields form five groups: the main dwelling, then Extension 1 to 4. Each
             ' group has the same 15 fields in the same order, ground floor first and exposed floor
@@ -271,7 +272,7 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", GroundFloorConstruction = " & sqlText(Energy.GroundFloorConstruction)
             strSQL = strSQL & ", GroundFloorInsulation = " & sqlText(Energy.GroundFloorInsulation)
             strSQL = strSQL & ", GroundFloorUValueKnown = " & BooleanToInt(Energy.GroundFloorUValueKnown)
-            strSQL = strSQL & ", GroundFloorUValue = " & Energy.GroundFloorUValue
+            strSQL = strSQL & ", GroundFloorUValue = " & Str(Energy.GroundFloorUValue)
             strSQL = strSQL & ", GroundFloorUValueEvidence = " & sqlText(Energy.GroundFloorUValueEvidence)
             strSQL = strSQL & ", GroundFloorInsulationThickness = " & sqlText(Energy.GroundFloorInsulationThickness)
             strSQL = strSQL & ", GroundFloorInsulationEvidence = " & sqlText(Energy.GroundFloorInsulationEvidence)
@@ -282,7 +283,7 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", ExposedFloorInsulation = " & sqlText(Energy.ExposedFloorInsulation)
             strSQL = strSQL & ", ExposedFloorInsulationEvidence = " & sqlText(Energy.ExposedFloorInsulationEvidence)
             strSQL = strSQL & ", ExposedFloorUValueKnown = " & BooleanToInt(Energy.ExposedFloorUValueKnown)
-            strSQL = strSQL & ", ExposedFloorUValue = " & Energy.ExposedFloorUValue
+            strSQL = strSQL & ", ExposedFloorUValue = " & Str(Energy.ExposedFloorUValue)
             strSQL = strSQL & ", ExposedFloorUValueEvidence = " & sqlText(Energy.ExposedFloorUValueEvidence)
 
             ' Extension 1 floor group, the same 15 fields as the main group with the suffix
@@ -291,7 +292,7 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", GroundFloorConstructionExtension = " & sqlText(Energy.GroundFloorConstructionExtension)
             strSQL = strSQL & ", GroundFloorInsulationExtension = " & sqlText(Energy.GroundFloorInsulationExtension)
             strSQL = strSQL & ", GroundFloorUValueKnownExtension = " & BooleanToInt(Energy.GroundFloorUValueKnownExtension)
-            strSQL = strSQL & ", GroundFloorUValueExtension = " & Energy.GroundFloorUValueExtension
+            strSQL = strSQL & ", GroundFloorUValueExtension = " & Str(Energy.GroundFloorUValueExtension)
             strSQL = strSQL & ", GroundFloorUValueEvidenceExtension = " & sqlText(Energy.GroundFloorUValueEvidenceExtension)
             strSQL = strSQL & ", GroundFloorInsulationThicknessExtension = " & sqlText(Energy.GroundFloorInsulationThicknessExtension)
             strSQL = strSQL & ", GroundFloorInsulationEvidenceExtension = " & sqlText(Energy.GroundFloorInsulationEvidenceExtension)
@@ -300,7 +301,7 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", ExposedFloorInsulationExtension = " & sqlText(Energy.ExposedFloorInsulationExtension)
             strSQL = strSQL & ", ExposedFloorInsulationEvidenceExtension = " & sqlText(Energy.ExposedFloorInsulationEvidenceExtension)
             strSQL = strSQL & ", ExposedFloorUValueKnownExtension = " & BooleanToInt(Energy.ExposedFloorUValueKnownExtension)
-            strSQL = strSQL & ", ExposedFloorUValueExtension = " & Energy.ExposedFloorUValueExtension
+            strSQL = strSQL & ", ExposedFloorUValueExtension = " & Str(Energy.ExposedFloorUValueExtension)
             strSQL = strSQL & ", ExposedFloorUValueEvidenceExtension = " & sqlText(Energy.ExposedFloorUValueEvidenceExtension)
 
             ' Extensions 2, 3 and 4 floor groups follow, with suffixes Extension2 to Extension4.
@@ -308,7 +309,7 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", GroundFloorConstructionExtension2 = " & sqlText(Energy.GroundFloorConstructionExtension2)
             strSQL = strSQL & ", GroundFloorInsulationExtension2 = " & sqlText(Energy.GroundFloorInsulationExtension2)
             strSQL = strSQL & ", GroundFloorUValueKnownExtension2 = " & BooleanToInt(Energy.GroundFloorUValueKnownExtension2)
-            strSQL = strSQL & ", GroundFloorUValueExtension2 = " & Energy.GroundFloorUValueExtension2
+            strSQL = strSQL & ", GroundFloorUValueExtension2 = " & Str(Energy.GroundFloorUValueExtension2)
             strSQL = strSQL & ", GroundFloorUValueEvidenceExtension2 = " & sqlText(Energy.GroundFloorUValueEvidenceExtension2)
             strSQL = strSQL & ", GroundFloorInsulationThicknessExtension2 = " & sqlText(Energy.GroundFloorInsulationThicknessExtension2)
             strSQL = strSQL & ", GroundFloorInsulationEvidenceExtension2 = " & sqlText(Energy.GroundFloorInsulationEvidenceExtension2)
@@ -317,14 +318,14 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", ExposedFloorInsulationExtension2 = " & sqlText(Energy.ExposedFloorInsulationExtension2)
             strSQL = strSQL & ", ExposedFloorInsulationEvidenceExtension2 = " & sqlText(Energy.ExposedFloorInsulationEvidenceExtension2)
             strSQL = strSQL & ", ExposedFloorUValueKnownExtension2 = " & BooleanToInt(Energy.ExposedFloorUValueKnownExtension2)
-            strSQL = strSQL & ", ExposedFloorUValueExtension2 = " & Energy.ExposedFloorUValueExtension2
+            strSQL = strSQL & ", ExposedFloorUValueExtension2 = " & Str(Energy.ExposedFloorUValueExtension2)
             strSQL = strSQL & ", ExposedFloorUValueEvidenceExtension2 = " & sqlText(Energy.ExposedFloorUValueEvidenceExtension2)
 
             strSQL = strSQL & ", GroundFloorTypeExtension3 = " & sqlText(Energy.GroundFloorTypeExtension3)
             strSQL = strSQL & ", GroundFloorConstructionExtension3 = " & sqlText(Energy.GroundFloorConstructionExtension3)
             strSQL = strSQL & ", GroundFloorInsulationExtension3 = " & sqlText(Energy.GroundFloorInsulationExtension3)
             strSQL = strSQL & ", GroundFloorUValueKnownExtension3 = " & BooleanToInt(Energy.GroundFloorUValueKnownExtension3)
-            strSQL = strSQL & ", GroundFloorUValueExtension3 = " & Energy.GroundFloorUValueExtension3
+            strSQL = strSQL & ", GroundFloorUValueExtension3 = " & Str(Energy.GroundFloorUValueExtension3)
             strSQL = strSQL & ", GroundFloorUValueEvidenceExtension3 = " & sqlText(Energy.GroundFloorUValueEvidenceExtension3)
             strSQL = strSQL & ", GroundFloorInsulationThicknessExtension3 = " & sqlText(Energy.GroundFloorInsulationThicknessExtension3)
             strSQL = strSQL & ", GroundFloorInsulationEvidenceExtension3 = " & sqlText(Energy.GroundFloorInsulationEvidenceExtension3)
@@ -333,14 +334,14 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", ExposedFloorInsulationExtension3 = " & sqlText(Energy.ExposedFloorInsulationExtension3)
             strSQL = strSQL & ", ExposedFloorInsulationEvidenceExtension3 = " & sqlText(Energy.ExposedFloorInsulationEvidenceExtension3)
             strSQL = strSQL & ", ExposedFloorUValueKnownExtension3 = " & BooleanToInt(Energy.ExposedFloorUValueKnownExtension3)
-            strSQL = strSQL & ", ExposedFloorUValueExtension3 = " & Energy.ExposedFloorUValueExtension3
+            strSQL = strSQL & ", ExposedFloorUValueExtension3 = " & Str(Energy.ExposedFloorUValueExtension3)
             strSQL = strSQL & ", ExposedFloorUValueEvidenceExtension3 = " & sqlText(Energy.ExposedFloorUValueEvidenceExtension3)
 
             strSQL = strSQL & ", GroundFloorTypeExtension4 = " & sqlText(Energy.GroundFloorTypeExtension4)
             strSQL = strSQL & ", GroundFloorConstructionExtension4 = " & sqlText(Energy.GroundFloorConstructionExtension4)
             strSQL = strSQL & ", GroundFloorInsulationExtension4 = " & sqlText(Energy.GroundFloorInsulationExtension4)
             strSQL = strSQL & ", GroundFloorUValueKnownExtension4 = " & BooleanToInt(Energy.GroundFloorUValueKnownExtension4)
-            strSQL = strSQL & ", GroundFloorUValueExtension4 = " & Energy.GroundFloorUValueExtension4
+            strSQL = strSQL & ", GroundFloorUValueExtension4 = " & Str(Energy.GroundFloorUValueExtension4)
             strSQL = strSQL & ", GroundFloorUValueEvidenceExtension4 = " & sqlText(Energy.GroundFloorUValueEvidenceExtension4)
             strSQL = strSQL & ", GroundFloorInsulationThicknessExtension4 = " & sqlText(Energy.GroundFloorInsulationThicknessExtension4)
             strSQL = strSQL & ", GroundFloorInsulationEvidenceExtension4 = " & sqlText(Energy.GroundFloorInsulationEvidenceExtension4)
@@ -349,7 +350,7 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", ExposedFloorInsulationExtension4 = " & sqlText(Energy.ExposedFloorInsulationExtension4)
             strSQL = strSQL & ", ExposedFloorInsulationEvidenceExtension4 = " & sqlText(Energy.ExposedFloorInsulationEvidenceExtension4)
             strSQL = strSQL & ", ExposedFloorUValueKnownExtension4 = " & BooleanToInt(Energy.ExposedFloorUValueKnownExtension4)
-            strSQL = strSQL & ", ExposedFloorUValueExtension4 = " & Energy.ExposedFloorUValueExtension4
+            strSQL = strSQL & ", ExposedFloorUValueExtension4 = " & Str(Energy.ExposedFloorUValueExtension4)
             strSQL = strSQL & ", ExposedFloorUValueEvidenceExtension4 = " & sqlText(Energy.ExposedFloorUValueEvidenceExtension4)
 
             ' The roof fields form five groups: main, then Extension 1 to 4. Each has 9 fields,
@@ -358,7 +359,7 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", RoofAccessMain = " & BooleanToInt(Energy.RoofAccessMain)
             strSQL = strSQL & ", RoofInsulationTypeMain = " & sqlText(Energy.RoofInsulationTypeMain)
             strSQL = strSQL & ", RoofUValueKnownMain = " & BooleanToInt(Energy.RoofUValueKnownMain)
-            strSQL = strSQL & ", RoofUValueMain = " & Energy.RoofUValueMain
+            strSQL = strSQL & ", RoofUValueMain = " & Str(Energy.RoofUValueMain)
             strSQL = strSQL & ", RoofUValueEvidenceMain = " & sqlText(Energy.RoofUValueEvidenceMain)
             ' Roof insulation thickness is text through sqlText here, as it is in every roof
             ' group.
@@ -370,7 +371,7 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", RoofAccessExtension = " & BooleanToInt(Energy.RoofAccessExtension)
             strSQL = strSQL & ", RoofInsulationTypeExtension = " & sqlText(Energy.RoofInsulationTypeExtension)
             strSQL = strSQL & ", RoofUValueKnownExtension = " & BooleanToInt(Energy.RoofUValueKnownExtension)
-            strSQL = strSQL & ", RoofUValueExtension = " & Energy.RoofUValueExtension
+            strSQL = strSQL & ", RoofUValueExtension = " & Str(Energy.RoofUValueExtension)
             strSQL = strSQL & ", RoofUValueEvidenceExtension = " & sqlText(Energy.RoofUValueEvidenceExtension)
             strSQL = strSQL & ", RoofInsulationThicknessExtension = " & sqlText(Energy.RoofInsulationThicknessExtension)
             strSQL = strSQL & ", RoofInsulationExtraExtension = " & BooleanToInt(Energy.RoofInsulationExtraExtension)
@@ -383,7 +384,7 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", RoofConstructionExtension2 = " & sqlText(Energy.RoofConstructionExtension2)
             strSQL = strSQL & ", RoofInsulationTypeExtension2 = " & sqlText(Energy.RoofInsulationTypeExtension2)
             strSQL = strSQL & ", RoofUValueKnownExtension2 = " & BooleanToInt(Energy.RoofUValueKnownExtension2)
-            strSQL = strSQL & ", RoofUValueExtension2 = " & Energy.RoofUValueExtension2
+            strSQL = strSQL & ", RoofUValueExtension2 = " & Str(Energy.RoofUValueExtension2)
             strSQL = strSQL & ", RoofUValueEvidenceExtension2 = " & sqlText(Energy.RoofUValueEvidenceExtension2)
             strSQL = strSQL & ", RoofInsulationThicknessExtension2 = " & sqlText(Energy.RoofInsulationThicknessExtension2)
             strSQL = strSQL & ", RoofInsulationExtraExtension2 = " & BooleanToInt(Energy.RoofInsulationExtraExtension2)
@@ -393,7 +394,7 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", RoofAccessExtension3 = " & BooleanToInt(Energy.RoofAccessExtension3)
             strSQL = strSQL & ", RoofInsulationTypeExtension3 = " & sqlText(Energy.RoofInsulationTypeExtension3)
             strSQL = strSQL & ", RoofUValueKnownExtension3 = " & BooleanToInt(Energy.RoofUValueKnownExtension3)
-            strSQL = strSQL & ", RoofUValueExtension3 = " & Energy.RoofUValueExtension3
+            strSQL = strSQL & ", RoofUValueExtension3 = " & Str(Energy.RoofUValueExtension3)
             strSQL = strSQL & ", RoofUValueEvidenceExtension3 = " & sqlText(Energy.RoofUValueEvidenceExtension3)
             strSQL = strSQL & ", RoofInsulationThicknessExtension3 = " & sqlText(Energy.RoofInsulationThicknessExtension3)
             strSQL = strSQL & ", RoofInsulationExtraExtension3 = " & BooleanToInt(Energy.RoofInsulationExtraExtension3)
@@ -403,7 +404,7 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", RoofAccessExtension4 = " & BooleanToInt(Energy.RoofAccessExtension4)
             strSQL = strSQL & ", RoofInsulationTypeExtension4 = " & sqlText(Energy.RoofInsulationTypeExtension4)
             strSQL = strSQL & ", RoofUValueKnownExtension4 = " & BooleanToInt(Energy.RoofUValueKnownExtension4)
-            strSQL = strSQL & ", RoofUValueExtension4 = " & Energy.RoofUValueExtension4
+            strSQL = strSQL & ", RoofUValueExtension4 = " & Str(Energy.RoofUValueExtension4)
             strSQL = strSQL & ", RoofUValueEvidenceExtension4 = " & sqlText(Energy.RoofUValueEvidenceExtension4)
             strSQL = strSQL & ", RoofInsulationThicknessExtension4 = " & sqlText(Energy.RoofInsulationThicknessExtension4)
             strSQL = strSQL & ", RoofInsulationExtraExtension4 = " & BooleanToInt(Energy.RoofInsulationExtraExtension4)
@@ -421,29 +422,29 @@ Partial Public Class RdSAP2009Calculations
 
             ' RoofFloorArea has no RoomsInRoof prefix but belongs to this main rooms-in-roof
             ' group. The extension groups use RoofFloorAreaExtension to RoofFloorAreaExtension4.
-            strSQL = strSQL & ", RoofFloorArea = " & Energy.RoofFloorArea
+            strSQL = strSQL & ", RoofFloorArea = " & Str(Energy.RoofFloorArea)
             strSQL = strSQL & ", RoomsInRoofConnectedMain = " & BooleanToInt(Energy.RoomsInRoofConnectedMain)
             strSQL = strSQL & ", RoomsInRoofKnownMain = " & BooleanToInt(Energy.RoomsInRoofKnownMain)
             strSQL = strSQL & ", RoomsInRoofUValueEvidenceMain = " & sqlText(Energy.RoomsInRoofUValueEvidenceMain)
             ' Each roof surface (ceiling, slope, stud and gable) has two entries, numbered 1 and
             ' 2, each with its own area here and its own U-value below. That gives 16 numeric
             ' columns per group.
-            strSQL = strSQL & ", RoomsInRoofCeilingArea1Main = " & Energy.RoomsInRoofCeilingArea1Main
-            strSQL = strSQL & ", RoomsInRoofCeilingArea2Main = " & Energy.RoomsInRoofCeilingArea2Main
-            strSQL = strSQL & ", RoomsInRoofSlopeArea1Main = " & Energy.RoomsInRoofSlopeArea1Main
-            strSQL = strSQL & ", RoomsInRoofSlopeArea2Main = " & Energy.RoomsInRoofSlopeArea2Main
-            strSQL = strSQL & ", RoomsInRoofStudArea1Main = " & Energy.RoomsInRoofStudArea1Main
-            strSQL = strSQL & ", RoomsInRoofStudArea2Main = " & Energy.RoomsInRoofStudArea2Main
-            strSQL = strSQL & ", RoomsInRoofGableArea1Main = " & Energy.RoomsInRoofGableArea1Main
-            strSQL = strSQL & ", RoomsInRoofGableArea2Main = " & Energy.RoomsInRoofGableArea2Main
-            strSQL = strSQL & ", RoomsInRoofCeilingUValue1Main = " & Energy.RoomsInRoofCeilingUValue1Main
-            strSQL = strSQL & ", RoomsInRoofCeilingUValue2Main = " & Energy.RoomsInRoofCeilingUValue2Main
-            strSQL = strSQL & ", RoomsInRoofSlopeUValue1Main = " & Energy.RoomsInRoofSlopeUValue1Main
-            strSQL = strSQL & ", RoomsInRoofSlopeUValue2Main = " & Energy.RoomsInRoofSlopeUValue2Main
-            strSQL = strSQL & ", RoomsInRoofStudUValue1Main = " & Energy.RoomsInRoofStudUValue1Main
-            strSQL = strSQL & ", RoomsInRoofStudUValue2Main = " & Energy.RoomsInRoofStudUValue2Main
-            strSQL = strSQL & ", RoomsInRoofGableUValue1Main = " & Energy.RoomsInRoofGableUValue1Main
-            strSQL = strSQL & ", RoomsInRoofGableUValue2Main = " & Energy.RoomsInRoofGableUValue2Main
+            strSQL = strSQL & ", RoomsInRoofCeilingArea1Main = " & Str(Energy.RoomsInRoofCeilingArea1Main)
+            strSQL = strSQL & ", RoomsInRoofCeilingArea2Main = " & Str(Energy.RoomsInRoofCeilingArea2Main)
+            strSQL = strSQL & ", RoomsInRoofSlopeArea1Main = " & Str(Energy.RoomsInRoofSlopeArea1Main)
+            strSQL = strSQL & ", RoomsInRoofSlopeArea2Main = " & Str(Energy.RoomsInRoofSlopeArea2Main)
+            strSQL = strSQL & ", RoomsInRoofStudArea1Main = " & Str(Energy.RoomsInRoofStudArea1Main)
+            strSQL = strSQL & ", RoomsInRoofStudArea2Main = " & Str(Energy.RoomsInRoofStudArea2Main)
+            strSQL = strSQL & ", RoomsInRoofGableArea1Main = " & Str(Energy.RoomsInRoofGableArea1Main)
+            strSQL = strSQL & ", RoomsInRoofGableArea2Main = " & Str(Energy.RoomsInRoofGableArea2Main)
+            strSQL = strSQL & ", RoomsInRoofCeilingUValue1Main = " & Str(Energy.RoomsInRoofCeilingUValue1Main)
+            strSQL = strSQL & ", RoomsInRoofCeilingUValue2Main = " & Str(Energy.RoomsInRoofCeilingUValue2Main)
+            strSQL = strSQL & ", RoomsInRoofSlopeUValue1Main = " & Str(Energy.RoomsInRoofSlopeUValue1Main)
+            strSQL = strSQL & ", RoomsInRoofSlopeUValue2Main = " & Str(Energy.RoomsInRoofSlopeUValue2Main)
+            strSQL = strSQL & ", RoomsInRoofStudUValue1Main = " & Str(Energy.RoomsInRoofStudUValue1Main)
+            strSQL = strSQL & ", RoomsInRoofStudUValue2Main = " & Str(Energy.RoomsInRoofStudUValue2Main)
+            strSQL = strSQL & ", RoomsInRoofGableUValue1Main = " & Str(Energy.RoomsInRoofGableUValue1Main)
+            strSQL = strSQL & ", RoomsInRoofGableUValue2Main = " & Str(Energy.RoomsInRoofGableUValue2Main)
 
             ' Extension 1 rooms-in-roof group, the same 24 fields as the main group with the
             ' suffix Extension.
@@ -451,26 +452,26 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", RoomsInRoofInsulationThicknessExtension = " & sqlText(Energy.RoomsInRoofInsulationThicknessExtension)
             strSQL = strSQL & ", RoomsInRoofWallInsulationThicknessExtension = " & sqlText(Energy.RoomsInRoofWallInsulationThicknessExtension)
             strSQL = strSQL & ", RoomsInRoofInsulationEvidenceExtension = " & sqlText(Energy.RoomsInRoofInsulationEvidenceExtension)
-            strSQL = strSQL & ", RoofFloorAreaExtension = " & Energy.RoofFloorAreaExtension
+            strSQL = strSQL & ", RoofFloorAreaExtension = " & Str(Energy.RoofFloorAreaExtension)
             strSQL = strSQL & ", RoomsInRoofConnectedExtension = " & BooleanToInt(Energy.RoomsInRoofConnectedExtension)
             strSQL = strSQL & ", RoomsInRoofKnownExtension = " & BooleanToInt(Energy.RoomsInRoofKnownExtension)
             strSQL = strSQL & ", RoomsInRoofUValueEvidenceExtension = " & sqlText(Energy.RoomsInRoofUValueEvidenceExtension)
-            strSQL = strSQL & ", RoomsInRoofCeilingArea1Extension = " & Energy.RoomsInRoofCeilingArea1Extension
-            strSQL = strSQL & ", RoomsInRoofCeilingArea2Extension = " & Energy.RoomsInRoofCeilingArea2Extension
-            strSQL = strSQL & ", RoomsInRoofSlopeArea1Extension = " & Energy.RoomsInRoofSlopeArea1Extension
-            strSQL = strSQL & ", RoomsInRoofSlopeArea2Extension = " & Energy.RoomsInRoofSlopeArea2Extension
-            strSQL = strSQL & ", RoomsInRoofStudArea1Extension = " & Energy.RoomsInRoofStudArea1Extension
-            strSQL = strSQL & ", RoomsInRoofStudArea2Extension = " & Energy.RoomsInRoofStudArea2Extension
-            strSQL = strSQL & ", RoomsInRoofGableArea1Extension = " & Energy.RoomsInRoofGableArea1Extension
-            strSQL = strSQL & ", RoomsInRoofGableArea2Extension = " & Energy.RoomsInRoofGableArea2Extension
-            strSQL = strSQL & ", RoomsInRoofCeilingUValue1Extension = " & Energy.RoomsInRoofCeilingUValue1Extension
-            strSQL = strSQL & ", RoomsInRoofCeilingUValue2Extension = " & Energy.RoomsInRoofCeilingUValue2Extension
-            strSQL = strSQL & ", RoomsInRoofSlopeUValue1Extension = " & Energy.RoomsInRoofSlopeUValue1Extension
-            strSQL = strSQL & ", RoomsInRoofSlopeUValue2Extension = " & Energy.RoomsInRoofSlopeUValue2Extension
-            strSQL = strSQL & ", RoomsInRoofStudUValue1Extension = " & Energy.RoomsInRoofStudUValue1Extension
-            strSQL = strSQL & ", RoomsInRoofStudUValue2Extension = " & Energy.RoomsInRoofStudUValue2Extension
-            strSQL = strSQL & ", RoomsInRoofGableUValue1Extension = " & Energy.RoomsInRoofGableUValue1Extension
-            strSQL = strSQL & ", RoomsInRoofGableUValue2Extension = " & Energy.RoomsInRoofGableUValue2Extension
+            strSQL = strSQL & ", RoomsInRoofCeilingArea1Extension = " & Str(Energy.RoomsInRoofCeilingArea1Extension)
+            strSQL = strSQL & ", RoomsInRoofCeilingArea2Extension = " & Str(Energy.RoomsInRoofCeilingArea2Extension)
+            strSQL = strSQL & ", RoomsInRoofSlopeArea1Extension = " & Str(Energy.RoomsInRoofSlopeArea1Extension)
+            strSQL = strSQL & ", RoomsInRoofSlopeArea2Extension = " & Str(Energy.RoomsInRoofSlopeArea2Extension)
+            strSQL = strSQL & ", RoomsInRoofStudArea1Extension = " & Str(Energy.RoomsInRoofStudArea1Extension)
+            strSQL = strSQL & ", RoomsInRoofStudArea2Extension = " & Str(Energy.RoomsInRoofStudArea2Extension)
+            strSQL = strSQL & ", RoomsInRoofGableArea1Extension = " & Str(Energy.RoomsInRoofGableArea1Extension)
+            strSQL = strSQL & ", RoomsInRoofGableArea2Extension = " & Str(Energy.RoomsInRoofGableArea2Extension)
+            strSQL = strSQL & ", RoomsInRoofCeilingUValue1Extension = " & Str(Energy.RoomsInRoofCeilingUValue1Extension)
+            strSQL = strSQL & ", RoomsInRoofCeilingUValue2Extension = " & Str(Energy.RoomsInRoofCeilingUValue2Extension)
+            strSQL = strSQL & ", RoomsInRoofSlopeUValue1Extension = " & Str(Energy.RoomsInRoofSlopeUValue1Extension)
+            strSQL = strSQL & ", RoomsInRoofSlopeUValue2Extension = " & Str(Energy.RoomsInRoofSlopeUValue2Extension)
+            strSQL = strSQL & ", RoomsInRoofStudUValue1Extension = " & Str(Energy.RoomsInRoofStudUValue1Extension)
+            strSQL = strSQL & ", RoomsInRoofStudUValue2Extension = " & Str(Energy.RoomsInRoofStudUValue2Extension)
+            strSQL = strSQL & ", RoomsInRoofGableUValue1Extension = " & Str(Energy.RoomsInRoofGableUValue1Extension)
+            strSQL = strSQL & ", RoomsInRoofGableUValue2Extension = " & Str(Energy.RoomsInRoofGableUValue2Extension)
 
             ' Extensions 2, 3 and 4 rooms-in-roof groups follow, with suffixes Extension2 to
             ' Extension4.
@@ -478,216 +479,216 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", RoomsInRoofInsulationThicknessExtension2 = " & sqlText(Energy.RoomsInRoofInsulationThicknessExtension2)
             strSQL = strSQL & ", RoomsInRoofWallInsulationThicknessExtension2 = " & sqlText(Energy.RoomsInRoofWallInsulationThicknessExtension2)
             strSQL = strSQL & ", RoomsInRoofInsulationEvidenceExtension2 = " & sqlText(Energy.RoomsInRoofInsulationEvidenceExtension2)
-            strSQL = strSQL & ", RoofFloorAreaExtension2 = " & Energy.RoofFloorAreaExtension2
+            strSQL = strSQL & ", RoofFloorAreaExtension2 = " & Str(Energy.RoofFloorAreaExtension2)
             strSQL = strSQL & ", RoomsInRoofConnectedExtension2 = " & BooleanToInt(Energy.RoomsInRoofConnectedExtension2)
             strSQL = strSQL & ", RoomsInRoofKnownExtension2 = " & BooleanToInt(Energy.RoomsInRoofKnownExtension2)
             strSQL = strSQL & ", RoomsInRoofUValueEvidenceExtension2 = " & sqlText(Energy.RoomsInRoofUValueEvidenceExtension2)
-            strSQL = strSQL & ", RoomsInRoofCeilingArea1Extension2 = " & Energy.RoomsInRoofCeilingArea1Extension2
-            strSQL = strSQL & ", RoomsInRoofCeilingArea2Extension2 = " & Energy.RoomsInRoofCeilingArea2Extension2
-            strSQL = strSQL & ", RoomsInRoofSlopeArea1Extension2 = " & Energy.RoomsInRoofSlopeArea1Extension2
-            strSQL = strSQL & ", RoomsInRoofSlopeArea2Extension2 = " & Energy.RoomsInRoofSlopeArea2Extension2
-            strSQL = strSQL & ", RoomsInRoofStudArea1Extension2 = " & Energy.RoomsInRoofStudArea1Extension2
-            strSQL = strSQL & ", RoomsInRoofStudArea2Extension2 = " & Energy.RoomsInRoofStudArea2Extension2
-            strSQL = strSQL & ", RoomsInRoofGableArea1Extension2 = " & Energy.RoomsInRoofGableArea1Extension2
-            strSQL = strSQL & ", RoomsInRoofGableArea2Extension2 = " & Energy.RoomsInRoofGableArea2Extension2
-            strSQL = strSQL & ", RoomsInRoofCeilingUValue1Extension2 = " & Energy.RoomsInRoofCeilingUValue1Extension2
-            strSQL = strSQL & ", RoomsInRoofCeilingUValue2Extension2 = " & Energy.RoomsInRoofCeilingUValue2Extension2
-            strSQL = strSQL & ", RoomsInRoofSlopeUValue1Extension2 = " & Energy.RoomsInRoofSlopeUValue1Extension2
-            strSQL = strSQL & ", RoomsInRoofSlopeUValue2Extension2 = " & Energy.RoomsInRoofSlopeUValue2Extension2
-            strSQL = strSQL & ", RoomsInRoofStudUValue1Extension2 = " & Energy.RoomsInRoofStudUValue1Extension2
-            strSQL = strSQL & ", RoomsInRoofStudUValue2Extension2 = " & Energy.RoomsInRoofStudUValue2Extension2
-            strSQL = strSQL & ", RoomsInRoofGableUValue1Extension2 = " & Energy.RoomsInRoofGableUValue1Extension2
-            strSQL = strSQL & ", RoomsInRoofGableUValue2Extension2 = " & Energy.RoomsInRoofGableUValue2Extension2
+            strSQL = strSQL & ", RoomsInRoofCeilingArea1Extension2 = " & Str(Energy.RoomsInRoofCeilingArea1Extension2)
+            strSQL = strSQL & ", RoomsInRoofCeilingArea2Extension2 = " & Str(Energy.RoomsInRoofCeilingArea2Extension2)
+            strSQL = strSQL & ", RoomsInRoofSlopeArea1Extension2 = " & Str(Energy.RoomsInRoofSlopeArea1Extension2)
+            strSQL = strSQL & ", RoomsInRoofSlopeArea2Extension2 = " & Str(Energy.RoomsInRoofSlopeArea2Extension2)
+            strSQL = strSQL & ", RoomsInRoofStudArea1Extension2 = " & Str(Energy.RoomsInRoofStudArea1Extension2)
+            strSQL = strSQL & ", RoomsInRoofStudArea2Extension2 = " & Str(Energy.RoomsInRoofStudArea2Extension2)
+            strSQL = strSQL & ", RoomsInRoofGableArea1Extension2 = " & Str(Energy.RoomsInRoofGableArea1Extension2)
+            strSQL = strSQL & ", RoomsInRoofGableArea2Extension2 = " & Str(Energy.RoomsInRoofGableArea2Extension2)
+            strSQL = strSQL & ", RoomsInRoofCeilingUValue1Extension2 = " & Str(Energy.RoomsInRoofCeilingUValue1Extension2)
+            strSQL = strSQL & ", RoomsInRoofCeilingUValue2Extension2 = " & Str(Energy.RoomsInRoofCeilingUValue2Extension2)
+            strSQL = strSQL & ", RoomsInRoofSlopeUValue1Extension2 = " & Str(Energy.RoomsInRoofSlopeUValue1Extension2)
+            strSQL = strSQL & ", RoomsInRoofSlopeUValue2Extension2 = " & Str(Energy.RoomsInRoofSlopeUValue2Extension2)
+            strSQL = strSQL & ", RoomsInRoofStudUValue1Extension2 = " & Str(Energy.RoomsInRoofStudUValue1Extension2)
+            strSQL = strSQL & ", RoomsInRoofStudUValue2Extension2 = " & Str(Energy.RoomsInRoofStudUValue2Extension2)
+            strSQL = strSQL & ", RoomsInRoofGableUValue1Extension2 = " & Str(Energy.RoomsInRoofGableUValue1Extension2)
+            strSQL = strSQL & ", RoomsInRoofGableUValue2Extension2 = " & Str(Energy.RoomsInRoofGableUValue2Extension2)
 
             strSQL = strSQL & ", RoomsInRoofInsulationTypeExtension3 = " & sqlText(Energy.RoomsInRoofInsulationTypeExtension3)
             strSQL = strSQL & ", RoomsInRoofInsulationThicknessExtension3 = " & sqlText(Energy.RoomsInRoofInsulationThicknessExtension3)
             strSQL = strSQL & ", RoomsInRoofWallInsulationThicknessExtension3 = " & sqlText(Energy.RoomsInRoofWallInsulationThicknessExtension3)
             strSQL = strSQL & ", RoomsInRoofInsulationEvidenceExtension3 = " & sqlText(Energy.RoomsInRoofInsulationEvidenceExtension3)
-            strSQL = strSQL & ", RoofFloorAreaExtension3 = " & Energy.RoofFloorAreaExtension3
+            strSQL = strSQL & ", RoofFloorAreaExtension3 = " & Str(Energy.RoofFloorAreaExtension3)
             strSQL = strSQL & ", RoomsInRoofConnectedExtension3 = " & BooleanToInt(Energy.RoomsInRoofConnectedExtension3)
             strSQL = strSQL & ", RoomsInRoofKnownExtension3 = " & BooleanToInt(Energy.RoomsInRoofKnownExtension3)
             strSQL = strSQL & ", RoomsInRoofUValueEvidenceExtension3 = " & sqlText(Energy.RoomsInRoofUValueEvidenceExtension3)
-            strSQL = strSQL & ", RoomsInRoofCeilingArea1Extension3 = " & Energy.RoomsInRoofCeilingArea1Extension3
-            strSQL = strSQL & ", RoomsInRoofCeilingArea2Extension3 = " & Energy.RoomsInRoofCeilingArea2Extension3
-            strSQL = strSQL & ", RoomsInRoofSlopeArea1Extension3 = " & Energy.RoomsInRoofSlopeArea1Extension3
-            strSQL = strSQL & ", RoomsInRoofSlopeArea2Extension3 = " & Energy.RoomsInRoofSlopeArea2Extension3
-            strSQL = strSQL & ", RoomsInRoofStudArea1Extension3 = " & Energy.RoomsInRoofStudArea1Extension3
-            strSQL = strSQL & ", RoomsInRoofStudArea2Extension3 = " & Energy.RoomsInRoofStudArea2Extension3
-            strSQL = strSQL & ", RoomsInRoofGableArea1Extension3 = " & Energy.RoomsInRoofGableArea1Extension3
-            strSQL = strSQL & ", RoomsInRoofGableArea2Extension3 = " & Energy.RoomsInRoofGableArea2Extension3
-            strSQL = strSQL & ", RoomsInRoofCeilingUValue1Extension3 = " & Energy.RoomsInRoofCeilingUValue1Extension3
-            strSQL = strSQL & ", RoomsInRoofCeilingUValue2Extension3 = " & Energy.RoomsInRoofCeilingUValue2Extension3
-            strSQL = strSQL & ", RoomsInRoofSlopeUValue1Extension3 = " & Energy.RoomsInRoofSlopeUValue1Extension3
-            strSQL = strSQL & ", RoomsInRoofSlopeUValue2Extension3 = " & Energy.RoomsInRoofSlopeUValue2Extension3
-            strSQL = strSQL & ", RoomsInRoofStudUValue1Extension3 = " & Energy.RoomsInRoofStudUValue1Extension3
-            strSQL = strSQL & ", RoomsInRoofStudUValue2Extension3 = " & Energy.RoomsInRoofStudUValue2Extension3
-            strSQL = strSQL & ", RoomsInRoofGableUValue1Extension3 = " & Energy.RoomsInRoofGableUValue1Extension3
-            strSQL = strSQL & ", RoomsInRoofGableUValue2Extension3 = " & Energy.RoomsInRoofGableUValue2Extension3
+            strSQL = strSQL & ", RoomsInRoofCeilingArea1Extension3 = " & Str(Energy.RoomsInRoofCeilingArea1Extension3)
+            strSQL = strSQL & ", RoomsInRoofCeilingArea2Extension3 = " & Str(Energy.RoomsInRoofCeilingArea2Extension3)
+            strSQL = strSQL & ", RoomsInRoofSlopeArea1Extension3 = " & Str(Energy.RoomsInRoofSlopeArea1Extension3)
+            strSQL = strSQL & ", RoomsInRoofSlopeArea2Extension3 = " & Str(Energy.RoomsInRoofSlopeArea2Extension3)
+            strSQL = strSQL & ", RoomsInRoofStudArea1Extension3 = " & Str(Energy.RoomsInRoofStudArea1Extension3)
+            strSQL = strSQL & ", RoomsInRoofStudArea2Extension3 = " & Str(Energy.RoomsInRoofStudArea2Extension3)
+            strSQL = strSQL & ", RoomsInRoofGableArea1Extension3 = " & Str(Energy.RoomsInRoofGableArea1Extension3)
+            strSQL = strSQL & ", RoomsInRoofGableArea2Extension3 = " & Str(Energy.RoomsInRoofGableArea2Extension3)
+            strSQL = strSQL & ", RoomsInRoofCeilingUValue1Extension3 = " & Str(Energy.RoomsInRoofCeilingUValue1Extension3)
+            strSQL = strSQL & ", RoomsInRoofCeilingUValue2Extension3 = " & Str(Energy.RoomsInRoofCeilingUValue2Extension3)
+            strSQL = strSQL & ", RoomsInRoofSlopeUValue1Extension3 = " & Str(Energy.RoomsInRoofSlopeUValue1Extension3)
+            strSQL = strSQL & ", RoomsInRoofSlopeUValue2Extension3 = " & Str(Energy.RoomsInRoofSlopeUValue2Extension3)
+            strSQL = strSQL & ", RoomsInRoofStudUValue1Extension3 = " & Str(Energy.RoomsInRoofStudUValue1Extension3)
+            strSQL = strSQL & ", RoomsInRoofStudUValue2Extension3 = " & Str(Energy.RoomsInRoofStudUValue2Extension3)
+            strSQL = strSQL & ", RoomsInRoofGableUValue1Extension3 = " & Str(Energy.RoomsInRoofGableUValue1Extension3)
+            strSQL = strSQL & ", RoomsInRoofGableUValue2Extension3 = " & Str(Energy.RoomsInRoofGableUValue2Extension3)
 
             strSQL = strSQL & ", RoomsInRoofInsulationTypeExtension4 = " & sqlText(Energy.RoomsInRoofInsulationTypeExtension4)
             strSQL = strSQL & ", RoomsInRoofInsulationThicknessExtension4 = " & sqlText(Energy.RoomsInRoofInsulationThicknessExtension4)
             strSQL = strSQL & ", RoomsInRoofWallInsulationThicknessExtension4 = " & sqlText(Energy.RoomsInRoofWallInsulationThicknessExtension4)
             strSQL = strSQL & ", RoomsInRoofInsulationEvidenceExtension4 = " & sqlText(Energy.RoomsInRoofInsulationEvidenceExtension4)
-            strSQL = strSQL & ", RoofFloorAreaExtension4 = " & Energy.RoofFloorAreaExtension4
+            strSQL = strSQL & ", RoofFloorAreaExtension4 = " & Str(Energy.RoofFloorAreaExtension4)
             strSQL = strSQL & ", RoomsInRoofConnectedExtension4 = " & BooleanToInt(Energy.RoomsInRoofConnectedExtension4)
             strSQL = strSQL & ", RoomsInRoofKnownExtension4 = " & BooleanToInt(Energy.RoomsInRoofKnownExtension4)
             strSQL = strSQL & ", RoomsInRoofUValueEvidenceExtension4 = " & sqlText(Energy.RoomsInRoofUValueEvidenceExtension4)
-            strSQL = strSQL & ", RoomsInRoofCeilingArea1Extension4 = " & Energy.RoomsInRoofCeilingArea1Extension4
-            strSQL = strSQL & ", RoomsInRoofCeilingArea2Extension4 = " & Energy.RoomsInRoofCeilingArea2Extension4
-            strSQL = strSQL & ", RoomsInRoofSlopeArea1Extension4 = " & Energy.RoomsInRoofSlopeArea1Extension4
-            strSQL = strSQL & ", RoomsInRoofSlopeArea2Extension4 = " & Energy.RoomsInRoofSlopeArea2Extension4
-            strSQL = strSQL & ", RoomsInRoofStudArea1Extension4 = " & Energy.RoomsInRoofStudArea1Extension4
-            strSQL = strSQL & ", RoomsInRoofStudArea2Extension4 = " & Energy.RoomsInRoofStudArea2Extension4
-            strSQL = strSQL & ", RoomsInRoofGableArea1Extension4 = " & Energy.RoomsInRoofGableArea1Extension4
-            strSQL = strSQL & ", RoomsInRoofGableArea2Extension4 = " & Energy.RoomsInRoofGableArea2Extension4
-            strSQL = strSQL & ", RoomsInRoofCeilingUValue1Extension4 = " & Energy.RoomsInRoofCeilingUValue1Extension4
-            strSQL = strSQL & ", RoomsInRoofCeilingUValue2Extension4 = " & Energy.RoomsInRoofCeilingUValue2Extension4
-            strSQL = strSQL & ", RoomsInRoofSlopeUValue1Extension4 = " & Energy.RoomsInRoofSlopeUValue1Extension4
-            strSQL = strSQL & ", RoomsInRoofSlopeUValue2Extension4 = " & Energy.RoomsInRoofSlopeUValue2Extension4
-            strSQL = strSQL & ", RoomsInRoofStudUValue1Extension4 = " & Energy.RoomsInRoofStudUValue1Extension4
-            strSQL = strSQL & ", RoomsInRoofStudUValue2Extension4 = " & Energy.RoomsInRoofStudUValue2Extension4
-            strSQL = strSQL & ", RoomsInRoofGableUValue1Extension4 = " & Energy.RoomsInRoofGableUValue1Extension4
-            strSQL = strSQL & ", RoomsInRoofGableUValue2Extension4 = " & Energy.RoomsInRoofGableUValue2Extension4
+            strSQL = strSQL & ", RoomsInRoofCeilingArea1Extension4 = " & Str(Energy.RoomsInRoofCeilingArea1Extension4)
+            strSQL = strSQL & ", RoomsInRoofCeilingArea2Extension4 = " & Str(Energy.RoomsInRoofCeilingArea2Extension4)
+            strSQL = strSQL & ", RoomsInRoofSlopeArea1Extension4 = " & Str(Energy.RoomsInRoofSlopeArea1Extension4)
+            strSQL = strSQL & ", RoomsInRoofSlopeArea2Extension4 = " & Str(Energy.RoomsInRoofSlopeArea2Extension4)
+            strSQL = strSQL & ", RoomsInRoofStudArea1Extension4 = " & Str(Energy.RoomsInRoofStudArea1Extension4)
+            strSQL = strSQL & ", RoomsInRoofStudArea2Extension4 = " & Str(Energy.RoomsInRoofStudArea2Extension4)
+            strSQL = strSQL & ", RoomsInRoofGableArea1Extension4 = " & Str(Energy.RoomsInRoofGableArea1Extension4)
+            strSQL = strSQL & ", RoomsInRoofGableArea2Extension4 = " & Str(Energy.RoomsInRoofGableArea2Extension4)
+            strSQL = strSQL & ", RoomsInRoofCeilingUValue1Extension4 = " & Str(Energy.RoomsInRoofCeilingUValue1Extension4)
+            strSQL = strSQL & ", RoomsInRoofCeilingUValue2Extension4 = " & Str(Energy.RoomsInRoofCeilingUValue2Extension4)
+            strSQL = strSQL & ", RoomsInRoofSlopeUValue1Extension4 = " & Str(Energy.RoomsInRoofSlopeUValue1Extension4)
+            strSQL = strSQL & ", RoomsInRoofSlopeUValue2Extension4 = " & Str(Energy.RoomsInRoofSlopeUValue2Extension4)
+            strSQL = strSQL & ", RoomsInRoofStudUValue1Extension4 = " & Str(Energy.RoomsInRoofStudUValue1Extension4)
+            strSQL = strSQL & ", RoomsInRoofStudUValue2Extension4 = " & Str(Energy.RoomsInRoofStudUValue2Extension4)
+            strSQL = strSQL & ", RoomsInRoofGableUValue1Extension4 = " & Str(Energy.RoomsInRoofGableUValue1Extension4)
+            strSQL = strSQL & ", RoomsInRoofGableUValue2Extension4 = " & Str(Energy.RoomsInRoofGableUValue2Extension4)
 
             ' DimensionType is text. The dimension rows that follow cover storeys Ground to
             ' Seventh, with area, height and perimeter each: 8 x 3 = 24 columns for the main
             ' dwelling and 24 for each of four extensions, 120 in all.
             strSQL = strSQL & ", DimensionType = " & sqlText(Energy.DimensionType)
-            strSQL = strSQL & ", GroundFloorArea = " & Energy.GroundFloorArea
-            strSQL = strSQL & ", GroundFloorHeight = " & Energy.GroundFloorHeight
-            strSQL = strSQL & ", GroundFloorPerimeter = " & Energy.GroundFloorPerimeter
-            strSQL = strSQL & ", FirstFloorArea = " & Energy.FirstFloorArea
-            strSQL = strSQL & ", FirstFloorHeight = " & Energy.FirstFloorHeight
-            strSQL = strSQL & ", FirstFloorPerimeter = " & Energy.FirstFloorPerimeter
-            strSQL = strSQL & ", SecondFloorArea = " & Energy.SecondFloorArea
-            strSQL = strSQL & ", SecondFloorHeight = " & Energy.SecondFloorHeight
-            strSQL = strSQL & ", SecondFloorPerimeter = " & Energy.SecondFloorPerimeter
-            strSQL = strSQL & ", ThirdFloorArea = " & Energy.ThirdFloorArea
-            strSQL = strSQL & ", ThirdFloorHeight = " & Energy.ThirdFloorHeight
-            strSQL = strSQL & ", ThirdFloorPerimeter = " & Energy.ThirdFloorPerimeter
-            strSQL = strSQL & ", FourthFloorArea = " & Energy.FourthFloorArea
-            strSQL = strSQL & ", FourthFloorHeight = " & Energy.FourthFloorHeight
-            strSQL = strSQL & ", FourthFloorPerimeter = " & Energy.FourthFloorPerimeter
-            strSQL = strSQL & ", FifthFloorArea = " & Energy.FifthFloorArea
-            strSQL = strSQL & ", FifthFloorHeight = " & Energy.FifthFloorHeight
-            strSQL = strSQL & ", FifthFloorPerimeter = " & Energy.FifthFloorPerimeter
-            strSQL = strSQL & ", SixthFloorArea = " & Energy.SixthFloorArea
-            strSQL = strSQL & ", SixthFloorHeight = " & Energy.SixthFloorHeight
-            strSQL = strSQL & ", SixthFloorPerimeter = " & Energy.SixthFloorPerimeter
-            strSQL = strSQL & ", SeventhFloorArea = " & Energy.SeventhFloorArea
-            strSQL = strSQL & ", SeventhFloorHeight = " & Energy.SeventhFloorHeight
-            strSQL = strSQL & ", SeventhFloorPerimeter = " & Energy.SeventhFloorPerimeter
+            strSQL = strSQL & ", GroundFloorArea = " & Str(Energy.GroundFloorArea)
+            strSQL = strSQL & ", GroundFloorHeight = " & Str(Energy.GroundFloorHeight)
+            strSQL = strSQL & ", GroundFloorPerimeter = " & Str(Energy.GroundFloorPerimeter)
+            strSQL = strSQL & ", FirstFloorArea = " & Str(Energy.FirstFloorArea)
+            strSQL = strSQL & ", FirstFloorHeight = " & Str(Energy.FirstFloorHeight)
+            strSQL = strSQL & ", FirstFloorPerimeter = " & Str(Energy.FirstFloorPerimeter)
+            strSQL = strSQL & ", SecondFloorArea = " & Str(Energy.SecondFloorArea)
+            strSQL = strSQL & ", SecondFloorHeight = " & Str(Energy.SecondFloorHeight)
+            strSQL = strSQL & ", SecondFloorPerimeter = " & Str(Energy.SecondFloorPerimeter)
+            strSQL = strSQL & ", ThirdFloorArea = " & Str(Energy.ThirdFloorArea)
+            strSQL = strSQL & ", ThirdFloorHeight = " & Str(Energy.ThirdFloorHeight)
+            strSQL = strSQL & ", ThirdFloorPerimeter = " & Str(Energy.ThirdFloorPerimeter)
+            strSQL = strSQL & ", FourthFloorArea = " & Str(Energy.FourthFloorArea)
+            strSQL = strSQL & ", FourthFloorHeight = " & Str(Energy.FourthFloorHeight)
+            strSQL = strSQL & ", FourthFloorPerimeter = " & Str(Energy.FourthFloorPerimeter)
+            strSQL = strSQL & ", FifthFloorArea = " & Str(Energy.FifthFloorArea)
+            strSQL = strSQL & ", FifthFloorHeight = " & Str(Energy.FifthFloorHeight)
+            strSQL = strSQL & ", FifthFloorPerimeter = " & Str(Energy.FifthFloorPerimeter)
+            strSQL = strSQL & ", SixthFloorArea = " & Str(Energy.SixthFloorArea)
+            strSQL = strSQL & ", SixthFloorHeight = " & Str(Energy.SixthFloorHeight)
+            strSQL = strSQL & ", SixthFloorPerimeter = " & Str(Energy.SixthFloorPerimeter)
+            strSQL = strSQL & ", SeventhFloorArea = " & Str(Energy.SeventhFloorArea)
+            strSQL = strSQL & ", SeventhFloorHeight = " & Str(Energy.SeventhFloorHeight)
+            strSQL = strSQL & ", SeventhFloorPerimeter = " & Str(Energy.SeventhFloorPerimeter)
 
             ' Extension 1 dimensions use the same 24 columns with the suffix Extension. Extensions
             ' 2 to 4 follow below.
-            strSQL = strSQL & ", GroundFloorAreaExtension = " & Energy.GroundFloorAreaExtension
-            strSQL = strSQL & ", GroundFloorHeightExtension = " & Energy.GroundFloorHeightExtension
-            strSQL = strSQL & ", GroundFloorPerimeterExtension = " & Energy.GroundFloorPerimeterExtension
-            strSQL = strSQL & ", FirstFloorAreaExtension = " & Energy.FirstFloorAreaExtension
-            strSQL = strSQL & ", FirstFloorHeightExtension = " & Energy.FirstFloorHeightExtension
-            strSQL = strSQL & ", FirstFloorPerimeterExtension = " & Energy.FirstFloorPerimeterExtension
-            strSQL = strSQL & ", SecondFloorAreaExtension = " & Energy.SecondFloorAreaExtension
-            strSQL = strSQL & ", SecondFloorHeightExtension = " & Energy.SecondFloorHeightExtension
-            strSQL = strSQL & ", SecondFloorPerimeterExtension = " & Energy.SecondFloorPerimeterExtension
-            strSQL = strSQL & ", ThirdFloorAreaExtension = " & Energy.ThirdFloorAreaExtension
-            strSQL = strSQL & ", ThirdFloorHeightExtension = " & Energy.ThirdFloorHeightExtension
-            strSQL = strSQL & ", ThirdFloorPerimeterExtension = " & Energy.ThirdFloorPerimeterExtension
-            strSQL = strSQL & ", FourthFloorAreaExtension = " & Energy.FourthFloorAreaExtension
-            strSQL = strSQL & ", FourthFloorHeightExtension = " & Energy.FourthFloorHeightExtension
-            strSQL = strSQL & ", FourthFloorPerimeterExtension = " & Energy.FourthFloorPerimeterExtension
-            strSQL = strSQL & ", FifthFloorAreaExtension = " & Energy.FifthFloorAreaExtension
-            strSQL = strSQL & ", FifthFloorHeightExtension = " & Energy.FifthFloorHeightExtension
-            strSQL = strSQL & ", FifthFloorPerimeterExtension = " & Energy.FifthFloorPerimeterExtension
-            strSQL = strSQL & ", SixthFloorAreaExtension = " & Energy.SixthFloorAreaExtension
-            strSQL = strSQL & ", SixthFloorHeightExtension = " & Energy.SixthFloorHeightExtension
-            strSQL = strSQL & ", SixthFloorPerimeterExtension = " & Energy.SixthFloorPerimeterExtension
-            strSQL = strSQL & ", SeventhFloorAreaExtension = " & Energy.SeventhFloorAreaExtension
-            strSQL = strSQL & ", SeventhFloorHeightExtension = " & Energy.SeventhFloorHeightExtension
-            strSQL = strSQL & ", SeventhFloorPerimeterExtension = " & Energy.SeventhFloorPerimeterExtension
+            strSQL = strSQL & ", GroundFloorAreaExtension = " & Str(Energy.GroundFloorAreaExtension)
+            strSQL = strSQL & ", GroundFloorHeightExtension = " & Str(Energy.GroundFloorHeightExtension)
+            strSQL = strSQL & ", GroundFloorPerimeterExtension = " & Str(Energy.GroundFloorPerimeterExtension)
+            strSQL = strSQL & ", FirstFloorAreaExtension = " & Str(Energy.FirstFloorAreaExtension)
+            strSQL = strSQL & ", FirstFloorHeightExtension = " & Str(Energy.FirstFloorHeightExtension)
+            strSQL = strSQL & ", FirstFloorPerimeterExtension = " & Str(Energy.FirstFloorPerimeterExtension)
+            strSQL = strSQL & ", SecondFloorAreaExtension = " & Str(Energy.SecondFloorAreaExtension)
+            strSQL = strSQL & ", SecondFloorHeightExtension = " & Str(Energy.SecondFloorHeightExtension)
+            strSQL = strSQL & ", SecondFloorPerimeterExtension = " & Str(Energy.SecondFloorPerimeterExtension)
+            strSQL = strSQL & ", ThirdFloorAreaExtension = " & Str(Energy.ThirdFloorAreaExtension)
+            strSQL = strSQL & ", ThirdFloorHeightExtension = " & Str(Energy.ThirdFloorHeightExtension)
+            strSQL = strSQL & ", ThirdFloorPerimeterExtension = " & Str(Energy.ThirdFloorPerimeterExtension)
+            strSQL = strSQL & ", FourthFloorAreaExtension = " & Str(Energy.FourthFloorAreaExtension)
+            strSQL = strSQL & ", FourthFloorHeightExtension = " & Str(Energy.FourthFloorHeightExtension)
+            strSQL = strSQL & ", FourthFloorPerimeterExtension = " & Str(Energy.FourthFloorPerimeterExtension)
+            strSQL = strSQL & ", FifthFloorAreaExtension = " & Str(Energy.FifthFloorAreaExtension)
+            strSQL = strSQL & ", FifthFloorHeightExtension = " & Str(Energy.FifthFloorHeightExtension)
+            strSQL = strSQL & ", FifthFloorPerimeterExtension = " & Str(Energy.FifthFloorPerimeterExtension)
+            strSQL = strSQL & ", SixthFloorAreaExtension = " & Str(Energy.SixthFloorAreaExtension)
+            strSQL = strSQL & ", SixthFloorHeightExtension = " & Str(Energy.SixthFloorHeightExtension)
+            strSQL = strSQL & ", SixthFloorPerimeterExtension = " & Str(Energy.SixthFloorPerimeterExtension)
+            strSQL = strSQL & ", SeventhFloorAreaExtension = " & Str(Energy.SeventhFloorAreaExtension)
+            strSQL = strSQL & ", SeventhFloorHeightExtension = " & Str(Energy.SeventhFloorHeightExtension)
+            strSQL = strSQL & ", SeventhFloorPerimeterExtension = " & Str(Energy.SeventhFloorPerimeterExtension)
 
-            strSQL = strSQL & ", GroundFloorAreaExtension2 = " & Energy.GroundFloorAreaExtension2
-            strSQL = strSQL & ", GroundFloorHeightExtension2 = " & Energy.GroundFloorHeightExtension2
-            strSQL = strSQL & ", GroundFloorPerimeterExtension2 = " & Energy.GroundFloorPerimeterExtension2
-            strSQL = strSQL & ", FirstFloorAreaExtension2 = " & Energy.FirstFloorAreaExtension2
-            strSQL = strSQL & ", FirstFloorHeightExtension2 = " & Energy.FirstFloorHeightExtension2
-            strSQL = strSQL & ", FirstFloorPerimeterExtension2 = " & Energy.FirstFloorPerimeterExtension2
-            strSQL = strSQL & ", SecondFloorAreaExtension2 = " & Energy.SecondFloorAreaExtension2
-            strSQL = strSQL & ", SecondFloorHeightExtension2 = " & Energy.SecondFloorHeightExtension2
-            strSQL = strSQL & ", SecondFloorPerimeterExtension2 = " & Energy.SecondFloorPerimeterExtension2
-            strSQL = strSQL & ", ThirdFloorAreaExtension2 = " & Energy.ThirdFloorAreaExtension2
-            strSQL = strSQL & ", ThirdFloorHeightExtension2 = " & Energy.ThirdFloorHeightExtension2
-            strSQL = strSQL & ", ThirdFloorPerimeterExtension2 = " & Energy.ThirdFloorPerimeterExtension2
-            strSQL = strSQL & ", FourthFloorAreaExtension2 = " & Energy.FourthFloorAreaExtension2
-            strSQL = strSQL & ", FourthFloorHeightExtension2 = " & Energy.FourthFloorHeightExtension2
-            strSQL = strSQL & ", FourthFloorPerimeterExtension2 = " & Energy.FourthFloorPerimeterExtension2
-            strSQL = strSQL & ", FifthFloorAreaExtension2 = " & Energy.FifthFloorAreaExtension2
-            strSQL = strSQL & ", FifthFloorHeightExtension2 = " & Energy.FifthFloorHeightExtension2
-            strSQL = strSQL & ", FifthFloorPerimeterExtension2 = " & Energy.FifthFloorPerimeterExtension2
-            strSQL = strSQL & ", SixthFloorAreaExtension2 = " & Energy.SixthFloorAreaExtension2
-            strSQL = strSQL & ", SixthFloorHeightExtension2 = " & Energy.SixthFloorHeightExtension2
-            strSQL = strSQL & ", SixthFloorPerimeterExtension2 = " & Energy.SixthFloorPerimeterExtension2
-            strSQL = strSQL & ", SeventhFloorAreaExtension2 = " & Energy.SeventhFloorAreaExtension2
-            strSQL = strSQL & ", SeventhFloorHeightExtension2 = " & Energy.SeventhFloorHeightExtension2
-            strSQL = strSQL & ", SeventhFloorPerimeterExtension2 = " & Energy.SeventhFloorPerimeterExtension2
+            strSQL = strSQL & ", GroundFloorAreaExtension2 = " & Str(Energy.GroundFloorAreaExtension2)
+            strSQL = strSQL & ", GroundFloorHeightExtension2 = " & Str(Energy.GroundFloorHeightExtension2)
+            strSQL = strSQL & ", GroundFloorPerimeterExtension2 = " & Str(Energy.GroundFloorPerimeterExtension2)
+            strSQL = strSQL & ", FirstFloorAreaExtension2 = " & Str(Energy.FirstFloorAreaExtension2)
+            strSQL = strSQL & ", FirstFloorHeightExtension2 = " & Str(Energy.FirstFloorHeightExtension2)
+            strSQL = strSQL & ", FirstFloorPerimeterExtension2 = " & Str(Energy.FirstFloorPerimeterExtension2)
+            strSQL = strSQL & ", SecondFloorAreaExtension2 = " & Str(Energy.SecondFloorAreaExtension2)
+            strSQL = strSQL & ", SecondFloorHeightExtension2 = " & Str(Energy.SecondFloorHeightExtension2)
+            strSQL = strSQL & ", SecondFloorPerimeterExtension2 = " & Str(Energy.SecondFloorPerimeterExtension2)
+            strSQL = strSQL & ", ThirdFloorAreaExtension2 = " & Str(Energy.ThirdFloorAreaExtension2)
+            strSQL = strSQL & ", ThirdFloorHeightExtension2 = " & Str(Energy.ThirdFloorHeightExtension2)
+            strSQL = strSQL & ", ThirdFloorPerimeterExtension2 = " & Str(Energy.ThirdFloorPerimeterExtension2)
+            strSQL = strSQL & ", FourthFloorAreaExtension2 = " & Str(Energy.FourthFloorAreaExtension2)
+            strSQL = strSQL & ", FourthFloorHeightExtension2 = " & Str(Energy.FourthFloorHeightExtension2)
+            strSQL = strSQL & ", FourthFloorPerimeterExtension2 = " & Str(Energy.FourthFloorPerimeterExtension2)
+            strSQL = strSQL & ", FifthFloorAreaExtension2 = " & Str(Energy.FifthFloorAreaExtension2)
+            strSQL = strSQL & ", FifthFloorHeightExtension2 = " & Str(Energy.FifthFloorHeightExtension2)
+            strSQL = strSQL & ", FifthFloorPerimeterExtension2 = " & Str(Energy.FifthFloorPerimeterExtension2)
+            strSQL = strSQL & ", SixthFloorAreaExtension2 = " & Str(Energy.SixthFloorAreaExtension2)
+            strSQL = strSQL & ", SixthFloorHeightExtension2 = " & Str(Energy.SixthFloorHeightExtension2)
+            strSQL = strSQL & ", SixthFloorPerimeterExtension2 = " & Str(Energy.SixthFloorPerimeterExtension2)
+            strSQL = strSQL & ", SeventhFloorAreaExtension2 = " & Str(Energy.SeventhFloorAreaExtension2)
+            strSQL = strSQL & ", SeventhFloorHeightExtension2 = " & Str(Energy.SeventhFloorHeightExtension2)
+            strSQL = strSQL & ", SeventhFloorPerimeterExtension2 = " & Str(Energy.SeventhFloorPerimeterExtension2)
 
-            strSQL = strSQL & ", GroundFloorAreaExtension3 = " & Energy.GroundFloorAreaExtension3
-            strSQL = strSQL & ", GroundFloorHeightExtension3 = " & Energy.GroundFloorHeightExtension3
-            strSQL = strSQL & ", GroundFloorPerimeterExtension3 = " & Energy.GroundFloorPerimeterExtension3
-            strSQL = strSQL & ", FirstFloorAreaExtension3 = " & Energy.FirstFloorAreaExtension3
-            strSQL = strSQL & ", FirstFloorHeightExtension3 = " & Energy.FirstFloorHeightExtension3
-            strSQL = strSQL & ", FirstFloorPerimeterExtension3 = " & Energy.FirstFloorPerimeterExtension3
-            strSQL = strSQL & ", SecondFloorAreaExtension3 = " & Energy.SecondFloorAreaExtension3
-            strSQL = strSQL & ", SecondFloorHeightExtension3 = " & Energy.SecondFloorHeightExtension3
-            strSQL = strSQL & ", SecondFloorPerimeterExtension3 = " & Energy.SecondFloorPerimeterExtension3
-            strSQL = strSQL & ", ThirdFloorAreaExtension3 = " & Energy.ThirdFloorAreaExtension3
-            strSQL = strSQL & ", ThirdFloorHeightExtension3 = " & Energy.ThirdFloorHeightExtension3
-            strSQL = strSQL & ", ThirdFloorPerimeterExtension3 = " & Energy.ThirdFloorPerimeterExtension3
-            strSQL = strSQL & ", FourthFloorAreaExtension3 = " & Energy.FourthFloorAreaExtension3
-            strSQL = strSQL & ", FourthFloorHeightExtension3 = " & Energy.FourthFloorHeightExtension3
-            strSQL = strSQL & ", FourthFloorPerimeterExtension3 = " & Energy.FourthFloorPerimeterExtension3
-            strSQL = strSQL & ", FifthFloorAreaExtension3 = " & Energy.FifthFloorAreaExtension3
-            strSQL = strSQL & ", FifthFloorHeightExtension3 = " & Energy.FifthFloorHeightExtension3
-            strSQL = strSQL & ", FifthFloorPerimeterExtension3 = " & Energy.FifthFloorPerimeterExtension3
-            strSQL = strSQL & ", SixthFloorAreaExtension3 = " & Energy.SixthFloorAreaExtension3
-            strSQL = strSQL & ", SixthFloorHeightExtension3 = " & Energy.SixthFloorHeightExtension3
-            strSQL = strSQL & ", SixthFloorPerimeterExtension3 = " & Energy.SixthFloorPerimeterExtension3
-            strSQL = strSQL & ", SeventhFloorAreaExtension3 = " & Energy.SeventhFloorAreaExtension3
-            strSQL = strSQL & ", SeventhFloorHeightExtension3 = " & Energy.SeventhFloorHeightExtension3
-            strSQL = strSQL & ", SeventhFloorPerimeterExtension3 = " & Energy.SeventhFloorPerimeterExtension3
+            strSQL = strSQL & ", GroundFloorAreaExtension3 = " & Str(Energy.GroundFloorAreaExtension3)
+            strSQL = strSQL & ", GroundFloorHeightExtension3 = " & Str(Energy.GroundFloorHeightExtension3)
+            strSQL = strSQL & ", GroundFloorPerimeterExtension3 = " & Str(Energy.GroundFloorPerimeterExtension3)
+            strSQL = strSQL & ", FirstFloorAreaExtension3 = " & Str(Energy.FirstFloorAreaExtension3)
+            strSQL = strSQL & ", FirstFloorHeightExtension3 = " & Str(Energy.FirstFloorHeightExtension3)
+            strSQL = strSQL & ", FirstFloorPerimeterExtension3 = " & Str(Energy.FirstFloorPerimeterExtension3)
+            strSQL = strSQL & ", SecondFloorAreaExtension3 = " & Str(Energy.SecondFloorAreaExtension3)
+            strSQL = strSQL & ", SecondFloorHeightExtension3 = " & Str(Energy.SecondFloorHeightExtension3)
+            strSQL = strSQL & ", SecondFloorPerimeterExtension3 = " & Str(Energy.SecondFloorPerimeterExtension3)
+            strSQL = strSQL & ", ThirdFloorAreaExtension3 = " & Str(Energy.ThirdFloorAreaExtension3)
+            strSQL = strSQL & ", ThirdFloorHeightExtension3 = " & Str(Energy.ThirdFloorHeightExtension3)
+            strSQL = strSQL & ", ThirdFloorPerimeterExtension3 = " & Str(Energy.ThirdFloorPerimeterExtension3)
+            strSQL = strSQL & ", FourthFloorAreaExtension3 = " & Str(Energy.FourthFloorAreaExtension3)
+            strSQL = strSQL & ", FourthFloorHeightExtension3 = " & Str(Energy.FourthFloorHeightExtension3)
+            strSQL = strSQL & ", FourthFloorPerimeterExtension3 = " & Str(Energy.FourthFloorPerimeterExtension3)
+            strSQL = strSQL & ", FifthFloorAreaExtension3 = " & Str(Energy.FifthFloorAreaExtension3)
+            strSQL = strSQL & ", FifthFloorHeightExtension3 = " & Str(Energy.FifthFloorHeightExtension3)
+            strSQL = strSQL & ", FifthFloorPerimeterExtension3 = " & Str(Energy.FifthFloorPerimeterExtension3)
+            strSQL = strSQL & ", SixthFloorAreaExtension3 = " & Str(Energy.SixthFloorAreaExtension3)
+            strSQL = strSQL & ", SixthFloorHeightExtension3 = " & Str(Energy.SixthFloorHeightExtension3)
+            strSQL = strSQL & ", SixthFloorPerimeterExtension3 = " & Str(Energy.SixthFloorPerimeterExtension3)
+            strSQL = strSQL & ", SeventhFloorAreaExtension3 = " & Str(Energy.SeventhFloorAreaExtension3)
+            strSQL = strSQL & ", SeventhFloorHeightExtension3 = " & Str(Energy.SeventhFloorHeightExtension3)
+            strSQL = strSQL & ", SeventhFloorPerimeterExtension3 = " & Str(Energy.SeventhFloorPerimeterExtension3)
 
-            strSQL = strSQL & ", GroundFloorAreaExtension4 = " & Energy.GroundFloorAreaExtension4
-            strSQL = strSQL & ", GroundFloorHeightExtension4 = " & Energy.GroundFloorHeightExtension4
-            strSQL = strSQL & ", GroundFloorPerimeterExtension4 = " & Energy.GroundFloorPerimeterExtension4
-            strSQL = strSQL & ", FirstFloorAreaExtension4 = " & Energy.FirstFloorAreaExtension4
-            strSQL = strSQL & ", FirstFloorHeightExtension4 = " & Energy.FirstFloorHeightExtension4
-            strSQL = strSQL & ", FirstFloorPerimeterExtension4 = " & Energy.FirstFloorPerimeterExtension4
-            strSQL = strSQL & ", SecondFloorAreaExtension4 = " & Energy.SecondFloorAreaExtension4
-            strSQL = strSQL & ", SecondFloorHeightExtension4 = " & Energy.SecondFloorHeightExtension4
-            strSQL = strSQL & ", SecondFloorPerimeterExtension4 = " & Energy.SecondFloorPerimeterExtension4
-            strSQL = strSQL & ", ThirdFloorAreaExtension4 = " & Energy.ThirdFloorAreaExtension4
-            strSQL = strSQL & ", ThirdFloorHeightExtension4 = " & Energy.ThirdFloorHeightExtension4
-            strSQL = strSQL & ", ThirdFloorPerimeterExtension4 = " & Energy.ThirdFloorPerimeterExtension4
-            strSQL = strSQL & ", FourthFloorAreaExtension4 = " & Energy.FourthFloorAreaExtension4
-            strSQL = strSQL & ", FourthFloorHeightExtension4 = " & Energy.FourthFloorHeightExtension4
-            strSQL = strSQL & ", FourthFloorPerimeterExtension4 = " & Energy.FourthFloorPerimeterExtension4
-            strSQL = strSQL & ", FifthFloorAreaExtension4 = " & Energy.FifthFloorAreaExtension4
-            strSQL = strSQL & ", FifthFloorHeightExtension4 = " & Energy.FifthFloorHeightExtension4
-            strSQL = strSQL & ", FifthFloorPerimeterExtension4 = " & Energy.FifthFloorPerimeterExtension4
-            strSQL = strSQL & ", SixthFloorAreaExtension4 = " & Energy.SixthFloorAreaExtension4
-            strSQL = strSQL & ", SixthFloorHeightExtension4 = " & Energy.SixthFloorHeightExtension4
-            strSQL = strSQL & ", SixthFloorPerimeterExtension4 = " & Energy.SixthFloorPerimeterExtension4
-            strSQL = strSQL & ", SeventhFloorAreaExtension4 = " & Energy.SeventhFloorAreaExtension4
-            strSQL = strSQL & ", SeventhFloorHeightExtension4 = " & Energy.SeventhFloorHeightExtension4
-            strSQL = strSQL & ", SeventhFloorPerimeterExtension4 = " & Energy.SeventhFloorPerimeterExtension4
+            strSQL = strSQL & ", GroundFloorAreaExtension4 = " & Str(Energy.GroundFloorAreaExtension4)
+            strSQL = strSQL & ", GroundFloorHeightExtension4 = " & Str(Energy.GroundFloorHeightExtension4)
+            strSQL = strSQL & ", GroundFloorPerimeterExtension4 = " & Str(Energy.GroundFloorPerimeterExtension4)
+            strSQL = strSQL & ", FirstFloorAreaExtension4 = " & Str(Energy.FirstFloorAreaExtension4)
+            strSQL = strSQL & ", FirstFloorHeightExtension4 = " & Str(Energy.FirstFloorHeightExtension4)
+            strSQL = strSQL & ", FirstFloorPerimeterExtension4 = " & Str(Energy.FirstFloorPerimeterExtension4)
+            strSQL = strSQL & ", SecondFloorAreaExtension4 = " & Str(Energy.SecondFloorAreaExtension4)
+            strSQL = strSQL & ", SecondFloorHeightExtension4 = " & Str(Energy.SecondFloorHeightExtension4)
+            strSQL = strSQL & ", SecondFloorPerimeterExtension4 = " & Str(Energy.SecondFloorPerimeterExtension4)
+            strSQL = strSQL & ", ThirdFloorAreaExtension4 = " & Str(Energy.ThirdFloorAreaExtension4)
+            strSQL = strSQL & ", ThirdFloorHeightExtension4 = " & Str(Energy.ThirdFloorHeightExtension4)
+            strSQL = strSQL & ", ThirdFloorPerimeterExtension4 = " & Str(Energy.ThirdFloorPerimeterExtension4)
+            strSQL = strSQL & ", FourthFloorAreaExtension4 = " & Str(Energy.FourthFloorAreaExtension4)
+            strSQL = strSQL & ", FourthFloorHeightExtension4 = " & Str(Energy.FourthFloorHeightExtension4)
+            strSQL = strSQL & ", FourthFloorPerimeterExtension4 = " & Str(Energy.FourthFloorPerimeterExtension4)
+            strSQL = strSQL & ", FifthFloorAreaExtension4 = " & Str(Energy.FifthFloorAreaExtension4)
+            strSQL = strSQL & ", FifthFloorHeightExtension4 = " & Str(Energy.FifthFloorHeightExtension4)
+            strSQL = strSQL & ", FifthFloorPerimeterExtension4 = " & Str(Energy.FifthFloorPerimeterExtension4)
+            strSQL = strSQL & ", SixthFloorAreaExtension4 = " & Str(Energy.SixthFloorAreaExtension4)
+            strSQL = strSQL & ", SixthFloorHeightExtension4 = " & Str(Energy.SixthFloorHeightExtension4)
+            strSQL = strSQL & ", SixthFloorPerimeterExtension4 = " & Str(Energy.SixthFloorPerimeterExtension4)
+            strSQL = strSQL & ", SeventhFloorAreaExtension4 = " & Str(Energy.SeventhFloorAreaExtension4)
+            strSQL = strSQL & ", SeventhFloorHeightExtension4 = " & Str(Energy.SeventhFloorHeightExtension4)
+            strSQL = strSQL & ", SeventhFloorPerimeterExtension4 = " & Str(Energy.SeventhFloorPerimeterExtension4)
 
-            strSQL = strSQL & ", ConservatoryArea = " & Energy.ConservatoryArea
-            strSQL = strSQL & ", ConservatoryPerimeter = " & Energy.ConservatoryPerimeter
+            strSQL = strSQL & ", ConservatoryArea = " & Str(Energy.ConservatoryArea)
+            strSQL = strSQL & ", ConservatoryPerimeter = " & Str(Energy.ConservatoryPerimeter)
             ' ConservatoryHeight goes through sqlText, while ConservatoryArea and
             ' ConservatoryPerimeter above are appended as numbers.
             strSQL = strSQL & ", ConservatoryHeight = " & sqlText(Energy.ConservatoryHeight)
             strSQL = strSQL & ", ConservatoryDoubleGlazed = " & BooleanToInt(Energy.ConservatoryDoubleGlazed)
             strSQL = strSQL & ", BlockCorridorType = " & sqlText(Energy.BlockCorridorType)
-            strSQL = strSQL & ", BlockWallLength = " & Energy.BlockWallLength
+            strSQL = strSQL & ", BlockWallLength = " & Str(Energy.BlockWallLength)
             strSQL = strSQL & ", BlockFloorLevel = " & Energy.BlockFloorLevel
             strSQL = strSQL & ", BlockNoOfStoreys = " & Energy.BlockNoOfStoreys
             strSQL = strSQL & ", BlockFloorType = " & sqlText(Energy.BlockFloorType)
@@ -717,7 +718,7 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", FGHRSVersion1 = " & sqlText(Energy.FGHRSVersion1)
             strSQL = strSQL & ", FGHRSCloseCoupledStore1 = " & BooleanToInt(Energy.FGHRSCloseCoupledStore1)
             strSQL = strSQL & ", FGHRSPVPresent1 = " & BooleanToInt(Energy.FGHRSPVPresent1)
-            strSQL = strSQL & ", FGHRSPVPower1 = " & Energy.FGHRSPVPower1
+            strSQL = strSQL & ", FGHRSPVPower1 = " & Str(Energy.FGHRSPVPower1)
             ' PV angle, orientation and shading are text columns here, as they are for the second
             ' FGHRS and the PV arrays below.
             strSQL = strSQL & ", FGHRSPVAngle1 = " & sqlText(Energy.FGHRSPVAngle1)
@@ -739,7 +740,7 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", FlueType_2 = " & sqlText(Energy.FlueType_2)
             strSQL = strSQL & ", FanAssistedPresent_2 = " & BooleanToInt(Energy.FanAssistedPresent_2)
             strSQL = strSQL & ", BoilerDHWOnly_2 = " & BooleanToInt(Energy.BoilerDHWOnly_2)
-            strSQL = strSQL & ", BoilerFraction_2 = " & Energy.BoilerFraction_2
+            strSQL = strSQL & ", BoilerFraction_2 = " & Str(Energy.BoilerFraction_2)
             strSQL = strSQL & ", HeatingSeparate = " & BooleanToInt(Energy.HeatingSeparate)
             strSQL = strSQL & ", FGHRSPresent2 = " & BooleanToInt(Energy.FGHRSPresent2)
             strSQL = strSQL & ", FGHRSCode2 = " & Energy.FGHRSCode2
@@ -748,16 +749,16 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", FGHRSVersion2 = " & sqlText(Energy.FGHRSVersion2)
             strSQL = strSQL & ", FGHRSCloseCoupledStore2 = " & BooleanToInt(Energy.FGHRSCloseCoupledStore2)
             strSQL = strSQL & ", FGHRSPVPresent2 = " & BooleanToInt(Energy.FGHRSPVPresent2)
-            strSQL = strSQL & ", FGHRSPVPower2 = " & Energy.FGHRSPVPower2
+            strSQL = strSQL & ", FGHRSPVPower2 = " & Str(Energy.FGHRSPVPower2)
             strSQL = strSQL & ", FGHRSPVAngle2 = " & sqlText(Energy.FGHRSPVAngle2)
             strSQL = strSQL & ", FGHRSPVOrientation2 = " & sqlText(Energy.FGHRSPVOrientation2)
             strSQL = strSQL & ", FGHRSPVShading2 = " & sqlText(Energy.FGHRSPVShading2)
 
             ' CHP fuel is text, and the fraction and both efficiencies are appended as numbers.
             strSQL = strSQL & ", CHPFuel = " & sqlText(Energy.CHPFuel)
-            strSQL = strSQL & ", CHPfraction = " & Energy.CHPfraction
-            strSQL = strSQL & ", CHPElectricalEfficiency = " & Energy.CHPElectricalEfficiency
-            strSQL = strSQL & ", CHPHeatEfficiency = " & Energy.CHPHeatEfficiency
+            strSQL = strSQL & ", CHPfraction = " & Str(Energy.CHPfraction)
+            strSQL = strSQL & ", CHPElectricalEfficiency = " & Str(Energy.CHPElectricalEfficiency)
+            strSQL = strSQL & ", CHPHeatEfficiency = " & Str(Energy.CHPHeatEfficiency)
 
             strSQL = strSQL & ", MainsDistributionType = " & sqlText(Energy.MainsDistributionType)
             strSQL = strSQL & ", SecondaryHeatingType1 = " & sqlText(Energy.SecondaryHeatingType1)
@@ -772,9 +773,9 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", CylinderStatPresent = " & BooleanToInt(Energy.CylinderStatPresent)
             strSQL = strSQL & ", DHWOnlySource = " & sqlText(Energy.DHWOnlySource)
             strSQL = strSQL & ", DHWOnlyFuel = " & sqlText(Energy.DHWOnlyFuel)
-            strSQL = strSQL & ", DHWOnlyHeatEfficiency = " & Energy.DHWOnlyHeatEfficiency
-            strSQL = strSQL & ", DHWOnlyFraction = " & Energy.DHWOnlyFraction
-            strSQL = strSQL & ", DHWOnlyElectricalEfficiency = " & Energy.DHWOnlyElectricalEfficiency
+            strSQL = strSQL & ", DHWOnlyHeatEfficiency = " & Str(Energy.DHWOnlyHeatEfficiency)
+            strSQL = strSQL & ", DHWOnlyFraction = " & Str(Energy.DHWOnlyFraction)
+            strSQL = strSQL & ", DHWOnlyElectricalEfficiency = " & Str(Energy.DHWOnlyElectricalEfficiency)
             strSQL = strSQL & ", DHWOnlyHeatingCode = " & Energy.DHWOnlyHeatingCode
             strSQL = strSQL & ", DHWOnlyFuelCode = " & Energy.DHWOnlyFuelCode
             strSQL = strSQL & ", DHWOnlyCharging = " & sqlText(Energy.DHWOnlyCharging)
@@ -810,12 +811,12 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", SolarHeatingCollectorAngle = " & sqlText(Energy.SolarHeatingCollectorAngle)
             strSQL = strSQL & ", SolarHeatingCollectorOrientation = " & sqlText(Energy.SolarHeatingCollectorOrientation)
             strSQL = strSQL & ", SolarHeatingShading = " & sqlText(Energy.SolarHeatingShading)
-            strSQL = strSQL & ", SolarHeatingArea = " & Energy.SolarHeatingArea
-            strSQL = strSQL & ", SolarHeatingZLCEfficiency = " & Energy.SolarHeatingZLCEfficiency
-            strSQL = strSQL & ", SolarHeatingAreaCollectorHeatLoss = " & Energy.SolarHeatingAreaCollectorHeatLoss
+            strSQL = strSQL & ", SolarHeatingArea = " & Str(Energy.SolarHeatingArea)
+            strSQL = strSQL & ", SolarHeatingZLCEfficiency = " & Str(Energy.SolarHeatingZLCEfficiency)
+            strSQL = strSQL & ", SolarHeatingAreaCollectorHeatLoss = " & Str(Energy.SolarHeatingAreaCollectorHeatLoss)
             strSQL = strSQL & ", SolarHeatingStorageKnown = " & BooleanToInt(Energy.SolarHeatingStorageKnown)
             strSQL = strSQL & ", SolarHeatingStorageCombined = " & BooleanToInt(Energy.SolarHeatingStorageCombined)
-            strSQL = strSQL & ", SolarHeatingStorageVolume = " & Energy.SolarHeatingStorageVolume
+            strSQL = strSQL & ", SolarHeatingStorageVolume = " & Str(Energy.SolarHeatingStorageVolume)
             strSQL = strSQL & ", SolarHeatingPumpType = " & sqlText(Energy.SolarHeatingPumpType)
             ' Up to three PV arrays. The first has no suffix, and the second and third use the
             ' suffixes 2 and 3.
@@ -823,15 +824,15 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", PVKnown = " & BooleanToInt(Energy.PVKnown)
             strSQL = strSQL & ", PVEvidence = " & sqlText(Energy.PVEvidence)
             strSQL = strSQL & ", PVPercentage = " & Energy.PVPercentage
-            strSQL = strSQL & ", PVPower = " & Energy.PVPower
+            strSQL = strSQL & ", PVPower = " & Str(Energy.PVPower)
             strSQL = strSQL & ", PVOrientation = " & sqlText(Energy.PVOrientation)
             strSQL = strSQL & ", PVAngle = " & sqlText(Energy.PVAngle)
             strSQL = strSQL & ", PVShading = " & sqlText(Energy.PVShading)
-            strSQL = strSQL & ", PVPower2 = " & Energy.PVPower2
+            strSQL = strSQL & ", PVPower2 = " & Str(Energy.PVPower2)
             strSQL = strSQL & ", PVOrientation2 = " & sqlText(Energy.PVOrientation2)
             strSQL = strSQL & ", PVAngle2 = " & sqlText(Energy.PVAngle2)
             strSQL = strSQL & ", PVShading2 = " & sqlText(Energy.PVShading2)
-            strSQL = strSQL & ", PVPower3 = " & Energy.PVPower3
+            strSQL = strSQL & ", PVPower3 = " & Str(Energy.PVPower3)
             strSQL = strSQL & ", PVOrientation3 = " & sqlText(Energy.PVOrientation3)
             strSQL = strSQL & ", PVAngle3 = " & sqlText(Energy.PVAngle3)
             strSQL = strSQL & ", PVShading3 = " & sqlText(Energy.PVShading3)
@@ -842,8 +843,8 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", WTKnown = " & BooleanToInt(Energy.WTKnown)
             strSQL = strSQL & ", WTEvidence = " & sqlText(Energy.WTEvidence)
             strSQL = strSQL & ", WTNoOfTurbines = " & Energy.WTNoOfTurbines
-            strSQL = strSQL & ", WTRotorDiameter = " & Energy.WTRotorDiameter
-            strSQL = strSQL & ", WTTurbineHeight = " & Energy.WTTurbineHeight
+            strSQL = strSQL & ", WTRotorDiameter = " & Str(Energy.WTRotorDiameter)
+            strSQL = strSQL & ", WTTurbineHeight = " & Str(Energy.WTTurbineHeight)
             strSQL = strSQL & ", CWAccessIssues = " & BooleanToInt(Energy.CWAccessIssues)
             strSQL = strSQL & ", CWNarrowCavity = " & BooleanToInt(Energy.CWNarrowCavity)
             strSQL = strSQL & ", CWHighExposure = " & BooleanToInt(Energy.CWHighExposure)
@@ -871,13 +872,13 @@ Partial Public Class RdSAP2009Calculations
             ' The boiler code, efficiency, group and warm-air count are numbers. The fan-assisted
             ' and condensing fields are flags. The second set uses the suffix _2.
             strSQL = strSQL & ", BoilerCode = " & Energy.BoilerCode
-            strSQL = strSQL & ", BoilerEfficiency = " & Energy.BoilerEfficiency
+            strSQL = strSQL & ", BoilerEfficiency = " & Str(Energy.BoilerEfficiency)
             strSQL = strSQL & ", PrimaryHeatingGroup = " & Energy.PrimaryHeatingGroup
             strSQL = strSQL & ", AutoFanAssisted = " & BooleanToInt(Energy.AutoFanAssisted)
             strSQL = strSQL & ", NoOfWarmAir = " & Energy.NoOfWarmAir
             strSQL = strSQL & ", CondensingBoiler = " & BooleanToInt(Energy.CondensingBoiler)
             strSQL = strSQL & ", BoilerCode_2 = " & Energy.BoilerCode_2
-            strSQL = strSQL & ", BoilerEfficiency_2 = " & Energy.BoilerEfficiency_2
+            strSQL = strSQL & ", BoilerEfficiency_2 = " & Str(Energy.BoilerEfficiency_2)
             strSQL = strSQL & ", PrimaryHeatingGroup_2 = " & Energy.PrimaryHeatingGroup_2
             strSQL = strSQL & ", AutoFanAssisted_2 = " & BooleanToInt(Energy.AutoFanAssisted_2)
             strSQL = strSQL & ", NoOfWarmAir_2 = " & Energy.NoOfWarmAir_2
@@ -889,9 +890,9 @@ Partial Public Class RdSAP2009Calculations
             strSQL = strSQL & ", _StoreType = " & sqlText(Energy._StoreType)
             ' _StoreVolume and _StoreInsulationThickness are appended as numbers, while the store
             ' type and insulation type are text.
-            strSQL = strSQL & ", _StoreVolume = " & Energy._StoreVolume
+            strSQL = strSQL & ", _StoreVolume = " & Str(Energy._StoreVolume)
             strSQL = strSQL & ", _StoreInsulationType = " & sqlText(Energy._StoreInsulationType)
-            strSQL = strSQL & ", _StoreInsulationThickness = " & Energy._StoreInsulationThickness
+            strSQL = strSQL & ", _StoreInsulationThickness = " & Str(Energy._StoreInsulationThickness)
             strSQL = strSQL & ", _LastYearOfManufacture = " & sqlText(Energy._LastYearOfManufacture)
             strSQL = strSQL & ", _MainType = " & sqlText(Energy._MainType)
             strSQL = strSQL & ", _AutoCombi = " & BooleanToInt(Energy._AutoCombi)
@@ -904,9 +905,9 @@ Partial Public Class RdSAP2009Calculations
 
             ' A parallel set for the second system, the same 13 fields with the suffix _2.
             strSQL = strSQL & ", _StoreType_2 = " & sqlText(Energy._StoreType_2)
-            strSQL = strSQL & ", _StoreVolume_2 = " & Energy._StoreVolume_2
+            strSQL = strSQL & ", _StoreVolume_2 = " & Str(Energy._StoreVolume_2)
             strSQL = strSQL & ", _StoreInsulationType_2 = " & sqlText(Energy._StoreInsulationType_2)
-            strSQL = strSQL & ", _StoreInsulationThickness_2 = " & Energy._StoreInsulationThickness_2
+            strSQL = strSQL & ", _StoreInsulationThickness_2 = " & Str(Energy._StoreInsulationThickness_2)
             strSQL = strSQL & ", _LastYearOfManufacture_2 = " & sqlText(Energy._LastYearOfManufacture_2)
             strSQL = strSQL & ", _MainType_2 = " & sqlText(Energy._MainType_2)
             strSQL = strSQL & ", _AutoCombi_2 = " & BooleanToInt(Energy._AutoCombi_2)
@@ -923,11 +924,11 @@ Partial Public Class RdSAP2009Calculations
 
             ' These four values are appended as numbers. Each _2 value belongs to the second
             ' system.
-            strSQL = strSQL & ", _BoilerECase = " & Energy._BoilerECase
-            strSQL = strSQL & ", _BoilerEWater = " & Energy._BoilerEWater
+            strSQL = strSQL & ", _BoilerECase = " & Str(Energy._BoilerECase)
+            strSQL = strSQL & ", _BoilerEWater = " & Str(Energy._BoilerEWater)
 
-            strSQL = strSQL & ", _BoilerECase_2 = " & Energy._BoilerECase_2
-            strSQL = strSQL & ", _BoilerEWater_2 = " & Energy._BoilerEWater_2
+            strSQL = strSQL & ", _BoilerECase_2 = " & Str(Energy._BoilerECase_2)
+            strSQL = strSQL & ", _BoilerEWater_2 = " & Str(Energy._BoilerEWater_2)
 
         End If
         ' Returns Nothing when intTableNumber is not 1, 2 or 3, because strSQL starts as Nothing

@@ -26,31 +26,29 @@ Partial Public Class RdSAP2009Calculations
         ' Table 1 holds 68 rating and dwelling values and then ten wall blocks totalling 106
         ' values, giving 1 + 68 + 106 = 175 with the property code.
         If intTableNumber = 1 Then
-            ' Numbers are appended unquoted through the & operator, which converts them using the
-            ' current culture. The line only splits into the right columns where that culture's
-            ' decimal separator is not a comma. For example, 1.5 written as 1,5 would be read as
-            ' two values.
-            strFields = strFields & ", " & Energy.TERValue
-            strFields = strFields & ", " & Energy.TERRating
-            strFields = strFields & ", " & Energy.DERValue
-            strFields = strFields & ", " & Energy.DERrating
-            strFields = strFields & ", " & Energy.EIValue
+            ' Numbers are appended unquoted. Fractional ones go through Str, whose decimal point is
+            ' a full stop whatever the culture, so 1.5 is never written 1,5 and read as two values.
+            strFields = strFields & ", " & Str(Energy.TERValue)
+            strFields = strFields & ", " & Str(Energy.TERRating)
+            strFields = strFields & ", " & Str(Energy.DERValue)
+            strFields = strFields & ", " & Str(Energy.DERrating)
+            strFields = strFields & ", " & Str(Energy.EIValue)
             strFields = strFields & ", " & Energy.EIRating
             ' Text goes through sqlText so it arrives quoted; a comma inside an unquoted text
             ' value would split it into two columns.
             strFields = strFields & ", " & sqlText(Energy.EIBand)
-            strFields = strFields & ", " & Energy.SAPValue
+            strFields = strFields & ", " & Str(Energy.SAPValue)
             strFields = strFields & ", " & Energy.SAPrating
             strFields = strFields & ", " & sqlText(Energy.SAPBand)
-            strFields = strFields & ", " & Energy.RHISpaceHeating
-            strFields = strFields & ", " & Energy.RHIWaterHeating
-            strFields = strFields & ", " & Energy.CO2Emissions
-            strFields = strFields & ", " & Energy.CO2EmissionsM2
-            strFields = strFields & ", " & Energy.CO2EmissionsKG
-            strFields = strFields & ", " & Energy.PrimaryEnergy
-            strFields = strFields & ", " & Energy.PrimaryEnergyM2
-            strFields = strFields & ", " & Energy.EnergyCost
-            strFields = strFields & ", " & Energy.EnergyCostM2
+            strFields = strFields & ", " & Str(Energy.RHISpaceHeating)
+            strFields = strFields & ", " & Str(Energy.RHIWaterHeating)
+            strFields = strFields & ", " & Str(Energy.CO2Emissions)
+            strFields = strFields & ", " & Str(Energy.CO2EmissionsM2)
+            strFields = strFields & ", " & Str(Energy.CO2EmissionsKG)
+            strFields = strFields & ", " & Str(Energy.PrimaryEnergy)
+            strFields = strFields & ", " & Str(Energy.PrimaryEnergyM2)
+            strFields = strFields & ", " & Str(Energy.EnergyCost)
+            strFields = strFields & ", " & Str(Energy.EnergyCostM2)
             strFields = strFields & ", " & sqlText(Energy.SAPversion)
             strFields = strFields & ", " & sqlText(Energy.SAPSystem)
             ' Dates go through sqlTime rather than sqlText, so their formatting depends on that
@@ -119,12 +117,12 @@ Partial Public Class RdSAP2009Calculations
             strFields = strFields & ", " & sqlText(Energy.WallConstructionMain)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationMain)
             strFields = strFields & ", " & BooleanToInt(Energy.WallUValueKnownMain)
-            strFields = strFields & ", " & Energy.WallUValueMain
+            strFields = strFields & ", " & Str(Energy.WallUValueMain)
             strFields = strFields & ", " & sqlText(Energy.WallUValueEvidenceMain)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationThicknessMain)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationEvidenceMain)
             strFields = strFields & ", " & BooleanToInt(Energy.WallThicknessKnownMain)
-            strFields = strFields & ", " & Energy.WallThicknessMain
+            strFields = strFields & ", " & Str(Energy.WallThicknessMain)
             strFields = strFields & ", " & BooleanToInt(Energy.WallDryLiningPresentMain)
 
             ' Alternative wall blocks add an area just before the dry lining flag. This main
@@ -133,13 +131,13 @@ Partial Public Class RdSAP2009Calculations
             strFields = strFields & ", " & sqlText(Energy.WallConstructionAlt)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationAlt)
             strFields = strFields & ", " & BooleanToInt(Energy.WallUValueKnownAlt)
-            strFields = strFields & ", " & Energy.WallUValueAlt
+            strFields = strFields & ", " & Str(Energy.WallUValueAlt)
             strFields = strFields & ", " & sqlText(Energy.WallUValueEvidenceAlt)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationThicknessAlt)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationEvidenceAlt)
             strFields = strFields & ", " & BooleanToInt(Energy.WallThicknessKnownAlt)
-            strFields = strFields & ", " & Energy.WallThicknessAlt
-            strFields = strFields & ", " & Energy.WallAreaAlt
+            strFields = strFields & ", " & Str(Energy.WallThicknessAlt)
+            strFields = strFields & ", " & Str(Energy.WallAreaAlt)
             strFields = strFields & ", " & BooleanToInt(Energy.WallDryLiningPresentAlt)
             strFields = strFields & ", " & BooleanToInt(Energy.WallShelteredAlt)
 
@@ -148,93 +146,93 @@ Partial Public Class RdSAP2009Calculations
             strFields = strFields & ", " & sqlText(Energy.WallConstructionExtension)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationExtension)
             strFields = strFields & ", " & BooleanToInt(Energy.WallUValueKnownExtension)
-            strFields = strFields & ", " & Energy.WallUValueExtension
+            strFields = strFields & ", " & Str(Energy.WallUValueExtension)
             strFields = strFields & ", " & sqlText(Energy.WallUValueEvidenceExtension)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationThicknessExtension)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationEvidenceExtension)
             strFields = strFields & ", " & BooleanToInt(Energy.WallThicknessKnownExtension)
-            strFields = strFields & ", " & Energy.WallThicknessExtension
+            strFields = strFields & ", " & Str(Energy.WallThicknessExtension)
             strFields = strFields & ", " & BooleanToInt(Energy.WallDryLiningPresentExtension)
 
             strFields = strFields & ", " & sqlText(Energy.WallConstructionExtensionAlt)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationExtensionAlt)
             strFields = strFields & ", " & BooleanToInt(Energy.WallUValueKnownExtensionAlt)
-            strFields = strFields & ", " & Energy.WallUValueExtensionAlt
+            strFields = strFields & ", " & Str(Energy.WallUValueExtensionAlt)
             strFields = strFields & ", " & sqlText(Energy.WallUValueEvidenceExtensionAlt)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationThicknessExtensionAlt)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationEvidenceExtensionAlt)
             strFields = strFields & ", " & BooleanToInt(Energy.WallThicknessKnownExtensionAlt)
-            strFields = strFields & ", " & Energy.WallThicknessExtensionAlt
-            strFields = strFields & ", " & Energy.WallAreaExtensionAlt
+            strFields = strFields & ", " & Str(Energy.WallThicknessExtensionAlt)
+            strFields = strFields & ", " & Str(Energy.WallAreaExtensionAlt)
             strFields = strFields & ", " & BooleanToInt(Energy.WallDryLiningPresentExtensionAlt)
 
             strFields = strFields & ", " & sqlText(Energy.WallConstructionExtension2)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationExtension2)
             strFields = strFields & ", " & BooleanToInt(Energy.WallUValueKnownExtension2)
-            strFields = strFields & ", " & Energy.WallUValueExtension2
+            strFields = strFields & ", " & Str(Energy.WallUValueExtension2)
             strFields = strFields & ", " & sqlText(Energy.WallUValueEvidenceExtension2)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationThicknessExtension2)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationEvidenceExtension2)
             strFields = strFields & ", " & BooleanToInt(Energy.WallThicknessKnownExtension2)
-            strFields = strFields & ", " & Energy.WallThicknessExtension2
+            strFields = strFields & ", " & Str(Energy.WallThicknessExtension2)
             strFields = strFields & ", " & BooleanToInt(Energy.WallDryLiningPresentExtension2)
 
             strFields = strFields & ", " & sqlText(Energy.WallConstructionExtension2Alt)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationExtension2Alt)
             strFields = strFields & ", " & BooleanToInt(Energy.WallUValueKnownExtension2Alt)
-            strFields = strFields & ", " & Energy.WallUValueExtension2Alt
+            strFields = strFields & ", " & Str(Energy.WallUValueExtension2Alt)
             strFields = strFields & ", " & sqlText(Energy.WallUValueEvidenceExtension2Alt)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationThicknessExtension2Alt)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationEvidenceExtension2Alt)
             strFields = strFields & ", " & BooleanToInt(Energy.WallThicknessKnownExtension2Alt)
-            strFields = strFields & ", " & Energy.WallThicknessExtension2Alt
-            strFields = strFields & ", " & Energy.WallAreaExtension2Alt
+            strFields = strFields & ", " & Str(Energy.WallThicknessExtension2Alt)
+            strFields = strFields & ", " & Str(Energy.WallAreaExtension2Alt)
             strFields = strFields & ", " & BooleanToInt(Energy.WallDryLiningPresentExtension2Alt)
 
             strFields = strFields & ", " & sqlText(Energy.WallConstructionExtension3)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationExtension3)
             strFields = strFields & ", " & BooleanToInt(Energy.WallUValueKnownExtension3)
-            strFields = strFields & ", " & Energy.WallUValueExtension3
+            strFields = strFields & ", " & Str(Energy.WallUValueExtension3)
             strFields = strFields & ", " & sqlText(Energy.WallUValueEvidenceExtension3)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationThicknessExtension3)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationEvidenceExtension3)
             strFields = strFields & ", " & BooleanToInt(Energy.WallThicknessKnownExtension3)
-            strFields = strFields & ", " & Energy.WallThicknessExtension3
+            strFields = strFields & ", " & Str(Energy.WallThicknessExtension3)
             strFields = strFields & ", " & BooleanToInt(Energy.WallDryLiningPresentExtension3)
 
             strFields = strFields & ", " & sqlText(Energy.WallConstructionExtension3Alt)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationExtension3Alt)
             strFields = strFields & ", " & BooleanToInt(Energy.WallUValueKnownExtension3Alt)
-            strFields = strFields & ", " & Energy.WallUValueExtension3Alt
+            strFields = strFields & ", " & Str(Energy.WallUValueExtension3Alt)
             strFields = strFields & ", " & sqlText(Energy.WallUValueEvidenceExtension3Alt)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationThicknessExtension3Alt)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationEvidenceExtension3Alt)
             strFields = strFields & ", " & BooleanToInt(Energy.WallThicknessKnownExtension3Alt)
-            strFields = strFields & ", " & Energy.WallThicknessExtension3Alt
-            strFields = strFields & ", " & Energy.WallAreaExtension3Alt
+            strFields = strFields & ", " & Str(Energy.WallThicknessExtension3Alt)
+            strFields = strFields & ", " & Str(Energy.WallAreaExtension3Alt)
             strFields = strFields & ", " & BooleanToInt(Energy.WallDryLiningPresentExtension3Alt)
 
             strFields = strFields & ", " & sqlText(Energy.WallConstructionExtension4)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationExtension4)
             strFields = strFields & ", " & BooleanToInt(Energy.WallUValueKnownExtension4)
-            strFields = strFields & ", " & Energy.WallUValueExtension4
+            strFields = strFields & ", " & Str(Energy.WallUValueExtension4)
             strFields = strFields & ", " & sqlText(Energy.WallUValueEvidenceExtension4)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationThicknessExtension4)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationEvidenceExtension4)
             strFields = strFields & ", " & BooleanToInt(Energy.WallThicknessKnownExtension4)
-            strFields = strFields & ", " & Energy.WallThicknessExtension4
+            strFields = strFields & ", " & Str(Energy.WallThicknessExtension4)
             strFields = strFields & ", " & BooleanToInt(Energy.WallDryLiningPresentExtension4)
 
             strFields = strFields & ", " & sqlText(Energy.WallConstructionExtension4Alt)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationExtension4Alt)
             strFields = strFields & ", " & BooleanToInt(Energy.WallUValueKnownExtension4Alt)
-            strFields = strFields & ", " & Energy.WallUValueExtension4Alt
+            strFields = strFields & ", " & Str(Energy.WallUValueExtension4Alt)
             strFields = strFields & ", " & sqlText(Energy.WallUValueEvidenceExtension4Alt)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationThicknessExtension4Alt)
             strFields = strFields & ", " & sqlText(Energy.WallInsulationEvidenceExtension4Alt)
             strFields = strFields & ", " & BooleanToInt(Energy.WallThicknessKnownExtension4Alt)
-            strFields = strFields & ", " & Energy.WallThicknessExtension4Alt
-            strFields = strFields & ", " & Energy.WallAreaExtension4Alt
+            strFields = strFields & ", " & Str(Energy.WallThicknessExtension4Alt)
+            strFields = strFields & ", " & Str(Energy.WallAreaExtension4Alt)
             strFields = strFields & ", " & BooleanToInt(Energy.WallDryLiningPresentExtension4Alt)
 
         End If
@@ -249,8 +247,8 @@ Partial Public Class RdSAP2009Calculations
             strFields = strFields & ", " & BooleanToInt(Energy.DoubleGlazingMultipleMain)
             strFields = strFields & ", " & Energy.DoubleGlazingPercentageMain
             strFields = strFields & ", " & BooleanToInt(Energy.DoubleGlazingValuesKnown)
-            strFields = strFields & ", " & Energy.DoubleGlazingUValue
-            strFields = strFields & ", " & Energy.DoubleGlazingGValue
+            strFields = strFields & ", " & Str(Energy.DoubleGlazingUValue)
+            strFields = strFields & ", " & Str(Energy.DoubleGlazingGValue)
             strFields = strFields & ", " & sqlText(Energy.DoubleGlazingSource)
             strFields = strFields & ", " & sqlText(Energy.DoubleGlazingTypeMain)
             strFields = strFields & ", " & sqlText(Energy.DoubleGlazingInstalledMain)
@@ -267,18 +265,18 @@ Partial Public Class RdSAP2009Calculations
                 strFields = strFields & ", " & sqlText(Energy.pWindowLocation)
                 strFields = strFields & ", " & sqlText(Energy.pWindowOrientation)
                 strFields = strFields & ", " & BooleanToInt(Energy.pDoubleGlazingValuesKnown)
-                strFields = strFields & ", " & Energy.pDoubleGlazingUValue
-                strFields = strFields & ", " & Energy.pDoubleGlazingGValue
+                strFields = strFields & ", " & Str(Energy.pDoubleGlazingUValue)
+                strFields = strFields & ", " & Str(Energy.pDoubleGlazingGValue)
                 strFields = strFields & ", " & sqlText(Energy.pDoubleGlazingSource)
                 strFields = strFields & ", " & sqlText(Energy.pWindowType)
-                strFields = strFields & ", " & Energy.pWindowArea
+                strFields = strFields & ", " & Str(Energy.pWindowArea)
                 strFields = strFields & ", " & BooleanToInt(Energy.pRooflight)
             Next
 
             strFields = strFields & ", " & Energy.PercentDraughtStripped
             strFields = strFields & ", " & Energy.NoOfDoors
             strFields = strFields & ", " & Energy.NoOfInsulatedDoors
-            strFields = strFields & ", " & Energy.DoorsUValue
+            strFields = strFields & ", " & Str(Energy.DoorsUValue)
             strFields = strFields & ", " & sqlText(Energy.DoorsInsulationEvidence)
 
             ' Each ground floor block holds eight values, starting with the type, and each exposed
@@ -288,7 +286,7 @@ Partial Public Class RdSAP2009Calculations
             strFields = strFields & ", " & sqlText(Energy.GroundFloorConstruction)
             strFields = strFields & ", " & sqlText(Energy.GroundFloorInsulation)
             strFields = strFields & ", " & BooleanToInt(Energy.GroundFloorUValueKnown)
-            strFields = strFields & ", " & Energy.GroundFloorUValue
+            strFields = strFields & ", " & Str(Energy.GroundFloorUValue)
             strFields = strFields & ", " & sqlText(Energy.GroundFloorUValueEvidence)
             strFields = strFields & ", " & sqlText(Energy.GroundFloorInsulationThickness)
             strFields = strFields & ", " & sqlText(Energy.GroundFloorInsulationEvidence)
@@ -300,14 +298,14 @@ Partial Public Class RdSAP2009Calculations
             strFields = strFields & ", " & sqlText(Energy.ExposedFloorInsulation)
             strFields = strFields & ", " & sqlText(Energy.ExposedFloorInsulationEvidence)
             strFields = strFields & ", " & BooleanToInt(Energy.ExposedFloorUValueKnown)
-            strFields = strFields & ", " & Energy.ExposedFloorUValue
+            strFields = strFields & ", " & Str(Energy.ExposedFloorUValue)
             strFields = strFields & ", " & sqlText(Energy.ExposedFloorUValueEvidence)
 
             strFields = strFields & ", " & sqlText(Energy.GroundFloorTypeExtension)
             strFields = strFields & ", " & sqlText(Energy.GroundFloorConstructionExtension)
             strFields = strFields & ", " & sqlText(Energy.GroundFloorInsulationExtension)
             strFields = strFields & ", " & BooleanToInt(Energy.GroundFloorUValueKnownExtension)
-            strFields = strFields & ", " & Energy.GroundFloorUValueExtension
+            strFields = strFields & ", " & Str(Energy.GroundFloorUValueExtension)
             strFields = strFields & ", " & sqlText(Energy.GroundFloorUValueEvidenceExtension)
             strFields = strFields & ", " & sqlText(Energy.GroundFloorInsulationThicknessExtension)
             strFields = strFields & ", " & sqlText(Energy.GroundFloorInsulationEvidenceExtension)
@@ -317,14 +315,14 @@ Partial Public Class RdSAP2009Calculations
             strFields = strFields & ", " & sqlText(Energy.ExposedFloorInsulationExtension)
             strFields = strFields & ", " & sqlText(Energy.ExposedFloorInsulationEvidenceExtension)
             strFields = strFields & ", " & BooleanToInt(Energy.ExposedFloorUValueKnownExtension)
-            strFields = strFields & ", " & Energy.ExposedFloorUValueExtension
+            strFields = strFields & ", " & Str(Energy.ExposedFloorUValueExtension)
             strFields = strFields & ", " & sqlText(Energy.ExposedFloorUValueEvidenceExtension)
 
             strFields = strFields & ", " & sqlText(Energy.GroundFloorTypeExtension2)
             strFields = strFields & ", " & sqlText(Energy.GroundFloorConstructionExtension2)
             strFields = strFields & ", " & sqlText(Energy.GroundFloorInsulationExtension2)
             strFields = strFields & ", " & BooleanToInt(Energy.GroundFloorUValueKnownExtension2)
-            strFields = strFields & ", " & Energy.GroundFloorUValueExtension2
+            strFields = strFields & ", " & Str(Energy.GroundFloorUValueExtension2)
             strFields = strFields & ", " & sqlText(Energy.GroundFloorUValueEvidenceExtension2)
             strFields = strFields & ", " & sqlText(Energy.GroundFloorInsulationThicknessExtension2)
             strFields = strFields & ", " & sqlText(Energy.GroundFloorInsulationEvidenceExtension2)
@@ -334,14 +332,14 @@ Partial Public Class RdSAP2009Calculations
             strFields = strFields & ", " & sqlText(Energy.ExposedFloorInsulationExtension2)
             strFields = strFields & ", " & sqlText(Energy.ExposedFloorInsulationEvidenceExtension2)
             strFields = strFields & ", " & BooleanToInt(Energy.ExposedFloorUValueKnownExtension2)
-            strFields = strFields & ", " & Energy.ExposedFloorUValueExtension2
+            strFields = strFields & ", " & Str(Energy.ExposedFloorUValueExtension2)
             strFields = strFields & ", " & sqlText(Energy.ExposedFloorUValueEvidenceExtension2)
 
             strFields = strFields & ", " & sqlText(Energy.GroundFloorTypeExtension3)
             strFields = strFields & ", " & sqlText(Energy.GroundFloorConstructionExtension3)
             strFields = strFields & ", " & sqlText(Energy.GroundFloorInsulationExtension3)
             strFields = strFields & ", " & BooleanToInt(Energy.GroundFloorUValueKnownExtension3)
-            strFields = strFields & ", " & Energy.GroundFloorUValueExtension3
+            strFields = strFields & ", " & Str(Energy.GroundFloorUValueExtension3)
             strFields = strFields & ", " & sqlText(Energy.GroundFloorUValueEvidenceExtension3)
             strFields = strFields & ", " & sqlText(Energy.GroundFloorInsulationThicknessExtension3)
             strFields = strFields & ", " & sqlText(Energy.GroundFloorInsulationEvidenceExtension3)
@@ -351,14 +349,14 @@ Partial Public Class RdSAP2009Calculations
             strFields = strFields & ", " & sqlText(Energy.ExposedFloorInsulationExtension3)
             strFields = strFields & ", " & sqlText(Energy.ExposedFloorInsulationEvidenceExtension3)
             strFields = strFields & ", " & BooleanToInt(Energy.ExposedFloorUValueKnownExtension3)
-            strFields = strFields & ", " & Energy.ExposedFloorUValueExtension3
+            strFields = strFields & ", " & Str(Energy.ExposedFloorUValueExtension3)
             strFields = strFields & ", " & sqlText(Energy.ExposedFloorUValueEvidenceExtension3)
 
             strFields = strFields & ", " & sqlText(Energy.GroundFloorTypeExtension4)
             strFields = strFields & ", " & sqlText(Energy.GroundFloorConstructionExtension4)
             strFields = strFields & ", " & sqlText(Energy.GroundFloorInsulationExtension4)
             strFields = strFields & ", " & BooleanToInt(Energy.GroundFloorUValueKnownExtension4)
-            strFields = strFields & ", " & Energy.GroundFloorUValueExtension4
+            strFields = strFields & ", " & Str(Energy.GroundFloorUValueExtension4)
             strFields = strFields & ", " & sqlText(Energy.GroundFloorUValueEvidenceExtension4)
             strFields = strFields & ", " & sqlText(Energy.GroundFloorInsulationThicknessExtension4)
             strFields = strFields & ", " & sqlText(Energy.GroundFloorInsulationEvidenceExtension4)
@@ -368,7 +366,7 @@ Partial Public Class RdSAP2009Calculations
             strFields = strFields & ", " & sqlText(Energy.ExposedFloorInsulationExtension4)
             strFields = strFields & ", " & sqlText(Energy.ExposedFloorInsulationEvidenceExtension4)
             strFields = strFields & ", " & BooleanToInt(Energy.ExposedFloorUValueKnownExtension4)
-            strFields = strFields & ", " & Energy.ExposedFloorUValueExtension4
+            strFields = strFields & ", " & Str(Energy.ExposedFloorUValueExtension4)
             strFields = strFields & ", " & sqlText(Energy.ExposedFloorUValueEvidenceExtension4)
 
             ' Each roof block holds nine values: construction, access flag, insulation type,
@@ -379,7 +377,7 @@ Partial Public Class RdSAP2009Calculations
             strFields = strFields & ", " & BooleanToInt(Energy.RoofAccessMain)
             strFields = strFields & ", " & sqlText(Energy.RoofInsulationTypeMain)
             strFields = strFields & ", " & BooleanToInt(Energy.RoofUValueKnownMain)
-            strFields = strFields & ", " & Energy.RoofUValueMain
+            strFields = strFields & ", " & Str(Energy.RoofUValueMain)
             strFields = strFields & ", " & sqlText(Energy.RoofUValueEvidenceMain)
             strFields = strFields & ", " & sqlText(Energy.RoofInsulationThicknessMain)
             strFields = strFields & ", " & BooleanToInt(Energy.RoofInsulationExtraMain)
@@ -389,7 +387,7 @@ Partial Public Class RdSAP2009Calculations
             strFields = strFields & ", " & BooleanToInt(Energy.RoofAccessExtension)
             strFields = strFields & ", " & sqlText(Energy.RoofInsulationTypeExtension)
             strFields = strFields & ", " & BooleanToInt(Energy.RoofUValueKnownExtension)
-            strFields = strFields & ", " & Energy.RoofUValueExtension
+            strFields = strFields & ", " & Str(Energy.RoofUValueExtension)
             strFields = strFields & ", " & sqlText(Energy.RoofUValueEvidenceExtension)
             strFields = strFields & ", " & sqlText(Energy.RoofInsulationThicknessExtension)
             strFields = strFields & ", " & BooleanToInt(Energy.RoofInsulationExtraExtension)
@@ -402,7 +400,7 @@ Partial Public Class RdSAP2009Calculations
             strFields = strFields & ", " & sqlText(Energy.RoofConstructionExtension2)
             strFields = strFields & ", " & sqlText(Energy.RoofInsulationTypeExtension2)
             strFields = strFields & ", " & BooleanToInt(Energy.RoofUValueKnownExtension2)
-            strFields = strFields & ", " & Energy.RoofUValueExtension2
+            strFields = strFields & ", " & Str(Energy.RoofUValueExtension2)
             strFields = strFields & ", " & sqlText(Energy.RoofUValueEvidenceExtension2)
             strFields = strFields & ", " & sqlText(Energy.RoofInsulationThicknessExtension2)
             strFields = strFields & ", " & BooleanToInt(Energy.RoofInsulationExtraExtension2)
@@ -412,7 +410,7 @@ Partial Public Class RdSAP2009Calculations
             strFields = strFields & ", " & BooleanToInt(Energy.RoofAccessExtension3)
             strFields = strFields & ", " & sqlText(Energy.RoofInsulationTypeExtension3)
             strFields = strFields & ", " & BooleanToInt(Energy.RoofUValueKnownExtension3)
-            strFields = strFields & ", " & Energy.RoofUValueExtension3
+            strFields = strFields & ", " & Str(Energy.RoofUValueExtension3)
             strFields = strFields & ", " & sqlText(Energy.RoofUValueEvidenceExtension3)
             strFields = strFields & ", " & sqlText(Energy.RoofInsulationThicknessExtension3)
             strFields = strFields & ", " & BooleanToInt(Energy.RoofInsulationExtraExtension3)
@@ -422,7 +420,7 @@ Partial Public Class RdSAP2009Calculations
             strFields = strFields & ", " & BooleanToInt(Energy.RoofAccessExtension4)
             strFields = strFields & ", " & sqlText(Energy.RoofInsulationTypeExtension4)
             strFields = strFields & ", " & BooleanToInt(Energy.RoofUValueKnownExtension4)
-            strFields = strFields & ", " & Energy.RoofUValueExtension4
+            strFields = strFields & ", " & Str(Energy.RoofUValueExtension4)
             strFields = strFields & ", " & sqlText(Energy.RoofUValueEvidenceExtension4)
             strFields = strFields & ", " & sqlText(Energy.RoofInsulationThicknessExtension4)
             strFields = strFields & ", " & BooleanToInt(Energy.RoofInsulationExtraExtension4)
@@ -448,130 +446,130 @@ Partial Public Class RdSAP2009Calculations
             ' The main roof room's floor area comes from RoofFloorArea, not from a RoomsInRoof
             ' member. The extension blocks use RoofFloorAreaExtension to RoofFloorAreaExtension4
             ' in the same position.
-            strFields = strFields & ", " & Energy.RoofFloorArea
+            strFields = strFields & ", " & Str(Energy.RoofFloorArea)
             strFields = strFields & ", " & BooleanToInt(Energy.RoomsInRoofConnectedMain)
             strFields = strFields & ", " & BooleanToInt(Energy.RoomsInRoofKnownMain)
             strFields = strFields & ", " & sqlText(Energy.RoomsInRoofUValueEvidenceMain)
-            strFields = strFields & ", " & Energy.RoomsInRoofCeilingArea1Main
-            strFields = strFields & ", " & Energy.RoomsInRoofCeilingArea2Main
-            strFields = strFields & ", " & Energy.RoomsInRoofSlopeArea1Main
-            strFields = strFields & ", " & Energy.RoomsInRoofSlopeArea2Main
-            strFields = strFields & ", " & Energy.RoomsInRoofStudArea1Main
-            strFields = strFields & ", " & Energy.RoomsInRoofStudArea2Main
-            strFields = strFields & ", " & Energy.RoomsInRoofGableArea1Main
-            strFields = strFields & ", " & Energy.RoomsInRoofGableArea2Main
-            strFields = strFields & ", " & Energy.RoomsInRoofCeilingUValue1Main
-            strFields = strFields & ", " & Energy.RoomsInRoofCeilingUValue2Main
-            strFields = strFields & ", " & Energy.RoomsInRoofSlopeUValue1Main
-            strFields = strFields & ", " & Energy.RoomsInRoofSlopeUValue2Main
-            strFields = strFields & ", " & Energy.RoomsInRoofStudUValue1Main
-            strFields = strFields & ", " & Energy.RoomsInRoofStudUValue2Main
-            strFields = strFields & ", " & Energy.RoomsInRoofGableUValue1Main
-            strFields = strFields & ", " & Energy.RoomsInRoofGableUValue2Main
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofCeilingArea1Main)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofCeilingArea2Main)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofSlopeArea1Main)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofSlopeArea2Main)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofStudArea1Main)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofStudArea2Main)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofGableArea1Main)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofGableArea2Main)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofCeilingUValue1Main)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofCeilingUValue2Main)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofSlopeUValue1Main)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofSlopeUValue2Main)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofStudUValue1Main)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofStudUValue2Main)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofGableUValue1Main)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofGableUValue2Main)
 
             strFields = strFields & ", " & sqlText(Energy.RoomsInRoofInsulationTypeExtension)
             strFields = strFields & ", " & sqlText(Energy.RoomsInRoofInsulationThicknessExtension)
             strFields = strFields & ", " & sqlText(Energy.RoomsInRoofWallInsulationThicknessExtension)
             strFields = strFields & ", " & sqlText(Energy.RoomsInRoofInsulationEvidenceExtension)
 
-            strFields = strFields & ", " & Energy.RoofFloorAreaExtension
+            strFields = strFields & ", " & Str(Energy.RoofFloorAreaExtension)
             strFields = strFields & ", " & BooleanToInt(Energy.RoomsInRoofConnectedExtension)
             strFields = strFields & ", " & BooleanToInt(Energy.RoomsInRoofKnownExtension)
             strFields = strFields & ", " & sqlText(Energy.RoomsInRoofUValueEvidenceExtension)
-            strFields = strFields & ", " & Energy.RoomsInRoofCeilingArea1Extension
-            strFields = strFields & ", " & Energy.RoomsInRoofCeilingArea2Extension
-            strFields = strFields & ", " & Energy.RoomsInRoofSlopeArea1Extension
-            strFields = strFields & ", " & Energy.RoomsInRoofSlopeArea2Extension
-            strFields = strFields & ", " & Energy.RoomsInRoofStudArea1Extension
-            strFields = strFields & ", " & Energy.RoomsInRoofStudArea2Extension
-            strFields = strFields & ", " & Energy.RoomsInRoofGableArea1Extension
-            strFields = strFields & ", " & Energy.RoomsInRoofGableArea2Extension
-            strFields = strFields & ", " & Energy.RoomsInRoofCeilingUValue1Extension
-            strFields = strFields & ", " & Energy.RoomsInRoofCeilingUValue2Extension
-            strFields = strFields & ", " & Energy.RoomsInRoofSlopeUValue1Extension
-            strFields = strFields & ", " & Energy.RoomsInRoofSlopeUValue2Extension
-            strFields = strFields & ", " & Energy.RoomsInRoofStudUValue1Extension
-            strFields = strFields & ", " & Energy.RoomsInRoofStudUValue2Extension
-            strFields = strFields & ", " & Energy.RoomsInRoofGableUValue1Extension
-            strFields = strFields & ", " & Energy.RoomsInRoofGableUValue2Extension
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofCeilingArea1Extension)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofCeilingArea2Extension)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofSlopeArea1Extension)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofSlopeArea2Extension)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofStudArea1Extension)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofStudArea2Extension)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofGableArea1Extension)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofGableArea2Extension)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofCeilingUValue1Extension)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofCeilingUValue2Extension)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofSlopeUValue1Extension)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofSlopeUValue2Extension)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofStudUValue1Extension)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofStudUValue2Extension)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofGableUValue1Extension)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofGableUValue2Extension)
 
             strFields = strFields & ", " & sqlText(Energy.RoomsInRoofInsulationTypeExtension2)
             strFields = strFields & ", " & sqlText(Energy.RoomsInRoofInsulationThicknessExtension2)
             strFields = strFields & ", " & sqlText(Energy.RoomsInRoofWallInsulationThicknessExtension2)
             strFields = strFields & ", " & sqlText(Energy.RoomsInRoofInsulationEvidenceExtension2)
 
-            strFields = strFields & ", " & Energy.RoofFloorAreaExtension2
+            strFields = strFields & ", " & Str(Energy.RoofFloorAreaExtension2)
             strFields = strFields & ", " & BooleanToInt(Energy.RoomsInRoofConnectedExtension2)
             strFields = strFields & ", " & BooleanToInt(Energy.RoomsInRoofKnownExtension2)
             strFields = strFields & ", " & sqlText(Energy.RoomsInRoofUValueEvidenceExtension2)
-            strFields = strFields & ", " & Energy.RoomsInRoofCeilingArea1Extension2
-            strFields = strFields & ", " & Energy.RoomsInRoofCeilingArea2Extension2
-            strFields = strFields & ", " & Energy.RoomsInRoofSlopeArea1Extension2
-            strFields = strFields & ", " & Energy.RoomsInRoofSlopeArea2Extension2
-            strFields = strFields & ", " & Energy.RoomsInRoofStudArea1Extension2
-            strFields = strFields & ", " & Energy.RoomsInRoofStudArea2Extension2
-            strFields = strFields & ", " & Energy.RoomsInRoofGableArea1Extension2
-            strFields = strFields & ", " & Energy.RoomsInRoofGableArea2Extension2
-            strFields = strFields & ", " & Energy.RoomsInRoofCeilingUValue1Extension2
-            strFields = strFields & ", " & Energy.RoomsInRoofCeilingUValue2Extension2
-            strFields = strFields & ", " & Energy.RoomsInRoofSlopeUValue1Extension2
-            strFields = strFields & ", " & Energy.RoomsInRoofSlopeUValue2Extension2
-            strFields = strFields & ", " & Energy.RoomsInRoofStudUValue1Extension2
-            strFields = strFields & ", " & Energy.RoomsInRoofStudUValue2Extension2
-            strFields = strFields & ", " & Energy.RoomsInRoofGableUValue1Extension2
-            strFields = strFields & ", " & Energy.RoomsInRoofGableUValue2Extension2
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofCeilingArea1Extension2)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofCeilingArea2Extension2)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofSlopeArea1Extension2)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofSlopeArea2Extension2)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofStudArea1Extension2)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofStudArea2Extension2)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofGableArea1Extension2)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofGableArea2Extension2)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofCeilingUValue1Extension2)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofCeilingUValue2Extension2)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofSlopeUValue1Extension2)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofSlopeUValue2Extension2)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofStudUValue1Extension2)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofStudUValue2Extension2)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofGableUValue1Extension2)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofGableUValue2Extension2)
 
             strFields = strFields & ", " & sqlText(Energy.RoomsInRoofInsulationTypeExtension3)
             strFields = strFields & ", " & sqlText(Energy.RoomsInRoofInsulationThicknessExtension3)
             strFields = strFields & ", " & sqlText(Energy.RoomsInRoofWallInsulationThicknessExtension3)
             strFields = strFields & ", " & sqlText(Energy.RoomsInRoofInsulationEvidenceExtension3)
 
-            strFields = strFields & ", " & Energy.RoofFloorAreaExtension3
+            strFields = strFields & ", " & Str(Energy.RoofFloorAreaExtension3)
             strFields = strFields & ", " & BooleanToInt(Energy.RoomsInRoofConnectedExtension3)
             strFields = strFields & ", " & BooleanToInt(Energy.RoomsInRoofKnownExtension3)
             strFields = strFields & ", " & sqlText(Energy.RoomsInRoofUValueEvidenceExtension3)
-            strFields = strFields & ", " & Energy.RoomsInRoofCeilingArea1Extension3
-            strFields = strFields & ", " & Energy.RoomsInRoofCeilingArea2Extension3
-            strFields = strFields & ", " & Energy.RoomsInRoofSlopeArea1Extension3
-            strFields = strFields & ", " & Energy.RoomsInRoofSlopeArea2Extension3
-            strFields = strFields & ", " & Energy.RoomsInRoofStudArea1Extension3
-            strFields = strFields & ", " & Energy.RoomsInRoofStudArea2Extension3
-            strFields = strFields & ", " & Energy.RoomsInRoofGableArea1Extension3
-            strFields = strFields & ", " & Energy.RoomsInRoofGableArea2Extension3
-            strFields = strFields & ", " & Energy.RoomsInRoofCeilingUValue1Extension3
-            strFields = strFields & ", " & Energy.RoomsInRoofCeilingUValue2Extension3
-            strFields = strFields & ", " & Energy.RoomsInRoofSlopeUValue1Extension3
-            strFields = strFields & ", " & Energy.RoomsInRoofSlopeUValue2Extension3
-            strFields = strFields & ", " & Energy.RoomsInRoofStudUValue1Extension3
-            strFields = strFields & ", " & Energy.RoomsInRoofStudUValue2Extension3
-            strFields = strFields & ", " & Energy.RoomsInRoofGableUValue1Extension3
-            strFields = strFields & ", " & Energy.RoomsInRoofGableUValue2Extension3
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofCeilingArea1Extension3)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofCeilingArea2Extension3)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofSlopeArea1Extension3)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofSlopeArea2Extension3)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofStudArea1Extension3)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofStudArea2Extension3)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofGableArea1Extension3)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofGableArea2Extension3)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofCeilingUValue1Extension3)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofCeilingUValue2Extension3)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofSlopeUValue1Extension3)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofSlopeUValue2Extension3)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofStudUValue1Extension3)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofStudUValue2Extension3)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofGableUValue1Extension3)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofGableUValue2Extension3)
 
             strFields = strFields & ", " & sqlText(Energy.RoomsInRoofInsulationTypeExtension4)
             strFields = strFields & ", " & sqlText(Energy.RoomsInRoofInsulationThicknessExtension4)
             strFields = strFields & ", " & sqlText(Energy.RoomsInRoofWallInsulationThicknessExtension4)
             strFields = strFields & ", " & sqlText(Energy.RoomsInRoofInsulationEvidenceExtension4)
 
-            strFields = strFields & ", " & Energy.RoofFloorAreaExtension4
+            strFields = strFields & ", " & Str(Energy.RoofFloorAreaExtension4)
             strFields = strFields & ", " & BooleanToInt(Energy.RoomsInRoofConnectedExtension4)
             strFields = strFields & ", " & BooleanToInt(Energy.RoomsInRoofKnownExtension4)
             strFields = strFields & ", " & sqlText(Energy.RoomsInRoofUValueEvidenceExtension4)
-            strFields = strFields & ", " & Energy.RoomsInRoofCeilingArea1Extension4
-            strFields = strFields & ", " & Energy.RoomsInRoofCeilingArea2Extension4
-            strFields = strFields & ", " & Energy.RoomsInRoofSlopeArea1Extension4
-            strFields = strFields & ", " & Energy.RoomsInRoofSlopeArea2Extension4
-            strFields = strFields & ", " & Energy.RoomsInRoofStudArea1Extension4
-            strFields = strFields & ", " & Energy.RoomsInRoofStudArea2Extension4
-            strFields = strFields & ", " & Energy.RoomsInRoofGableArea1Extension4
-            strFields = strFields & ", " & Energy.RoomsInRoofGableArea2Extension4
-            strFields = strFields & ", " & Energy.RoomsInRoofCeilingUValue1Extension4
-            strFields = strFields & ", " & Energy.RoomsInRoofCeilingUValue2Extension4
-            strFields = strFields & ", " & Energy.RoomsInRoofSlopeUValue1Extension4
-            strFields = strFields & ", " & Energy.RoomsInRoofSlopeUValue2Extension4
-            strFields = strFields & ", " & Energy.RoomsInRoofStudUValue1Extension4
-            strFields = strFields & ", " & Energy.RoomsInRoofStudUValue2Extension4
-            strFields = strFields & ", " & Energy.RoomsInRoofGableUValue1Extension4
-            strFields = strFields & ", " & Energy.RoomsInRoofGableUValue2Extension4
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofCeilingArea1Extension4)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofCeilingArea2Extension4)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofSlopeArea1Extension4)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofSlopeArea2Extension4)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofStudArea1Extension4)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofStudArea2Extension4)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofGableArea1Extension4)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofGableArea2Extension4)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofCeilingUValue1Extension4)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofCeilingUValue2Extension4)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofSlopeUValue1Extension4)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofSlopeUValue2Extension4)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofStudUValue1Extension4)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofStudUValue2Extension4)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofGableUValue1Extension4)
+            strFields = strFields & ", " & Str(Energy.RoomsInRoofGableUValue2Extension4)
 
             ' The dimension type is written once, ahead of all five storey blocks, not once per
             ' block.
@@ -580,140 +578,140 @@ Partial Public Class RdSAP2009Calculations
             ' Eight storeys, from ground to seventh, are always written whether or not they exist,
             ' each as area, height and perimeter. That gives 8 × 3 = 24 values per block, repeated
             ' for the main dwelling and four extensions for 120 values.
-            strFields = strFields & ", " & Energy.GroundFloorArea
-            strFields = strFields & ", " & Energy.GroundFloorHeight
-            strFields = strFields & ", " & Energy.GroundFloorPerimeter
-            strFields = strFields & ", " & Energy.FirstFloorArea
-            strFields = strFields & ", " & Energy.FirstFloorHeight
-            strFields = strFields & ", " & Energy.FirstFloorPerimeter
-            strFields = strFields & ", " & Energy.SecondFloorArea
-            strFields = strFields & ", " & Energy.SecondFloorHeight
-            strFields = strFields & ", " & Energy.SecondFloorPerimeter
-            strFields = strFields & ", " & Energy.ThirdFloorArea
-            strFields = strFields & ", " & Energy.ThirdFloorHeight
-            strFields = strFields & ", " & Energy.ThirdFloorPerimeter
-            strFields = strFields & ", " & Energy.FourthFloorArea
-            strFields = strFields & ", " & Energy.FourthFloorHeight
-            strFields = strFields & ", " & Energy.FourthFloorPerimeter
-            strFields = strFields & ", " & Energy.FifthFloorArea
-            strFields = strFields & ", " & Energy.FifthFloorHeight
-            strFields = strFields & ", " & Energy.FifthFloorPerimeter
-            strFields = strFields & ", " & Energy.SixthFloorArea
-            strFields = strFields & ", " & Energy.SixthFloorHeight
-            strFields = strFields & ", " & Energy.SixthFloorPerimeter
-            strFields = strFields & ", " & Energy.SeventhFloorArea
-            strFields = strFields & ", " & Energy.SeventhFloorHeight
-            strFields = strFields & ", " & Energy.SeventhFloorPerimeter
+            strFields = strFields & ", " & Str(Energy.GroundFloorArea)
+            strFields = strFields & ", " & Str(Energy.GroundFloorHeight)
+            strFields = strFields & ", " & Str(Energy.GroundFloorPerimeter)
+            strFields = strFields & ", " & Str(Energy.FirstFloorArea)
+            strFields = strFields & ", " & Str(Energy.FirstFloorHeight)
+            strFields = strFields & ", " & Str(Energy.FirstFloorPerimeter)
+            strFields = strFields & ", " & Str(Energy.SecondFloorArea)
+            strFields = strFields & ", " & Str(Energy.SecondFloorHeight)
+            strFields = strFields & ", " & Str(Energy.SecondFloorPerimeter)
+            strFields = strFields & ", " & Str(Energy.ThirdFloorArea)
+            strFields = strFields & ", " & Str(Energy.ThirdFloorHeight)
+            strFields = strFields & ", " & Str(Energy.ThirdFloorPerimeter)
+            strFields = strFields & ", " & Str(Energy.FourthFloorArea)
+            strFields = strFields & ", " & Str(Energy.FourthFloorHeight)
+            strFields = strFields & ", " & Str(Energy.FourthFloorPerimeter)
+            strFields = strFields & ", " & Str(Energy.FifthFloorArea)
+            strFields = strFields & ", " & Str(Energy.FifthFloorHeight)
+            strFields = strFields & ", " & Str(Energy.FifthFloorPerimeter)
+            strFields = strFields & ", " & Str(Energy.SixthFloorArea)
+            strFields = strFields & ", " & Str(Energy.SixthFloorHeight)
+            strFields = strFields & ", " & Str(Energy.SixthFloorPerimeter)
+            strFields = strFields & ", " & Str(Energy.SeventhFloorArea)
+            strFields = strFields & ", " & Str(Energy.SeventhFloorHeight)
+            strFields = strFields & ", " & Str(Energy.SeventhFloorPerimeter)
 
-            strFields = strFields & ", " & Energy.GroundFloorAreaExtension
-            strFields = strFields & ", " & Energy.GroundFloorHeightExtension
-            strFields = strFields & ", " & Energy.GroundFloorPerimeterExtension
-            strFields = strFields & ", " & Energy.FirstFloorAreaExtension
-            strFields = strFields & ", " & Energy.FirstFloorHeightExtension
-            strFields = strFields & ", " & Energy.FirstFloorPerimeterExtension
-            strFields = strFields & ", " & Energy.SecondFloorAreaExtension
-            strFields = strFields & ", " & Energy.SecondFloorHeightExtension
-            strFields = strFields & ", " & Energy.SecondFloorPerimeterExtension
-            strFields = strFields & ", " & Energy.ThirdFloorAreaExtension
-            strFields = strFields & ", " & Energy.ThirdFloorHeightExtension
-            strFields = strFields & ", " & Energy.ThirdFloorPerimeterExtension
-            strFields = strFields & ", " & Energy.FourthFloorAreaExtension
-            strFields = strFields & ", " & Energy.FourthFloorHeightExtension
-            strFields = strFields & ", " & Energy.FourthFloorPerimeterExtension
-            strFields = strFields & ", " & Energy.FifthFloorAreaExtension
-            strFields = strFields & ", " & Energy.FifthFloorHeightExtension
-            strFields = strFields & ", " & Energy.FifthFloorPerimeterExtension
-            strFields = strFields & ", " & Energy.SixthFloorAreaExtension
-            strFields = strFields & ", " & Energy.SixthFloorHeightExtension
-            strFields = strFields & ", " & Energy.SixthFloorPerimeterExtension
-            strFields = strFields & ", " & Energy.SeventhFloorAreaExtension
-            strFields = strFields & ", " & Energy.SeventhFloorHeightExtension
-            strFields = strFields & ", " & Energy.SeventhFloorPerimeterExtension
+            strFields = strFields & ", " & Str(Energy.GroundFloorAreaExtension)
+            strFields = strFields & ", " & Str(Energy.GroundFloorHeightExtension)
+            strFields = strFields & ", " & Str(Energy.GroundFloorPerimeterExtension)
+            strFields = strFields & ", " & Str(Energy.FirstFloorAreaExtension)
+            strFields = strFields & ", " & Str(Energy.FirstFloorHeightExtension)
+            strFields = strFields & ", " & Str(Energy.FirstFloorPerimeterExtension)
+            strFields = strFields & ", " & Str(Energy.SecondFloorAreaExtension)
+            strFields = strFields & ", " & Str(Energy.SecondFloorHeightExtension)
+            strFields = strFields & ", " & Str(Energy.SecondFloorPerimeterExtension)
+            strFields = strFields & ", " & Str(Energy.ThirdFloorAreaExtension)
+            strFields = strFields & ", " & Str(Energy.ThirdFloorHeightExtension)
+            strFields = strFields & ", " & Str(Energy.ThirdFloorPerimeterExtension)
+            strFields = strFields & ", " & Str(Energy.FourthFloorAreaExtension)
+            strFields = strFields & ", " & Str(Energy.FourthFloorHeightExtension)
+            strFields = strFields & ", " & Str(Energy.FourthFloorPerimeterExtension)
+            strFields = strFields & ", " & Str(Energy.FifthFloorAreaExtension)
+            strFields = strFields & ", " & Str(Energy.FifthFloorHeightExtension)
+            strFields = strFields & ", " & Str(Energy.FifthFloorPerimeterExtension)
+            strFields = strFields & ", " & Str(Energy.SixthFloorAreaExtension)
+            strFields = strFields & ", " & Str(Energy.SixthFloorHeightExtension)
+            strFields = strFields & ", " & Str(Energy.SixthFloorPerimeterExtension)
+            strFields = strFields & ", " & Str(Energy.SeventhFloorAreaExtension)
+            strFields = strFields & ", " & Str(Energy.SeventhFloorHeightExtension)
+            strFields = strFields & ", " & Str(Energy.SeventhFloorPerimeterExtension)
 
-            strFields = strFields & ", " & Energy.GroundFloorAreaExtension2
-            strFields = strFields & ", " & Energy.GroundFloorHeightExtension2
-            strFields = strFields & ", " & Energy.GroundFloorPerimeterExtension2
-            strFields = strFields & ", " & Energy.FirstFloorAreaExtension2
-            strFields = strFields & ", " & Energy.FirstFloorHeightExtension2
-            strFields = strFields & ", " & Energy.FirstFloorPerimeterExtension2
-            strFields = strFields & ", " & Energy.SecondFloorAreaExtension2
-            strFields = strFields & ", " & Energy.SecondFloorHeightExtension2
-            strFields = strFields & ", " & Energy.SecondFloorPerimeterExtension2
-            strFields = strFields & ", " & Energy.ThirdFloorAreaExtension2
-            strFields = strFields & ", " & Energy.ThirdFloorHeightExtension2
-            strFields = strFields & ", " & Energy.ThirdFloorPerimeterExtension2
-            strFields = strFields & ", " & Energy.FourthFloorAreaExtension2
-            strFields = strFields & ", " & Energy.FourthFloorHeightExtension2
-            strFields = strFields & ", " & Energy.FourthFloorPerimeterExtension2
-            strFields = strFields & ", " & Energy.FifthFloorAreaExtension2
-            strFields = strFields & ", " & Energy.FifthFloorHeightExtension2
-            strFields = strFields & ", " & Energy.FifthFloorPerimeterExtension2
-            strFields = strFields & ", " & Energy.SixthFloorAreaExtension2
-            strFields = strFields & ", " & Energy.SixthFloorHeightExtension2
-            strFields = strFields & ", " & Energy.SixthFloorPerimeterExtension2
-            strFields = strFields & ", " & Energy.SeventhFloorAreaExtension2
-            strFields = strFields & ", " & Energy.SeventhFloorHeightExtension2
-            strFields = strFields & ", " & Energy.SeventhFloorPerimeterExtension2
+            strFields = strFields & ", " & Str(Energy.GroundFloorAreaExtension2)
+            strFields = strFields & ", " & Str(Energy.GroundFloorHeightExtension2)
+            strFields = strFields & ", " & Str(Energy.GroundFloorPerimeterExtension2)
+            strFields = strFields & ", " & Str(Energy.FirstFloorAreaExtension2)
+            strFields = strFields & ", " & Str(Energy.FirstFloorHeightExtension2)
+            strFields = strFields & ", " & Str(Energy.FirstFloorPerimeterExtension2)
+            strFields = strFields & ", " & Str(Energy.SecondFloorAreaExtension2)
+            strFields = strFields & ", " & Str(Energy.SecondFloorHeightExtension2)
+            strFields = strFields & ", " & Str(Energy.SecondFloorPerimeterExtension2)
+            strFields = strFields & ", " & Str(Energy.ThirdFloorAreaExtension2)
+            strFields = strFields & ", " & Str(Energy.ThirdFloorHeightExtension2)
+            strFields = strFields & ", " & Str(Energy.ThirdFloorPerimeterExtension2)
+            strFields = strFields & ", " & Str(Energy.FourthFloorAreaExtension2)
+            strFields = strFields & ", " & Str(Energy.FourthFloorHeightExtension2)
+            strFields = strFields & ", " & Str(Energy.FourthFloorPerimeterExtension2)
+            strFields = strFields & ", " & Str(Energy.FifthFloorAreaExtension2)
+            strFields = strFields & ", " & Str(Energy.FifthFloorHeightExtension2)
+            strFields = strFields & ", " & Str(Energy.FifthFloorPerimeterExtension2)
+            strFields = strFields & ", " & Str(Energy.SixthFloorAreaExtension2)
+            strFields = strFields & ", " & Str(Energy.SixthFloorHeightExtension2)
+            strFields = strFields & ", " & Str(Energy.SixthFloorPerimeterExtension2)
+            strFields = strFields & ", " & Str(Energy.SeventhFloorAreaExtension2)
+            strFields = strFields & ", " & Str(Energy.SeventhFloorHeightExtension2)
+            strFields = strFields & ", " & Str(Energy.SeventhFloorPerimeterExtension2)
 
-            strFields = strFields & ", " & Energy.GroundFloorAreaExtension3
-            strFields = strFields & ", " & Energy.GroundFloorHeightExtension3
-            strFields = strFields & ", " & Energy.GroundFloorPerimeterExtension3
-            strFields = strFields & ", " & Energy.FirstFloorAreaExtension3
-            strFields = strFields & ", " & Energy.FirstFloorHeightExtension3
-            strFields = strFields & ", " & Energy.FirstFloorPerimeterExtension3
-            strFields = strFields & ", " & Energy.SecondFloorAreaExtension3
-            strFields = strFields & ", " & Energy.SecondFloorHeightExtension3
-            strFields = strFields & ", " & Energy.SecondFloorPerimeterExtension3
-            strFields = strFields & ", " & Energy.ThirdFloorAreaExtension3
-            strFields = strFields & ", " & Energy.ThirdFloorHeightExtension3
-            strFields = strFields & ", " & Energy.ThirdFloorPerimeterExtension3
-            strFields = strFields & ", " & Energy.FourthFloorAreaExtension3
-            strFields = strFields & ", " & Energy.FourthFloorHeightExtension3
-            strFields = strFields & ", " & Energy.FourthFloorPerimeterExtension3
-            strFields = strFields & ", " & Energy.FifthFloorAreaExtension3
-            strFields = strFields & ", " & Energy.FifthFloorHeightExtension3
-            strFields = strFields & ", " & Energy.FifthFloorPerimeterExtension3
-            strFields = strFields & ", " & Energy.SixthFloorAreaExtension3
-            strFields = strFields & ", " & Energy.SixthFloorHeightExtension3
-            strFields = strFields & ", " & Energy.SixthFloorPerimeterExtension3
-            strFields = strFields & ", " & Energy.SeventhFloorAreaExtension3
-            strFields = strFields & ", " & Energy.SeventhFloorHeightExtension3
-            strFields = strFields & ", " & Energy.SeventhFloorPerimeterExtension3
+            strFields = strFields & ", " & Str(Energy.GroundFloorAreaExtension3)
+            strFields = strFields & ", " & Str(Energy.GroundFloorHeightExtension3)
+            strFields = strFields & ", " & Str(Energy.GroundFloorPerimeterExtension3)
+            strFields = strFields & ", " & Str(Energy.FirstFloorAreaExtension3)
+            strFields = strFields & ", " & Str(Energy.FirstFloorHeightExtension3)
+            strFields = strFields & ", " & Str(Energy.FirstFloorPerimeterExtension3)
+            strFields = strFields & ", " & Str(Energy.SecondFloorAreaExtension3)
+            strFields = strFields & ", " & Str(Energy.SecondFloorHeightExtension3)
+            strFields = strFields & ", " & Str(Energy.SecondFloorPerimeterExtension3)
+            strFields = strFields & ", " & Str(Energy.ThirdFloorAreaExtension3)
+            strFields = strFields & ", " & Str(Energy.ThirdFloorHeightExtension3)
+            strFields = strFields & ", " & Str(Energy.ThirdFloorPerimeterExtension3)
+            strFields = strFields & ", " & Str(Energy.FourthFloorAreaExtension3)
+            strFields = strFields & ", " & Str(Energy.FourthFloorHeightExtension3)
+            strFields = strFields & ", " & Str(Energy.FourthFloorPerimeterExtension3)
+            strFields = strFields & ", " & Str(Energy.FifthFloorAreaExtension3)
+            strFields = strFields & ", " & Str(Energy.FifthFloorHeightExtension3)
+            strFields = strFields & ", " & Str(Energy.FifthFloorPerimeterExtension3)
+            strFields = strFields & ", " & Str(Energy.SixthFloorAreaExtension3)
+            strFields = strFields & ", " & Str(Energy.SixthFloorHeightExtension3)
+            strFields = strFields & ", " & Str(Energy.SixthFloorPerimeterExtension3)
+            strFields = strFields & ", " & Str(Energy.SeventhFloorAreaExtension3)
+            strFields = strFields & ", " & Str(Energy.SeventhFloorHeightExtension3)
+            strFields = strFields & ", " & Str(Energy.SeventhFloorPerimeterExtension3)
 
-            strFields = strFields & ", " & Energy.GroundFloorAreaExtension4
-            strFields = strFields & ", " & Energy.GroundFloorHeightExtension4
-            strFields = strFields & ", " & Energy.GroundFloorPerimeterExtension4
-            strFields = strFields & ", " & Energy.FirstFloorAreaExtension4
-            strFields = strFields & ", " & Energy.FirstFloorHeightExtension4
-            strFields = strFields & ", " & Energy.FirstFloorPerimeterExtension4
-            strFields = strFields & ", " & Energy.SecondFloorAreaExtension4
-            strFields = strFields & ", " & Energy.SecondFloorHeightExtension4
-            strFields = strFields & ", " & Energy.SecondFloorPerimeterExtension4
-            strFields = strFields & ", " & Energy.ThirdFloorAreaExtension4
-            strFields = strFields & ", " & Energy.ThirdFloorHeightExtension4
-            strFields = strFields & ", " & Energy.ThirdFloorPerimeterExtension4
-            strFields = strFields & ", " & Energy.FourthFloorAreaExtension4
-            strFields = strFields & ", " & Energy.FourthFloorHeightExtension4
-            strFields = strFields & ", " & Energy.FourthFloorPerimeterExtension4
-            strFields = strFields & ", " & Energy.FifthFloorAreaExtension4
-            strFields = strFields & ", " & Energy.FifthFloorHeightExtension4
-            strFields = strFields & ", " & Energy.FifthFloorPerimeterExtension4
-            strFields = strFields & ", " & Energy.SixthFloorAreaExtension4
-            strFields = strFields & ", " & Energy.SixthFloorHeightExtension4
-            strFields = strFields & ", " & Energy.SixthFloorPerimeterExtension4
-            strFields = strFields & ", " & Energy.SeventhFloorAreaExtension4
-            strFields = strFields & ", " & Energy.SeventhFloorHeightExtension4
-            strFields = strFields & ", " & Energy.SeventhFloorPerimeterExtension4
+            strFields = strFields & ", " & Str(Energy.GroundFloorAreaExtension4)
+            strFields = strFields & ", " & Str(Energy.GroundFloorHeightExtension4)
+            strFields = strFields & ", " & Str(Energy.GroundFloorPerimeterExtension4)
+            strFields = strFields & ", " & Str(Energy.FirstFloorAreaExtension4)
+            strFields = strFields & ", " & Str(Energy.FirstFloorHeightExtension4)
+            strFields = strFields & ", " & Str(Energy.FirstFloorPerimeterExtension4)
+            strFields = strFields & ", " & Str(Energy.SecondFloorAreaExtension4)
+            strFields = strFields & ", " & Str(Energy.SecondFloorHeightExtension4)
+            strFields = strFields & ", " & Str(Energy.SecondFloorPerimeterExtension4)
+            strFields = strFields & ", " & Str(Energy.ThirdFloorAreaExtension4)
+            strFields = strFields & ", " & Str(Energy.ThirdFloorHeightExtension4)
+            strFields = strFields & ", " & Str(Energy.ThirdFloorPerimeterExtension4)
+            strFields = strFields & ", " & Str(Energy.FourthFloorAreaExtension4)
+            strFields = strFields & ", " & Str(Energy.FourthFloorHeightExtension4)
+            strFields = strFields & ", " & Str(Energy.FourthFloorPerimeterExtension4)
+            strFields = strFields & ", " & Str(Energy.FifthFloorAreaExtension4)
+            strFields = strFields & ", " & Str(Energy.FifthFloorHeightExtension4)
+            strFields = strFields & ", " & Str(Energy.FifthFloorPerimeterExtension4)
+            strFields = strFields & ", " & Str(Energy.SixthFloorAreaExtension4)
+            strFields = strFields & ", " & Str(Energy.SixthFloorHeightExtension4)
+            strFields = strFields & ", " & Str(Energy.SixthFloorPerimeterExtension4)
+            strFields = strFields & ", " & Str(Energy.SeventhFloorAreaExtension4)
+            strFields = strFields & ", " & Str(Energy.SeventhFloorHeightExtension4)
+            strFields = strFields & ", " & Str(Energy.SeventhFloorPerimeterExtension4)
 
-            strFields = strFields & ", " & Energy.ConservatoryArea
-            strFields = strFields & ", " & Energy.ConservatoryPerimeter
+            strFields = strFields & ", " & Str(Energy.ConservatoryArea)
+            strFields = strFields & ", " & Str(Energy.ConservatoryPerimeter)
             ' Conservatory height is quoted as text, while area and perimeter are written as plain
             ' numbers.
             strFields = strFields & ", " & sqlText(Energy.ConservatoryHeight)
             strFields = strFields & ", " & BooleanToInt(Energy.ConservatoryDoubleGlazed)
 
             strFields = strFields & ", " & sqlText(Energy.BlockCorridorType)
-            strFields = strFields & ", " & Energy.BlockWallLength
+            strFields = strFields & ", " & Str(Energy.BlockWallLength)
             strFields = strFields & ", " & Energy.BlockFloorLevel
             strFields = strFields & ", " & Energy.BlockNoOfStoreys
             strFields = strFields & ", " & sqlText(Energy.BlockFloorType)
@@ -750,7 +748,7 @@ Partial Public Class RdSAP2009Calculations
             strFields = strFields & ", " & BooleanToInt(Energy.FGHRSCloseCoupledStore1)
 
             strFields = strFields & ", " & BooleanToInt(Energy.FGHRSPVPresent1)
-            strFields = strFields & ", " & Energy.FGHRSPVPower1
+            strFields = strFields & ", " & Str(Energy.FGHRSPVPower1)
             strFields = strFields & ", " & sqlText(Energy.FGHRSPVAngle1)
             strFields = strFields & ", " & sqlText(Energy.FGHRSPVOrientation1)
             strFields = strFields & ", " & sqlText(Energy.FGHRSPVShading1)
@@ -770,7 +768,7 @@ Partial Public Class RdSAP2009Calculations
             strFields = strFields & ", " & sqlText(Energy.FlueType_2)
             strFields = strFields & ", " & BooleanToInt(Energy.FanAssistedPresent_2)
             strFields = strFields & ", " & BooleanToInt(Energy.BoilerDHWOnly_2)
-            strFields = strFields & ", " & Energy.BoilerFraction_2
+            strFields = strFields & ", " & Str(Energy.BoilerFraction_2)
             strFields = strFields & ", " & BooleanToInt(Energy.HeatingSeparate)
 
             strFields = strFields & ", " & BooleanToInt(Energy.FGHRSPresent2)
@@ -781,16 +779,16 @@ Partial Public Class RdSAP2009Calculations
             strFields = strFields & ", " & BooleanToInt(Energy.FGHRSCloseCoupledStore2)
 
             strFields = strFields & ", " & BooleanToInt(Energy.FGHRSPVPresent2)
-            strFields = strFields & ", " & Energy.FGHRSPVPower2
+            strFields = strFields & ", " & Str(Energy.FGHRSPVPower2)
             strFields = strFields & ", " & sqlText(Energy.FGHRSPVAngle2)
             strFields = strFields & ", " & sqlText(Energy.FGHRSPVOrientation2)
             strFields = strFields & ", " & sqlText(Energy.FGHRSPVShading2)
 
             ' The CHP fuel is quoted, and the fraction and two efficiencies follow as numbers.
             strFields = strFields & ", " & sqlText(Energy.CHPFuel) 'CHP
-            strFields = strFields & ", " & Energy.CHPfraction
-            strFields = strFields & ", " & Energy.CHPElectricalEfficiency
-            strFields = strFields & ", " & Energy.CHPHeatEfficiency
+            strFields = strFields & ", " & Str(Energy.CHPfraction)
+            strFields = strFields & ", " & Str(Energy.CHPElectricalEfficiency)
+            strFields = strFields & ", " & Str(Energy.CHPHeatEfficiency)
             strFields = strFields & ", " & sqlText(Energy.MainsDistributionType) 'Cylinder/Combi entry
             strFields = strFields & ", " & sqlText(Energy.SecondaryHeatingType1)
             strFields = strFields & ",  " & sqlText(Energy.SecondaryHeatingType2)
@@ -808,9 +806,9 @@ Partial Public Class RdSAP2009Calculations
             ' fraction, electrical efficiency, heating code, fuel code), then two quoted values.
             strFields = strFields & ", " & sqlText(Energy.DHWOnlySource) 'DHW Only
             strFields = strFields & ", " & sqlText(Energy.DHWOnlyFuel)
-            strFields = strFields & ", " & Energy.DHWOnlyHeatEfficiency
-            strFields = strFields & ", " & Energy.DHWOnlyFraction
-            strFields = strFields & ", " & Energy.DHWOnlyElectricalEfficiency
+            strFields = strFields & ", " & Str(Energy.DHWOnlyHeatEfficiency)
+            strFields = strFields & ", " & Str(Energy.DHWOnlyFraction)
+            strFields = strFields & ", " & Str(Energy.DHWOnlyElectricalEfficiency)
             strFields = strFields & ", " & Energy.DHWOnlyHeatingCode
             strFields = strFields & ", " & Energy.DHWOnlyFuelCode
             strFields = strFields & ", " & sqlText(Energy.DHWOnlyCharging) 'Storage for DHW
@@ -850,12 +848,12 @@ Partial Public Class RdSAP2009Calculations
             strFields = strFields & ", " & sqlText(Energy.SolarHeatingCollectorAngle)
             strFields = strFields & ", " & sqlText(Energy.SolarHeatingCollectorOrientation)
             strFields = strFields & ", " & sqlText(Energy.SolarHeatingShading)
-            strFields = strFields & ", " & Energy.SolarHeatingArea
-            strFields = strFields & ", " & Energy.SolarHeatingZLCEfficiency
-            strFields = strFields & ", " & Energy.SolarHeatingAreaCollectorHeatLoss
+            strFields = strFields & ", " & Str(Energy.SolarHeatingArea)
+            strFields = strFields & ", " & Str(Energy.SolarHeatingZLCEfficiency)
+            strFields = strFields & ", " & Str(Energy.SolarHeatingAreaCollectorHeatLoss)
             strFields = strFields & ", " & BooleanToInt(Energy.SolarHeatingStorageKnown)
             strFields = strFields & ", " & BooleanToInt(Energy.SolarHeatingStorageCombined)
-            strFields = strFields & ", " & Energy.SolarHeatingStorageVolume
+            strFields = strFields & ", " & Str(Energy.SolarHeatingStorageVolume)
             strFields = strFields & ", " & sqlText(Energy.SolarHeatingPumpType)
 
             ' Only the first PV array carries the presence flag, known flag, evidence and
@@ -865,19 +863,19 @@ Partial Public Class RdSAP2009Calculations
             strFields = strFields & ", " & BooleanToInt(Energy.PVKnown)
             strFields = strFields & ", " & sqlText(Energy.PVEvidence)
             strFields = strFields & ", " & Energy.PVPercentage
-            strFields = strFields & ", " & Energy.PVPower
+            strFields = strFields & ", " & Str(Energy.PVPower)
             ' In all three PV arrays orientation comes before angle. This is the reverse of the PV
             ' values inside the two flue gas heat recovery groups, where angle comes first.
             strFields = strFields & ", " & sqlText(Energy.PVOrientation)
             strFields = strFields & ", " & sqlText(Energy.PVAngle)
             strFields = strFields & ", " & sqlText(Energy.PVShading)
 
-            strFields = strFields & ", " & Energy.PVPower2
+            strFields = strFields & ", " & Str(Energy.PVPower2)
             strFields = strFields & ", " & sqlText(Energy.PVOrientation2)
             strFields = strFields & ", " & sqlText(Energy.PVAngle2)
             strFields = strFields & ", " & sqlText(Energy.PVShading2)
 
-            strFields = strFields & ", " & Energy.PVPower3
+            strFields = strFields & ", " & Str(Energy.PVPower3)
             strFields = strFields & ", " & sqlText(Energy.PVOrientation3)
             strFields = strFields & ", " & sqlText(Energy.PVAngle3)
             strFields = strFields & ", " & sqlText(Energy.PVShading3)
@@ -888,8 +886,8 @@ Partial Public Class RdSAP2009Calculations
             strFields = strFields & ", " & BooleanToInt(Energy.WTKnown)
             strFields = strFields & ", " & sqlText(Energy.WTEvidence)
             strFields = strFields & ", " & Energy.WTNoOfTurbines
-            strFields = strFields & ", " & Energy.WTRotorDiameter
-            strFields = strFields & ", " & Energy.WTTurbineHeight
+            strFields = strFields & ", " & Str(Energy.WTRotorDiameter)
+            strFields = strFields & ", " & Str(Energy.WTTurbineHeight)
 
             ' These three cavity wall flags are the last values entered by the user; everything
             ' after them is derived or looked up.
@@ -919,14 +917,14 @@ Partial Public Class RdSAP2009Calculations
             strFields = strFields & ", " & sqlText(Energy.BoilerDatabaseVersion) 'Auto Determined Fields
             strFields = strFields & ", " & sqlTime(Energy.BoilerDatabaseDate)
             strFields = strFields & ", " & Energy.BoilerCode
-            strFields = strFields & ", " & Energy.BoilerEfficiency
+            strFields = strFields & ", " & Str(Energy.BoilerEfficiency)
             strFields = strFields & ", " & Energy.PrimaryHeatingGroup
             strFields = strFields & ", " & BooleanToInt(Energy.AutoFanAssisted)
             strFields = strFields & ", " & Energy.NoOfWarmAir
             strFields = strFields & ", " & BooleanToInt(Energy.CondensingBoiler)
 
             strFields = strFields & ", " & Energy.BoilerCode_2
-            strFields = strFields & ", " & Energy.BoilerEfficiency_2
+            strFields = strFields & ", " & Str(Energy.BoilerEfficiency_2)
             strFields = strFields & ", " & Energy.PrimaryHeatingGroup_2
             strFields = strFields & ", " & BooleanToInt(Energy.AutoFanAssisted_2)
             strFields = strFields & ", " & Energy.NoOfWarmAir_2
@@ -935,9 +933,9 @@ Partial Public Class RdSAP2009Calculations
             ' The underscore-prefixed members are written here in thirteen values per heating
             ' system. The _2 set below keeps the same order.
             strFields = strFields & ", " & sqlText(Energy._StoreType) 'From Entry
-            strFields = strFields & ", " & Energy._StoreVolume
+            strFields = strFields & ", " & Str(Energy._StoreVolume)
             strFields = strFields & ", " & sqlText(Energy._StoreInsulationType)
-            strFields = strFields & ", " & Energy._StoreInsulationThickness
+            strFields = strFields & ", " & Str(Energy._StoreInsulationThickness)
             strFields = strFields & ", " & sqlText(Energy._LastYearOfManufacture)
             strFields = strFields & ", " & sqlText(Energy._MainType)
             strFields = strFields & ", " & BooleanToInt(Energy._AutoCombi)
@@ -949,9 +947,9 @@ Partial Public Class RdSAP2009Calculations
             strFields = strFields & ", " & sqlText(Energy._HWVessel)
 
             strFields = strFields & ", " & sqlText(Energy._StoreType_2) 'From Entry
-            strFields = strFields & ", " & Energy._StoreVolume_2
+            strFields = strFields & ", " & Str(Energy._StoreVolume_2)
             strFields = strFields & ", " & sqlText(Energy._StoreInsulationType_2)
-            strFields = strFields & ", " & Energy._StoreInsulationThickness_2
+            strFields = strFields & ", " & Str(Energy._StoreInsulationThickness_2)
             strFields = strFields & ", " & sqlText(Energy._LastYearOfManufacture_2)
             strFields = strFields & ", " & sqlText(Energy._MainType_2)
             strFields = strFields & ", " & BooleanToInt(Energy._AutoCombi_2)
@@ -966,11 +964,11 @@ Partial Public Class RdSAP2009Calculations
             ' follow, and only those two are repeated with _2 below.
             strFields = strFields & ", " & sqlText(Energy.EDVersion) 'From database
             strFields = strFields & ", " & sqlTime(Energy.EDDate)
-            strFields = strFields & ", " & Energy._BoilerECase
-            strFields = strFields & ", " & Energy._BoilerEWater
+            strFields = strFields & ", " & Str(Energy._BoilerECase)
+            strFields = strFields & ", " & Str(Energy._BoilerEWater)
 
-            strFields = strFields & ", " & Energy._BoilerECase_2
-            strFields = strFields & ", " & Energy._BoilerEWater_2
+            strFields = strFields & ", " & Str(Energy._BoilerECase_2)
+            strFields = strFields & ", " & Str(Energy._BoilerEWater_2)
 
         End If
 

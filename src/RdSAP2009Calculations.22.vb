@@ -29,19 +29,19 @@ Partial Public Class RdSAP2009Calculations
                 Results += ", " & ItemCode & "_RecNumber = " & IM.RecNumber
             End If
 
-            Results += ", " & ItemCode & "_SAPvalue = " & IM.SAPvalue
-            Results += ", " & ItemCode & "_EIvalue = " & IM.EIvalue
+            Results += ", " & ItemCode & "_SAPvalue = " & Str(IM.SAPvalue)
+            Results += ", " & ItemCode & "_EIvalue = " & Str(IM.EIvalue)
             Results += ", " & ItemCode & "_SAPrating = " & IM.SAPrating
             Results += ", " & ItemCode & "_EIrating = " & IM.EIrating
             Results += ", " & ItemCode & "_SAPband = " & sqlText(IM.SAPband)
             Results += ", " & ItemCode & "_EIband = " & sqlText(IM.EIband)
-            Results += ", " & ItemCode & "_CO2emissions = " & IM.CO2emissions
-            Results += ", " & ItemCode & "_EnergyCost = " & IM.EnergyCost
+            Results += ", " & ItemCode & "_CO2emissions = " & Str(IM.CO2emissions)
+            Results += ", " & ItemCode & "_EnergyCost = " & Str(IM.EnergyCost)
             Results += ", " & ItemCode & "_IndicativeCost = " & sqlText(IM.IndicativeCost)
-            Results += ", " & ItemCode & "_CO2reduction = " & IM.CO2reduction
-            Results += ", " & ItemCode & "_CostSaving = " & IM.CostSaving
-            Results += ", " & ItemCode & "_SAPchange = " & IM.SAPchange
-            Results += ", " & ItemCode & "_EIchange = " & IM.EIchange
+            Results += ", " & ItemCode & "_CO2reduction = " & Str(IM.CO2reduction)
+            Results += ", " & ItemCode & "_CostSaving = " & Str(IM.CostSaving)
+            Results += ", " & ItemCode & "_SAPchange = " & Str(IM.SAPchange)
+            Results += ", " & ItemCode & "_EIchange = " & Str(IM.EIchange)
             Results += ", " & ItemCode & "_Selected = " & BooleanToInt(IM.Selected)
             Results += ", " & ItemCode & "_Status = " & sqlText(IM.Status)
             Results += ", " & ItemCode & "_Cancelled = " & sqlText(IM.Cancelled)
@@ -59,35 +59,35 @@ Partial Public Class RdSAP2009Calculations
         Results += ", W_Affects = " & sqlText(IM.W_Affects)
 
         ' Base Calculations
-        Results += ", Current_SAPvalue = " & IM.Current_SAPvalue
+        Results += ", Current_SAPvalue = " & Str(IM.Current_SAPvalue)
         Results += ", Current_SAPrating = " & IM.Current_SAPrating
         Results += ", Current_SAPband = " & sqlText(IM.Current_SAPband)
-        Results += ", Current_EIvalue = " & IM.Current_EIvalue
+        Results += ", Current_EIvalue = " & Str(IM.Current_EIvalue)
         Results += ", Current_EIrating = " & IM.Current_EIrating
         Results += ", Current_EIband = " & sqlText(IM.Current_EIband)
-        Results += ", Current_CO2emissions = " & IM.Current_CO2emissions
-        Results += ", Current_EnergyCost = " & IM.Current_EnergyCost
-        Results += ", Current_PrimaryEnergy = " & IM.Current_PrimaryEnergy
+        Results += ", Current_CO2emissions = " & Str(IM.Current_CO2emissions)
+        Results += ", Current_EnergyCost = " & Str(IM.Current_EnergyCost)
+        Results += ", Current_PrimaryEnergy = " & Str(IM.Current_PrimaryEnergy)
 
-        Results += ", Potential_SAPvalue = " & IM.Potential_SAPvalue
+        Results += ", Potential_SAPvalue = " & Str(IM.Potential_SAPvalue)
         Results += ", Potential_SAPrating = " & IM.Potential_SAPrating
         Results += ", Potential_SAPband = " & sqlText(IM.Potential_SAPband)
-        Results += ", Potential_EIvalue = " & IM.Potential_EIvalue
+        Results += ", Potential_EIvalue = " & Str(IM.Potential_EIvalue)
         Results += ", Potential_EIrating = " & IM.Potential_EIrating
         Results += ", Potential_EIband = " & sqlText(IM.Potential_EIband)
-        Results += ", Potential_CO2emissions = " & IM.Potential_CO2emissions
-        Results += ", Potential_EnergyCost = " & IM.Potential_EnergyCost
-        Results += ", Potential_PrimaryEnergy = " & IM.Potential_PrimaryEnergy
+        Results += ", Potential_CO2emissions = " & Str(IM.Potential_CO2emissions)
+        Results += ", Potential_EnergyCost = " & Str(IM.Potential_EnergyCost)
+        Results += ", Potential_PrimaryEnergy = " & Str(IM.Potential_PrimaryEnergy)
 
-        Results += ", Enhanced_SAPvalue = " & IM.Enhanced_SAPvalue
+        Results += ", Enhanced_SAPvalue = " & Str(IM.Enhanced_SAPvalue)
         Results += ", Enhanced_SAPrating = " & IM.Enhanced_SAPrating
         Results += ", Enhanced_SAPband = " & sqlText(IM.Enhanced_SAPband)
-        Results += ", Enhanced_EIvalue = " & IM.Enhanced_EIvalue
+        Results += ", Enhanced_EIvalue = " & Str(IM.Enhanced_EIvalue)
         Results += ", Enhanced_EIrating = " & IM.Enhanced_EIrating
         Results += ", Enhanced_EIband = " & sqlText(IM.Enhanced_EIband)
-        Results += ", Enhanced_CO2emissions = " & IM.Enhanced_CO2emissions
-        Results += ", Enhanced_EnergyCost = " & IM.Enhanced_EnergyCost
-        Results += ", Enhanced_PrimaryEnergy = " & IM.Enhanced_PrimaryEnergy
+        Results += ", Enhanced_CO2emissions = " & Str(IM.Enhanced_CO2emissions)
+        Results += ", Enhanced_EnergyCost = " & Str(IM.Enhanced_EnergyCost)
+        Results += ", Enhanced_PrimaryEnergy = " & Str(IM.Enhanced_PrimaryEnergy)
 
         Return Results
 
@@ -195,19 +195,19 @@ Partial Public Class RdSAP2009Calculations
             IM.SelectedIndex = x
 
             Results += ", " & IM.RecNumber
-            Results += ", " & IM.SAPvalue
-            Results += ", " & IM.EIvalue
+            Results += ", " & Str(IM.SAPvalue)
+            Results += ", " & Str(IM.EIvalue)
             Results += ", " & IM.SAPrating
             Results += ", " & IM.EIrating
             Results += ", " & sqlText(IM.SAPband)
             Results += ", " & sqlText(IM.EIband)
-            Results += ", " & IM.CO2emissions
-            Results += ", " & IM.EnergyCost
+            Results += ", " & Str(IM.CO2emissions)
+            Results += ", " & Str(IM.EnergyCost)
             Results += ", " & sqlText(IM.IndicativeCost)
-            Results += ", " & IM.CO2reduction
-            Results += ", " & IM.CostSaving
-            Results += ", " & IM.SAPchange
-            Results += ", " & IM.EIchange
+            Results += ", " & Str(IM.CO2reduction)
+            Results += ", " & Str(IM.CostSaving)
+            Results += ", " & Str(IM.SAPchange)
+            Results += ", " & Str(IM.EIchange)
             Results += ", " & BooleanToInt(IM.Selected)
             Results += ", " & sqlText(IM.Status)
             Results += ", " & sqlText(IM.Cancelled)
@@ -225,35 +225,35 @@ Partial Public Class RdSAP2009Calculations
         Results += ", " & sqlText(IM.W_Affects)
 
         ' Base Calculations
-        Results += ", " & IM.Current_SAPvalue
+        Results += ", " & Str(IM.Current_SAPvalue)
         Results += ", " & IM.Current_SAPrating
         Results += ", " & sqlText(IM.Current_SAPband)
-        Results += ", " & IM.Current_EIvalue
+        Results += ", " & Str(IM.Current_EIvalue)
         Results += ", " & IM.Current_EIrating
         Results += ", " & sqlText(IM.Current_EIband)
-        Results += ", " & IM.Current_CO2emissions
-        Results += ", " & IM.Current_EnergyCost
-        Results += ", " & IM.Current_PrimaryEnergy
+        Results += ", " & Str(IM.Current_CO2emissions)
+        Results += ", " & Str(IM.Current_EnergyCost)
+        Results += ", " & Str(IM.Current_PrimaryEnergy)
 
-        Results += ", " & IM.Potential_SAPvalue
+        Results += ", " & Str(IM.Potential_SAPvalue)
         Results += ", " & IM.Potential_SAPrating
         Results += ", " & sqlText(IM.Potential_SAPband)
-        Results += ", " & IM.Potential_EIvalue
+        Results += ", " & Str(IM.Potential_EIvalue)
         Results += ", " & IM.Potential_EIrating
         Results += ", " & sqlText(IM.Potential_EIband)
-        Results += ", " & IM.Potential_CO2emissions
-        Results += ", " & IM.Potential_EnergyCost
-        Results += ", " & IM.Potential_PrimaryEnergy
+        Results += ", " & Str(IM.Potential_CO2emissions)
+        Results += ", " & Str(IM.Potential_EnergyCost)
+        Results += ", " & Str(IM.Potential_PrimaryEnergy)
 
-        Results += ", " & IM.Enhanced_SAPvalue
+        Results += ", " & Str(IM.Enhanced_SAPvalue)
         Results += ", " & IM.Enhanced_SAPrating
         Results += ", " & sqlText(IM.Enhanced_SAPband)
-        Results += ", " & IM.Enhanced_EIvalue
+        Results += ", " & Str(IM.Enhanced_EIvalue)
         Results += ", " & IM.Enhanced_EIrating
         Results += ", " & sqlText(IM.Enhanced_EIband)
-        Results += ", " & IM.Enhanced_CO2emissions
-        Results += ", " & IM.Enhanced_EnergyCost
-        Results += ", " & IM.Enhanced_PrimaryEnergy
+        Results += ", " & Str(IM.Enhanced_CO2emissions)
+        Results += ", " & Str(IM.Enhanced_EnergyCost)
+        Results += ", " & Str(IM.Enhanced_PrimaryEnergy)
 
         Return Results
 

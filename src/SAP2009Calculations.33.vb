@@ -30,33 +30,33 @@ Partial Public Class SAP2009Calculations
         sqlString &= ", " & sqlTime(Energy.EDDate)
 
         ' Main EPC results
-        sqlString &= ", " & Energy.TERValue
+        sqlString &= ", " & Str(Energy.TERValue)
         ' Numeric results are appended bare. The & operator turns them into text without quotes,
         ' and nothing here checks or rounds them.
-        sqlString &= ", " & Energy.TERRating
-        sqlString &= ", " & Energy.DERValue
-        sqlString &= ", " & Energy.DERrating
-        sqlString &= ", " & Energy.EIValue
-        sqlString &= ", " & Energy.EIRating
+        sqlString &= ", " & Str(Energy.TERRating)
+        sqlString &= ", " & Str(Energy.DERValue)
+        sqlString &= ", " & Str(Energy.DERrating)
+        sqlString &= ", " & Str(Energy.EIValue)
+        sqlString &= ", " & Str(Energy.EIRating)
         sqlString &= ", " & sqlText(Energy.EIBand)
-        sqlString &= ", " & Energy.SAPValue
-        sqlString &= ", " & Energy.SAPrating
+        sqlString &= ", " & Str(Energy.SAPValue)
+        sqlString &= ", " & Str(Energy.SAPrating)
         sqlString &= ", " & sqlText(Energy.SAPBand)
-        sqlString &= ", " & Energy.FEErating
+        sqlString &= ", " & Str(Energy.FEErating)
 
         ' Environmental impact results
-        sqlString &= ", " & Energy.RHIWaterHeating
-        sqlString &= ", " & Energy.RHISpaceHeating
+        sqlString &= ", " & Str(Energy.RHIWaterHeating)
+        sqlString &= ", " & Str(Energy.RHISpaceHeating)
         sqlString &= ", " & Energy.CSH
         ' BooleanToInt turns each yes/no answer into a number, so it is written without quotes.
         ' ZCpass sits among the results, while ZCpresent and ZCelectricity come near the end.
         ' Position decides which column each value meets, not how the members are named.
         sqlString &= ", " & BooleanToInt(Energy.ZCpass)
-        sqlString &= ", " & Energy.CO2Emissions
-        sqlString &= ", " & Energy.CO2EmissionsM2
-        sqlString &= ", " & Energy.PrimaryEnergy
-        sqlString &= ", " & Energy.PrimaryEnergyM2
-        sqlString &= ", " & Energy.EnergyCost
+        sqlString &= ", " & Str(Energy.CO2Emissions)
+        sqlString &= ", " & Str(Energy.CO2EmissionsM2)
+        sqlString &= ", " & Str(Energy.PrimaryEnergy)
+        sqlString &= ", " & Str(Energy.PrimaryEnergyM2)
+        sqlString &= ", " & Str(Energy.EnergyCost)
         sqlString &= ", " & BooleanToInt(Energy.ElementalCompliance)
 
         ' System and location results
@@ -86,7 +86,7 @@ Partial Public Class SAP2009Calculations
         ' BooleanToInt as numbers.
         sqlString &= ", " & sqlText(Energy.TMPKnown)
         sqlString &= ", " & sqlText(Energy.ThermalMass)
-        sqlString &= ", " & Energy.TMPValue
+        sqlString &= ", " & Str(Energy.TMPValue)
         sqlString &= ", " & sqlText(Energy.TMPDescription44)
         sqlString &= ", " & sqlText(Energy.TMPDescription45)
         sqlString &= ", " & sqlText(Energy.TMPDescription46)
@@ -98,62 +98,62 @@ Partial Public Class SAP2009Calculations
         sqlString &= ", " & Energy.TMPKValue46
         sqlString &= ", " & Energy.TMPKValue47
         ' The areas always take 47 positions, TMPArea1 to TMPArea47, whatever their values.
-        sqlString &= ", " & Energy.TMPArea1
-        sqlString &= ", " & Energy.TMPArea2
-        sqlString &= ", " & Energy.TMPArea3
-        sqlString &= ", " & Energy.TMPArea4
-        sqlString &= ", " & Energy.TMPArea5
-        sqlString &= ", " & Energy.TMPArea6
-        sqlString &= ", " & Energy.TMPArea7
-        sqlString &= ", " & Energy.TMPArea8
-        sqlString &= ", " & Energy.TMPArea9
-        sqlString &= ", " & Energy.TMPArea10
-        sqlString &= ", " & Energy.TMPArea11
-        sqlString &= ", " & Energy.TMPArea12
-        sqlString &= ", " & Energy.TMPArea13
-        sqlString &= ", " & Energy.TMPArea14
-        sqlString &= ", " & Energy.TMPArea15
-        sqlString &= ", " & Energy.TMPArea16
-        sqlString &= ", " & Energy.TMPArea17
-        sqlString &= ", " & Energy.TMPArea18
-        sqlString &= ", " & Energy.TMPArea19
-        sqlString &= ", " & Energy.TMPArea20
-        sqlString &= ", " & Energy.TMPArea21
-        sqlString &= ", " & Energy.TMPArea22
-        sqlString &= ", " & Energy.TMPArea23
-        sqlString &= ", " & Energy.TMPArea24
-        sqlString &= ", " & Energy.TMPArea25
-        sqlString &= ", " & Energy.TMPArea26
-        sqlString &= ", " & Energy.TMPArea27
-        sqlString &= ", " & Energy.TMPArea28
-        sqlString &= ", " & Energy.TMPArea29
-        sqlString &= ", " & Energy.TMPArea30
-        sqlString &= ", " & Energy.TMPArea31
-        sqlString &= ", " & Energy.TMPArea32
-        sqlString &= ", " & Energy.TMPArea33
-        sqlString &= ", " & Energy.TMPArea34
-        sqlString &= ", " & Energy.TMPArea35
-        sqlString &= ", " & Energy.TMPArea36
-        sqlString &= ", " & Energy.TMPArea37
-        sqlString &= ", " & Energy.TMPArea38
-        sqlString &= ", " & Energy.TMPArea39
-        sqlString &= ", " & Energy.TMPArea40
-        sqlString &= ", " & Energy.TMPArea41
-        sqlString &= ", " & Energy.TMPArea42
-        sqlString &= ", " & Energy.TMPArea43
-        sqlString &= ", " & Energy.TMPArea44
-        sqlString &= ", " & Energy.TMPArea45
-        sqlString &= ", " & Energy.TMPArea46
-        sqlString &= ", " & Energy.TMPArea47
-        sqlString &= ", " & Energy.LivingRoomArea
+        sqlString &= ", " & Str(Energy.TMPArea1)
+        sqlString &= ", " & Str(Energy.TMPArea2)
+        sqlString &= ", " & Str(Energy.TMPArea3)
+        sqlString &= ", " & Str(Energy.TMPArea4)
+        sqlString &= ", " & Str(Energy.TMPArea5)
+        sqlString &= ", " & Str(Energy.TMPArea6)
+        sqlString &= ", " & Str(Energy.TMPArea7)
+        sqlString &= ", " & Str(Energy.TMPArea8)
+        sqlString &= ", " & Str(Energy.TMPArea9)
+        sqlString &= ", " & Str(Energy.TMPArea10)
+        sqlString &= ", " & Str(Energy.TMPArea11)
+        sqlString &= ", " & Str(Energy.TMPArea12)
+        sqlString &= ", " & Str(Energy.TMPArea13)
+        sqlString &= ", " & Str(Energy.TMPArea14)
+        sqlString &= ", " & Str(Energy.TMPArea15)
+        sqlString &= ", " & Str(Energy.TMPArea16)
+        sqlString &= ", " & Str(Energy.TMPArea17)
+        sqlString &= ", " & Str(Energy.TMPArea18)
+        sqlString &= ", " & Str(Energy.TMPArea19)
+        sqlString &= ", " & Str(Energy.TMPArea20)
+        sqlString &= ", " & Str(Energy.TMPArea21)
+        sqlString &= ", " & Str(Energy.TMPArea22)
+        sqlString &= ", " & Str(Energy.TMPArea23)
+        sqlString &= ", " & Str(Energy.TMPArea24)
+        sqlString &= ", " & Str(Energy.TMPArea25)
+        sqlString &= ", " & Str(Energy.TMPArea26)
+        sqlString &= ", " & Str(Energy.TMPArea27)
+        sqlString &= ", " & Str(Energy.TMPArea28)
+        sqlString &= ", " & Str(Energy.TMPArea29)
+        sqlString &= ", " & Str(Energy.TMPArea30)
+        sqlString &= ", " & Str(Energy.TMPArea31)
+        sqlString &= ", " & Str(Energy.TMPArea32)
+        sqlString &= ", " & Str(Energy.TMPArea33)
+        sqlString &= ", " & Str(Energy.TMPArea34)
+        sqlString &= ", " & Str(Energy.TMPArea35)
+        sqlString &= ", " & Str(Energy.TMPArea36)
+        sqlString &= ", " & Str(Energy.TMPArea37)
+        sqlString &= ", " & Str(Energy.TMPArea38)
+        sqlString &= ", " & Str(Energy.TMPArea39)
+        sqlString &= ", " & Str(Energy.TMPArea40)
+        sqlString &= ", " & Str(Energy.TMPArea41)
+        sqlString &= ", " & Str(Energy.TMPArea42)
+        sqlString &= ", " & Str(Energy.TMPArea43)
+        sqlString &= ", " & Str(Energy.TMPArea44)
+        sqlString &= ", " & Str(Energy.TMPArea45)
+        sqlString &= ", " & Str(Energy.TMPArea46)
+        sqlString &= ", " & Str(Energy.TMPArea47)
+        sqlString &= ", " & Str(Energy.LivingRoomArea)
         sqlString &= ", " & sqlText(Energy.Shading)
 
         ' Thermal bridging details
         sqlString &= ", " & BooleanToInt(Energy.TBknown)
         sqlString &= ", " & sqlText(Energy.TBtype)
         sqlString &= ", " & sqlText(Energy.TBReference)
-        sqlString &= ", " & Energy.TBYValue
-        sqlString &= ", " & Energy.TBHeatLoss
+        sqlString &= ", " & Str(Energy.TBYValue)
+        sqlString &= ", " & Str(Energy.TBHeatLoss)
         ' The 23 junctions are written as three runs: all sources, then all values, then all
         ' lengths. They are not written as a source, value and length for each junction. Within
         ' these 69 values, source k is the kth, value k the (23 + k)th and length k the (46 +
@@ -181,56 +181,56 @@ Partial Public Class SAP2009Calculations
         sqlString &= ", " & sqlText(Energy.TBsource21)
         sqlString &= ", " & sqlText(Energy.TBsource22)
         sqlString &= ", " & sqlText(Energy.TBsource23)
-        sqlString &= ", " & Energy.TBvalue1
-        sqlString &= ", " & Energy.TBvalue2
-        sqlString &= ", " & Energy.TBvalue3
-        sqlString &= ", " & Energy.TBvalue4
-        sqlString &= ", " & Energy.TBvalue5
-        sqlString &= ", " & Energy.TBvalue6
-        sqlString &= ", " & Energy.TBvalue7
-        sqlString &= ", " & Energy.TBvalue8
-        sqlString &= ", " & Energy.TBvalue9
-        sqlString &= ", " & Energy.TBvalue10
-        sqlString &= ", " & Energy.TBvalue11
-        sqlString &= ", " & Energy.TBvalue12
-        sqlString &= ", " & Energy.TBvalue13
-        sqlString &= ", " & Energy.TBvalue14
-        sqlString &= ", " & Energy.TBvalue15
-        sqlString &= ", " & Energy.TBvalue16
-        sqlString &= ", " & Energy.TBvalue17
-        sqlString &= ", " & Energy.TBvalue18
-        sqlString &= ", " & Energy.TBvalue19
-        sqlString &= ", " & Energy.TBvalue20
-        sqlString &= ", " & Energy.TBvalue21
-        sqlString &= ", " & Energy.TBvalue22
-        sqlString &= ", " & Energy.TBvalue23
-        sqlString &= ", " & Energy.TBlength1
-        sqlString &= ", " & Energy.TBlength2
-        sqlString &= ", " & Energy.TBlength3
-        sqlString &= ", " & Energy.TBlength4
-        sqlString &= ", " & Energy.TBlength5
-        sqlString &= ", " & Energy.TBlength6
-        sqlString &= ", " & Energy.TBlength7
-        sqlString &= ", " & Energy.TBlength8
-        sqlString &= ", " & Energy.TBlength9
-        sqlString &= ", " & Energy.TBlength10
-        sqlString &= ", " & Energy.TBlength11
-        sqlString &= ", " & Energy.TBlength12
-        sqlString &= ", " & Energy.TBlength13
-        sqlString &= ", " & Energy.TBlength14
-        sqlString &= ", " & Energy.TBlength15
-        sqlString &= ", " & Energy.TBlength16
-        sqlString &= ", " & Energy.TBlength17
-        sqlString &= ", " & Energy.TBlength18
-        sqlString &= ", " & Energy.TBlength19
-        sqlString &= ", " & Energy.TBlength20
-        sqlString &= ", " & Energy.TBlength21
-        sqlString &= ", " & Energy.TBlength22
-        sqlString &= ", " & Energy.TBlength23
+        sqlString &= ", " & Str(Energy.TBvalue1)
+        sqlString &= ", " & Str(Energy.TBvalue2)
+        sqlString &= ", " & Str(Energy.TBvalue3)
+        sqlString &= ", " & Str(Energy.TBvalue4)
+        sqlString &= ", " & Str(Energy.TBvalue5)
+        sqlString &= ", " & Str(Energy.TBvalue6)
+        sqlString &= ", " & Str(Energy.TBvalue7)
+        sqlString &= ", " & Str(Energy.TBvalue8)
+        sqlString &= ", " & Str(Energy.TBvalue9)
+        sqlString &= ", " & Str(Energy.TBvalue10)
+        sqlString &= ", " & Str(Energy.TBvalue11)
+        sqlString &= ", " & Str(Energy.TBvalue12)
+        sqlString &= ", " & Str(Energy.TBvalue13)
+        sqlString &= ", " & Str(Energy.TBvalue14)
+        sqlString &= ", " & Str(Energy.TBvalue15)
+        sqlString &= ", " & Str(Energy.TBvalue16)
+        sqlString &= ", " & Str(Energy.TBvalue17)
+        sqlString &= ", " & Str(Energy.TBvalue18)
+        sqlString &= ", " & Str(Energy.TBvalue19)
+        sqlString &= ", " & Str(Energy.TBvalue20)
+        sqlString &= ", " & Str(Energy.TBvalue21)
+        sqlString &= ", " & Str(Energy.TBvalue22)
+        sqlString &= ", " & Str(Energy.TBvalue23)
+        sqlString &= ", " & Str(Energy.TBlength1)
+        sqlString &= ", " & Str(Energy.TBlength2)
+        sqlString &= ", " & Str(Energy.TBlength3)
+        sqlString &= ", " & Str(Energy.TBlength4)
+        sqlString &= ", " & Str(Energy.TBlength5)
+        sqlString &= ", " & Str(Energy.TBlength6)
+        sqlString &= ", " & Str(Energy.TBlength7)
+        sqlString &= ", " & Str(Energy.TBlength8)
+        sqlString &= ", " & Str(Energy.TBlength9)
+        sqlString &= ", " & Str(Energy.TBlength10)
+        sqlString &= ", " & Str(Energy.TBlength11)
+        sqlString &= ", " & Str(Energy.TBlength12)
+        sqlString &= ", " & Str(Energy.TBlength13)
+        sqlString &= ", " & Str(Energy.TBlength14)
+        sqlString &= ", " & Str(Energy.TBlength15)
+        sqlString &= ", " & Str(Energy.TBlength16)
+        sqlString &= ", " & Str(Energy.TBlength17)
+        sqlString &= ", " & Str(Energy.TBlength18)
+        sqlString &= ", " & Str(Energy.TBlength19)
+        sqlString &= ", " & Str(Energy.TBlength20)
+        sqlString &= ", " & Str(Energy.TBlength21)
+        sqlString &= ", " & Str(Energy.TBlength22)
+        sqlString &= ", " & Str(Energy.TBlength23)
 
         ' Air tightness details
         sqlString &= ", " & sqlText(Energy.PressureTestType)
-        sqlString &= ", " & Energy.PressureTestValue
+        sqlString &= ", " & Str(Energy.PressureTestValue)
         sqlString &= ", " & sqlText(Energy.WallStructure)
         sqlString &= ", " & sqlText(Energy.FloorType)
         sqlString &= ", " & Energy.PercentDraughtStripped
@@ -245,28 +245,28 @@ Partial Public Class SAP2009Calculations
         sqlString &= ", " & Energy.NoOfFans
         sqlString &= ", " & Energy.NoOfVents
         sqlString &= ", " & Energy.NoOfGasFires
-        sqlString &= ", " & Energy.NoOfShelteredSides
+        sqlString &= ", " & Str(Energy.NoOfShelteredSides)
 
         ' Ventilation
         sqlString &= ", " & sqlText(Energy.VentilationType)
         sqlString &= ", " & sqlText(Energy.VentilationSource)
-        sqlString &= ", " & Energy.SFPValue
-        sqlString &= ", " & Energy.MVHRValue
+        sqlString &= ", " & Str(Energy.SFPValue)
+        sqlString &= ", " & Str(Energy.MVHRValue)
         sqlString &= ", " & Energy.NoOfWetRooms
         sqlString &= ", " & Energy.VentilationCode
         sqlString &= ", " & sqlText(Energy.VentilationDuctingType)
         sqlString &= ", " & BooleanToInt(Energy.VentilationDuctingInsulated)
         sqlString &= ", " & BooleanToInt(Energy.ApprovedInsulationScheme)
         sqlString &= ", " & sqlText(Energy.VentilationDescription)
-        sqlString &= ", " & Energy.KitchenSFP1
-        sqlString &= ", " & Energy.KitchenSFP2
-        sqlString &= ", " & Energy.KitchenSFP3
+        sqlString &= ", " & Str(Energy.KitchenSFP1)
+        sqlString &= ", " & Str(Energy.KitchenSFP2)
+        sqlString &= ", " & Str(Energy.KitchenSFP3)
         sqlString &= ", " & Energy.KitchenNoOfFans1
         sqlString &= ", " & Energy.KitchenNoOfFans2
         sqlString &= ", " & Energy.KitchenNoOfFans3
-        sqlString &= ", " & Energy.OtherSFP1
-        sqlString &= ", " & Energy.OtherSFP2
-        sqlString &= ", " & Energy.OtherSFP3
+        sqlString &= ", " & Str(Energy.OtherSFP1)
+        sqlString &= ", " & Str(Energy.OtherSFP2)
+        sqlString &= ", " & Str(Energy.OtherSFP3)
         sqlString &= ", " & Energy.OtherNoOfFans1
         sqlString &= ", " & Energy.OtherNoOfFans2
         sqlString &= ", " & Energy.OtherNoOfFans3
@@ -290,8 +290,8 @@ Partial Public Class SAP2009Calculations
         ' position.
         sqlString &= ",  " & BooleanToInt(Energy.HetasApproved)
         sqlString &= ", " & sqlText(Energy.BoilerDescription)
-        sqlString &= ", " & Energy.BoilerEfficiency
-        sqlString &= ", " & Energy.BoilerEfficiencySummer
+        sqlString &= ", " & Str(Energy.BoilerEfficiency)
+        sqlString &= ", " & Str(Energy.BoilerEfficiencySummer)
 
         ' The FGHRS group is eight values: a code, three flags, a power and three quoted PV
         ' settings. The group written after the second boiler, suffixed 2, has the same eight in
@@ -300,15 +300,15 @@ Partial Public Class SAP2009Calculations
         sqlString &= ", " & BooleanToInt(Energy.FGHRSPresent1)
         sqlString &= ", " & BooleanToInt(Energy.FGHRSCloseCoupledStore1)
         sqlString &= ", " & BooleanToInt(Energy.FGHRSPVPresent1)
-        sqlString &= ", " & Energy.FGHRSPVPower1
+        sqlString &= ", " & Str(Energy.FGHRSPVPower1)
         sqlString &= ", " & sqlText(Energy.FGHRSPVOrientation1)
         sqlString &= ", " & sqlText(Energy.FGHRSPVAngle1)
         sqlString &= ", " & sqlText(Energy.FGHRSPVShading1)
 
         ' These values follow the FGHRS group rather than the boiler efficiencies above, and the
         ' second boiler block repeats this split.
-        sqlString &= ", " & Energy.BoilerECase
-        sqlString &= ", " & Energy.BoilerEWater
+        sqlString &= ", " & Str(Energy.BoilerECase)
+        sqlString &= ", " & Str(Energy.BoilerEWater)
         sqlString &= ", " & Energy.PrimaryHeatingGroup
         sqlString &= ", " & Energy.HeatingCodeControls
         sqlString &= ", " & sqlText(Energy.HeatingSystemControlType)
@@ -334,12 +334,12 @@ Partial Public Class SAP2009Calculations
         sqlString &= ", " & sqlText(Energy.BurnerControl2)
         sqlString &= ", " & BooleanToInt(Energy.HetasApproved2)
         sqlString &= ", " & sqlText(Energy.BoilerDescription2)
-        sqlString &= ", " & Energy.BoilerEfficiency2
-        sqlString &= ", " & Energy.BoilerEfficiencySummer2
+        sqlString &= ", " & Str(Energy.BoilerEfficiency2)
+        sqlString &= ", " & Str(Energy.BoilerEfficiencySummer2)
         ' BoilerFraction2 has no counterpart in the first boiler block. This block writes 14
         ' values from FuelCodePrimary2 to here, where the first block writes 13 from
         ' FuelCodePrimary to BoilerEfficiencySummer.
-        sqlString &= ", " & Energy.BoilerFraction2
+        sqlString &= ", " & Str(Energy.BoilerFraction2)
 
         ' This has the same shape as the first FGHRS group, so both groups take eight positions
         ' each.
@@ -347,13 +347,13 @@ Partial Public Class SAP2009Calculations
         sqlString &= ", " & BooleanToInt(Energy.FGHRSPresent2)
         sqlString &= ", " & BooleanToInt(Energy.FGHRSCloseCoupledStore2)
         sqlString &= ", " & BooleanToInt(Energy.FGHRSPVPresent2)
-        sqlString &= ", " & Energy.FGHRSPVPower2
+        sqlString &= ", " & Str(Energy.FGHRSPVPower2)
         sqlString &= ", " & sqlText(Energy.FGHRSPVOrientation2)
         sqlString &= ", " & sqlText(Energy.FGHRSPVAngle2)
         sqlString &= ", " & sqlText(Energy.FGHRSPVShading2)
 
-        sqlString &= ", " & Energy.BoilerECase2
-        sqlString &= ", " & Energy.BoilerEWater2
+        sqlString &= ", " & Str(Energy.BoilerECase2)
+        sqlString &= ", " & Str(Energy.BoilerEWater2)
         sqlString &= ", " & Energy.PrimaryHeatingGroup2
         sqlString &= ", " & Energy.HeatingCodeControls2
         sqlString &= ", " & sqlText(Energy.HeatingSystemControlType2)
@@ -372,44 +372,44 @@ Partial Public Class SAP2009Calculations
         sqlString &= ", " & sqlText(Energy.CommunityHeatingSource1)
         sqlString &= ", " & sqlText(Energy.CommunityHeatingFuel1)
         sqlString &= ", " & BooleanToInt(Energy.CommunityHeatingEfficiencyKnown1)
-        sqlString &= ", " & Energy.CommunityHeatingEfficiency1
-        sqlString &= ", " & Energy.CommunityHeatingFraction1
+        sqlString &= ", " & Str(Energy.CommunityHeatingEfficiency1)
+        sqlString &= ", " & Str(Energy.CommunityHeatingFraction1)
         ' Only source 1 writes CHPElectricalEfficiency1, so it has eight values while sources 2 to
         ' 5 have seven each. A new source copied from this block would put one value too many in
         ' line. Worked count: 8 + 4 × 7 = 36 values for the five sources, then 2 for the controls.
-        sqlString &= ", " & Energy.CHPElectricalEfficiency1
+        sqlString &= ", " & Str(Energy.CHPElectricalEfficiency1)
         sqlString &= ", " & Energy.CommunityHeatingCode1
         sqlString &= ", " & Energy.CommunityFuelCode1
 
         sqlString &= ", " & sqlText(Energy.CommunityHeatingSource2)
         sqlString &= ", " & sqlText(Energy.CommunityHeatingFuel2)
         sqlString &= ", " & BooleanToInt(Energy.CommunityHeatingEfficiencyKnown2)
-        sqlString &= ", " & Energy.CommunityHeatingEfficiency2
-        sqlString &= ", " & Energy.CommunityHeatingFraction2
+        sqlString &= ", " & Str(Energy.CommunityHeatingEfficiency2)
+        sqlString &= ", " & Str(Energy.CommunityHeatingFraction2)
         sqlString &= ", " & Energy.CommunityHeatingCode2
         sqlString &= ", " & Energy.CommunityFuelCode2
 
         sqlString &= ", " & sqlText(Energy.CommunityHeatingSource3)
         sqlString &= ", " & sqlText(Energy.CommunityHeatingFuel3)
         sqlString &= ", " & BooleanToInt(Energy.CommunityHeatingEfficiencyKnown3)
-        sqlString &= ", " & Energy.CommunityHeatingEfficiency3
-        sqlString &= ", " & Energy.CommunityHeatingFraction3
+        sqlString &= ", " & Str(Energy.CommunityHeatingEfficiency3)
+        sqlString &= ", " & Str(Energy.CommunityHeatingFraction3)
         sqlString &= ", " & Energy.CommunityHeatingCode3
         sqlString &= ", " & Energy.CommunityFuelCode3
 
         sqlString &= ", " & sqlText(Energy.CommunityHeatingSource4)
         sqlString &= ", " & sqlText(Energy.CommunityHeatingFuel4)
         sqlString &= ", " & BooleanToInt(Energy.CommunityHeatingEfficiencyKnown4)
-        sqlString &= ", " & Energy.CommunityHeatingEfficiency4
-        sqlString &= ", " & Energy.CommunityHeatingFraction4
+        sqlString &= ", " & Str(Energy.CommunityHeatingEfficiency4)
+        sqlString &= ", " & Str(Energy.CommunityHeatingFraction4)
         sqlString &= ", " & Energy.CommunityHeatingCode4
         sqlString &= ", " & Energy.CommunityFuelCode4
 
         sqlString &= ", " & sqlText(Energy.CommunityHeatingSource5)
         sqlString &= ", " & sqlText(Energy.CommunityHeatingFuel5)
         sqlString &= ", " & BooleanToInt(Energy.CommunityHeatingEfficiencyKnown5)
-        sqlString &= ", " & Energy.CommunityHeatingEfficiency5
-        sqlString &= ", " & Energy.CommunityHeatingFraction5
+        sqlString &= ", " & Str(Energy.CommunityHeatingEfficiency5)
+        sqlString &= ", " & Str(Energy.CommunityHeatingFraction5)
         sqlString &= ", " & Energy.CommunityHeatingCode5
         sqlString &= ", " & Energy.CommunityFuelCode5
 
@@ -419,7 +419,7 @@ Partial Public Class SAP2009Calculations
 
         ' District heating loss factor
         sqlString &= ", " & sqlText(Energy.MainsDistributionLossFactorSource)
-        sqlString &= ", " & Energy.MainsDistributionLossFactor
+        sqlString &= ", " & Str(Energy.MainsDistributionLossFactor)
         sqlString &= ", " & sqlText(Energy.MainsDistributionType)
 
         ' Secondary heating (inc. Heating codes)
@@ -434,7 +434,7 @@ Partial Public Class SAP2009Calculations
         sqlString &= ", " & sqlText(Energy.SecondaryHeatingSubType)
 
 
-        sqlString &= ", " & Energy.GasFireEfficiency
+        sqlString &= ", " & Str(Energy.GasFireEfficiency)
         sqlString &= ", " & BooleanToInt(Energy.SecondaryHeatingHetasApproved)
 
         ' Air conditioning
@@ -443,10 +443,10 @@ Partial Public Class SAP2009Calculations
         sqlString &= ", " & BooleanToInt(Energy.ACEERKnown)
         sqlString &= ", " & sqlText(Energy.ACSystemType)
         sqlString &= ", " & sqlText(Energy.ACEnergyLabelClass)
-        sqlString &= ", " & Energy.ACEERValue
+        sqlString &= ", " & Str(Energy.ACEERValue)
         sqlString &= ", " & sqlText(Energy.ACControlType)
-        sqlString &= ", " & Energy.ACSEERValue
-        sqlString &= ", " & Energy.ACCooledArea
+        sqlString &= ", " & Str(Energy.ACSEERValue)
+        sqlString &= ", " & Str(Energy.ACCooledArea)
 
         ' Water heating
         sqlString &= ", " & Energy.HeatingCodeWater
@@ -477,18 +477,18 @@ Partial Public Class SAP2009Calculations
         sqlString &= ", " & BooleanToInt(Energy.CylinderPresent)
         sqlString &= ", " & BooleanToInt(Energy.CylinderStatPresent)
         sqlString &= ", " & BooleanToInt(Energy.TimerPresent)
-        sqlString &= ", " & Energy.HeatExchangerArea
+        sqlString &= ", " & Str(Energy.HeatExchangerArea)
 
         ' HotWaterVolume and HotWaterInsulationThickness are quoted as text. The
         ' OtherHotWaterVolume and OtherHotWaterInsulationThickness values next to them are written
         ' bare.
         sqlString &= ", " & sqlText(Energy.HotWaterVolume)
-        sqlString &= ", " & Energy.OtherHotWaterVolume
+        sqlString &= ", " & Str(Energy.OtherHotWaterVolume)
         sqlString &= ", " & BooleanToInt(Energy.HotWaterStorageLossKnown)
-        sqlString &= ", " & Energy.HotWaterStorageLossFactor
+        sqlString &= ", " & Str(Energy.HotWaterStorageLossFactor)
         sqlString &= ", " & sqlText(Energy.HotWaterInsulationType)
         sqlString &= ", " & sqlText(Energy.HotWaterInsulationThickness)
-        sqlString &= ", " & Energy.OtherHotWaterInsulationThickness
+        sqlString &= ", " & Str(Energy.OtherHotWaterInsulationThickness)
 
         sqlString &= ", " & BooleanToInt(Energy.WaterUse125Litres)
 
@@ -496,19 +496,19 @@ Partial Public Class SAP2009Calculations
         sqlString &= ", " & sqlText(Energy.DHWonlySource)
         sqlString &= ", " & sqlText(Energy.DHWonlyFuel)
         sqlString &= ", " & BooleanToInt(Energy.DHWonlyHeatEfficiencyKnown)
-        sqlString &= ", " & Energy.DHWonlyHeatEfficiency
-        sqlString &= ", " & Energy.DHWonlyFraction
+        sqlString &= ", " & Str(Energy.DHWonlyHeatEfficiency)
+        sqlString &= ", " & Str(Energy.DHWonlyFraction)
         ' Only the first water-only source writes an electrical efficiency, so the second block
         ' below is one value shorter: seven against eight.
-        sqlString &= ", " & Energy.DHWonlyElectricalEfficiency
+        sqlString &= ", " & Str(Energy.DHWonlyElectricalEfficiency)
         sqlString &= ", " & Energy.DHWonlyHeatingCode
         sqlString &= ", " & Energy.DHWonlyFuelCode
 
         sqlString &= ", " & sqlText(Energy.DHWonlySource2)
         sqlString &= ", " & sqlText(Energy.DHWonlyFuel2)
         sqlString &= ", " & BooleanToInt(Energy.DHWonlyHeatEfficiencyKnown2)
-        sqlString &= ", " & Energy.DHWonlyHeatEfficiency2
-        sqlString &= ", " & Energy.DHWonlyFraction2
+        sqlString &= ", " & Str(Energy.DHWonlyHeatEfficiency2)
+        sqlString &= ", " & Str(Energy.DHWonlyFraction2)
         sqlString &= ", " & Energy.DHWonlyHeatingCode2
         sqlString &= ", " & Energy.DHWonlyFuelCode2
 
@@ -516,7 +516,7 @@ Partial Public Class SAP2009Calculations
         sqlString &= ", " & sqlText(Energy.DHWOnlyCharging)
 
         sqlString &= ", " & BooleanToInt(Energy.DHWonlyMainsDistributionLossFactorKnown)
-        sqlString &= ", " & Energy.DHWonlyMainsDistributionLossFactor
+        sqlString &= ", " & Str(Energy.DHWonlyMainsDistributionLossFactor)
         sqlString &= ", " & sqlText(Energy.DHWonlyMainsDistributionType)
 
         ' Waste water heat recovery system
@@ -534,36 +534,36 @@ Partial Public Class SAP2009Calculations
 
         ' Community heating solar collector information
         sqlString &= ", " & BooleanToInt(Energy.CommunitySolarHeatingPresent)
-        sqlString &= ", " & Energy.CommunityTotalFloorArea
-        sqlString &= ", " & Energy.CommunitySolarHeatingArea
-        sqlString &= ", " & Energy.CommunitySolarHeatingStorageVolume
+        sqlString &= ", " & Str(Energy.CommunityTotalFloorArea)
+        sqlString &= ", " & Str(Energy.CommunitySolarHeatingArea)
+        sqlString &= ", " & Str(Energy.CommunitySolarHeatingStorageVolume)
 
         ' Solar Water heating source information (collector specific)
         sqlString &= ", " & BooleanToInt(Energy.SolarHeatingPresent)
         sqlString &= ", " & sqlText(Energy.SolarHeatingCollectorType)
         sqlString &= ", " & sqlText(Energy.SolarHeatingAreaType)
-        sqlString &= ", " & Energy.SolarHeatingArea
+        sqlString &= ", " & Str(Energy.SolarHeatingArea)
         sqlString &= ", " & BooleanToInt(Energy.SolarHeatingZLCEfficiencyKnown)
-        sqlString &= ", " & Energy.SolarHeatingZLCEfficiency
+        sqlString &= ", " & Str(Energy.SolarHeatingZLCEfficiency)
         sqlString &= ", " & BooleanToInt(Energy.SolarHeatingCollectorHeatLossKnown)
-        sqlString &= ", " & Energy.SolarHeatingCollectorHeatLoss
+        sqlString &= ", " & Str(Energy.SolarHeatingCollectorHeatLoss)
         sqlString &= ", " & sqlText(Energy.SolarHeatingCollectorOrientation)
         sqlString &= ", " & sqlText(Energy.SolarHeatingCollectorAngle)
         sqlString &= ", " & sqlText(Energy.SolarHeatingShading)
 
         sqlString &= ", " & sqlText(Energy.SolarHeatingStorageVolumeType)
-        sqlString &= ", " & Energy.SolarHeatingStorageVolume
+        sqlString &= ", " & Str(Energy.SolarHeatingStorageVolume)
         sqlString &= ", " & BooleanToInt(Energy.SolarHeatingHeatPumpPresent)
 
         ' Photovoltaic information
         sqlString &= ", " & BooleanToInt(Energy.PVPresent)
-        sqlString &= ", " & Energy.PVPower
+        sqlString &= ", " & Str(Energy.PVPower)
         sqlString &= ", " & sqlText(Energy.PVOrientation)
         sqlString &= ", " & sqlText(Energy.PVAngle)
         sqlString &= ", " & sqlText(Energy.PVShading)
 
         sqlString &= ", " & BooleanToInt(Energy.PVPresent2)
-        sqlString &= ", " & Energy.PVPower2
+        sqlString &= ", " & Str(Energy.PVPower2)
         sqlString &= ", " & sqlText(Energy.PVOrientation2)
         sqlString &= ", " & sqlText(Energy.PVAngle2)
         sqlString &= ", " & sqlText(Energy.PVShading2)
@@ -571,54 +571,54 @@ Partial Public Class SAP2009Calculations
         ' Wind turbine information
         sqlString &= ", " & BooleanToInt(Energy.MWT_Present)
         sqlString &= ", " & Energy.MWT_NoOfTurbines
-        sqlString &= ", " & Energy.MWT_RotorDiameter
-        sqlString &= ", " & Energy.MWT_TurbineHeight
+        sqlString &= ", " & Str(Energy.MWT_RotorDiameter)
+        sqlString &= ", " & Str(Energy.MWT_TurbineHeight)
 
         sqlString &= ", " & BooleanToInt(Energy.HEPresent)
-        sqlString &= ", " & Energy.HEEnergySaved
+        sqlString &= ", " & Str(Energy.HEEnergySaved)
 
         ' There are six NT blocks of six values each, 36 in all, in the same order. Energy amounts
         ' are written bare and fuels are quoted.
         sqlString &= ", " & BooleanToInt(Energy.NTPresent)
         sqlString &= ", " & sqlText(Energy.NTDescription)
-        sqlString &= ", " & Energy.NTEnergySaved
+        sqlString &= ", " & Str(Energy.NTEnergySaved)
         sqlString &= ", " & sqlText(Energy.NTFuelSaved)
-        sqlString &= ", " & Energy.NTEnergyUsed
+        sqlString &= ", " & Str(Energy.NTEnergyUsed)
         sqlString &= ", " & sqlText(Energy.NTFuelUsed)
 
         sqlString &= ", " & BooleanToInt(Energy.NTPresent2)
         sqlString &= ", " & sqlText(Energy.NTDescription2)
-        sqlString &= ", " & Energy.NTEnergySaved2
+        sqlString &= ", " & Str(Energy.NTEnergySaved2)
         sqlString &= ", " & sqlText(Energy.NTFuelSaved2)
-        sqlString &= ", " & Energy.NTEnergyUsed2
+        sqlString &= ", " & Str(Energy.NTEnergyUsed2)
         sqlString &= ", " & sqlText(Energy.NTFuelUsed2)
 
         sqlString &= ", " & BooleanToInt(Energy.NTPresent3)
         sqlString &= ", " & sqlText(Energy.NTDescription3)
-        sqlString &= ", " & Energy.NTEnergySaved3
+        sqlString &= ", " & Str(Energy.NTEnergySaved3)
         sqlString &= ", " & sqlText(Energy.NTFuelSaved3)
-        sqlString &= ", " & Energy.NTEnergyUsed3
+        sqlString &= ", " & Str(Energy.NTEnergyUsed3)
         sqlString &= ", " & sqlText(Energy.NTFuelUsed3)
 
         sqlString &= ", " & BooleanToInt(Energy.NTPresent4)
         sqlString &= ", " & sqlText(Energy.NTDescription4)
-        sqlString &= ", " & Energy.NTEnergySaved4
+        sqlString &= ", " & Str(Energy.NTEnergySaved4)
         sqlString &= ", " & sqlText(Energy.NTFuelSaved4)
-        sqlString &= ", " & Energy.NTEnergyUsed4
+        sqlString &= ", " & Str(Energy.NTEnergyUsed4)
         sqlString &= ", " & sqlText(Energy.NTFuelUsed4)
 
         sqlString &= ", " & BooleanToInt(Energy.NTPresent5)
         sqlString &= ", " & sqlText(Energy.NTDescription5)
-        sqlString &= ", " & Energy.NTEnergySaved5
+        sqlString &= ", " & Str(Energy.NTEnergySaved5)
         sqlString &= ", " & sqlText(Energy.NTFuelSaved5)
-        sqlString &= ", " & Energy.NTEnergyUsed5
+        sqlString &= ", " & Str(Energy.NTEnergyUsed5)
         sqlString &= ", " & sqlText(Energy.NTFuelUsed5)
 
         sqlString &= ", " & BooleanToInt(Energy.NTPresent6)
         sqlString &= ", " & sqlText(Energy.NTDescription6)
-        sqlString &= ", " & Energy.NTEnergySaved6
+        sqlString &= ", " & Str(Energy.NTEnergySaved6)
         sqlString &= ", " & sqlText(Energy.NTFuelSaved6)
-        sqlString &= ", " & Energy.NTEnergyUsed6
+        sqlString &= ", " & Str(Energy.NTEnergyUsed6)
         sqlString &= ", " & sqlText(Energy.NTFuelUsed6)
 
         ' The twelve NTACR entries always follow NTACRNumber in twelve fixed positions, whatever
@@ -641,7 +641,7 @@ Partial Public Class SAP2009Calculations
 
         ' ZCpresent and ZCelectricity come here, well after ZCpass in the results section.
         sqlString &= ", " & BooleanToInt(Energy.ZCpresent)
-        sqlString &= ", " & Energy.ZCelectricity
+        sqlString &= ", " & Str(Energy.ZCelectricity)
 
         ' The IT block closes the list. ITRegion is written earlier among the location results,
         ' not here.
@@ -650,7 +650,7 @@ Partial Public Class SAP2009Calculations
         sqlString &= ", " & BooleanToInt(Energy.ITACHKnown)
         sqlString &= ", " & sqlText(Energy.ITWindowOpening1)
         sqlString &= ", " & sqlText(Energy.ITWindowOpening2)
-        sqlString &= ", " & Energy.ITACHValue
+        sqlString &= ", " & Str(Energy.ITACHValue)
         sqlString &= ", " & BooleanToInt(Energy.ITNightVentilation)
         sqlString &= ", " & sqlText(Energy.ITCurtains)
         sqlString &= ", " & Energy.ITPercentage

@@ -19,41 +19,41 @@ Partial Public Class SAP2009Calculations
 		'Field 0
 		SQL &= "PropertyCode = " & Calculations.PropertyCode
 		' Field 1		
-		SQL &= ", SAPValue = " & Calculations.SAPValue
+		SQL &= ", SAPValue = " & Str(Calculations.SAPValue)
 		' Field 2		
         SQL &= ", SAPRating = " & Calculations.SAPrating
 		' Field 3
 		SQL &= ", SAPBand = " & sqlText(Calculations.SAPBand)
 		' Field 4
-		SQL &= ", EIValue = " & Calculations.EIValue
+		SQL &= ", EIValue = " & Str(Calculations.EIValue)
 		' Field 5
 		SQL &= ", EIRating = " & Calculations.EIRating
 		' Field 6
 		SQL &= ", EIBand = " & sqlText(Calculations.EIBand)
 		' Field 7		
-		SQL &= ", DERValue = " & Calculations.DERValue
+		SQL &= ", DERValue = " & Str(Calculations.DERValue)
 		' Field 8		
-		SQL &= ", DERRating = " & Calculations.DERrating
+		SQL &= ", DERRating = " & Str(Calculations.DERrating)
 		' Field 9		
-		SQL &= ", FEERating = " & Calculations.FEErating
+		SQL &= ", FEERating = " & Str(Calculations.FEErating)
 		' Field 10
-		SQL &= ", EnergyCost = " & Calculations.EnergyCost
+		SQL &= ", EnergyCost = " & Str(Calculations.EnergyCost)
 		' Field 11
-		SQL &= ", PrimaryEnergy = " & Calculations.PrimaryEnergy
+		SQL &= ", PrimaryEnergy = " & Str(Calculations.PrimaryEnergy)
 		' Field 12
-		SQL &= ", PrimaryEnergyM2 = " & Calculations.PrimaryEnergyM2
+		SQL &= ", PrimaryEnergyM2 = " & Str(Calculations.PrimaryEnergyM2)
 		' Field 13
-		SQL &= ", CO2Emissions = " & Calculations.CO2Emissions
+		SQL &= ", CO2Emissions = " & Str(Calculations.CO2Emissions)
 		'Field 14 
 		SQL &= ", ElementalCompliance = " & BooleanToInt(Calculations.ElementalCompliance)
 		' Field 15
-		SQL &= ", ITRating = " & Calculations.ITRating
+		SQL &= ", ITRating = " & Str(Calculations.ITRating)
 		' Field 16
 		SQL &= ", ITBand = " & sqlText(Calculations.ITBand)
 		' Field 17
-		SQL &= ", Field4 = " & Calculations.dblField4
+		SQL &= ", Field4 = " & Str(Calculations.dblField4)
 		' Field 18
-		SQL &= ", Field5 = " & Calculations.dblField5
+		SQL &= ", Field5 = " & Str(Calculations.dblField5)
 		' Field 19
 		SQL &= ", Field6a = " & Calculations.intField6a
 		' Field 20
@@ -65,263 +65,263 @@ Partial Public Class SAP2009Calculations
 		' Field 23
 		SQL &= ", Field7c = " & Calculations.intField7c
 		' Field 24
-		SQL &= ", Field8a = " & Calculations.dblField8a
+		SQL &= ", Field8a = " & Str(Calculations.dblField8a)
 		' Field 25
-		SQL &= ", Field8 = " & Calculations.dblField8
+		SQL &= ", Field8 = " & Str(Calculations.dblField8)
 		' Field 26
 		SQL &= ", Field9 = " & Calculations.intField9
 		' Field 27
-		SQL &= ", Field10 = " & Calculations.dblField10
+		SQL &= ", Field10 = " & Str(Calculations.dblField10)
 		' Field 28
-		SQL &= ", Field11 = " & Calculations.dblField11
+		SQL &= ", Field11 = " & Str(Calculations.dblField11)
 		' Field 29
-		SQL &= ", Field12 = " & Calculations.dblField12
+		SQL &= ", Field12 = " & Str(Calculations.dblField12)
 		' Field 30
-		SQL &= ", Field13 = " & Calculations.dblField13
+		SQL &= ", Field13 = " & Str(Calculations.dblField13)
 		' Field 31
 		SQL &= ", Field14 = " & Calculations.intField14
 		' Field 32
-		SQL &= ", Field15 = " & Calculations.dblField15
+		SQL &= ", Field15 = " & Str(Calculations.dblField15)
 		' Field 33
-		SQL &= ", Field16 = " & (Calculations.dblField16)
+		SQL &= ", Field16 = " & Str(Calculations.dblField16)
 		' Field 34
-		SQL &= ", Field17 = " & Calculations.dblField17
+		SQL &= ", Field17 = " & Str(Calculations.dblField17)
 		' Field 35
-		SQL &= ", Field18 = " & Calculations.dblField18
+		SQL &= ", Field18 = " & Str(Calculations.dblField18)
 		' Field 36
-		SQL &= ", Field19 = " & Calculations.dblField19
+		SQL &= ", Field19 = " & Str(Calculations.dblField19)
 		' Field 37
-		SQL &= ", Field20 = " & Calculations.dblField20
+		SQL &= ", Field20 = " & Str(Calculations.dblField20)
 		' Field 38
-		SQL &= ", Field21 = " & Calculations.dblField21
+		SQL &= ", Field21 = " & Str(Calculations.dblField21)
 		' Field 39
-		SQL &= ", Field22 = " & Calculations.dblField22
+		SQL &= ", Field22 = " & Str(Calculations.dblField22)
 		' Field 40
-		SQL &= ", Field22a = " & Calculations.dblField22a
+		SQL &= ", Field22a = " & Str(Calculations.dblField22a)
 		'Field 41
-        SQL &= ", Field22b = " & Calculations.dblField22b
+        SQL &= ", Field22b = " & Str(Calculations.dblField22b)
 		' Field 42
-		SQL &= ", Field23a = " & Calculations.dblField23a
+		SQL &= ", Field23a = " & Str(Calculations.dblField23a)
 		' Field 43
-		SQL &= ", Field23b = " & Calculations.dblField23b
+		SQL &= ", Field23b = " & Str(Calculations.dblField23b)
 		' Field 44
-		SQL &= ", Field23c = " & Calculations.dblField23c
+		SQL &= ", Field23c = " & Str(Calculations.dblField23c)
 		' Field 45
-		SQL &= ", DesignHeatLoss = " & Calculations.dblDesignHeatLoss
+		SQL &= ", DesignHeatLoss = " & Str(Calculations.dblDesignHeatLoss)
 		' Field 46
-		SQL &= ", MaximumOutput = " & Calculations.dblMaximumOutput
+		SQL &= ", MaximumOutput = " & Str(Calculations.dblMaximumOutput)
 		' Field 47
-		SQL &= ", PSR = " & Calculations.dblPSR
+		SQL &= ", PSR = " & Str(Calculations.dblPSR)
 		' Field 48
-		SQL &= ", DwellingAFR = " & Calculations.dblDwellingAFR
+		SQL &= ", DwellingAFR = " & Str(Calculations.dblDwellingAFR)
 		' Field 49 
-		SQL &= ", Hhp = " & Calculations.dblHhp
+		SQL &= ", Hhp = " & Str(Calculations.dblHhp)
 		' Field 50
-		SQL &= ", Rhp = " & Calculations.dblRhp
+		SQL &= ", Rhp = " & Str(Calculations.dblRhp)
 		' Field 51
-		SQL &= ", Fmv = " & Calculations.dblFmv
+		SQL &= ", Fmv = " & Str(Calculations.dblFmv)
 		' Field 52
-		SQL &= ", Field24a = " & Calculations.dblField24a
+		SQL &= ", Field24a = " & Str(Calculations.dblField24a)
 		' Field 53
-		SQL &= ", Field24b = " & Calculations.dblField24b
+		SQL &= ", Field24b = " & Str(Calculations.dblField24b)
 		' Field 54
-		SQL &= ", Field24c = " & Calculations.dblField24c
+		SQL &= ", Field24c = " & Str(Calculations.dblField24c)
 		' Field 54A
-		SQL &= ", Field24d = " & Calculations.dblField24d
+		SQL &= ", Field24d = " & Str(Calculations.dblField24d)
 		' Field 55
-		SQL &= ", Field25 = " & Calculations.dblField25
+		SQL &= ", Field25 = " & Str(Calculations.dblField25)
 		' Field 56
-		SQL &= ", Field31 = " & Calculations.dblField31
+		SQL &= ", Field31 = " & Str(Calculations.dblField31)
 		' Field 57
-		SQL &= ", Field33 = " & Calculations.dblField33
+		SQL &= ", Field33 = " & Str(Calculations.dblField33)
 		' Field 58
-		SQL &= ", Field34 = " & Calculations.dblField34
+		SQL &= ", Field34 = " & Str(Calculations.dblField34)
 		' Field 59
-		SQL &= ", Field35 = " & Calculations.dblField35
+		SQL &= ", Field35 = " & Str(Calculations.dblField35)
 		' Field 60
-		SQL &= ", Field36 = " & Calculations.dblField36
+		SQL &= ", Field36 = " & Str(Calculations.dblField36)
 		' Field 61
-		SQL &= ", Field37 = " & Calculations.dblField37
+		SQL &= ", Field37 = " & Str(Calculations.dblField37)
 		' Field62
-		SQL &= ", Field39 = " & Calculations.dblField39
+		SQL &= ", Field39 = " & Str(Calculations.dblField39)
 		' Field 63
-		SQL &= ", Field40 = " & Calculations.dblField40
+		SQL &= ", Field40 = " & Str(Calculations.dblField40)
 		' Field 64
 		SQL &= ", Field41 = " & Calculations.intField41
 		' Field 65
-		SQL &= ", Field42 = " & Calculations.dblField42
+		SQL &= ", Field42 = " & Str(Calculations.dblField42)
 		' Field 66
-		SQL &= ", Field43 = " & Calculations.dblField43
+		SQL &= ", Field43 = " & Str(Calculations.dblField43)
 		' Field 67
-		SQL &= ", Field44 = " & Calculations.dblField44
+		SQL &= ", Field44 = " & Str(Calculations.dblField44)
 		' Field 68
-		SQL &= ", Field45 = " & Calculations.dblField45
+		SQL &= ", Field45 = " & Str(Calculations.dblField45)
 		' Field69
-		SQL &= ", Field47 = " & Calculations.dblField47
+		SQL &= ", Field47 = " & Str(Calculations.dblField47)
 		' Field 70
-		SQL &= ", Field48 = " & Calculations.dblField48
+		SQL &= ", Field48 = " & Str(Calculations.dblField48)
 		' Field 71
-		SQL &= ", Field49 = " & Calculations.dblField49
+		SQL &= ", Field49 = " & Str(Calculations.dblField49)
 		' Field 72
-		SQL &= ", Field50 = " & Calculations.dblField50
+		SQL &= ", Field50 = " & Str(Calculations.dblField50)
 		' Field 73
-		SQL &= ", Field51 = " & Calculations.dblField51
+		SQL &= ", Field51 = " & Str(Calculations.dblField51)
 		' Field 74
-		SQL &= ", Field52 = " & Calculations.dblField52
+		SQL &= ", Field52 = " & Str(Calculations.dblField52)
 		' Field 75
-		SQL &= ", Field53 = " & Calculations.dblField53
+		SQL &= ", Field53 = " & Str(Calculations.dblField53)
 		' Field 76
-		SQL &= ", Field54 = " & Calculations.dblField54
+		SQL &= ", Field54 = " & Str(Calculations.dblField54)
 		' Field 77
-		SQL &= ", Field55 = " & Calculations.dblField55
+		SQL &= ", Field55 = " & Str(Calculations.dblField55)
 		' Field 78
-		SQL &= ", Field58 = " & Calculations.dblField58
+		SQL &= ", Field58 = " & Str(Calculations.dblField58)
 		' Field 79
-		SQL &= ", Field58Summer = " & Calculations.dblField58Summer
+		SQL &= ", Field58Summer = " & Str(Calculations.dblField58Summer)
 		' Field 80
-		SQL &= ", Field64 = " & Calculations.dblField64
+		SQL &= ", Field64 = " & Str(Calculations.dblField64)
 		' Field 80a
-		SQL &= ", Field64Winter = " & Calculations.dblField64Winter
+		SQL &= ", Field64Winter = " & Str(Calculations.dblField64Winter)
 		'field 80b
-		SQL &= ", Field64Summer = " & Calculations.dblField64Summer
+		SQL &= ", Field64Summer = " & Str(Calculations.dblField64Summer)
 		' Field 81
-		SQL &= ", LightingEnergy = " & Calculations.dblLightingEnergy
+		SQL &= ", LightingEnergy = " & Str(Calculations.dblLightingEnergy)
 		' Field 82
-		SQL &= ", G1a = " & Calculations.dblG1a
+		SQL &= ", G1a = " & Str(Calculations.dblG1a)
 		' Field 83
-		SQL &= ", G2a = " & Calculations.dblG2a
+		SQL &= ", G2a = " & Str(Calculations.dblG2a)
 		' Field 84
-		SQL &= ", G3a = " & Calculations.dblG3a
+		SQL &= ", G3a = " & Str(Calculations.dblG3a)
 		' Field 85
-		SQL &= ", G4a = " & Calculations.dblG4a
+		SQL &= ", G4a = " & Str(Calculations.dblG4a)
 		' Field 86
-		SQL &= ", G5a = " & Calculations.dblG5a
+		SQL &= ", G5a = " & Str(Calculations.dblG5a)
 		' Field 87
-		SQL &= ", G6a = " & Calculations.dblG6a
+		SQL &= ", G6a = " & Str(Calculations.dblG6a)
 		' Field 88
-		SQL &= ", G7a = " & Calculations.dblG7a
+		SQL &= ", G7a = " & Str(Calculations.dblG7a)
 		' Field 89
-		SQL &= ", G8a = " & Calculations.dblG8a
+		SQL &= ", G8a = " & Str(Calculations.dblG8a)
 		' Field 90
-		SQL &= ", G9a = " & Calculations.dblG9a
+		SQL &= ", G9a = " & Str(Calculations.dblG9a)
 		' Field 91
-		SQL &= ", G10a = " & Calculations.dblG10a
+		SQL &= ", G10a = " & Str(Calculations.dblG10a)
 		' Field 92
-		SQL &= ", G11a = " & Calculations.dblG11a
+		SQL &= ", G11a = " & Str(Calculations.dblG11a)
 		' Field 93
-		SQL &= ", G12a = " & Calculations.dblG12a
+		SQL &= ", G12a = " & Str(Calculations.dblG12a)
 		' Field 94
-		SQL &= ", G13a = " & Calculations.dblG13a
+		SQL &= ", G13a = " & Str(Calculations.dblG13a)
 		' Field 95
-		SQL &= ", G1b = " & Calculations.dblG1b
+		SQL &= ", G1b = " & Str(Calculations.dblG1b)
 		' Field 96
-		SQL &= ", G2b = " & Calculations.dblG2b
+		SQL &= ", G2b = " & Str(Calculations.dblG2b)
 		' Field 97
-		SQL &= ", G3b = " & Calculations.dblG3b
+		SQL &= ", G3b = " & Str(Calculations.dblG3b)
 		' Field 98
-		SQL &= ", G4b = " & Calculations.dblG4b
+		SQL &= ", G4b = " & Str(Calculations.dblG4b)
 		' Field 99
-		SQL &= ", G5b = " & Calculations.dblG5b
+		SQL &= ", G5b = " & Str(Calculations.dblG5b)
 		' Field 100
-		SQL &= ", G6b = " & Calculations.dblG6b
+		SQL &= ", G6b = " & Str(Calculations.dblG6b)
 		' Field 101
-		SQL &= ", G7b = " & Calculations.dblG7b
+		SQL &= ", G7b = " & Str(Calculations.dblG7b)
 		' Field 102
-		SQL &= ", G8b = " & Calculations.dblG8b
+		SQL &= ", G8b = " & Str(Calculations.dblG8b)
 		' Field 103
-		SQL &= ", G9b = " & Calculations.dblG9b
+		SQL &= ", G9b = " & Str(Calculations.dblG9b)
 		' Field 104
-		SQL &= ", G10b = " & Calculations.dblG10b
+		SQL &= ", G10b = " & Str(Calculations.dblG10b)
 		' Field 105
-		SQL &= ", G11b = " & Calculations.dblG11b
+		SQL &= ", G11b = " & Str(Calculations.dblG11b)
 		' Field 106 
-		SQL &= ", G12b = " & Calculations.dblG12b
+		SQL &= ", G12b = " & Str(Calculations.dblG12b)
 		' Field 107
-		SQL &= ", G13b = " & Calculations.dblG13b
+		SQL &= ", G13b = " & Str(Calculations.dblG13b)
 		' Field 108
-		SQL &= ", H1 = " & Calculations.dblH1
+		SQL &= ", H1 = " & Str(Calculations.dblH1)
 		' Field 109
-		SQL &= ", H2 = " & Calculations.dblH2
+		SQL &= ", H2 = " & Str(Calculations.dblH2)
 		' Field 110
-		SQL &= ", H3 = " & Calculations.dblH3
+		SQL &= ", H3 = " & Str(Calculations.dblH3)
 		' Field 111
-		SQL &= ", H4 = " & Calculations.dblH4
+		SQL &= ", H4 = " & Str(Calculations.dblH4)
 		' Field 112
-		SQL &= ", H5 = " & Calculations.dblH5
+		SQL &= ", H5 = " & Str(Calculations.dblH5)
 		' Field 113
-		SQL &= ", H6 = " & Calculations.dblH6
+		SQL &= ", H6 = " & Str(Calculations.dblH6)
 		' Field 114
-		SQL &= ", H7 = " & Calculations.dblH7
+		SQL &= ", H7 = " & Str(Calculations.dblH7)
 		' Field 115
-		SQL &= ", H8 = " & Calculations.dblH8
+		SQL &= ", H8 = " & Str(Calculations.dblH8)
 		' Field 116
-		SQL &= ", H9 = " & Calculations.dblH9
+		SQL &= ", H9 = " & Str(Calculations.dblH9)
 		' Field 117
-		SQL &= ", H10 = " & Calculations.dblH10
+		SQL &= ", H10 = " & Str(Calculations.dblH10)
 		' Field 118
-		SQL &= ", H11 = " & Calculations.dblH11
+		SQL &= ", H11 = " & Str(Calculations.dblH11)
 		' Field 119
-		SQL &= ", H12 = " & Calculations.dblH12
+		SQL &= ", H12 = " & Str(Calculations.dblH12)
 		' Field 120
-		SQL &= ", H13 = " & Calculations.dblH13
+		SQL &= ", H13 = " & Str(Calculations.dblH13)
 		' Field 121
-		SQL &= ", H14 = " & Calculations.dblH14
+		SQL &= ", H14 = " & Str(Calculations.dblH14)
 		' Field 122
-		SQL &= ", H15 = " & Calculations.dblH15
+		SQL &= ", H15 = " & Str(Calculations.dblH15)
 		' Field 123
-		SQL &= ", H16 = " & Calculations.dblH16
+		SQL &= ", H16 = " & Str(Calculations.dblH16)
 		' Field 124
-		SQL &= ", H17 = " & Calculations.dblH17
+		SQL &= ", H17 = " & Str(Calculations.dblH17)
 		' Field 125
-		SQL &= ", LightingEB = " & Calculations.dblLightingEB
+		SQL &= ", LightingEB = " & Str(Calculations.dblLightingEB)
 		' Field 126
-		SQL &= ", LightingC1 = " & Calculations.dblLightingC1
+		SQL &= ", LightingC1 = " & Str(Calculations.dblLightingC1)
 		' Field 127
-		SQL &= ", LightingC2 = " & Calculations.dblLightingC2
+		SQL &= ", LightingC2 = " & Str(Calculations.dblLightingC2)
 		' Field 128
-		SQL &= ", LightingGL = " & Calculations.dblLightingGL
+		SQL &= ", LightingGL = " & Str(Calculations.dblLightingGL)
 		' Field 129
-		SQL &= ", LightingEL = " & Calculations.dblLightingEL
+		SQL &= ", LightingEL = " & Str(Calculations.dblLightingEL)
 		' Field 130
-		SQL &= ", Field85 = " & Calculations.dblField85
+		SQL &= ", Field85 = " & Str(Calculations.dblField85)
 		' Field 131
-		SQL &= ", Field91 = " & Calculations.dblField91
+		SQL &= ", Field91 = " & Str(Calculations.dblField91)
 		' Field 132
-		SQL &= ", Field98 = " & Calculations.dblField98
+		SQL &= ", Field98 = " & Str(Calculations.dblField98)
 		' Field 133
-		SQL &= ", Field99 = " & Calculations.dblField99
+		SQL &= ", Field99 = " & Str(Calculations.dblField99)
 		' Field 134
-		SQL &= ", ECaseEWater = " & Calculations.dblECaseEWater
+		SQL &= ", ECaseEWater = " & Str(Calculations.dblECaseEWater)
 		' Field 135
-		SQL &= ", Field104 = " & Calculations.dblField104
+		SQL &= ", Field104 = " & Str(Calculations.dblField104)
 		' Field 136
-		SQL &= ", Field105 = " & Calculations.dblField105
+		SQL &= ", Field105 = " & Str(Calculations.dblField105)
 		' Field 137
-		SQL &= ", Field106 = " & Calculations.dblField106
+		SQL &= ", Field106 = " & Str(Calculations.dblField106)
 		' Field 138		
-		SQL &= ", Field107 = " & Calculations.dblField107
+		SQL &= ", Field107 = " & Str(Calculations.dblField107)
 		' Field 139
-		SQL &= ", Field108 = " & Calculations.dblField108
+		SQL &= ", Field108 = " & Str(Calculations.dblField108)
 		' Field 140
-		SQL &= ", Field109 = " & Calculations.dblField109
+		SQL &= ", Field109 = " & Str(Calculations.dblField109)
 		' Field 141
-		SQL &= ", FuelFactor = " & Calculations.FuelFactor
+		SQL &= ", FuelFactor = " & Str(Calculations.FuelFactor)
 		' Field 142
-		SQL &= ", EmissionsHeating = " & Calculations.EmissionsHeating
+		SQL &= ", EmissionsHeating = " & Str(Calculations.EmissionsHeating)
 		' Field 143
-		SQL &= ", EmissionsLighting = " & Calculations.EmissionsLighting
+		SQL &= ", EmissionsLighting = " & Str(Calculations.EmissionsLighting)
 		' Field 144 
-        SQL &= ", EmissionsCooling = " & Calculations.dblEmissionsCooling
+        SQL &= ", EmissionsCooling = " & Str(Calculations.dblEmissionsCooling)
 		' Field 145
-        SQL &= ", PrimaryEnergyCooling = " & Calculations.dblPrimaryEnergyCooling
+        SQL &= ", PrimaryEnergyCooling = " & Str(Calculations.dblPrimaryEnergyCooling)
 		' Field 146
-        SQL &= ", EmissionsElectricity = " & Calculations.dblEmissionsElectricity
+        SQL &= ", EmissionsElectricity = " & Str(Calculations.dblEmissionsElectricity)
 		' Field 147
-        SQL &= ", PrimaryEnergyElectricity = " & Calculations.dblPrimaryEnergyElectricity
+        SQL &= ", PrimaryEnergyElectricity = " & Str(Calculations.dblPrimaryEnergyElectricity)
         ' Field 148
-		SQL &= ", TERValue = " & Calculations.TERValue
+		SQL &= ", TERValue = " & Str(Calculations.TERValue)
         ' Field 149
-        SQL &= ", TERRating = " & Calculations.TERRating
+        SQL &= ", TERRating = " & Str(Calculations.TERRating)
 
         ' The Field numbers in the comments above count positions in this list, not the digits in
         ' the column names. For example, Field 17 is the column Field4. Entries inserted later

@@ -13,162 +13,162 @@ Partial Public Class SAP2009Calculations
         ' first append yields just the property code with no leading comma.
         Dim strReturn As String = Nothing
         strReturn &= Calculations.PropertyCode
-        strReturn &= ", " & Calculations.SAPValue
+        strReturn &= ", " & Str(Calculations.SAPValue)
         strReturn &= ", " & Calculations.SAPrating
-        ' Text values such as bands go through sqlText, while numeric values are appended as they
-        ' are. A new text field needs the same wrapping to match the other text fields.
+        ' Text values such as bands go through sqlText, fractional numbers through Str, and whole
+        ' numbers are appended as they are. A new field needs the wrapping of its kind.
         strReturn &= ", " & sqlText(Calculations.SAPBand)
-        strReturn &= ", " & Calculations.EIValue
+        strReturn &= ", " & Str(Calculations.EIValue)
         strReturn &= ", " & Calculations.EIRating
         strReturn &= ", " & sqlText(Calculations.EIBand)
-        strReturn &= ", " & Calculations.DERValue
-        strReturn &= ", " & Calculations.DERrating
-        strReturn &= ", " & Calculations.FEErating
-        strReturn &= ", " & Calculations.EnergyCost
-        strReturn &= ", " & Calculations.PrimaryEnergy
-        strReturn &= ", " & Calculations.PrimaryEnergyM2
-        strReturn &= ", " & Calculations.CO2Emissions
+        strReturn &= ", " & Str(Calculations.DERValue)
+        strReturn &= ", " & Str(Calculations.DERrating)
+        strReturn &= ", " & Str(Calculations.FEErating)
+        strReturn &= ", " & Str(Calculations.EnergyCost)
+        strReturn &= ", " & Str(Calculations.PrimaryEnergy)
+        strReturn &= ", " & Str(Calculations.PrimaryEnergyM2)
+        strReturn &= ", " & Str(Calculations.CO2Emissions)
         ' The Boolean is stored as a number via BooleanToInt rather than appended directly, which
         ' would give the words True or False.
         strReturn &= ", " & BooleanToInt(Calculations.ElementalCompliance)
-        strReturn &= ", " & Calculations.ITRating
+        strReturn &= ", " & Str(Calculations.ITRating)
         strReturn &= ", " & sqlText(Calculations.ITBand)
-        strReturn &= ", " & Calculations.dblField4
-        strReturn &= ", " & Calculations.dblField5
+        strReturn &= ", " & Str(Calculations.dblField4)
+        strReturn &= ", " & Str(Calculations.dblField5)
         strReturn &= ", " & Calculations.intField6a
         strReturn &= ", " & Calculations.intField6b
         strReturn &= ", " & Calculations.intField7a
         strReturn &= ", " & Calculations.intField7b
         strReturn &= ", " & Calculations.intField7c
-        strReturn &= ", " & Calculations.dblField8a
-        strReturn &= ", " & Calculations.dblField8
+        strReturn &= ", " & Str(Calculations.dblField8a)
+        strReturn &= ", " & Str(Calculations.dblField8)
         strReturn &= ", " & Calculations.intField9
-        strReturn &= ", " & Calculations.dblField10
-        strReturn &= ", " & Calculations.dblField11
-        strReturn &= ", " & Calculations.dblField12
-        strReturn &= ", " & Calculations.dblField13
+        strReturn &= ", " & Str(Calculations.dblField10)
+        strReturn &= ", " & Str(Calculations.dblField11)
+        strReturn &= ", " & Str(Calculations.dblField12)
+        strReturn &= ", " & Str(Calculations.dblField13)
         strReturn &= ", " & Calculations.intField14
-        strReturn &= ", " & Calculations.dblField15
-        strReturn &= ", " & Calculations.dblField16
-        strReturn &= ", " & Calculations.dblField17
-        strReturn &= ", " & Calculations.dblField18
-        strReturn &= ", " & Calculations.dblField19
-        strReturn &= ", " & Calculations.dblField20
-        strReturn &= ", " & Calculations.dblField21
-        strReturn &= ", " & Calculations.dblField22
-        strReturn &= ", " & Calculations.dblField22a
-        strReturn &= ", " & Calculations.dblField22b
-        strReturn &= ", " & Calculations.dblField23a
-        strReturn &= ", " & Calculations.dblField23b
-        strReturn &= ", " & Calculations.dblField23c
-        strReturn &= ", " & Calculations.dblDesignHeatLoss
-        strReturn &= ", " & Calculations.dblMaximumOutput
-        strReturn &= ", " & Calculations.dblPSR
-        strReturn &= ", " & Calculations.dblDwellingAFR
-        strReturn &= ", " & Calculations.dblHhp
-        strReturn &= ", " & Calculations.dblRhp
-        strReturn &= ", " & Calculations.dblFmv
-        strReturn &= ", " & Calculations.dblField24a
-        strReturn &= ", " & Calculations.dblField24b
-        strReturn &= ", " & Calculations.dblField24c
-        strReturn &= ", " & Calculations.dblField24d
-        strReturn &= ", " & Calculations.dblField25
-        strReturn &= ", " & Calculations.dblField31
-        strReturn &= ", " & Calculations.dblField33
-        strReturn &= ", " & Calculations.dblField34
-        strReturn &= ", " & Calculations.dblField35
-        strReturn &= ", " & Calculations.dblField36
-        strReturn &= ", " & Calculations.dblField37
-        strReturn &= ", " & Calculations.dblField39
-        strReturn &= ", " & Calculations.dblField40
+        strReturn &= ", " & Str(Calculations.dblField15)
+        strReturn &= ", " & Str(Calculations.dblField16)
+        strReturn &= ", " & Str(Calculations.dblField17)
+        strReturn &= ", " & Str(Calculations.dblField18)
+        strReturn &= ", " & Str(Calculations.dblField19)
+        strReturn &= ", " & Str(Calculations.dblField20)
+        strReturn &= ", " & Str(Calculations.dblField21)
+        strReturn &= ", " & Str(Calculations.dblField22)
+        strReturn &= ", " & Str(Calculations.dblField22a)
+        strReturn &= ", " & Str(Calculations.dblField22b)
+        strReturn &= ", " & Str(Calculations.dblField23a)
+        strReturn &= ", " & Str(Calculations.dblField23b)
+        strReturn &= ", " & Str(Calculations.dblField23c)
+        strReturn &= ", " & Str(Calculations.dblDesignHeatLoss)
+        strReturn &= ", " & Str(Calculations.dblMaximumOutput)
+        strReturn &= ", " & Str(Calculations.dblPSR)
+        strReturn &= ", " & Str(Calculations.dblDwellingAFR)
+        strReturn &= ", " & Str(Calculations.dblHhp)
+        strReturn &= ", " & Str(Calculations.dblRhp)
+        strReturn &= ", " & Str(Calculations.dblFmv)
+        strReturn &= ", " & Str(Calculations.dblField24a)
+        strReturn &= ", " & Str(Calculations.dblField24b)
+        strReturn &= ", " & Str(Calculations.dblField24c)
+        strReturn &= ", " & Str(Calculations.dblField24d)
+        strReturn &= ", " & Str(Calculations.dblField25)
+        strReturn &= ", " & Str(Calculations.dblField31)
+        strReturn &= ", " & Str(Calculations.dblField33)
+        strReturn &= ", " & Str(Calculations.dblField34)
+        strReturn &= ", " & Str(Calculations.dblField35)
+        strReturn &= ", " & Str(Calculations.dblField36)
+        strReturn &= ", " & Str(Calculations.dblField37)
+        strReturn &= ", " & Str(Calculations.dblField39)
+        strReturn &= ", " & Str(Calculations.dblField40)
         strReturn &= ", " & Calculations.intField41
-        strReturn &= ", " & Calculations.dblField42
-        strReturn &= ", " & Calculations.dblField43
-        strReturn &= ", " & Calculations.dblField44
-        strReturn &= ", " & Calculations.dblField45
-        strReturn &= ", " & Calculations.dblField47
-        strReturn &= ", " & Calculations.dblField48
-        strReturn &= ", " & Calculations.dblField49
-        strReturn &= ", " & Calculations.dblField50
-        strReturn &= ", " & Calculations.dblField51
-        strReturn &= ", " & Calculations.dblField52
-        strReturn &= ", " & Calculations.dblField53
-        strReturn &= ", " & Calculations.dblField54
-        strReturn &= ", " & Calculations.dblField55
-        strReturn &= ", " & Calculations.dblField58
-        strReturn &= ", " & Calculations.dblField58Summer
-        strReturn &= ", " & Calculations.dblField64
-        strReturn &= ", " & Calculations.dblField64Winter
-        strReturn &= ", " & Calculations.dblField64Summer
-        strReturn &= ", " & Calculations.dblLightingEnergy
-        strReturn &= ", " & Calculations.dblG1a
-        strReturn &= ", " & Calculations.dblG2a
-        strReturn &= ", " & Calculations.dblG3a
-        strReturn &= ", " & Calculations.dblG4a
-        strReturn &= ", " & Calculations.dblG5a
-        strReturn &= ", " & Calculations.dblG6a
-        strReturn &= ", " & Calculations.dblG7a
-        strReturn &= ", " & Calculations.dblG8a
-        strReturn &= ", " & Calculations.dblG9a
-        strReturn &= ", " & Calculations.dblG10a
-        strReturn &= ", " & Calculations.dblG11a
-        strReturn &= ", " & Calculations.dblG12a
-        strReturn &= ", " & Calculations.dblG13a
-        strReturn &= ", " & Calculations.dblG1b
-        strReturn &= ", " & Calculations.dblG2b
-        strReturn &= ", " & Calculations.dblG3b
-        strReturn &= ", " & Calculations.dblG4b
-        strReturn &= ", " & Calculations.dblG5b
-        strReturn &= ", " & Calculations.dblG6b
-        strReturn &= ", " & Calculations.dblG7b
-        strReturn &= ", " & Calculations.dblG8b
-        strReturn &= ", " & Calculations.dblG9b
-        strReturn &= ", " & Calculations.dblG10b
-        strReturn &= ", " & Calculations.dblG11b
-        strReturn &= ", " & Calculations.dblG12b
-        strReturn &= ", " & Calculations.dblG13b
-        strReturn &= ", " & Calculations.dblH1
-        strReturn &= ", " & Calculations.dblH2
-        strReturn &= ", " & Calculations.dblH3
-        strReturn &= ", " & Calculations.dblH4
-        strReturn &= ", " & Calculations.dblH5
-        strReturn &= ", " & Calculations.dblH6
-        strReturn &= ", " & Calculations.dblH7
-        strReturn &= ", " & Calculations.dblH8
-        strReturn &= ", " & Calculations.dblH9
-        strReturn &= ", " & Calculations.dblH10
-        strReturn &= ", " & Calculations.dblH11
-        strReturn &= ", " & Calculations.dblH12
-        strReturn &= ", " & Calculations.dblH13
-        strReturn &= ", " & Calculations.dblH14
-        strReturn &= ", " & Calculations.dblH15
-        strReturn &= ", " & Calculations.dblH16
-        strReturn &= ", " & Calculations.dblH17
-        strReturn &= ", " & Calculations.dblLightingEB
-        strReturn &= ", " & Calculations.dblLightingC1
-        strReturn &= ", " & Calculations.dblLightingC2
-        strReturn &= ", " & Calculations.dblLightingGL
-        strReturn &= ", " & Calculations.dblLightingEL
-        strReturn &= ", " & Calculations.dblField85
-        strReturn &= ", " & Calculations.dblField91
-        strReturn &= ", " & Calculations.dblField98
-        strReturn &= ", " & Calculations.dblField99
-        strReturn &= ", " & Calculations.dblECaseEWater
-        strReturn &= ", " & Calculations.dblField104
-        strReturn &= ", " & Calculations.dblField105
-        strReturn &= ", " & Calculations.dblField106
-        strReturn &= ", " & Calculations.dblField107
-        strReturn &= ", " & Calculations.dblField108
-        strReturn &= ", " & Calculations.dblField109
-        strReturn &= ", " & Calculations.FuelFactor
-        strReturn &= ", " & Calculations.EmissionsHeating
-        strReturn &= ", " & Calculations.EmissionsLighting
-        strReturn &= ", " & Calculations.dblEmissionsCooling
-        strReturn &= ", " & Calculations.dblPrimaryEnergyCooling
-        strReturn &= ", " & Calculations.dblEmissionsElectricity
-        strReturn &= ", " & Calculations.dblPrimaryEnergyElectricity
-        strReturn &= ", " & Calculations.TERValue
-        strReturn &= ", " & Calculations.TERRating
+        strReturn &= ", " & Str(Calculations.dblField42)
+        strReturn &= ", " & Str(Calculations.dblField43)
+        strReturn &= ", " & Str(Calculations.dblField44)
+        strReturn &= ", " & Str(Calculations.dblField45)
+        strReturn &= ", " & Str(Calculations.dblField47)
+        strReturn &= ", " & Str(Calculations.dblField48)
+        strReturn &= ", " & Str(Calculations.dblField49)
+        strReturn &= ", " & Str(Calculations.dblField50)
+        strReturn &= ", " & Str(Calculations.dblField51)
+        strReturn &= ", " & Str(Calculations.dblField52)
+        strReturn &= ", " & Str(Calculations.dblField53)
+        strReturn &= ", " & Str(Calculations.dblField54)
+        strReturn &= ", " & Str(Calculations.dblField55)
+        strReturn &= ", " & Str(Calculations.dblField58)
+        strReturn &= ", " & Str(Calculations.dblField58Summer)
+        strReturn &= ", " & Str(Calculations.dblField64)
+        strReturn &= ", " & Str(Calculations.dblField64Winter)
+        strReturn &= ", " & Str(Calculations.dblField64Summer)
+        strReturn &= ", " & Str(Calculations.dblLightingEnergy)
+        strReturn &= ", " & Str(Calculations.dblG1a)
+        strReturn &= ", " & Str(Calculations.dblG2a)
+        strReturn &= ", " & Str(Calculations.dblG3a)
+        strReturn &= ", " & Str(Calculations.dblG4a)
+        strReturn &= ", " & Str(Calculations.dblG5a)
+        strReturn &= ", " & Str(Calculations.dblG6a)
+        strReturn &= ", " & Str(Calculations.dblG7a)
+        strReturn &= ", " & Str(Calculations.dblG8a)
+        strReturn &= ", " & Str(Calculations.dblG9a)
+        strReturn &= ", " & Str(Calculations.dblG10a)
+        strReturn &= ", " & Str(Calculations.dblG11a)
+        strReturn &= ", " & Str(Calculations.dblG12a)
+        strReturn &= ", " & Str(Calculations.dblG13a)
+        strReturn &= ", " & Str(Calculations.dblG1b)
+        strReturn &= ", " & Str(Calculations.dblG2b)
+        strReturn &= ", " & Str(Calculations.dblG3b)
+        strReturn &= ", " & Str(Calculations.dblG4b)
+        strReturn &= ", " & Str(Calculations.dblG5b)
+        strReturn &= ", " & Str(Calculations.dblG6b)
+        strReturn &= ", " & Str(Calculations.dblG7b)
+        strReturn &= ", " & Str(Calculations.dblG8b)
+        strReturn &= ", " & Str(Calculations.dblG9b)
+        strReturn &= ", " & Str(Calculations.dblG10b)
+        strReturn &= ", " & Str(Calculations.dblG11b)
+        strReturn &= ", " & Str(Calculations.dblG12b)
+        strReturn &= ", " & Str(Calculations.dblG13b)
+        strReturn &= ", " & Str(Calculations.dblH1)
+        strReturn &= ", " & Str(Calculations.dblH2)
+        strReturn &= ", " & Str(Calculations.dblH3)
+        strReturn &= ", " & Str(Calculations.dblH4)
+        strReturn &= ", " & Str(Calculations.dblH5)
+        strReturn &= ", " & Str(Calculations.dblH6)
+        strReturn &= ", " & Str(Calculations.dblH7)
+        strReturn &= ", " & Str(Calculations.dblH8)
+        strReturn &= ", " & Str(Calculations.dblH9)
+        strReturn &= ", " & Str(Calculations.dblH10)
+        strReturn &= ", " & Str(Calculations.dblH11)
+        strReturn &= ", " & Str(Calculations.dblH12)
+        strReturn &= ", " & Str(Calculations.dblH13)
+        strReturn &= ", " & Str(Calculations.dblH14)
+        strReturn &= ", " & Str(Calculations.dblH15)
+        strReturn &= ", " & Str(Calculations.dblH16)
+        strReturn &= ", " & Str(Calculations.dblH17)
+        strReturn &= ", " & Str(Calculations.dblLightingEB)
+        strReturn &= ", " & Str(Calculations.dblLightingC1)
+        strReturn &= ", " & Str(Calculations.dblLightingC2)
+        strReturn &= ", " & Str(Calculations.dblLightingGL)
+        strReturn &= ", " & Str(Calculations.dblLightingEL)
+        strReturn &= ", " & Str(Calculations.dblField85)
+        strReturn &= ", " & Str(Calculations.dblField91)
+        strReturn &= ", " & Str(Calculations.dblField98)
+        strReturn &= ", " & Str(Calculations.dblField99)
+        strReturn &= ", " & Str(Calculations.dblECaseEWater)
+        strReturn &= ", " & Str(Calculations.dblField104)
+        strReturn &= ", " & Str(Calculations.dblField105)
+        strReturn &= ", " & Str(Calculations.dblField106)
+        strReturn &= ", " & Str(Calculations.dblField107)
+        strReturn &= ", " & Str(Calculations.dblField108)
+        strReturn &= ", " & Str(Calculations.dblField109)
+        strReturn &= ", " & Str(Calculations.FuelFactor)
+        strReturn &= ", " & Str(Calculations.EmissionsHeating)
+        strReturn &= ", " & Str(Calculations.EmissionsLighting)
+        strReturn &= ", " & Str(Calculations.dblEmissionsCooling)
+        strReturn &= ", " & Str(Calculations.dblPrimaryEnergyCooling)
+        strReturn &= ", " & Str(Calculations.dblEmissionsElectricity)
+        strReturn &= ", " & Str(Calculations.dblPrimaryEnergyElectricity)
+        strReturn &= ", " & Str(Calculations.TERValue)
+        strReturn &= ", " & Str(Calculations.TERRating)
         Return strReturn
     End Function
 
@@ -181,9 +181,9 @@ Partial Public Class SAP2009Calculations
         Dim strReturn As String = Nothing
         strReturn &= "PropertyCode = " & Calculations.PropertyCode
         strReturn &= ", FloorName = " & sqlText(Calculations.aFieldFloorName(intIndex))
-        strReturn &= ", Field1 = " & Calculations.aField1(intIndex)
-        strReturn &= ", Field2 = " & Calculations.aField2(intIndex)
-        strReturn &= ", Field3 = " & Calculations.aField3(intIndex)
+        strReturn &= ", Field1 = " & Str(Calculations.aField1(intIndex))
+        strReturn &= ", Field2 = " & Str(Calculations.aField2(intIndex))
+        strReturn &= ", Field3 = " & Str(Calculations.aField3(intIndex))
         Return strReturn
     End Function
     ''' <summary>
@@ -208,9 +208,9 @@ Partial Public Class SAP2009Calculations
         Dim strReturn As String = Nothing
         strReturn &= Calculations.PropertyCode
         strReturn &= ", " & sqlText(Calculations.aFieldFloorName(intIndex))
-        strReturn &= ", " & Calculations.aField1(intIndex)
-        strReturn &= ", " & Calculations.aField2(intIndex)
-        strReturn &= ", " & Calculations.aField3(intIndex)
+        strReturn &= ", " & Str(Calculations.aField1(intIndex))
+        strReturn &= ", " & Str(Calculations.aField2(intIndex))
+        strReturn &= ", " & Str(Calculations.aField3(intIndex))
         Return strReturn
     End Function
 
@@ -223,13 +223,13 @@ Partial Public Class SAP2009Calculations
         strReturn &= "PropertyCode = " & Calculations.PropertyCode
         strReturn &= ", SAPFieldNumber = " & sqlText(Calculations.aField26SAPFieldNumber(intIndex))
         strReturn &= ", ElementName = " & sqlText(Calculations.aField26ElementName(intIndex))
-        strReturn &= ", AreaGross = " & Calculations.aField26AreaGross(intIndex)
-        strReturn &= ", AreaOpenings = " & Calculations.aField26AreaOpenings(intIndex)
-        strReturn &= ", AreaNet = " & Calculations.aField26AreaNet(intIndex)
-        strReturn &= ", UValue = " & Calculations.aField26UValue(intIndex)
-        strReturn &= ", AU = " & Calculations.aField26AU(intIndex)
-        strReturn &= ", KValue = " & Calculations.aField26KValue(intIndex)
-        strReturn &= ", AK = " & Calculations.aField26AK(intIndex)
+        strReturn &= ", AreaGross = " & Str(Calculations.aField26AreaGross(intIndex))
+        strReturn &= ", AreaOpenings = " & Str(Calculations.aField26AreaOpenings(intIndex))
+        strReturn &= ", AreaNet = " & Str(Calculations.aField26AreaNet(intIndex))
+        strReturn &= ", UValue = " & Str(Calculations.aField26UValue(intIndex))
+        strReturn &= ", AU = " & Str(Calculations.aField26AU(intIndex))
+        strReturn &= ", KValue = " & Str(Calculations.aField26KValue(intIndex))
+        strReturn &= ", AK = " & Str(Calculations.aField26AK(intIndex))
         Return strReturn
     End Function
     ''' <summary>
@@ -261,13 +261,13 @@ Partial Public Class SAP2009Calculations
         strReturn &= Calculations.PropertyCode
         strReturn &= ", " & sqlText(Calculations.aField26SAPFieldNumber(intIndex))
         strReturn &= ", " & sqlText(Calculations.aField26ElementName(intIndex))
-        strReturn &= ", " & Calculations.aField26AreaGross(intIndex)
-        strReturn &= ", " & Calculations.aField26AreaOpenings(intIndex)
-        strReturn &= ", " & Calculations.aField26AreaNet(intIndex)
-        strReturn &= ", " & Calculations.aField26UValue(intIndex)
-        strReturn &= ", " & Calculations.aField26AU(intIndex)
-        strReturn &= ", " & Calculations.aField26KValue(intIndex)
-        strReturn &= ", " & Calculations.aField26AK(intIndex)
+        strReturn &= ", " & Str(Calculations.aField26AreaGross(intIndex))
+        strReturn &= ", " & Str(Calculations.aField26AreaOpenings(intIndex))
+        strReturn &= ", " & Str(Calculations.aField26AreaNet(intIndex))
+        strReturn &= ", " & Str(Calculations.aField26UValue(intIndex))
+        strReturn &= ", " & Str(Calculations.aField26AU(intIndex))
+        strReturn &= ", " & Str(Calculations.aField26KValue(intIndex))
+        strReturn &= ", " & Str(Calculations.aField26AK(intIndex))
         Return strReturn
     End Function
 
@@ -285,14 +285,14 @@ Partial Public Class SAP2009Calculations
         ' written as Month 1, and intMonth 5 as Month 6.
         strReturn &= ", Month = " & (intMonth + 1)
         strReturn &= ", Field74OrientationCode = " & Calculations.aField74OrientationCode(intIndex)
-        strReturn &= ", Field74Factor = " & Calculations.aField74Factor(intIndex)
-        strReturn &= ", Field74Area = " & Calculations.aField74Area(intIndex)
-        strReturn &= ", Field74Flux = " & Calculations.aField74Flux(intIndex, intMonth)
-        strReturn &= ", Field74G = " & Calculations.aField74G(intIndex)
-        strReturn &= ", Field74FF = " & Calculations.aField74FF(intIndex)
-        strReturn &= ", Field74 = " & Calculations.aField74(intIndex, intMonth)
-        strReturn &= ", Field74cFlux = " & Calculations.aField74cFlux(intIndex, intMonth)
-        strReturn &= ", Field74c = " & Calculations.aField74c(intIndex, intMonth)
+        strReturn &= ", Field74Factor = " & Str(Calculations.aField74Factor(intIndex))
+        strReturn &= ", Field74Area = " & Str(Calculations.aField74Area(intIndex))
+        strReturn &= ", Field74Flux = " & Str(Calculations.aField74Flux(intIndex, intMonth))
+        strReturn &= ", Field74G = " & Str(Calculations.aField74G(intIndex))
+        strReturn &= ", Field74FF = " & Str(Calculations.aField74FF(intIndex))
+        strReturn &= ", Field74 = " & Str(Calculations.aField74(intIndex, intMonth))
+        strReturn &= ", Field74cFlux = " & Str(Calculations.aField74cFlux(intIndex, intMonth))
+        strReturn &= ", Field74c = " & Str(Calculations.aField74c(intIndex, intMonth))
         Return strReturn
     End Function
     ''' <summary>
@@ -328,14 +328,14 @@ Partial Public Class SAP2009Calculations
         ' and updated rows agree on month numbering.
         strReturn &= ", " & (intMonth + 1)
         strReturn &= ", " & Calculations.aField74OrientationCode(intIndex)
-        strReturn &= ", " & Calculations.aField74Factor(intIndex)
-        strReturn &= ", " & Calculations.aField74Area(intIndex)
-        strReturn &= ", " & Calculations.aField74Flux(intIndex, intMonth)
-        strReturn &= ", " & Calculations.aField74G(intIndex)
-        strReturn &= ", " & Calculations.aField74FF(intIndex)
-        strReturn &= ", " & Calculations.aField74(intIndex, intMonth)
-        strReturn &= ", " & Calculations.aField74cFlux(intIndex, intMonth)
-        strReturn &= ", " & Calculations.aField74c(intIndex, intMonth)
+        strReturn &= ", " & Str(Calculations.aField74Factor(intIndex))
+        strReturn &= ", " & Str(Calculations.aField74Area(intIndex))
+        strReturn &= ", " & Str(Calculations.aField74Flux(intIndex, intMonth))
+        strReturn &= ", " & Str(Calculations.aField74G(intIndex))
+        strReturn &= ", " & Str(Calculations.aField74FF(intIndex))
+        strReturn &= ", " & Str(Calculations.aField74(intIndex, intMonth))
+        strReturn &= ", " & Str(Calculations.aField74cFlux(intIndex, intMonth))
+        strReturn &= ", " & Str(Calculations.aField74c(intIndex, intMonth))
         Return strReturn
     End Function
 End Class

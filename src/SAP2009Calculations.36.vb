@@ -17,6 +17,9 @@ Partial Public Class SAP2009Calculations
         ' so the first += gives just the first pair. That is why the first item has no leading ",
         ' " and every later item does.
         Dim strFormat As String = Nothing
+        Dim previousCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
+        System.Threading.Thread.CurrentThread.CurrentCulture = System.Globalization.CultureInfo.InvariantCulture
+        Try
         strFormat += "PropertyCode = " & Calculations.PropertyCode
         ' The stored month is one-based while the series index is zero-based. intMonth 0 is
         ' written as Month = 1, and intMonth 11 as Month = 12. The values list makes the same
@@ -106,6 +109,9 @@ Partial Public Class SAP2009Calculations
         strFormat += ", Field219 = " & Calculations.aField219(intMonth)
         strFormat += ", Field221 = " & Calculations.aField221(intMonth)
         Return strFormat
+        Finally
+            System.Threading.Thread.CurrentThread.CurrentCulture = previousCulture
+        End Try
 
     End Function
 
@@ -214,6 +220,9 @@ Partial Public Class SAP2009Calculations
     ''' </summary>
     Public Function FormatAppend2_CalculationsBothMonthly(ByVal Calculations As SAP2009XMLresults, ByVal intMonth As Integer) As String
         Dim strFormat As String = Nothing
+        Dim previousCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
+        System.Threading.Thread.CurrentThread.CurrentCulture = System.Globalization.CultureInfo.InvariantCulture
+        Try
         ' Here the first term has no string literal joined to it. With +, a String and a number
         ' would be added as numbers rather than joined, so CStr keeps this a text join. The later
         ' lines use & with ", ", which always joins text.
@@ -300,5 +309,8 @@ Partial Public Class SAP2009Calculations
         strFormat += ", " & Calculations.aField219(intMonth)
         strFormat += ", " & Calculations.aField221(intMonth)
         Return strFormat
+        Finally
+            System.Threading.Thread.CurrentThread.CurrentCulture = previousCulture
+        End Try
     End Function
 End Class

@@ -19,6 +19,9 @@ Partial Public Class SAP2009Calculations
         ' Starting from Nothing works because the & operator treats Nothing as an empty string, so
         ' the first column has no leading separator.
         Dim tmpString As String = Nothing
+        Dim previousCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
+        System.Threading.Thread.CurrentThread.CurrentCulture = System.Globalization.CultureInfo.InvariantCulture
+        Try
         ' The property code is written without quotes or escaping, so it must contain no comma for
         ' the column positions to hold.
         tmpString &= CStr(Calculations.PropertyCode)
@@ -260,6 +263,9 @@ Partial Public Class SAP2009Calculations
         tmpString &= ", " & CStr(Calculations.dblUsedPrimaryEnergyNT6)
         ' The returned line has no line terminator; the text is only the column values.
         Return tmpString
+        Finally
+            System.Threading.Thread.CurrentThread.CurrentCulture = previousCulture
+        End Try
     End Function
 
 #End Region

@@ -19,12 +19,14 @@ Partial Public Class SAP2009Calculations
         ' Starting from Nothing does no harm, because Nothing & text gives just the text. The
         ' first value therefore needs no leading separator, and the result never begins with ", ".
         Dim output As String = Nothing
+        Dim previousCulture As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
+        System.Threading.Thread.CurrentThread.CurrentCulture = System.Globalization.CultureInfo.InvariantCulture
+        Try
         ' Every value is written bare, with no quoting. Each one has to read as a number for the
         ' list to hold one value per column.
         output = output & Calculations.PropertyCode
-        ' Each Double is turned into text using the current thread culture. Under a culture with a
-        ' comma decimal separator, 1.5 becomes "1,5" and splits into two values, shifting every
-        ' later column. The list only lines up when the separator is a period.
+        ' Each Double is turned into text under the invariant culture set above, so 1.5 stays
+        ' "1.5" and never splits into two values, whatever the user's culture.
         output = output & ", " & Calculations.dblField301
         output = output & ", " & Calculations.dblField302
         output = output & ", " & Calculations.dblField303a
@@ -269,6 +271,9 @@ Partial Public Class SAP2009Calculations
         ' Every field is always emitted, so the number of values is fixed whatever the data holds.
         ' There is no trailing separator.
         Return output
+        Finally
+            System.Threading.Thread.CurrentThread.CurrentCulture = previousCulture
+        End Try
     End Function
 
     ''' <summary>
@@ -285,20 +290,19 @@ Partial Public Class SAP2009Calculations
         ' PropertyCode is assigned like any other column, so the statement built from this text
         ' rewrites it too. The row to change is not picked by this text.
         output = output & "PropertyCode = " & Calculations.PropertyCode
-        output = output & ", ITRating = " & Calculations.ITRating
+        output = output & ", ITRating = " & Str(Calculations.ITRating)
         ' ITBand is the only value passed through sqlText. All the others are written as bare
         ' numbers and follow the same decimal-separator rule as the community list.
         output = output & ", ITBand = " & sqlText(Calculations.ITBand)
-        ' Doubles here are converted with the current thread culture. A comma decimal separator
-        ' would make "ACH = 1,5" read as an assignment followed by a stray value.
-        output = output & ", ACH = " & Calculations.dblACH
-        output = output & ", P1 = " & Calculations.dblP1
-        output = output & ", P2 = " & Calculations.dblP2
-        output = output & ", Z1 = " & Calculations.dblZ1
-        output = output & ", Z2 = " & Calculations.dblZ2
-        output = output & ", ZBlinds = " & Calculations.dblZBlinds
-        output = output & ", ZBlindsR = " & Calculations.dblZBlindsR
-        output = output & ", TMass = " & Calculations.dblTMass
+        ' Doubles here go through Str, so "ACH = 1.5" keeps its full stop whatever the culture.
+        output = output & ", ACH = " & Str(Calculations.dblACH)
+        output = output & ", P1 = " & Str(Calculations.dblP1)
+        output = output & ", P2 = " & Str(Calculations.dblP2)
+        output = output & ", Z1 = " & Str(Calculations.dblZ1)
+        output = output & ", Z2 = " & Str(Calculations.dblZ2)
+        output = output & ", ZBlinds = " & Str(Calculations.dblZBlinds)
+        output = output & ", ZBlindsR = " & Str(Calculations.dblZBlindsR)
+        output = output & ", TMass = " & Str(Calculations.dblTMass)
 
         Return output
     End Function
