@@ -14,8 +14,8 @@ Partial Public Class SAP2009Calculations
 
     ''' <summary>
     ''' Reads one solid-fuel boiler table (actual or illustrative) and queues a batch insert for
-    ''' each record with a positive efficiency. Returns True once a data line has been reached,
-    ''' whether or not any insert succeeded.
+    ''' each record with a positive efficiency. Returns True once a data line has been reached
+    ''' and the batch execution succeeded.
     ''' </summary>
     Private Function ImportSolidFuelBoilerTable(ByVal objReader As StreamReader, ByVal fIllustrative As Boolean) As Boolean
 
@@ -63,7 +63,7 @@ Partial Public Class SAP2009Calculations
                 fStart = True
             ElseIf Not fStart And fIllustrative And strTableNum = TypeSolidFuelBoilerI And strFormatNum = FormatSolidFuelBoilerI Then
                 fStart = True
-            ElseIf fStart And Not fAppend And strKEY <> "$" And strKEY <> "#" Then
+            ElseIf fStart And Not fAppend And strKEY <> "$" And strKEY <> "#" And Len(LineItem) > 0 Then
                 fAppend = True  ' Ready for checking the data
             ElseIf fStart And fAppend And strKEY = "$" Then
                 fEndOfTable = True ' End of this table and if we have a match on Table Number and Version we process the data.
@@ -71,7 +71,7 @@ Partial Public Class SAP2009Calculations
                 fEndOfTable = True
             End If
 
-            If fStart And fAppend And strKEY <> "$" And strKEY <> "#" Then
+            If fStart And fAppend And strKEY <> "$" And strKEY <> "#" And Len(LineItem) > 0 Then
                 ' A Data Line
                 tb.BoilerCode = Val(GetProductDatabaseField(LineItem, 1))
                 tb.ManufacturerCode = Val(GetProductDatabaseField(LineItem, 2))
@@ -315,7 +315,7 @@ Partial Public Class SAP2009Calculations
         Loop
 
         flgOK = sqlBatchExecute()
-        Return fAppend
+        Return fAppend And flgOK
 
     End Function
 

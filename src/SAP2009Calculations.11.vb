@@ -52,7 +52,7 @@ Partial Public Class SAP2009Calculations
             If Not InDataSection And BoilerTypeField = TypeCookerBoiler And boilerformat = FormatCookerBoiler Then
                 InDataSection = True
             ElseIf InDataSection And Not InVariableSection _
-                                           And FirstField <> "$" And FirstField <> "#" Then
+                                           And FirstField <> "$" And FirstField <> "#" And Len(strLine) > 0 Then
                 InVariableSection = True
             ElseIf InDataSection And InVariableSection And FirstField = "$" Then
                 EOT = True
@@ -64,7 +64,7 @@ Partial Public Class SAP2009Calculations
 
             'A1.
             If InDataSection And InVariableSection And _
-                FirstField <> "$" And FirstField <> "#" Then
+                FirstField <> "$" And FirstField <> "#" And Len(strLine) > 0 Then
 
                 'A2.
                 rcd.BoilerCode = Val(GetProductDatabaseField(strLine, 1))
@@ -140,7 +140,7 @@ Partial Public Class SAP2009Calculations
                 ElseIf rcd.FlueType = "2" Then
                     rcd.FlueType = "Room Sealed"
                 ElseIf rcd.FlueType = "3" Then
-                    rcd.FlueType = " Open or Room Sealed"
+                    rcd.FlueType = "Open or Room Sealed"
                 Else
                     rcd.FlueType = DistributionLossSource_Unknown
                 End If
@@ -246,23 +246,23 @@ Partial Public Class SAP2009Calculations
                     sqlValues = sqlValues & sqlText(rcd.Condensing) & ", "
                     sqlValues = sqlValues & sqlText(rcd.FlueType) & ", "
                     sqlValues = sqlValues & sqlText(rcd.FanAssistance) & ", "
-                    sqlValues = sqlValues & rcd.BoilerPowerBottomOfRange & ", "
-                    sqlValues = sqlValues & rcd.BoilerPowerTopOfRange & ", "
-                    sqlValues = sqlValues & rcd.CaseLoss & ", "
-                    sqlValues = sqlValues & rcd.OutputPower & ", "
+                    sqlValues = sqlValues & Str(rcd.BoilerPowerBottomOfRange) & ", "
+                    sqlValues = sqlValues & Str(rcd.BoilerPowerTopOfRange) & ", "
+                    sqlValues = sqlValues & Str(rcd.CaseLoss) & ", "
+                    sqlValues = sqlValues & Str(rcd.OutputPower) & ", "
                     sqlValues = sqlValues & sqlText(rcd.EfficiencyClass) & ", "
-                    sqlValues = sqlValues & rcd.Efficiency & ", "
-                    sqlValues = sqlValues & rcd.EfficiencyWinter & ", "
-                    sqlValues = sqlValues & rcd.EfficiencySummer & ", "
-                    sqlValues = sqlValues & rcd.EfficiencyHotWater & ", "
-                    sqlValues = sqlValues & rcd.EfficiencySAP2005 & ", "
+                    sqlValues = sqlValues & Str(rcd.Efficiency) & ", "
+                    sqlValues = sqlValues & Str(rcd.EfficiencyWinter) & ", "
+                    sqlValues = sqlValues & Str(rcd.EfficiencySummer) & ", "
+                    sqlValues = sqlValues & Str(rcd.EfficiencyHotWater) & ", "
+                    sqlValues = sqlValues & Str(rcd.EfficiencySAP2005) & ", "
                     sqlValues = sqlValues & sqlText(rcd.EfficiencyCategory) & ", "
                     sqlValues = sqlValues & sqlText(rcd.TestGasForLPG) & ", "
                     sqlValues = sqlValues & sqlText(rcd.SAPequationUsed) & ", "
                     sqlValues = sqlValues & sqlText(rcd.Ignition) & ", "
                     sqlValues = sqlValues & sqlText(rcd.BurnerControl) & ", "
-                    sqlValues = sqlValues & rcd.ElectricalPowerBoilerFiring & ", "
-                    sqlValues = sqlValues & rcd.ElectricalPowerBoilerNotFiring
+                    sqlValues = sqlValues & Str(rcd.ElectricalPowerBoilerFiring) & ", "
+                    sqlValues = sqlValues & Str(rcd.ElectricalPowerBoilerNotFiring)
 
                     _BatchStarted = sqlBatchAppend(sqlTable, sqlColumns, sqlValues)
                 End If
@@ -278,9 +278,10 @@ Partial Public Class SAP2009Calculations
 
         _BatchFinished = sqlBatchExecute()
 
-        ' Returns True once any product row was reached, even if every row was skipped for zero
-        ' efficiency. Returns False when the cooker boiler header was never found.
-        ImportCookerBoilerTable = InVariableSection
+        ' Returns True once any product row was reached and the batch ran, even if every row was
+        ' skipped for zero efficiency. Returns False when the cooker boiler header was never found
+        ' or the batch failed.
+        ImportCookerBoilerTable = InVariableSection And _BatchFinished
     End Function
 
 #End Region

@@ -62,14 +62,14 @@ Partial Public Class SAP2009Calculations
                 fBoilerTable = True
             ElseIf fBoilerTable = False And fIllustrative = True And sType = TypeCogenI And sFormat = FormatCogenI Then
                 fBoilerTable = True
-            ElseIf fBoilerTable = True And fValid = False And sDType <> "$" And sDType <> "#" Then
+            ElseIf fBoilerTable = True And fValid = False And sDType <> "$" And sDType <> "#" And Len(sLine) > 0 Then
                 fValid = True
             ElseIf fBoilerTable = True And fValid = True And sDType = "$" Then
                 fEOT = True
             ElseIf fBoilerTable = True And (Contains(sLine, LineEOT) = True Or Contains(sLine, LineEOTalt) = True) Then
                 fEOT = True
             End If
-            If fBoilerTable = True And fValid = True And sDType <> "$" And sDType <> "#" Then
+            If fBoilerTable = True And fValid = True And sDType <> "$" And sDType <> "#" And Len(sLine) > 0 Then
                 ' Val gives 0 for an empty or non-numeric field and stops at the first non-numeric
                 ' character, e.g. "12.5x" gives 12.5.
                 rPB.BoilerCode = Val(GetProductDatabaseField(sLine, 1))
@@ -296,7 +296,7 @@ Partial Public Class SAP2009Calculations
                 If fIllustrative = True Then sData &= sqlText(rPB.ProductType) & ", "
 
                 sData &= sqlTime(rPB.DateUpdated) & ", "
-                sData &= CStr(rPB.APMVersionNumber) & ", "
+                sData &= Str(rPB.APMVersionNumber) & ", "
                 sData &= sqlText(rPB.OriginalManufacturer) & ", "
                 sData &= sqlText(rPB.Brand) & ", "
                 sData &= sqlText(rPB.Model) & ", "
@@ -310,37 +310,37 @@ Partial Public Class SAP2009Calculations
                 sData &= sqlText(rPB.ServiceProvision) & ", "
                 sData &= sqlText(rPB.HWVessel) & ", "
                 sData &= sqlText(rPB.EfficiencyClass) & ", "
-                sData &= CStr(rPB.EfficiencyWaterHeating_2) & ", "
-                sData &= CStr(rPB.ElectricityUsed_2) & ", "
-                sData &= CStr(rPB.EfficiencyWaterHeating_3) & ", "
-                sData &= CStr(rPB.ElectricityUsed_3) & ", "
+                sData &= Str(rPB.EfficiencyWaterHeating_2) & ", "
+                sData &= Str(rPB.ElectricityUsed_2) & ", "
+                sData &= Str(rPB.EfficiencyWaterHeating_3) & ", "
+                sData &= Str(rPB.ElectricityUsed_3) & ", "
 
-                sData &= CStr(rPB.CogenPowerBottomOfRange) & ", "
-                sData &= CStr(rPB.CogenPowerTopOfRange) & ", "
+                sData &= Str(rPB.CogenPowerBottomOfRange) & ", "
+                sData &= Str(rPB.CogenPowerTopOfRange) & ", "
                 sData &= sqlText(rPB.HeatingDuration) & ", "
                 sData &= sqlText(rPB.SeparateCirculator) & ", "
                 sData &= CStr(rPB.TotalPlantSizeRatios) & ", "
-                sData &= CStr(rPB.PlantSizeRatio_A) & ", "
-                sData &= CStr(rPB.Efficiency_A) & ", "
-                sData &= CStr(rPB.Electricity_A) & ", "
-                sData &= CStr(rPB.PlantSizeRatio_B) & ", "
-                sData &= CStr(rPB.Efficiency_B) & ", "
-                sData &= CStr(rPB.Electricity_B) & ", "
-                sData &= CStr(rPB.PlantSizeRatio_C) & ", "
-                sData &= CStr(rPB.Efficiency_C) & ", "
-                sData &= CStr(rPB.Electricity_C) & ", "
-                sData &= CStr(rPB.PlantSizeRatio_D) & ", "
-                sData &= CStr(rPB.Efficiency_D) & ", "
-                sData &= CStr(rPB.Electricity_D) & ", "
-                sData &= CStr(rPB.PlantSizeRatio_E) & ", "
-                sData &= CStr(rPB.Efficiency_E) & ", "
-                sData &= CStr(rPB.Electricity_E) & ", "
-                sData &= CStr(rPB.PlantSizeRatio_F) & ", "
-                sData &= CStr(rPB.Efficiency_F) & ", "
-                sData &= CStr(rPB.Electricity_F) & ", "
-                sData &= CStr(rPB.PlantSizeRatio_G) & ", "
-                sData &= CStr(rPB.Efficiency_G) & ", "
-                sData &= CStr(rPB.Electricity_G)
+                sData &= Str(rPB.PlantSizeRatio_A) & ", "
+                sData &= Str(rPB.Efficiency_A) & ", "
+                sData &= Str(rPB.Electricity_A) & ", "
+                sData &= Str(rPB.PlantSizeRatio_B) & ", "
+                sData &= Str(rPB.Efficiency_B) & ", "
+                sData &= Str(rPB.Electricity_B) & ", "
+                sData &= Str(rPB.PlantSizeRatio_C) & ", "
+                sData &= Str(rPB.Efficiency_C) & ", "
+                sData &= Str(rPB.Electricity_C) & ", "
+                sData &= Str(rPB.PlantSizeRatio_D) & ", "
+                sData &= Str(rPB.Efficiency_D) & ", "
+                sData &= Str(rPB.Electricity_D) & ", "
+                sData &= Str(rPB.PlantSizeRatio_E) & ", "
+                sData &= Str(rPB.Efficiency_E) & ", "
+                sData &= Str(rPB.Electricity_E) & ", "
+                sData &= Str(rPB.PlantSizeRatio_F) & ", "
+                sData &= Str(rPB.Efficiency_F) & ", "
+                sData &= Str(rPB.Electricity_F) & ", "
+                sData &= Str(rPB.PlantSizeRatio_G) & ", "
+                sData &= Str(rPB.Efficiency_G) & ", "
+                sData &= Str(rPB.Electricity_G)
 
                 fOK = sqlBatchAppend(sTable, sHdr, sData)
 

@@ -15,8 +15,8 @@ Partial Public Class SAP2009Calculations
     ''' the expected type and format for the chosen kind, actual or illustrative, appears. A file of
     ''' the other kind never starts a session, so nothing is appended and False is returned. Each
     ''' record line becomes one row appended to the batch opened below, and the batch is executed
-    ''' once after the loop. The return value is True when at least one record line was reached. It
-    ''' does not reflect whether the appends or the final execute succeeded.
+    ''' once after the loop. The return value is True when at least one record line was reached and
+    ''' the final execute succeeded. It does not reflect whether the appends succeeded.
     ''' </summary>
     Private Function ImportHeatPumpTable(ByVal objReader As System.IO.StreamReader, ByVal fIllustrative As Boolean) As Boolean
         '---------------------------------------------------------------------------------------------------------------------
@@ -73,11 +73,11 @@ Partial Public Class SAP2009Calculations
             ElseIf fSessionStarted _
                And (Not fRecordStarted) _
                And (strFieldName <> "$") _
-               And (strFieldName <> "#") Then 'first record line
+               And (strFieldName <> "#") And (Len(strLine) > 0) Then 'first record line
                 ' The first line after the header that does not start with "$" or "#" opens the
                 ' records. It is parsed in this same pass, because the parse test below is a
-                ' separate If. An empty line has no first character, so it also counts as a record
-                ' line.
+                ' separate If. An empty line has no first character, and it is skipped rather
+                ' than taken as a record line.
                 fRecordStarted = True
             ElseIf fSessionStarted _
                And fRecordStarted _
@@ -95,7 +95,7 @@ Partial Public Class SAP2009Calculations
             If fSessionStarted _
                And fRecordStarted _
                And (strFieldName <> "$") _
-               And (strFieldName <> "#") Then 'OK to read items appropriate to this subtable
+               And (strFieldName <> "#") And (Len(strLine) > 0) Then 'OK to read items appropriate to this subtable
                 With rec
                     ' Val returns 0 for empty or non-numeric text and stops at the first character
                     ' that cannot be part of a number. A missing code therefore becomes 0 instead
@@ -762,9 +762,9 @@ Partial Public Class SAP2009Calculations
                     strFieldText &= "Hours_G3"
 
                     ' Text fields go through sqlText and the date goes through sqlTime, while
-                    ' numeric fields are concatenated as they are. Val always reads a period as
-                    ' the decimal point, but & formats numbers with the current culture, so a
-                    ' culture that uses a decimal comma changes the numeric text written here.
+                    ' whole numbers are concatenated as they are. Fractional fields go through Str,
+                    ' which always writes a period as the decimal point, whatever the current
+                    ' culture.
                     strValueText = Nothing
                     strValueText &= rec.BoilerCode & ", "
                     strValueText &= rec.ManufacturerCode & ", "
@@ -787,131 +787,131 @@ Partial Public Class SAP2009Calculations
                     strValueText &= sqlText(rec.HeatSource) & ", "
                     strValueText &= sqlText(rec.ServiceProvision) & ", "
                     strValueText &= sqlText(rec.HWVessel) & ", "
-                    strValueText &= rec.VesselVolume & ", "
-                    strValueText &= rec.VesselHeatLoss & ", "
-                    strValueText &= rec.VesselHeatExchangerArea & ", "
+                    strValueText &= Str(rec.VesselVolume) & ", "
+                    strValueText &= Str(rec.VesselHeatLoss) & ", "
+                    strValueText &= Str(rec.VesselHeatExchangerArea) & ", "
                     strValueText &= sqlText(rec.EfficiencyClass) & ", "
-                    strValueText &= rec.EfficiencyWaterHeating_2 & ", "
-                    strValueText &= rec.ElectricityUsed_2 & ", "
-                    strValueText &= rec.EfficiencyWaterHeating_3 & ", "
-                    strValueText &= rec.ElectricityUsed_3 & ", "
+                    strValueText &= Str(rec.EfficiencyWaterHeating_2) & ", "
+                    strValueText &= Str(rec.ElectricityUsed_2) & ", "
+                    strValueText &= Str(rec.EfficiencyWaterHeating_3) & ", "
+                    strValueText &= Str(rec.ElectricityUsed_3) & ", "
                     strValueText &= sqlText(rec.Reversible) & ", "
-                    strValueText &= rec.EER & ", "
-                    strValueText &= rec.MaximumOutput & ", "
+                    strValueText &= Str(rec.EER) & ", "
+                    strValueText &= Str(rec.MaximumOutput) & ", "
                     strValueText &= sqlText(rec.HeatingDuration) & ", "
                     strValueText &= rec.VentilationCode & ", "
                     strValueText &= sqlText(rec.CompensatorEffect) & ", "
                     strValueText &= sqlText(rec.SeparateCirculator) & ", "
 
                     strValueText &= rec.TotalAirFlowRates & ", "
-                    strValueText &= rec.AirFlowRate_1 & ", "
-                    strValueText &= rec.AirFlowRate_2 & ", "
-                    strValueText &= rec.AirFlowRate_3 & ", "
+                    strValueText &= Str(rec.AirFlowRate_1) & ", "
+                    strValueText &= Str(rec.AirFlowRate_2) & ", "
+                    strValueText &= Str(rec.AirFlowRate_3) & ", "
                     strValueText &= rec.TotalPlantSizeRatios & ", "
 
-                    strValueText &= rec.PlantSizeRatio_A1 & ", "
-                    strValueText &= rec.Efficiency_A1 & ", "
-                    strValueText &= rec.Electricity_A1 & ", "
+                    strValueText &= Str(rec.PlantSizeRatio_A1) & ", "
+                    strValueText &= Str(rec.Efficiency_A1) & ", "
+                    strValueText &= Str(rec.Electricity_A1) & ", "
                     strValueText &= rec.Hours_A1 & ", "
 
-                    strValueText &= rec.PlantSizeRatio_B1 & ", "
-                    strValueText &= rec.Efficiency_B1 & ", "
-                    strValueText &= rec.Electricity_B1 & ", "
+                    strValueText &= Str(rec.PlantSizeRatio_B1) & ", "
+                    strValueText &= Str(rec.Efficiency_B1) & ", "
+                    strValueText &= Str(rec.Electricity_B1) & ", "
                     strValueText &= rec.Hours_B1 & ", "
 
-                    strValueText &= rec.PlantSizeRatio_C1 & ", "
-                    strValueText &= rec.Efficiency_C1 & ", "
-                    strValueText &= rec.Electricity_C1 & ", "
+                    strValueText &= Str(rec.PlantSizeRatio_C1) & ", "
+                    strValueText &= Str(rec.Efficiency_C1) & ", "
+                    strValueText &= Str(rec.Electricity_C1) & ", "
                     strValueText &= rec.Hours_C1 & ", "
 
-                    strValueText &= rec.PlantSizeRatio_D1 & ", "
-                    strValueText &= rec.Efficiency_D1 & ", "
-                    strValueText &= rec.Electricity_D1 & ", "
+                    strValueText &= Str(rec.PlantSizeRatio_D1) & ", "
+                    strValueText &= Str(rec.Efficiency_D1) & ", "
+                    strValueText &= Str(rec.Electricity_D1) & ", "
                     strValueText &= rec.Hours_D1 & ", "
 
-                    strValueText &= rec.PlantSizeRatio_E1 & ", "
-                    strValueText &= rec.Efficiency_E1 & ", "
-                    strValueText &= rec.Electricity_E1 & ", "
+                    strValueText &= Str(rec.PlantSizeRatio_E1) & ", "
+                    strValueText &= Str(rec.Efficiency_E1) & ", "
+                    strValueText &= Str(rec.Electricity_E1) & ", "
                     strValueText &= rec.Hours_E1 & ", "
 
-                    strValueText &= rec.PlantSizeRatio_F1 & ", "
-                    strValueText &= rec.Efficiency_F1 & ", "
-                    strValueText &= rec.Electricity_F1 & ", "
+                    strValueText &= Str(rec.PlantSizeRatio_F1) & ", "
+                    strValueText &= Str(rec.Efficiency_F1) & ", "
+                    strValueText &= Str(rec.Electricity_F1) & ", "
                     strValueText &= rec.Hours_F1 & ", "
 
-                    strValueText &= rec.PlantSizeRatio_G1 & ", "
-                    strValueText &= rec.Efficiency_G1 & ", "
-                    strValueText &= rec.Electricity_G1 & ", "
+                    strValueText &= Str(rec.PlantSizeRatio_G1) & ", "
+                    strValueText &= Str(rec.Efficiency_G1) & ", "
+                    strValueText &= Str(rec.Electricity_G1) & ", "
                     strValueText &= rec.Hours_G1 & ", "
 
-                    strValueText &= rec.PlantSizeRatio_A2 & ", "
-                    strValueText &= rec.Efficiency_A2 & ", "
-                    strValueText &= rec.Electricity_A2 & ", "
+                    strValueText &= Str(rec.PlantSizeRatio_A2) & ", "
+                    strValueText &= Str(rec.Efficiency_A2) & ", "
+                    strValueText &= Str(rec.Electricity_A2) & ", "
                     strValueText &= rec.Hours_A2 & ", "
 
-                    strValueText &= rec.PlantSizeRatio_B2 & ", "
-                    strValueText &= rec.Efficiency_B2 & ", "
-                    strValueText &= rec.Electricity_B2 & ", "
+                    strValueText &= Str(rec.PlantSizeRatio_B2) & ", "
+                    strValueText &= Str(rec.Efficiency_B2) & ", "
+                    strValueText &= Str(rec.Electricity_B2) & ", "
                     strValueText &= rec.Hours_B2 & ", "
 
-                    strValueText &= rec.PlantSizeRatio_C2 & ", "
-                    strValueText &= rec.Efficiency_C2 & ", "
-                    strValueText &= rec.Electricity_C2 & ", "
+                    strValueText &= Str(rec.PlantSizeRatio_C2) & ", "
+                    strValueText &= Str(rec.Efficiency_C2) & ", "
+                    strValueText &= Str(rec.Electricity_C2) & ", "
                     strValueText &= rec.Hours_C2 & ", "
 
-                    strValueText &= rec.PlantSizeRatio_D2 & ", "
-                    strValueText &= rec.Efficiency_D2 & ", "
-                    strValueText &= rec.Electricity_D2 & ", "
+                    strValueText &= Str(rec.PlantSizeRatio_D2) & ", "
+                    strValueText &= Str(rec.Efficiency_D2) & ", "
+                    strValueText &= Str(rec.Electricity_D2) & ", "
                     strValueText &= rec.Hours_D2 & ", "
 
-                    strValueText &= rec.PlantSizeRatio_E2 & ", "
-                    strValueText &= rec.Efficiency_E2 & ", "
-                    strValueText &= rec.Electricity_E2 & ", "
+                    strValueText &= Str(rec.PlantSizeRatio_E2) & ", "
+                    strValueText &= Str(rec.Efficiency_E2) & ", "
+                    strValueText &= Str(rec.Electricity_E2) & ", "
                     strValueText &= rec.Hours_E2 & ", "
 
-                    strValueText &= rec.PlantSizeRatio_F2 & ", "
-                    strValueText &= rec.Efficiency_F2 & ", "
-                    strValueText &= rec.Electricity_F2 & ", "
+                    strValueText &= Str(rec.PlantSizeRatio_F2) & ", "
+                    strValueText &= Str(rec.Efficiency_F2) & ", "
+                    strValueText &= Str(rec.Electricity_F2) & ", "
                     strValueText &= rec.Hours_F2 & ", "
 
-                    strValueText &= rec.PlantSizeRatio_G2 & ", "
-                    strValueText &= rec.Efficiency_G2 & ", "
-                    strValueText &= rec.Electricity_G2 & ", "
+                    strValueText &= Str(rec.PlantSizeRatio_G2) & ", "
+                    strValueText &= Str(rec.Efficiency_G2) & ", "
+                    strValueText &= Str(rec.Electricity_G2) & ", "
                     strValueText &= rec.Hours_G2 & ", "
 
-                    strValueText &= rec.PlantSizeRatio_A3 & ", "
-                    strValueText &= rec.Efficiency_A3 & ", "
-                    strValueText &= rec.Electricity_A3 & ", "
+                    strValueText &= Str(rec.PlantSizeRatio_A3) & ", "
+                    strValueText &= Str(rec.Efficiency_A3) & ", "
+                    strValueText &= Str(rec.Electricity_A3) & ", "
                     strValueText &= rec.Hours_A3 & ", "
 
-                    strValueText &= rec.PlantSizeRatio_B3 & ", "
-                    strValueText &= rec.Efficiency_B3 & ", "
-                    strValueText &= rec.Electricity_B3 & ", "
+                    strValueText &= Str(rec.PlantSizeRatio_B3) & ", "
+                    strValueText &= Str(rec.Efficiency_B3) & ", "
+                    strValueText &= Str(rec.Electricity_B3) & ", "
                     strValueText &= rec.Hours_B3 & ", "
 
-                    strValueText &= rec.PlantSizeRatio_C3 & ", "
-                    strValueText &= rec.Efficiency_C3 & ", "
-                    strValueText &= rec.Electricity_C3 & ", "
+                    strValueText &= Str(rec.PlantSizeRatio_C3) & ", "
+                    strValueText &= Str(rec.Efficiency_C3) & ", "
+                    strValueText &= Str(rec.Electricity_C3) & ", "
                     strValueText &= rec.Hours_C3 & ", "
 
-                    strValueText &= rec.PlantSizeRatio_D3 & ", "
-                    strValueText &= rec.Efficiency_D3 & ", "
-                    strValueText &= rec.Electricity_D3 & ", "
+                    strValueText &= Str(rec.PlantSizeRatio_D3) & ", "
+                    strValueText &= Str(rec.Efficiency_D3) & ", "
+                    strValueText &= Str(rec.Electricity_D3) & ", "
                     strValueText &= rec.Hours_D3 & ", "
 
-                    strValueText &= rec.PlantSizeRatio_E3 & ", "
-                    strValueText &= rec.Efficiency_E3 & ", "
-                    strValueText &= rec.Electricity_E3 & ", "
+                    strValueText &= Str(rec.PlantSizeRatio_E3) & ", "
+                    strValueText &= Str(rec.Efficiency_E3) & ", "
+                    strValueText &= Str(rec.Electricity_E3) & ", "
                     strValueText &= rec.Hours_E3 & ", "
 
-                    strValueText &= rec.PlantSizeRatio_F3 & ", "
-                    strValueText &= rec.Efficiency_F3 & ", "
-                    strValueText &= rec.Electricity_F3 & ", "
+                    strValueText &= Str(rec.PlantSizeRatio_F3) & ", "
+                    strValueText &= Str(rec.Efficiency_F3) & ", "
+                    strValueText &= Str(rec.Electricity_F3) & ", "
                     strValueText &= rec.Hours_F3 & ", "
 
-                    strValueText &= rec.PlantSizeRatio_G3 & ", "
-                    strValueText &= rec.Efficiency_G3 & ", "
-                    strValueText &= rec.Electricity_G3 & ", "
+                    strValueText &= Str(rec.PlantSizeRatio_G3) & ", "
+                    strValueText &= Str(rec.Efficiency_G3) & ", "
+                    strValueText &= Str(rec.Electricity_G3) & ", "
                     strValueText &= rec.Hours_G3
 
 
@@ -931,7 +931,7 @@ Partial Public Class SAP2009Calculations
         ' Runs even when no record was found, including for an empty file where the loop body
         ' never runs.
         fOK = sqlBatchExecute()
-        Return fRecordStarted
+        Return fRecordStarted And fOK
 
     End Function
 

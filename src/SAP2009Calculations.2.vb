@@ -529,7 +529,7 @@ Partial Public Class SAP2009Calculations
     ''' <summary>
     ''' Reads only table 171 in format 271, starting at the reader's current position, and
     ''' leaves the reader just past the line that ended the table. Returns True once a data row
-    ''' has been reached, even if the region check skipped every row.
+    ''' has been reached and the batch ran, even if the region check skipped every row.
     ''' </summary>
     Private Function ImportPostcodes(ByVal objReader As System.IO.StreamReader) As Boolean
         'This function reads Postcodes from the (internet) Product Database file and imports into SQL
@@ -661,8 +661,8 @@ Partial Public Class SAP2009Calculations
                     strValues = sqlText(oPostcodeRecord.Postcode) & ", " &
                             sqlText(oPostcodeRecord.Region) & ", " &
                             sqlText(oPostcodeRecord.Country) & ", " &
-                            oPostcodeRecord.HeightAboveSeaLevel & ", " &
-                            oPostcodeRecord.WindSpeed & ", " &
+                            Str(oPostcodeRecord.HeightAboveSeaLevel) & ", " &
+                            Str(oPostcodeRecord.WindSpeed) & ", " &
                             sqlTime(oPostcodeRecord.DateUpdated)
 
                     ' Rows are queued in the batch started by sqlBatchCreate above and are
@@ -681,7 +681,7 @@ Partial Public Class SAP2009Calculations
         'Write records to SQL file
         blnOK = sqlBatchExecute()
 
-        Return blnDataStart
+        Return blnDataStart And blnOK
 
     End Function
 
@@ -761,7 +761,7 @@ Partial Public Class SAP2009Calculations
                     strTable = "991 RdSAP2009-Product_InterestRate"
                     strFields = "InterestRate"
                     ' The rate is field 5; Val turns a blank or non-numeric value into "0".
-                    strInterestRate = CStr(Val(GetProductDatabaseField(strReadline, 5)))
+                    strInterestRate = Str(Val(GetProductDatabaseField(strReadline, 5)))
                     blnFieldOK = sqlBatchAppend(strTable, strFields, strInterestRate)
                 Else
 
@@ -839,15 +839,15 @@ Partial Public Class SAP2009Calculations
                         oIndicativeCostsRecord.RecNumber & ", " &
                         sqlText(oIndicativeCostsRecord.CostRange) & ", " &
                         sqlText(oIndicativeCostsRecord.CostType) & ", " &
-                        oIndicativeCostsRecord.CostA_BottomOfRange & ", " &
-                        oIndicativeCostsRecord.CostB_BottomOfRange & ", " &
-                        oIndicativeCostsRecord.CostA_TopOfRange & ", " &
-                        oIndicativeCostsRecord.CostB_TopOfRange & ", " &
+                        Str(oIndicativeCostsRecord.CostA_BottomOfRange) & ", " &
+                        Str(oIndicativeCostsRecord.CostB_BottomOfRange) & ", " &
+                        Str(oIndicativeCostsRecord.CostA_TopOfRange) & ", " &
+                        Str(oIndicativeCostsRecord.CostB_TopOfRange) & ", " &
                         oIndicativeCostsRecord.GDLifetime & ", " &
-                        oIndicativeCostsRecord.GDCost & ", " &
+                        Str(oIndicativeCostsRecord.GDCost) & ", " &
                         sqlText(oIndicativeCostsRecord.GDEligible) & ", " &
-                        oIndicativeCostsRecord.GDInUseFactor & ", " &
-                        oIndicativeCostsRecord.MinSAPIncrease & ", " &
+                        Str(oIndicativeCostsRecord.GDInUseFactor) & ", " &
+                        Str(oIndicativeCostsRecord.MinSAPIncrease) & ", " &
                         sqlTime(oIndicativeCostsRecord.DateUpdated)
                     blnFieldOK = sqlBatchAppend(strTable, strFields, strValues)
                 End If
@@ -859,9 +859,9 @@ Partial Public Class SAP2009Calculations
         Loop
 
         blnFieldOK = sqlBatchExecute()
-        ' As in ImportPostcodes, True means a data row was reached; the result of the batch
-        ' execution is not returned.
-        Return blnDataStart
+        ' As in ImportPostcodes, True means a data row was reached and the batch execution
+        ' succeeded.
+        Return blnDataStart And blnFieldOK
 
     End Function
 

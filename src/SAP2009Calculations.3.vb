@@ -157,7 +157,7 @@ Partial Public Class SAP2009Calculations
                 tableName = "991 RdSAP2009-Product_FuelPrices"
                 ' Default SET text for most fuels. The community, CHP and Anthracite branches
                 ' replace it.
-                strNewValue = "UnitPriceLatest = " & FPrecord.UnitPrice & ", AdditionalPriceLatest = " & FPrecord.AdditionalPrice & ", DateUpdated = " & sqlTime(FPrecord.DateUpdated)
+                strNewValue = "UnitPriceLatest = " & Str(FPrecord.UnitPrice) & ", AdditionalPriceLatest = " & Str(FPrecord.AdditionalPrice) & ", DateUpdated = " & sqlTime(FPrecord.DateUpdated)
 
                 ' Comment: We need to do 2 things here. We want to update the database, at the same time we want to have a 'log' of changes.
                 ' Need to report on the 'changes' that have been made. Firstly, find the changes. Do this by pulling out the current 'values' and compare them to the 'new' values.
@@ -198,7 +198,7 @@ Partial Public Class SAP2009Calculations
                 ' community boiler rows, then only the additional price on the three
                 ' heat-source rows below.
                 If FPrecord.FuelType = "Community scheme" Then
-                    strNewValue = "AdditionalPriceLatest = " & FPrecord.AdditionalPrice & ", UnitPriceLatest = " & FPrecord.UnitPrice & ", DateUpdated = " & sqlTime(FPrecord.DateUpdated)
+                    strNewValue = "AdditionalPriceLatest = " & Str(FPrecord.AdditionalPrice) & ", UnitPriceLatest = " & Str(FPrecord.UnitPrice) & ", DateUpdated = " & sqlTime(FPrecord.DateUpdated)
 
                     Criteria = "FuelType = " & sqlText("Community scheme - boilers (Gas)")                                                      ' 01A: community gas boilers.
                     fOK = sqlBatchUpdate(tableName, strNewValue, Criteria)
@@ -222,7 +222,7 @@ Partial Public Class SAP2009Calculations
                     ' These three heat-source rows take only their additional price from the
                     ' community record; their unit price and date come from the category 6
                     ' (CHP) record.
-                    strNewValue = "AdditionalPriceLatest = " & FPrecord.AdditionalPrice
+                    strNewValue = "AdditionalPriceLatest = " & Str(FPrecord.AdditionalPrice)
                     Criteria = "FuelType = " & sqlText("Heat from CHP")
                     fOK = sqlBatchUpdate(tableName, strNewValue, Criteria)
                     Criteria = "FuelType = " & sqlText("Waste heat from power stations")                                                          ' 10A: waste heat from power stations.
@@ -233,7 +233,7 @@ Partial Public Class SAP2009Calculations
                 ElseIf FPrecord.FuelType = HeatSource_CHP Then
                     ' A CHP record leaves the additional price alone, because that comes from
                     ' the community-scheme record.
-                    strNewValue = "UnitPriceLatest = " & FPrecord.UnitPrice & ", DateUpdated = " & sqlTime(FPrecord.DateUpdated)
+                    strNewValue = "UnitPriceLatest = " & Str(FPrecord.UnitPrice) & ", DateUpdated = " & sqlTime(FPrecord.DateUpdated)
                     Criteria = "FuelType = " & sqlText("Heat from CHP")
                     fOK = sqlBatchUpdate(tableName, strNewValue, Criteria)
                     Criteria = "FuelType = " & sqlText("Waste heat from power stations")                                                          ' 10A: waste heat from power stations.
@@ -244,7 +244,7 @@ Partial Public Class SAP2009Calculations
                 ElseIf FPrecord.FuelType = "Anthracite" Then
                     ' There is no separate "Anthracite" row; the Anthracite price is written
                     ' to both the Nuts and Grains rows.
-                    strNewValue = "AdditionalPriceLatest = " & FPrecord.AdditionalPrice & ", UnitPriceLatest = " & FPrecord.UnitPrice & ", DateUpdated = " & sqlTime(FPrecord.DateUpdated)
+                    strNewValue = "AdditionalPriceLatest = " & Str(FPrecord.AdditionalPrice) & ", UnitPriceLatest = " & Str(FPrecord.UnitPrice) & ", DateUpdated = " & sqlTime(FPrecord.DateUpdated)
                     Criteria = "FuelType = " & sqlText("Anthracite Nuts")                                                                         ' 14A: solid fuel Anthracite Nuts
                     fOK = sqlBatchUpdate(tableName, strNewValue, Criteria)
                     Criteria = "FuelType = " & sqlText("Anthracite Grains")                                                                       ' 16A: solid fuel Anthracite Grains.
@@ -369,9 +369,9 @@ Partial Public Class SAP2009Calculations
         End While                                                                                                                                    ' end While loop
 
         fOK = sqlBatchExecute()
-        ' Returns True once any data line was reached, even if no row passed the filter, and
-        ' regardless of the result of the append or execute calls.
-        ImportManufacturerTable = fStartOfData
+        ' Returns True once any data line was reached and the batch ran, even if no row passed
+        ' the filter, and regardless of the result of the append calls.
+        ImportManufacturerTable = fStartOfData And fOK
 
     End Function
 

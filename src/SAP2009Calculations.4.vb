@@ -23,7 +23,7 @@ Partial Public Class SAP2009Calculations
     ''' Reads from the reader's current position and never rewinds it. Lines are consumed up to and
     ''' including the terminator, or to end of stream if none is met, so the caller's next read
     ''' starts after this table. Returns True once the table header has been seen and at least one
-    ''' data row followed it, even if no row passed the ducting filter or the batch failed. On an
+    ''' data row followed it and the batch ran, even if no row passed the ducting filter. On an
     ''' empty stream it still creates and executes an empty batch and returns False.
     ''' </summary>
     Private Function ImportMVCentralisedTable(ByVal objReader As StreamReader) As Boolean
@@ -511,7 +511,7 @@ Partial Public Class SAP2009Calculations
         '
         blnOK = sqlBatchExecute()
         '
-        ImportMVCentralisedTable = blnInData
+        ImportMVCentralisedTable = blnInData And blnOK
     End Function
     '
     '

@@ -50,7 +50,7 @@ Partial Public Class SAP2009Calculations
                 ' False when the row test below runs. Only the first matching header counts, and
                 ' later ones are ignored while InTable is True.
                 InTable = True
-            ElseIf InTable And (Not InBody) And (Not (RecordID = "$")) And (Not (RecordID = "#")) Then
+            ElseIf InTable And (Not InBody) And (Not (RecordID = "$")) And (Not (RecordID = "#")) And (Len(TextLine) > 0) Then
                 ' The first line after the header that does not start with "$" or "#" opens the
                 ' body, and the block below also parses it in this same pass. "$" and "#" lines
                 ' between the header and the body are skipped.
@@ -63,7 +63,7 @@ Partial Public Class SAP2009Calculations
             End If
             If InTable And InBody And
                 Not (RecordID = "$") And
-                Not (RecordID = "#") Then
+                Not (RecordID = "#") And (Len(TextLine) > 0) Then
                 ' Val stops at the first character that cannot be part of a number, so "12a"
                 ' stores 12 and a blank field stores 0.
                 ProductRecord.ProductCode = Val(GetProductDatabaseField(TextLine, 1))
@@ -545,10 +545,10 @@ Partial Public Class SAP2009Calculations
             End If
         Loop
         result = sqlBatchExecute()
-        ' True means a body line was reached after the header. It does not mean any product was
-        ' queued or that the batch succeeded. A stream without the table, or an empty stream,
-        ' gives False.
-        Return InBody
+        ' True means a body line was reached after the header and the batch succeeded. It does not
+        ' mean any product was queued. A stream without the table, or an empty stream, gives
+        ' False.
+        Return InBody And result
     End Function
 
 End Class

@@ -98,16 +98,16 @@ Partial Public Class SAP2009Calculations
                     strSQLfields = strSQLfields & "DateUpdated"
                     Dim strSQLvalues As String = Nothing
                     strSQLvalues = strSQLvalues & sqlText(objMVFRecord.MainType) & ", "
-                    strSQLvalues = strSQLvalues & CStr(objMVFRecord.SFP_Flexible_1) & ", "
-                    strSQLvalues = strSQLvalues & CStr(objMVFRecord.SFP_Rigid_1) & ", "
-                    strSQLvalues = strSQLvalues & CStr(objMVFRecord.SFP_None_1) & ", "
-                    strSQLvalues = strSQLvalues & CStr(objMVFRecord.MVHR_Uninsulated_1) & ", "
-                    strSQLvalues = strSQLvalues & CStr(objMVFRecord.MVHR_Insulated_1) & ", "
-                    strSQLvalues = strSQLvalues & CStr(objMVFRecord.SFP_Flexible_2) & ", "
-                    strSQLvalues = strSQLvalues & CStr(objMVFRecord.SFP_Rigid_2) & ", "
-                    strSQLvalues = strSQLvalues & CStr(objMVFRecord.SFP_None_2) & ", "
-                    strSQLvalues = strSQLvalues & CStr(objMVFRecord.MVHR_Uninsulated_2) & ", "
-                    strSQLvalues = strSQLvalues & CStr(objMVFRecord.MVHR_Insulated_2) & ", "
+                    strSQLvalues = strSQLvalues & Str(objMVFRecord.SFP_Flexible_1) & ", "
+                    strSQLvalues = strSQLvalues & Str(objMVFRecord.SFP_Rigid_1) & ", "
+                    strSQLvalues = strSQLvalues & Str(objMVFRecord.SFP_None_1) & ", "
+                    strSQLvalues = strSQLvalues & Str(objMVFRecord.MVHR_Uninsulated_1) & ", "
+                    strSQLvalues = strSQLvalues & Str(objMVFRecord.MVHR_Insulated_1) & ", "
+                    strSQLvalues = strSQLvalues & Str(objMVFRecord.SFP_Flexible_2) & ", "
+                    strSQLvalues = strSQLvalues & Str(objMVFRecord.SFP_Rigid_2) & ", "
+                    strSQLvalues = strSQLvalues & Str(objMVFRecord.SFP_None_2) & ", "
+                    strSQLvalues = strSQLvalues & Str(objMVFRecord.MVHR_Uninsulated_2) & ", "
+                    strSQLvalues = strSQLvalues & Str(objMVFRecord.MVHR_Insulated_2) & ", "
                     strSQLvalues = strSQLvalues & sqlTime(objMVFRecord.DateUpdated)
                     success = sqlBatchAppend(strTableIDString, strSQLfields, strSQLvalues)
                 End If

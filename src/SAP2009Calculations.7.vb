@@ -91,7 +91,7 @@ Partial Public Class SAP2009Calculations
                     ' fInRecord is never reset, so every later line not starting with "$" or "#"
                     ' is treated as a record.
                     f = fInTable And Not fInRecord And _
-                        strChar <> "$" And strChar <> "#"
+                        strChar <> "$" And strChar <> "#" And Len(strIn) > 0
 
 
                     If f Then
@@ -119,7 +119,7 @@ Partial Public Class SAP2009Calculations
             End If
 
             ' Have we got a record in a boiler type table
-            f = fInTable And fInRecord And strChar <> "$" And strChar <> "#"
+            f = fInTable And fInRecord And strChar <> "$" And strChar <> "#" And Len(strIn) > 0
 
 
             If f Then
@@ -581,9 +581,9 @@ Partial Public Class SAP2009Calculations
         ' where the loop never runs.
         fOut = sqlBatchExecute()
 
-        ' Returns True only if the table header was found and at least one record line was
-        ' reached. A missing or empty table returns False.
-        Return fInRecord
+        ' Returns True only if the table header was found, at least one record line was
+        ' reached and the batch succeeded. A missing or empty table returns False.
+        Return fInRecord And fOut
 
     End Function
 

@@ -101,7 +101,7 @@ Partial Public Class SAP2009Calculations
                 fStarted = True
 
                 'check for KEYB within a file
-            ElseIf fStarted And Not fTypeUnknown And strCode <> "$" And strCode <> "#" Then
+            ElseIf fStarted And Not fTypeUnknown And strCode <> "$" And strCode <> "#" And Len(strLine) > 0 Then
                 ' The first line after the header that does not start with "$" or "#" marks the
                 ' start of data. It is extracted in this same pass because the extraction test
                 ' below runs after this flag is set.
@@ -118,7 +118,7 @@ Partial Public Class SAP2009Calculations
 
             End If
             'check for KEYB within a file
-            If fStarted And fTypeUnknown And strCode <> "$" And strCode <> "#" Then
+            If fStarted And fTypeUnknown And strCode <> "$" And strCode <> "#" And Len(strLine) > 0 Then
 
                 'continue with extraction here
                 'populate WWHRSProduct getting values from the recordArray

@@ -12,8 +12,8 @@ Partial Public Class SAP2009Calculations
     ''' Imports one boiler table from the product database text into the SQL batch. It reads from
     ''' the reader's current position until the table ends. fIllustrative selects the illustrative
     ''' table (header 105/209, with extra ProductType and ControlType fields) instead of the actual
-    ''' one (104/208). Returns True only when at least one data line after the header was reached;
-    ''' the results of the batch calls do not change the return value.
+    ''' one (104/208). Returns True only when at least one data line after the header was reached
+    ''' and the batch execution succeeded.
     ''' </summary>
     Private Function ImportGasOilBoilerTable(ByVal objReader As StreamReader, ByVal fIllustrative As Boolean) As Boolean
         Dim strLine As String
@@ -54,7 +54,7 @@ Partial Public Class SAP2009Calculations
                 fTypeMatch = True
             ElseIf Not fTypeMatch And fIllustrative And strType = TypeGasOilBoilerI And strFormat = FormatGasOilBoilerI Then
                 fTypeMatch = True
-            ElseIf fTypeMatch And Not fFormatMatch And strFirstChar <> "$" And strFirstChar <> "#" Then
+            ElseIf fTypeMatch And Not fFormatMatch And strFirstChar <> "$" And strFirstChar <> "#" And Len(strLine) > 0 Then
                 fFormatMatch = True
             ElseIf fTypeMatch And fFormatMatch And strFirstChar = "$" Then
                 fEOF = True
@@ -64,7 +64,7 @@ Partial Public Class SAP2009Calculations
             If fTypeMatch = True _
                     And fFormatMatch = True _
                     And strFirstChar <> "$" _
-                    And strFirstChar <> "#" Then
+                    And strFirstChar <> "#" And Len(strLine) > 0 Then
                 ' Val returns 0 for empty or non-numeric text, so a missing numeric field becomes
                 ' 0 rather than an error.
                 b.BoilerCode = Val(GetProductDatabaseField(strLine, 1))
@@ -409,21 +409,21 @@ Partial Public Class SAP2009Calculations
                     strItemList += "FanAssistance, "
                     strSQL += sqlText(b.FanAssistance) + ", "
                     strItemList += "BoilerPowerBottomOfRange, "
-                    strSQL += CStr(b.BoilerPowerBottomOfRange) + ", "
+                    strSQL += Str(b.BoilerPowerBottomOfRange) + ", "
                     strItemList += "BoilerPowerTopOfRange, "
-                    strSQL += CStr(b.BoilerPowerTopOfRange) + ", "
+                    strSQL += Str(b.BoilerPowerTopOfRange) + ", "
                     strItemList += "EfficiencyClass, "
                     strSQL += sqlText(b.EfficiencyClass) + ", "
                     strItemList += "Efficiency, "
-                    strSQL += CStr(b.Efficiency) + ", "
+                    strSQL += Str(b.Efficiency) + ", "
                     strItemList += "EfficiencyWinter, "
-                    strSQL += CStr(b.EfficiencyWinter) + ", "
+                    strSQL += Str(b.EfficiencyWinter) + ", "
                     strItemList += "EfficiencySummer, "
-                    strSQL += CStr(b.EfficiencySummer) + ", "
+                    strSQL += Str(b.EfficiencySummer) + ", "
                     strItemList += "EfficiencyHotWater, "
-                    strSQL += CStr(b.EfficiencyHotWater) + ", "
+                    strSQL += Str(b.EfficiencyHotWater) + ", "
                     strItemList += "EfficiencySAP2005, "
-                    strSQL += CStr(b.EfficiencySAP2005) + ", "
+                    strSQL += Str(b.EfficiencySAP2005) + ", "
                     strItemList += "EfficiencyCategory, "
                     strSQL += sqlText(b.EfficiencyCategory) + ", "
                     strItemList += "TestGasForLPG, "
@@ -437,9 +437,9 @@ Partial Public Class SAP2009Calculations
                     strItemList += "BurnerControl, "
                     strSQL += sqlText(b.BurnerControl) + ", "
                     strItemList += "ElectricalPowerBoilerFiring, "
-                    strSQL += CStr(b.ElectricalPowerBoilerFiring) + ", "
+                    strSQL += Str(b.ElectricalPowerBoilerFiring) + ", "
                     strItemList += "ElectricalPowerBoilerNotFiring, "
-                    strSQL += CStr(b.ElectricalPowerBoilerNotFiring) + ", "
+                    strSQL += Str(b.ElectricalPowerBoilerNotFiring) + ", "
                     strItemList += "StoreType, "
                     strSQL += sqlText(b.StoreType) + ", "
                     strItemList += "StoreLoss, "
@@ -447,9 +447,9 @@ Partial Public Class SAP2009Calculations
                     strItemList += "SeparateStore, "
                     strSQL += sqlText(b.SeparateStore) + ", "
                     strItemList += "StoreVolume, "
-                    strSQL += CStr(b.StoreVolume) + ", "
+                    strSQL += Str(b.StoreVolume) + ", "
                     strItemList += "StoreSolarVolume, "
-                    strSQL += CStr(b.StoreSolarVolume) + ", "
+                    strSQL += Str(b.StoreSolarVolume) + ", "
                     strItemList += "StoreInsulationThickness, "
                     strSQL += CStr(b.StoreInsulationThickness) + ", "
                     strItemList += "StoreInsulationType, "
@@ -461,23 +461,23 @@ Partial Public Class SAP2009Calculations
                     strItemList += "SeparateDHWTests, "
                     strSQL += sqlText(b.SeparateDHWTests) + ", "
                     strItemList += "FuelEnergyHW_Test1, "
-                    strSQL += CStr(b.FuelEnergyHW_Test1) + ", "
+                    strSQL += Str(b.FuelEnergyHW_Test1) + ", "
                     strItemList += "ElectricalEnergyHW_Test1, "
-                    strSQL += CStr(b.ElectricalEnergyHW_Test1) + ", "
+                    strSQL += Str(b.ElectricalEnergyHW_Test1) + ", "
                     strItemList += "RejectedEnergyHW_Test1, "
-                    strSQL += CStr(b.RejectedEnergyHW_Test1) + ", "
+                    strSQL += Str(b.RejectedEnergyHW_Test1) + ", "
                     strItemList += "StorageLossFactor_F1, "
-                    strSQL += CStr(b.StorageLossFactor_F1) + ", "
+                    strSQL += Str(b.StorageLossFactor_F1) + ", "
                     strItemList += "FuelEnergyHW_Test2, "
-                    strSQL += CStr(b.FuelEnergyHW_Test2) + ", "
+                    strSQL += Str(b.FuelEnergyHW_Test2) + ", "
                     strItemList += "ElectricalEnergyHW_Test2, "
-                    strSQL += CStr(b.ElectricalEnergyHW_Test2) + ", "
+                    strSQL += Str(b.ElectricalEnergyHW_Test2) + ", "
                     strItemList += "RejectedEnergyHW_Test2, "
-                    strSQL += CStr(b.RejectedEnergyHW_Test2) + ", "
+                    strSQL += Str(b.RejectedEnergyHW_Test2) + ", "
                     strItemList += "StorageLossFactor_F2, "
-                    strSQL += CStr(b.StorageLossFactor_F2) + ", "
+                    strSQL += Str(b.StorageLossFactor_F2) + ", "
                     strItemList += "StorageLossFactor_F3, "
-                    strSQL += CStr(b.StorageLossFactor_F3) + ", "
+                    strSQL += Str(b.StorageLossFactor_F3) + ", "
                     strItemList += "KeepHotFacility, "
                     strSQL += sqlText(b.KeepHotFacility) + ", "
                     strItemList += "KeepHotTimer, "
@@ -485,7 +485,7 @@ Partial Public Class SAP2009Calculations
                     ' The last shared column has no trailing separator, so the optional
                     ' ControlType below prefixes its own ", ".
                     strItemList += "KeepHotElectric"
-                    strSQL += CStr(b.KeepHotElectric)
+                    strSQL += Str(b.KeepHotElectric)
                     If fIllustrative Then
                         strItemList += ", ControlType"
                         strSQL += ", " + sqlText(b.ControlType)
@@ -501,7 +501,7 @@ Partial Public Class SAP2009Calculations
         End While
         fResult = sqlBatchExecute()
 
-        Return fFormatMatch
+        Return fFormatMatch And fResult
     End Function
 
 #End Region
