@@ -36,6 +36,7 @@ Partial Public Class SAP2009Outputs
         ' The connection is opened before any lookup and closed at the end whether or not
         ' either record is found.
         Call sqlOpenConnection2()
+        Try
 
         ' The table read depends on BoilerSelect, so the same BoilerCode can name different
         ' products in different tables.
@@ -389,7 +390,9 @@ Partial Public Class SAP2009Outputs
             Call sqlCloseDR(rsBoiler)
         End If
 
-        Call sqlCloseConnection2()
+        Finally
+            Call sqlCloseConnection2()
+        End Try
 
     End Sub
 

@@ -20,6 +20,7 @@ Partial Public Class SAP2009Outputs
         Dim strTable2 As String = Nothing
 
         sqlOpenConnection2()
+        Try
 
         strTable2 = "991 RdSAP2009-Product_FGHRS"
 
@@ -185,8 +186,10 @@ Partial Public Class SAP2009Outputs
 
         End If
 
-        ' The connection is closed whether or not any records were found.
-        sqlCloseConnection2()
+        Finally
+            ' The connection is closed whether or not any records were found.
+            sqlCloseConnection2()
+        End Try
 
     End Sub
 
@@ -205,6 +208,7 @@ Partial Public Class SAP2009Outputs
         Dim strTable2 As String = Nothing
 
         sqlOpenConnection2()
+        Try
 
         strTable2 = "Product_WWHRS"
 
@@ -280,7 +284,9 @@ Partial Public Class SAP2009Outputs
 
         End If
 
-        sqlCloseConnection2()
+        Finally
+            sqlCloseConnection2()
+        End Try
 
     End Sub
 

@@ -107,6 +107,7 @@ Partial Public Class SAP2009Outputs
         'ENERGY BANDING ---------------------------------------------------------------------------
 
         sqlOpenConnection()
+        Try
 
         '....................................
         'Envelope areas - just use the SAP fields
@@ -1076,9 +1077,11 @@ Partial Public Class SAP2009Outputs
 
         objBanding.ATCO2Rating = objBanding.ATCostRating
 
-        ' Closes the connection opened before the envelope loop; every window lookup happens
-        ' between the two.
-        sqlCloseConnection()
+        Finally
+            ' Closes the connection opened before the envelope loop; every window lookup happens
+            ' between the two.
+            sqlCloseConnection()
+        End Try
 
     End Sub
 

@@ -197,6 +197,7 @@ Partial Public Class SAP2009Outputs
             ' The connection is opened only for the combi lookup and is closed before the
             ' calculations run.
             sqlOpenConnection()
+            Try
 
             If IsBoilerEfficiencySourceDatabase_Gas(Energy_Normal.BoilerSelect) Then
                 Me.strTableName = GetBoilerDatabaseTableName(Energy_Normal.BoilerSelect)
@@ -215,7 +216,9 @@ Partial Public Class SAP2009Outputs
                 End If
             End If
 
-            sqlCloseConnection()
+            Finally
+                sqlCloseConnection()
+            End Try
 
             ' The storage choice below rests on this flag as well as the hot water and
             ' thermal store checks.
