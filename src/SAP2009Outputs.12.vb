@@ -231,6 +231,7 @@ Partial Public Class SAP2009Outputs
                 ' The row ends with the blue reference tag drawn through DrawStringBlue, so the
                 ' cursor is moved down by hand rather than by a closing DrawStringY.
                 intY += 10
+                PageHandler()
 
                 intIndex += 1
             End If
@@ -313,6 +314,7 @@ Partial Public Class SAP2009Outputs
                 DrawString(RoundUp(objCalc.aGSummerSolar(intIndex), 0), aCol(8), CType(-1, XFontStyle), 8, False)
                 DrawStringBlue("(P3)", aCol(9), CType(-1, XFontStyle), 8, False)
                 intY += 10
+                PageHandler()
 
                 intIndex += 1
             End If
