@@ -77,6 +77,7 @@ Partial Public Class RdSAP2009Calculations
                 RE_Enhanced._StoreInsulationType = SQLR("StoreInsulationType")
                 RE_Enhanced._StoreInsulationThickness = SQLR("StoreInsulationThickness")
                 RE_Enhanced.WaterHeatingType = WaterHeating
+                RE_Enhanced.WaterHeatingFuel = RE_Enhanced.PrimaryHeatingType2
                 RE_Enhanced.CylinderSize = s_NA
                 RE_Enhanced.OtherCylinderSize = 0
                 RE_Enhanced.CylinderInsulationType = s_NA
