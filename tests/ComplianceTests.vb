@@ -281,6 +281,13 @@ Public Class ComplianceTests
         Assert.Equal(0.56, objResults.aZSummer(0), 6)
         Assert.Equal(0.72, objResults.aG(1), 6)
 
+        ' A north window of no listed construction keeps its own frame factor, not the south one's.
+        objData = SunnyHouse()
+        objData.Openings(1).ConstructionCode = 0 : objData.Openings(1).FrameFactor = 0.8
+        objResults = New SAP2009Calculations.SAP2009XMLresults
+        RunQuietly(Function() objCalc.CalculateDER2009(objData, objResults))
+        Assert.Equal(0.8, objResults.aFF(1), 6)
+
         objData = SunnyHouse()
         objData.SAPSystem = SAP2009Calculations.SAP_SYSTEM_EXISTING
         objResults = New SAP2009Calculations.SAP2009XMLresults

@@ -318,6 +318,12 @@ Public Class ImprovementTests
         Assert.Equal(SAP2009Calculations.s_R, IM.I_Status)
         Assert.Equal(SAP2009Calculations.s_R, IM.G_Status)
 
+        ' Oil warm air with mains gas at hand: a gas condensing boiler (T) is tried.
+        re = OldHouse()
+        re.PrimaryHeatingGroup = 5 : re.PrimaryHeatingType2 = "Oil" : re.PrimaryHeatingType3 = "Oil fired warm air" : re.PrimaryHeatingType4 = "Ducted output, on/off control"
+        re.PrimaryHeatingControlType = "Programmer and room thermostat" : re.PrimaryHeatingEmitterType = SAP2009Calculations.s_NA
+        Assert.Equal(SAP2009Calculations.s_R, Improved(re).T_Status)
+
         ' Gas fires heating one room of five, with panel heaters: the panel heaters count as the
         ' main heating, and a condensing gas boiler replaces the gas fires (S).
         re = OldHouse()

@@ -103,6 +103,11 @@ Public Class LodgementTests
     Public Sub EnglandAndWales()
         ' The micro-CHP alternative is lodged among the alternative improvements, category 3.
         AssertLodged("England and Wales", "Thames", "http://www.epcregister.com", "EAW", "Z3", "3")
+
+        ' An alternative wall of known U-value lodges it once.
+        Dim re As SAP2009Calculations.RdSAP2009Data = House("England and Wales", "Thames")
+        re.WallConstructionAlt = "Solid Brick" : re.WallInsulationAlt = "As Built" : re.WallAreaAlt = 10 : re.WallUValueKnownAlt = True : re.WallUValueAlt = 1.5
+        Assert.Equal(1, Lodged(re, New SAP2009Calculations.SAP2009XMLresults).SelectNodes("//*[local-name()='SAP-Alternative-Wall']/*[local-name()='Wall-U-Value']").Count)
     End Sub
 
     <Fact>

@@ -1,4 +1,6 @@
+Imports System.Globalization
 Imports System.IO
+Imports System.Threading
 Imports Xunit
 
 ''' <summary>
@@ -66,6 +68,33 @@ Public Class ProductDatabaseTests
         ' A cost range without a Green Deal cost is costed at its midpoint.
         Assert.Equal(225.0, FindField("991 RdSAP2009-Product_IndicativeCosts", "GDCost", "RecType = 'A'"))
         Assert.Equal(3.65, FindField("991 RdSAP2009-Product_FuelPrices", "UnitPriceLatest", "FuelType = 'Gas'"))
+        objCalc.sqlCloseConnection()
+    End Sub
+
+    <Fact>
+    Public Sub ProductUpdateUnderADecimalCommaWithBlankLinesKeepsTheFractions()
+        ' A blank line after each table's header; a French culture writes 89.6 as "89,6".
+        Dim aLines As New List(Of String)
+        For Each strLine As String In File.ReadAllLines("data/pcdf2009.dat")
+            aLines.Add(strLine)
+            If strLine.StartsWith("$") And Not strLine.StartsWith("$end") And Not strLine.StartsWith("$001") Then aLines.Add("")
+        Next
+        Dim objCulture As CultureInfo = Thread.CurrentThread.CurrentCulture
+        Dim fResult As Boolean
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("fr-FR")
+        Try
+            Assert.Equal(2, UpdateProductTablesFrom(aLines, fResult))
+        Finally
+            Thread.CurrentThread.CurrentCulture = objCulture
+        End Try
+        Assert.True(fResult)
+
+        objCalc.sqlOpenConnection()
+        Assert.Equal(89.6, FindField("991 RdSAP2009-Product_MH_GasOil", "Efficiency", "BoilerCode = 10001"))
+        Assert.Equal(77.5, FindField("991 RdSAP2009-Product_MH_SolidFuel", "Efficiency", "BoilerCode = 20001"))
+        Assert.Equal(58.2, FindField("991 RdSAP2009-Product_WWHRS", "Efficiency", "ProductCode = 70001"))
+        Assert.Equal(3.65, FindField("991 RdSAP2009-Product_FuelPrices", "UnitPriceLatest", "FuelType = 'Gas'"))
+        Assert.Equal(1, objCalc.sqlCount("991 RdSAP2009-Product_MV_Centralised"))
         objCalc.sqlCloseConnection()
     End Sub
 

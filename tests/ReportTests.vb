@@ -244,6 +244,8 @@ Public Class ReportTests
     <Fact>
     Public Sub RegulationsCheckListTestsTheDesign()
         Dim objData As SAP2009Calculations.SAP2009Data = House()
+        ' A tested air permeability at the maximum of 10 complies.
+        objData.PressureTestValue = 10
         Dim objDER As SAP2009Calculations.SAP2009XMLresults = Calculated(objData, SAP2009Calculations.sapCalculationType.sapCalculationType_DER)
         Dim objRun As SAP2009Calculations.SAP2009Data = House()
         objData.TERRating = Calculated(objRun, SAP2009Calculations.sapCalculationType.sapCalculationType_TER).TERRating
@@ -254,6 +256,7 @@ Public Class ReportTests
         AssertRow(strText, "External Walls", "0.3 (max 0.3)", "0.3 (max 0.7)", "Yes")
         AssertRow(strText, "Percentage of Fixed Lights with Low Energy Fittings", "50%")
         AssertRow(strText, "Overheating Risk (East Pennines)", objData.ITBand, "Yes")
+        AssertRow(strText, "Maximum Permitted", "10", "Yes")
     End Sub
 
     <Fact>

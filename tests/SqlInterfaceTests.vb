@@ -57,6 +57,8 @@ Public Class SqlInterfaceTests
         Assert.Equal(3L, objSql.sqlCount(strTable))
         Assert.Equal(1L, objSql.sqlCount(strTable, "DateUpdated IS NULL AND Community = 0"))
         Assert.Equal(3.48 + 12.5 + 0.00001, objSql.sqlExecuteAggregate("SELECT SUM(UnitPrice) FROM [" & strTable & "]"), 9)
+        ' A sum over no rows is NULL, and reads as 0.
+        Assert.Equal(0.0, objSql.sqlExecuteAggregate("SELECT SUM(UnitPrice) FROM [" & strTable & "] WHERE FuelCode = 99"))
         Assert.True(objSql.sqlTruncate(strTable))
         Assert.Equal(0L, objSql.sqlCount(strTable))
         objSql.sqlCloseConnection()

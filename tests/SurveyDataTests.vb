@@ -104,6 +104,8 @@ Public Class SurveyDataTests
         Dim strEnvelopeFields As String = "EnvelopeCode, PropertyCode, EnvelopeTypeCode, Name, Storey, UValue, KValue, Perimeter, Area, Height"
         Assert.True(objCalc.sqlAppend("991 RdSAP2009-P_Data-Envelopes", strEnvelopeFields, "9041, 904, 2, 'Roof', 1, 0.13, 9, 0, 40, 0"))
         Assert.True(objCalc.sqlAppend("991 RdSAP2009-P_Data-Envelopes", strEnvelopeFields, "9042, 904, 1, 'Walls', 0, 0.28, 60, 0, 75.5, 0"))
+        ' A surface of no known type is left out.
+        Assert.True(objCalc.sqlAppend("991 RdSAP2009-P_Data-Envelopes", strEnvelopeFields, "9044, 904, 0, 'Unknown', 0, 0, 0, 0, 0, 0"))
         Assert.True(objCalc.sqlAppend("991 RdSAP2009-P_Data-Openings",
                                       "OpeningCode, EnvelopeCode, OpeningTypeCode, Name, OrientationCode, ConstructionCode, SourceCode, UValue, GValue, FrameFactorKnown, FrameFactor, Width, Height, Area, Description, OverhangWidthCode, OverhangRatio",
                                       "9043, 9042, 4, 'Front', 1, 0, 1, 1.6, 0.63, 1, 0.7, 2.4, 1.2, 2.88, 'PVC-U', 0, '0.5'"))

@@ -271,6 +271,10 @@ Public Class WorksheetTests
         Assert.Equal(360 * 31 / 365 * 0.94, objResults.aField59(2), 6)
         Assert.Equal(0.0, objResults.aField59(6), 6)
 
+        ' A glazed flat plate collector of 3 m2 gross has 0.9 of it as aperture.
+        objData.SolarHeatingCollectorType = "Flat plate - glazed" : objData.SolarHeatingAreaType = "Gross"
+        Assert.Equal(2.7, Calculate(objData).dblH1, 6)
+
         ' A combi with an electrically heated keep-hot facility on a time clock: Table 3a loss 600
         ' a year in (61), the keep-hot's 600 kWh electricity in (230f), and (219) heats only the
         ' demand, July (45) 103.147 / 0.795 = 129.745.
