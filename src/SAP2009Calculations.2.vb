@@ -138,6 +138,7 @@ Partial Public Class SAP2009Calculations
                     If Not blnCogenBoiler Then strMessage += C_COGEN_BOILER_NOK & vbNewLine
                     If Not blnHeatPump Then strMessage += C_HEATPUMP_BOILER_NOK & vbNewLine
                 End If
+                InfoMessage(strMessage)
 
 
             End If
@@ -269,6 +270,7 @@ Partial Public Class SAP2009Calculations
 
         '----------- Open file
         fs = File.OpenText(strFilename)
+        Try
 
         '----------- Read first line of file
         blnEndOfFile = fs.EndOfStream
@@ -314,8 +316,10 @@ Partial Public Class SAP2009Calculations
 
         Loop
 
-        'close file
-        fs.Close()
+        Finally
+            'close file
+            fs.Close()
+        End Try
 
     End Function
 
@@ -345,6 +349,7 @@ Partial Public Class SAP2009Calculations
         ' The connection stays open across all imports and the version update, and is closed
         ' only at the end.
         sqlOpenConnection()
+        Try
 
         'Open file for import
         Try
@@ -353,6 +358,7 @@ Partial Public Class SAP2009Calculations
 
         Catch ex As Exception
             logger.ErrorException("Error opening text file for reading  ", ex)
+            Return False
         End Try
 
         'Truncate tables
@@ -511,7 +517,10 @@ Partial Public Class SAP2009Calculations
                     "ProductDatabaseDate = " & sqlTime(varNewDate)
         blnOK = sqlUpdate(strTable, strFields, Nothing, Nothing)
 
-        sqlCloseConnection()
+        Finally
+            If objReader IsNot Nothing Then objReader.Close()
+            sqlCloseConnection()
+        End Try
         ' Only the two manufacturer imports decide the result, so a failed fuel price,
         ' postcode, cost or product table import still returns True.
         Return blnManufacturer1 And blnManufacturer2
@@ -520,7 +529,7 @@ Partial Public Class SAP2009Calculations
     ''' <summary>
     ''' Reads only table 171 in format 271, starting at the reader's current position, and
     ''' leaves the reader just past the line that ended the table. Returns True once a data row
-    ''' has been reached, even if the region check skipped every row.
+    ''' has been reached and the batch ran, even if the region check skipped every row.
     ''' </summary>
     Private Function ImportPostcodes(ByVal objReader As System.IO.StreamReader) As Boolean
         'This function reads Postcodes from the (internet) Product Database file and imports into SQL
@@ -652,8 +661,8 @@ Partial Public Class SAP2009Calculations
                     strValues = sqlText(oPostcodeRecord.Postcode) & ", " &
                             sqlText(oPostcodeRecord.Region) & ", " &
                             sqlText(oPostcodeRecord.Country) & ", " &
-                            oPostcodeRecord.HeightAboveSeaLevel & ", " &
-                            oPostcodeRecord.WindSpeed & ", " &
+                            Str(oPostcodeRecord.HeightAboveSeaLevel) & ", " &
+                            Str(oPostcodeRecord.WindSpeed) & ", " &
                             sqlTime(oPostcodeRecord.DateUpdated)
 
                     ' Rows are queued in the batch started by sqlBatchCreate above and are
@@ -672,7 +681,7 @@ Partial Public Class SAP2009Calculations
         'Write records to SQL file
         blnOK = sqlBatchExecute()
 
-        Return blnDataStart
+        Return blnDataStart And blnOK
 
     End Function
 
@@ -752,7 +761,7 @@ Partial Public Class SAP2009Calculations
                     strTable = "991 RdSAP2009-Product_InterestRate"
                     strFields = "InterestRate"
                     ' The rate is field 5; Val turns a blank or non-numeric value into "0".
-                    strInterestRate = CStr(Val(GetProductDatabaseField(strReadline, 5)))
+                    strInterestRate = Str(Val(GetProductDatabaseField(strReadline, 5)))
                     blnFieldOK = sqlBatchAppend(strTable, strFields, strInterestRate)
                 Else
 
@@ -830,15 +839,15 @@ Partial Public Class SAP2009Calculations
                         oIndicativeCostsRecord.RecNumber & ", " &
                         sqlText(oIndicativeCostsRecord.CostRange) & ", " &
                         sqlText(oIndicativeCostsRecord.CostType) & ", " &
-                        oIndicativeCostsRecord.CostA_BottomOfRange & ", " &
-                        oIndicativeCostsRecord.CostB_BottomOfRange & ", " &
-                        oIndicativeCostsRecord.CostA_TopOfRange & ", " &
-                        oIndicativeCostsRecord.CostB_TopOfRange & ", " &
+                        Str(oIndicativeCostsRecord.CostA_BottomOfRange) & ", " &
+                        Str(oIndicativeCostsRecord.CostB_BottomOfRange) & ", " &
+                        Str(oIndicativeCostsRecord.CostA_TopOfRange) & ", " &
+                        Str(oIndicativeCostsRecord.CostB_TopOfRange) & ", " &
                         oIndicativeCostsRecord.GDLifetime & ", " &
-                        oIndicativeCostsRecord.GDCost & ", " &
+                        Str(oIndicativeCostsRecord.GDCost) & ", " &
                         sqlText(oIndicativeCostsRecord.GDEligible) & ", " &
-                        oIndicativeCostsRecord.GDInUseFactor & ", " &
-                        oIndicativeCostsRecord.MinSAPIncrease & ", " &
+                        Str(oIndicativeCostsRecord.GDInUseFactor) & ", " &
+                        Str(oIndicativeCostsRecord.MinSAPIncrease) & ", " &
                         sqlTime(oIndicativeCostsRecord.DateUpdated)
                     blnFieldOK = sqlBatchAppend(strTable, strFields, strValues)
                 End If
@@ -850,9 +859,9 @@ Partial Public Class SAP2009Calculations
         Loop
 
         blnFieldOK = sqlBatchExecute()
-        ' As in ImportPostcodes, True means a data row was reached; the result of the batch
-        ' execution is not returned.
-        Return blnDataStart
+        ' As in ImportPostcodes, True means a data row was reached and the batch execution
+        ' succeeded.
+        Return blnDataStart And blnFieldOK
 
     End Function
 

@@ -1,6 +1,7 @@
 Option Compare Text
 Imports System.IO
 Imports System.Math
+Imports System.Globalization
 Partial Public Class SAP2009Calculations
     Inherits SAP2009sqlInterface
 
@@ -49,7 +50,7 @@ Partial Public Class SAP2009Calculations
                 ' False when the row test below runs. Only the first matching header counts, and
                 ' later ones are ignored while InTable is True.
                 InTable = True
-            ElseIf InTable And (Not InBody) And (Not (RecordID = "$")) And (Not (RecordID = "#")) Then
+            ElseIf InTable And (Not InBody) And (Not (RecordID = "$")) And (Not (RecordID = "#")) And (Len(TextLine) > 0) Then
                 ' The first line after the header that does not start with "$" or "#" opens the
                 ' body, and the block below also parses it in this same pass. "$" and "#" lines
                 ' between the header and the body are skipped.
@@ -62,7 +63,7 @@ Partial Public Class SAP2009Calculations
             End If
             If InTable And InBody And
                 Not (RecordID = "$") And
-                Not (RecordID = "#") Then
+                Not (RecordID = "#") And (Len(TextLine) > 0) Then
                 ' Val stops at the first character that cannot be part of a number, so "12a"
                 ' stores 12 and a blank field stores 0.
                 ProductRecord.ProductCode = Val(GetProductDatabaseField(TextLine, 1))
@@ -492,45 +493,45 @@ Partial Public Class SAP2009Calculations
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.DuctingType) & ", "
                     ProductDBvals = ProductDBvals & ProductRecord.NoOfTests & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.Configuration_1) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_1 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_1.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.FanSpeedSetting_1) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.SFP_1 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.SFP_1.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.Configuration_2) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_2 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_2.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.FanSpeedSetting_2) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.SFP_2 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.SFP_2.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.Configuration_3) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_3 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_3.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.FanSpeedSetting_3) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.SFP_3 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.SFP_3.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.Configuration_4) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_4 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_4.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.FanSpeedSetting_4) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.SFP_4 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.SFP_4.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.Configuration_5) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_5 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_5.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.FanSpeedSetting_5) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.SFP_5 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.SFP_5.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.Configuration_6) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_6 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_6.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.FanSpeedSetting_6) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.SFP_6 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.SFP_6.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.Configuration_7) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_7 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_7.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.FanSpeedSetting_7) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.SFP_7 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.SFP_7.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.Configuration_8) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_8 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_8.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.FanSpeedSetting_8) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.SFP_8 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.SFP_8.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.Configuration_9) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_9 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_9.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.FanSpeedSetting_9) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.SFP_9 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.SFP_9.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.Configuration_10) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_10 & ", "
+                    ProductDBvals = ProductDBvals & ProductRecord.TestFlowRate_10.ToString(CultureInfo.InvariantCulture) & ", "
                     ProductDBvals = ProductDBvals & SqlText(ProductRecord.FanSpeedSetting_10) & ", "
-                    ProductDBvals = ProductDBvals & ProductRecord.SFP_10
+                    ProductDBvals = ProductDBvals & ProductRecord.SFP_10.ToString(CultureInfo.InvariantCulture)
 
                     ' Appending only queues the insert. It runs when sqlBatchExecute is called
                     ' after the loop.
@@ -544,10 +545,10 @@ Partial Public Class SAP2009Calculations
             End If
         Loop
         result = sqlBatchExecute()
-        ' True means a body line was reached after the header. It does not mean any product was
-        ' queued or that the batch succeeded. A stream without the table, or an empty stream,
-        ' gives False.
-        Return InBody
+        ' True means a body line was reached after the header and the batch succeeded. It does not
+        ' mean any product was queued. A stream without the table, or an empty stream, gives
+        ' False.
+        Return InBody And result
     End Function
 
 End Class

@@ -77,11 +77,10 @@ Partial Public Class SAP2009Calculations
                     Case Else : objMVFRecord.MainType = DistributionLossSource_Unknown
                 End Select
 
-                ' This runs before the Unknown filter, so an unparsable date field throws even on
-                ' rows that would be skipped.
-                objMVFRecord.DateUpdated = DateValue(CStr(objMVFRecord.DateUpdated))
-
                 If objMVFRecord.MainType <> DistributionLossSource_Unknown Then
+                    ' This runs after the Unknown filter, so the date field is only parsed on
+                    ' rows that are kept.
+                    objMVFRecord.DateUpdated = DateValue(CStr(objMVFRecord.DateUpdated))
                     'insert changes into SQL DB
                     strTableIDString = "991 RdSAP2009-Product_MV_Factors"
                     Dim strSQLfields As String = Nothing
@@ -99,16 +98,16 @@ Partial Public Class SAP2009Calculations
                     strSQLfields = strSQLfields & "DateUpdated"
                     Dim strSQLvalues As String = Nothing
                     strSQLvalues = strSQLvalues & sqlText(objMVFRecord.MainType) & ", "
-                    strSQLvalues = strSQLvalues & CStr(objMVFRecord.SFP_Flexible_1) & ", "
-                    strSQLvalues = strSQLvalues & CStr(objMVFRecord.SFP_Rigid_1) & ", "
-                    strSQLvalues = strSQLvalues & CStr(objMVFRecord.SFP_None_1) & ", "
-                    strSQLvalues = strSQLvalues & CStr(objMVFRecord.MVHR_Uninsulated_1) & ", "
-                    strSQLvalues = strSQLvalues & CStr(objMVFRecord.MVHR_Insulated_1) & ", "
-                    strSQLvalues = strSQLvalues & CStr(objMVFRecord.SFP_Flexible_2) & ", "
-                    strSQLvalues = strSQLvalues & CStr(objMVFRecord.SFP_Rigid_2) & ", "
-                    strSQLvalues = strSQLvalues & CStr(objMVFRecord.SFP_None_2) & ", "
-                    strSQLvalues = strSQLvalues & CStr(objMVFRecord.MVHR_Uninsulated_2) & ", "
-                    strSQLvalues = strSQLvalues & CStr(objMVFRecord.MVHR_Insulated_2) & ", "
+                    strSQLvalues = strSQLvalues & Str(objMVFRecord.SFP_Flexible_1) & ", "
+                    strSQLvalues = strSQLvalues & Str(objMVFRecord.SFP_Rigid_1) & ", "
+                    strSQLvalues = strSQLvalues & Str(objMVFRecord.SFP_None_1) & ", "
+                    strSQLvalues = strSQLvalues & Str(objMVFRecord.MVHR_Uninsulated_1) & ", "
+                    strSQLvalues = strSQLvalues & Str(objMVFRecord.MVHR_Insulated_1) & ", "
+                    strSQLvalues = strSQLvalues & Str(objMVFRecord.SFP_Flexible_2) & ", "
+                    strSQLvalues = strSQLvalues & Str(objMVFRecord.SFP_Rigid_2) & ", "
+                    strSQLvalues = strSQLvalues & Str(objMVFRecord.SFP_None_2) & ", "
+                    strSQLvalues = strSQLvalues & Str(objMVFRecord.MVHR_Uninsulated_2) & ", "
+                    strSQLvalues = strSQLvalues & Str(objMVFRecord.MVHR_Insulated_2) & ", "
                     strSQLvalues = strSQLvalues & sqlTime(objMVFRecord.DateUpdated)
                     success = sqlBatchAppend(strTableIDString, strSQLfields, strSQLvalues)
                 End If
@@ -125,9 +124,9 @@ Partial Public Class SAP2009Calculations
         ' The following line submits the record insertions to the database.
         success = sqlBatchExecute()
 
-        ' Returns True only if at least one data line followed the header, not merely if the
-        ' header was found.
-        Return blnTableStarted
+        ' Returns True only if at least one data line followed the header and the batch was
+        ' submitted, not merely if the header was found.
+        Return blnTableStarted And success
     End Function
 #End Region
 

@@ -91,7 +91,7 @@ Partial Public Class SAP2009Calculations
                     ' fInRecord is never reset, so every later line not starting with "$" or "#"
                     ' is treated as a record.
                     f = fInTable And Not fInRecord And _
-                        strChar <> "$" And strChar <> "#"
+                        strChar <> "$" And strChar <> "#" And Len(strIn) > 0
 
 
                     If f Then
@@ -119,7 +119,7 @@ Partial Public Class SAP2009Calculations
             End If
 
             ' Have we got a record in a boiler type table
-            f = fInTable And fInRecord And strChar <> "$" And strChar <> "#"
+            f = fInTable And fInRecord And strChar <> "$" And strChar <> "#" And Len(strIn) > 0
 
 
             If f Then
@@ -485,8 +485,8 @@ Partial Public Class SAP2009Calculations
 
                 strSQLvalues = Nothing
 
-                ' Numbers are appended through default string conversion, which follows the
-                ' current culture's decimal separator.
+                ' Code numbers are appended through default string conversion. Fractional values
+                ' are written with Str, whose decimal point is a full stop whatever the culture.
                 strSQLvalues = strSQLvalues & r.ProductCode & ", "
                 strSQLvalues = strSQLvalues & r.ManufacturerCode & ", "
 
@@ -508,63 +508,63 @@ Partial Public Class SAP2009Calculations
                 strSQLvalues = strSQLvalues & sqlText(r.BoilerTypes) & ", "
                 strSQLvalues = strSQLvalues & sqlText(r.IntegralOnly) & ", "
                 strSQLvalues = strSQLvalues & sqlText(r.HeatStore) & ", "
-                strSQLvalues = strSQLvalues & r.HeatStoreTotalVolume & ", "
-                strSQLvalues = strSQLvalues & r.HeatStoreRecapturedVolume & ", "
-                strSQLvalues = strSQLvalues & r.HeatStoreLossRate & ", "
-                strSQLvalues = strSQLvalues & r.HeatRecoveredTotal & ", "
-                strSQLvalues = strSQLvalues & r.HeatRecoveredUseful & ", "
-                strSQLvalues = strSQLvalues & r.Power & ", "
+                strSQLvalues = strSQLvalues & Str(r.HeatStoreTotalVolume) & ", "
+                strSQLvalues = strSQLvalues & Str(r.HeatStoreRecapturedVolume) & ", "
+                strSQLvalues = strSQLvalues & Str(r.HeatStoreLossRate) & ", "
+                strSQLvalues = strSQLvalues & Str(r.HeatRecoveredTotal) & ", "
+                strSQLvalues = strSQLvalues & Str(r.HeatRecoveredUseful) & ", "
+                strSQLvalues = strSQLvalues & Str(r.Power) & ", "
                 strSQLvalues = strSQLvalues & sqlText(r.Photovoltaic) & ", "
-                strSQLvalues = strSQLvalues & r.CableLoss & ", "
+                strSQLvalues = strSQLvalues & Str(r.CableLoss) & ", "
                 strSQLvalues = strSQLvalues & r.TotalEquations & ", "
 
-                strSQLvalues = strSQLvalues & r.SpaceHeating_1 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientACombi_1 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientBCombi_1 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientCCombi_1 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientAOther_1 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientBOther_1 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientCOther_1 & ", "
+                strSQLvalues = strSQLvalues & Str(r.SpaceHeating_1) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientACombi_1) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientBCombi_1) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientCCombi_1) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientAOther_1) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientBOther_1) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientCOther_1) & ", "
 
-                strSQLvalues = strSQLvalues & r.SpaceHeating_2 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientACombi_2 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientBCombi_2 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientCCombi_2 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientAOther_2 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientBOther_2 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientCOther_2 & ", "
+                strSQLvalues = strSQLvalues & Str(r.SpaceHeating_2) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientACombi_2) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientBCombi_2) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientCCombi_2) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientAOther_2) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientBOther_2) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientCOther_2) & ", "
 
-                strSQLvalues = strSQLvalues & r.SpaceHeating_3 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientACombi_3 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientBCombi_3 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientCCombi_3 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientAOther_3 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientBOther_3 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientCOther_3 & ", "
+                strSQLvalues = strSQLvalues & Str(r.SpaceHeating_3) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientACombi_3) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientBCombi_3) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientCCombi_3) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientAOther_3) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientBOther_3) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientCOther_3) & ", "
 
-                strSQLvalues = strSQLvalues & r.SpaceHeating_4 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientACombi_4 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientBCombi_4 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientCCombi_4 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientAOther_4 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientBOther_4 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientCOther_4 & ", "
+                strSQLvalues = strSQLvalues & Str(r.SpaceHeating_4) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientACombi_4) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientBCombi_4) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientCCombi_4) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientAOther_4) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientBOther_4) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientCOther_4) & ", "
 
-                strSQLvalues = strSQLvalues & r.SpaceHeating_5 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientACombi_5 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientBCombi_5 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientCCombi_5 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientAOther_5 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientBOther_5 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientCOther_5 & ", "
+                strSQLvalues = strSQLvalues & Str(r.SpaceHeating_5) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientACombi_5) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientBCombi_5) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientCCombi_5) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientAOther_5) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientBOther_5) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientCOther_5) & ", "
 
-                strSQLvalues = strSQLvalues & r.SpaceHeating_6 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientACombi_6 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientBCombi_6 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientCCombi_6 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientAOther_6 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientBOther_6 & ", "
-                strSQLvalues = strSQLvalues & r.CoefficientCOther_6
+                strSQLvalues = strSQLvalues & Str(r.SpaceHeating_6) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientACombi_6) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientBCombi_6) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientCCombi_6) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientAOther_6) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientBOther_6) & ", "
+                strSQLvalues = strSQLvalues & Str(r.CoefficientCOther_6)
 
                 ' Each record only adds to the batch begun by sqlBatchCreate. Nothing is sent
                 ' until sqlBatchExecute runs after the loop.
@@ -581,9 +581,9 @@ Partial Public Class SAP2009Calculations
         ' where the loop never runs.
         fOut = sqlBatchExecute()
 
-        ' Returns True only if the table header was found and at least one record line was
-        ' reached. A missing or empty table returns False.
-        Return fInRecord
+        ' Returns True only if the table header was found, at least one record line was
+        ' reached and the batch succeeded. A missing or empty table returns False.
+        Return fInRecord And fOut
 
     End Function
 

@@ -55,6 +55,7 @@ Partial Public Class SAP2009Calculations
         'Value equivalents of CELLS in record
         Dim WWHRSProduct As WWHRSRecord
         Dim ReturnValue As Boolean
+        Dim fBatchOK As Boolean = True
 
         Dim FieldOffset As Integer = 0 'offset to shift fields in WWCS and WWHRS tables to accommodate 'ProductType' for Ildus entries
 
@@ -100,7 +101,7 @@ Partial Public Class SAP2009Calculations
                 fStarted = True
 
                 'check for KEYB within a file
-            ElseIf fStarted And Not fTypeUnknown And strCode <> "$" And strCode <> "#" Then
+            ElseIf fStarted And Not fTypeUnknown And strCode <> "$" And strCode <> "#" And Len(strLine) > 0 Then
                 ' The first line after the header that does not start with "$" or "#" marks the
                 ' start of data. It is extracted in this same pass because the extraction test
                 ' below runs after this flag is set.
@@ -117,7 +118,7 @@ Partial Public Class SAP2009Calculations
 
             End If
             'check for KEYB within a file
-            If fStarted And fTypeUnknown And strCode <> "$" And strCode <> "#" Then
+            If fStarted And fTypeUnknown And strCode <> "$" And strCode <> "#" And Len(strLine) > 0 Then
 
                 'continue with extraction here
                 'populate WWHRSProduct getting values from the recordArray
@@ -190,11 +191,12 @@ Partial Public Class SAP2009Calculations
                 strValueList += sqlText(WWHRSProduct.Version) & ", "
                 strValueList += sqlText(WWHRSProduct.FirstYearOfManufacture) & ", "
                 strValueList += sqlText(WWHRSProduct.LastYearOfManufacture) & ", "
-                strValueList += WWHRSProduct.Efficiency & ", "
-                strValueList &= WWHRSProduct.Factor
+                strValueList += Str(WWHRSProduct.Efficiency) & ", "
+                strValueList &= Str(WWHRSProduct.Factor)
 
                 'append command to batch
                 ReturnValue = sqlBatchAppend(strName, strFieldList, strValueList)
+                If Not ReturnValue Then fBatchOK = False
             End If
             ' Tested after processing so the last line of the file is still handled.
             If objReader.EndOfStream Then fEndOfFile = True
@@ -203,8 +205,8 @@ Partial Public Class SAP2009Calculations
         'execute the batch to database
         'returning if no record found
         ReturnValue = sqlBatchExecute()
-        ' Reports whether any data line followed the header. The result of sqlBatchExecute is not
-        ' what is returned.
-        Return fTypeUnknown
+        ' Reports whether any data line followed the header and every append and the batch
+        ' execution succeeded.
+        Return fTypeUnknown And fBatchOK And ReturnValue
     End Function
 End Class
