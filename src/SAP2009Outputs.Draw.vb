@@ -8,7 +8,7 @@ Imports PdfSharp.Pdf
 Partial Public Class SAP2009Outputs
     Inherits SAP2009Calculations
 #Region "Constants"
-    ' The community heating calculations (SAP2009Outputs.8.vb) name the point size and the row
+    ' The community heating calculations (SAP2009Outputs.CalculationsCommunityHeating.vb) name the point size and the row
     ' height that the individual heating calculations write as 8 and 10.
     Private Const conPointSizeA As Double = 8
     Private Const conDataSpace As Integer = 10
