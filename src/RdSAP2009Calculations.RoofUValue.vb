@@ -48,7 +48,7 @@ Partial Public Class RdSAP2009Calculations
         ' error.
         Dim UValue As Double = 0.0
         Dim UValuewall As Double = 0.0
-        '20120707 #695 U value for pitched with between joist insulation
+        ' U value for pitched with between joist insulation
         'ceiling and midlayer should be the same.
         If (strRoofConstruction = "Pitched (Slates or Tiles)" And strRoofInsulationType = "None") Then
             ' This test ignores fRoomsInRoof, so a slate roof with rooms in the roof and no
@@ -86,7 +86,7 @@ Partial Public Class RdSAP2009Calculations
                         And strRoofInsulationThickness <> DistributionLossSource_Unknown) Then
             If strCalculationType = "Ceiling" Then
                 If strRoofInsulationType = "All Elements" And strRoofInsulationThickness = s_NA Then
-                    '20151119 Testcase 146: if slope insulation and lofts insulation thickness are an undefined value, behave exactly like insulation type unknown
+                    ' If slope insulation and lofts insulation thickness are an undefined value, behave exactly like insulation type unknown
                     fPitchedThatched_RoomsinRoof_WithIns_Mid = True
                 Else
                     fPitchedThatched_NoRoomsinRoof_BJ = True
@@ -111,7 +111,7 @@ Partial Public Class RdSAP2009Calculations
             ' with rooms in the roof matches no test and returns 0.
             fFlatWithIns = True
         ElseIf (fRoomsInRoof And strRoofConstruction = "Pitched (Slates or Tiles)" And (strRoofInsulationType = DistributionLossSource_Unknown Or strRoofInsulationThickness = DistributionLossSource_Unknown)) Then
-            '20130220 - T102 - R50% need to set a flag so that code below is achieved
+            ' R50%: need to set a flag so that code below is achieved
             fPitchedSlateorTiles_RoomsinRoof_WithIns_Mid = True
         ElseIf (Not fRoomsInRoof And strRoofConstruction = "Pitched (Thatched)" And strRoofInsulationType = "Between Joists" And strRoofInsulationThickness = DistributionLossSource_Unknown) Then
             ' Thatched between joists of unknown thickness, unknown type and between rafters

@@ -4,7 +4,7 @@ Imports System.Reflection
 Imports Xunit
 
 ''' <summary>
-''' Job J15: the energy performance certificate of SaveEPC, made as the host makes it from an RdSAP
+''' The energy performance certificate of SaveEPC, made as the host makes it from an RdSAP
 ''' survey rated by CalculateRDSAP2009, with its element descriptions, improvement measures
 ''' (RDCalculateImprovementMeasures), heat demand and recommendations, the sample product file and
 ''' External Definitions loaded. The PDF is read back with pdftotext, and its chart taken out with

@@ -1,7 +1,7 @@
 Imports Xunit
 
 ''' <summary>
-''' Jobs J8 and J9 (SAP side): DER, TER, FEE, heat demand (RHI), zero carbon and the Code for
+''' The SAP side of DER, TER, FEE, heat demand (RHI), zero carbon and the Code for
 ''' Sustainable Homes, and the Appendix P overheating check, each through its public call on
 ''' dwellings built here (the worksheet tests' house), with values worked out by hand from the
 ''' SAP 2009 worksheet and the Part L 2010 target formula; then the rules they rest on. A correct

@@ -1,7 +1,7 @@
 Imports Xunit
 
 ''' <summary>
-''' Jobs J19 (scheme and assessor details) and J22 (general helpers) of SAP2009General.
+''' The scheme and assessor details and the general helpers of SAP2009General.
 ''' </summary>
 Public Class GeneralTests
 

@@ -3,7 +3,7 @@ Imports System.IO
 Imports Xunit
 
 ''' <summary>
-''' Job J12 on the RdSAP side: the improvement measures of SAP 2009 Appendix T tried on RdSAP
+''' The improvement measures of SAP 2009 Appendix T tried on RdSAP
 ''' surveys by RDCalculateImprovementMeasures, with the illustrative products and indicative costs
 ''' of the sample product file, then the recommendation list, the Green Deal package and the
 ''' rules the measures rest on. A correct run shows no message box.

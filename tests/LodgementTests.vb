@@ -3,7 +3,7 @@ Imports System.Xml
 Imports Xunit
 
 ''' <summary>
-''' Job J16: the lodgement file of an RdSAP assessment written by SaveXMLRDSAP for the register of
+''' The lodgement file of an RdSAP assessment written by SaveXMLRDSAP for the register of
 ''' each country, from the survey rated by CalculateRDSAP2009, its banding, improvements (with
 ''' their energy use), heat demand and recommendation list, and the assessor's and scheme's
 ''' details; then the error paths the writer checks. A correct run shows no message box.

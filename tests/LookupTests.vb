@@ -1,7 +1,7 @@
 Imports Xunit
 
 ''' <summary>
-''' Job J20: the SAP classification and fuel look-ups that need no database.
+''' The SAP classification and fuel look-ups that need no database.
 ''' </summary>
 Public Class LookupTests
 

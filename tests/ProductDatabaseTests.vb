@@ -4,7 +4,7 @@ Imports System.Threading
 Imports Xunit
 
 ''' <summary>
-''' Jobs J3 (product database update from a PCDF file) and J4 (External Definitions import),
+''' The product database update from a PCDF file and the External Definitions import,
 ''' through their public calls against the stand-in database. The library's message boxes are
 ''' answered as a user would, with Yes or OK, and counted: every SQL error adds one.
 ''' </summary>

@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 Imports Xunit
 
 ''' <summary>
-''' Job J10: RdSAP 2009 surveys expanded into SAP data by CalculateRDSAP2009, a house and a flat
+''' RdSAP 2009 surveys expanded into SAP data by CalculateRDSAP2009, a house and a flat
 ''' written to the host's survey tables with the library's Format* output and read back with
 ''' ReadReducedEnergyData, then the Appendix S rules the conversion rests on. Expected values are
 ''' worked out by hand from SAP 2009 Appendix S (9.91).

@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 Imports Xunit
 
 ''' <summary>
-''' Jobs J10, J9 (RdSAP side), J11, J13 and J18 on whole surveys: the rest of the RdSAP 2009 survey
+''' Whole surveys: the rest of the RdSAP 2009 survey
 ''' expanded by CalculateRDSAP2009 (extensions, rooms in the roof, conservatory, community and
 ''' product database heating, hot water options, renewables), the energy banding, the RHI heat
 ''' demand and a survey in the older column layout; then the Appendix S (9.91) rules they rest on,

@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports Xunit
 
 ''' <summary>
-''' Job J20 on the loaded database: the monthly values, the SAP table look-ups by code and name,
+''' On the loaded database: the monthly values, the SAP table look-ups by code and name,
 ''' the postcode look-up of country and region, and the window U-value.
 ''' </summary>
 <Collection("Database")>

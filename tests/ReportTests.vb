@@ -2,7 +2,7 @@ Imports System.Text.RegularExpressions
 Imports Xunit
 
 ''' <summary>
-''' Job J14: the PDF reports of SAP2009Outputs.Save, one test a writer, on the results of real
+''' The PDF reports of SAP2009Outputs.Save, one test a writer, on the results of real
 ''' calculations: of the worksheet tests' house for the SAP reports, of the conversion tests' survey
 ''' for the RdSAP ones. Each report is read back with pdftotext (poppler-utils): it opens, every
 ''' page holds more than its header, and it shows the figures the calculation produced. A correct

@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports Xunit
 
 ''' <summary>
-''' Jobs J1 (SQL access through the library's interface) and J2 (filling UI lists from the database),
+''' SQL access through the library's interface and the filling of UI lists from the database,
 ''' against the stand-in SQL Server that tests/run.sh starts. The connection settings are written to the
 ''' registry by DatabaseFixture, as the host's installer would.
 ''' </summary>

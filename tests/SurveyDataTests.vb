@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports Xunit
 
 ''' <summary>
-''' Job J6: a project and a SAP dwelling written to the host tables with the library's own Format*
+''' A project and a SAP dwelling written to the host tables with the library's own Format*
 ''' output, and read back with ReadProjectData, ReadEnergyData, ReadEnergyData_Envelopes/_Openings
 ''' and ReadEnergyImprovementMeasures.
 ''' </summary>

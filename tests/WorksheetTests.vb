@@ -1,10 +1,9 @@
 Imports Xunit
 
 ''' <summary>
-''' Job J7 (CalculateSAP2009, the SAP 2009 worksheet) on dwellings built here, against values
-''' worked out by hand from the SAP 2009 (9.90) equations and tables, then the branches the
-''' worksheet rests on; J12a (CalculateImprovementMeasures) and J17 (the results written with the
-''' library's Format* output). A correct run shows no message box.
+''' CalculateSAP2009, the SAP 2009 worksheet, on dwellings built here, against values worked out
+''' by hand from the SAP 2009 (9.90) equations and tables, then the branches the worksheet rests
+''' on; CalculateImprovementMeasures and the results written with the library's Format* output. A correct run shows no message box.
 ''' </summary>
 <Collection("Database")>
 Public Class WorksheetTests
