@@ -18,9 +18,9 @@ Partial Public Class RdSAP2009Calculations
         Dim SQLR As SqlDataReader = Nothing
         Dim fIllustrativeProcessed As Boolean = False
 
-        Dim BoilerDatabase As String
+        Dim strTable As String
         Dim WaterHeating As String
-        Dim Text As String
+        Dim strWhere As String
 
         ' Cleared at the start of each heating measure, so a value left in this instance by an
         ' earlier call does not carry over.
@@ -32,20 +32,20 @@ Partial Public Class RdSAP2009Calculations
             RE_Enhanced.FuelCodePrimary = 1
         End If
         RE_Enhanced.BoilerSelect = BOILER_SOURCE_DATABASE_GAS_I
-        BoilerDatabase = "991 RdSAP2009-Product_MH_GasOil_I"
+        strTable = "991 RdSAP2009-Product_MH_GasOil_I"
         ' This test reads the fuel after the optional switch to gas above, so that switch must
         ' stay first. Gas gets the storage combi product 690003; any other fuel gets the combi
         ' product 690005.
         If (RE_Enhanced.PrimaryHeatingType2 = "Gas") Then
             WaterHeating = "From storage combi boiler"
-            Text = "BoilerCode = 690003"
+            strWhere = "BoilerCode = 690003"
         Else
             WaterHeating = "From combi boiler"
-            Text = "BoilerCode = 690005"
+            strWhere = "BoilerCode = 690005"
         End If
 
         If sqlOpenConnection() Then
-            If sqlOpenDR(SQLR, BoilerDatabase, , Text, , , 1) Then
+            If sqlOpenDR(SQLR, strTable, , strWhere, , , 1) Then
                 fIllustrativeProcessed = True
 
                 RE_Enhanced.BoilerManufacturer = SQLR("Brand")
@@ -98,19 +98,19 @@ Partial Public Class RdSAP2009Calculations
     ''' </summary>
     Public Function InstallFGHRS(ByRef RE_Enhanced As RdSAP2009Data) As Boolean
         Dim SQLR As SqlDataReader = Nothing
-        Dim Text As String
-        Dim FGHRSKey As String
+        Dim strWhere As String
+        Dim strTable As String
         Dim fIllustrativeProcessed As Boolean = False
 
-        FGHRSKey = "991 RdSAP2009-Product_FGHRS_I"
+        strTable = "991 RdSAP2009-Product_FGHRS_I"
         If (RE_Enhanced.PrimaryHeatingType2 = "Gas") Then
-            Text = "ProductCode = 694001"
+            strWhere = "ProductCode = 694001"
         Else
-            Text = "ProductCode = 694002"
+            strWhere = "ProductCode = 694002"
         End If
 
         If sqlOpenConnection() Then
-            If sqlOpenDR(SQLR, FGHRSKey, , Text, , , 1) Then
+            If sqlOpenDR(SQLR, strTable, , strWhere, , , 1) Then
                 fIllustrativeProcessed = True
 
                 RE_Enhanced._FGHRSIllustrative1 = True
@@ -137,15 +137,15 @@ Partial Public Class RdSAP2009Calculations
 
     Public Function InstallWWHRS(ByRef RE_Enhanced As RdSAP2009Data) As Boolean
         Dim SQLR As SqlDataReader = Nothing
-        Dim Text As String
-        Dim WWHRSKey As String
+        Dim strWhere As String
+        Dim strTable As String
         Dim fIllustrativeProcessed As Boolean = False
 
-        WWHRSKey = "991 RdSAP2009-Product_WWHRS_I"
-        Text = "ProductCode = 695001"
+        strTable = "991 RdSAP2009-Product_WWHRS_I"
+        strWhere = "ProductCode = 695001"
 
         If sqlOpenConnection() Then
-            If sqlOpenDR(SQLR, WWHRSKey, , Text, , , 1) Then
+            If sqlOpenDR(SQLR, strTable, , strWhere, , , 1) Then
                 fIllustrativeProcessed = True
 
                 RE_Enhanced._WWHRSIllustrative1 = True
@@ -207,8 +207,8 @@ Partial Public Class RdSAP2009Calculations
                                           Optional ByVal fChangeImmersion As Boolean = True _
                                           ) As Boolean
         Dim SQLR As SqlDataReader = Nothing
-        Dim Text As String
-        Dim SAPHeatingKey As String
+        Dim strWhere As String
+        Dim strTable As String
         Dim ElectricityTariff As String
         Dim fIllustrativeProcessed As Boolean = False
 
@@ -233,19 +233,19 @@ Partial Public Class RdSAP2009Calculations
 
         RE_Enhanced.BoilerCode = 0
         RE_Enhanced.HeatingCodePrimary = 0
-        Text = Nothing
+        strWhere = Nothing
         ' The filter is built from the type fields assigned above, so those assignments must come
         ' first. Concatenating onto Nothing starts from an empty string.
-        Text = Text & "PrimaryHeatingType = " & sqlText(RE_Enhanced.PrimaryHeatingType1) & " AND "
-        Text = Text & "PrimaryHeatingFuel = " & sqlText(RE_Enhanced.PrimaryHeatingType2) & " AND "
-        Text = Text & "BoilerType = " & sqlText(RE_Enhanced.PrimaryHeatingType3) & " AND "
-        Text = Text & "BoilerOptions = " & sqlText(RE_Enhanced.PrimaryHeatingType4) & " AND "
+        strWhere = strWhere & "PrimaryHeatingType = " & sqlText(RE_Enhanced.PrimaryHeatingType1) & " AND "
+        strWhere = strWhere & "PrimaryHeatingFuel = " & sqlText(RE_Enhanced.PrimaryHeatingType2) & " AND "
+        strWhere = strWhere & "BoilerType = " & sqlText(RE_Enhanced.PrimaryHeatingType3) & " AND "
+        strWhere = strWhere & "BoilerOptions = " & sqlText(RE_Enhanced.PrimaryHeatingType4) & " AND "
         ' Restricts the match to rows that are not excluded for RdSAP.
-        Text &= "ExcludeRDSAP = 0" ' RDSAP Table Selection
+        strWhere &= "ExcludeRDSAP = 0" ' RDSAP Table Selection
 
-        SAPHeatingKey = "991 RdSAP2009-SAP_HeatingSystems"
+        strTable = "991 RdSAP2009-SAP_HeatingSystems"
         If sqlOpenConnection() Then
-            If sqlOpenDR(SQLR, SAPHeatingKey, , Text, , , 1) Then
+            If sqlOpenDR(SQLR, strTable, , strWhere, , , 1) Then
                 fIllustrativeProcessed = True
                 RE_Enhanced.PrimaryHeatingGroup = SQLR("Group")
                 RE_Enhanced.AutoFanAssisted = SQLR("AutoFanAssisted")

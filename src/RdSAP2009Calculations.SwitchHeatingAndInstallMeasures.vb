@@ -364,17 +364,17 @@ Partial Public Class RdSAP2009Calculations
 
     Public Function InstallBiomassBoiler(ByRef RE_Enhanced As RdSAP2009Data, ByVal fAlternative As Boolean) As Boolean
         Dim drSQL As SqlDataReader = Nothing
-        Dim strS As String
-        Dim strW As String
+        Dim strTable As String
+        Dim strWhere As String
 
 
         InstallBiomassBoiler = False
 
-        strS = "991 RdSAP2009-Product_MH_SolidFuel_I"
-        strW = "BoilerCode = 691001" 'Biomass Logs
+        strTable = "991 RdSAP2009-Product_MH_SolidFuel_I"
+        strWhere = "BoilerCode = 691001" 'Biomass Logs
 
         If sqlOpenConnection() Then
-            If sqlOpenDR(drSQL, strS, Nothing, strW, Nothing, 0L, 1) Then
+            If sqlOpenDR(drSQL, strTable, Nothing, strWhere, Nothing, 0L, 1) Then
                 ' True only when the product row was read. If the connection or reader fails,
                 ' RE_Enhanced is left unchanged.
                 InstallBiomassBoiler = True

@@ -14,17 +14,17 @@ Partial Public Class SAP2009Calculations
         Dim i As Integer
         Dim intMonthIndex As Integer
         Dim strCoolingField As String
-        Dim dblSummer As Double
-        Dim dblGainsSummer As Double
-        Dim dblSummerCoolingTime As Double
-        Dim dblVentED As Double
-        Dim dblblMED As Double
+        Dim dblGains As Double
+        Dim dblTMP As Double
+        Dim dblExternalTemperature As Double
+        Dim dblHTC As Double
+        Dim dblHLP As Double
         Dim dblTimeConstant As Double
         Dim dblUtilisationParameter As Double
         Dim dblTheta As Double
         Dim dblPOFiR As Double
         Dim blnSummer As Boolean
-        Dim dblOutsideSummer As Double
+        Dim dblInternalTemperature As Double
 
         For i = 1 To 12
             ' IsSummerMonth and GetCoolingFieldNameMET take the 1-based month, while the pCalc
@@ -32,22 +32,22 @@ Partial Public Class SAP2009Calculations
             intMonthIndex = i - 1
             blnSummer = IsSummerMonth(i)
             If blnSummer = True Then
-                dblGainsSummer = pCalc.dblField35
-                dblblMED = pCalc.aField40(intMonthIndex)
-                dblVentED = pCalc.aField39(intMonthIndex)
-                dblSummer = pCalc.aField103(intMonthIndex)
-                dblOutsideSummer = dblSummerTemperature
+                dblTMP = pCalc.dblField35
+                dblHLP = pCalc.aField40(intMonthIndex)
+                dblHTC = pCalc.aField39(intMonthIndex)
+                dblGains = pCalc.aField103(intMonthIndex)
+                dblInternalTemperature = dblSummerTemperature
                 strCoolingField = GetCoolingFieldNameMET(i)
-                dblSummerCoolingTime = GetCoolingValue(strCoolingField, strRegion)
+                dblExternalTemperature = GetCoolingValue(strCoolingField, strRegion)
                 'Calculate the time constant
-                dblTimeConstant = dblGainsSummer / (3.6 * dblblMED)
+                dblTimeConstant = dblTMP / (3.6 * dblHLP)
                 ' Example: dblField35 = 162 and aField40 = 1 give a time constant of 162 / 3.6 =
                 ' 45 and a = 1 + 45 / 15 = 4.
                 dblUtilisationParameter = 1 + dblTimeConstant / ASSUMED_PRESSURE_TEST_LEAKAGE_RATE
                 'Calculate the heat loss rate
-                dblPOFiR = dblVentED * (dblOutsideSummer - dblSummerCoolingTime)
+                dblPOFiR = dblHTC * (dblInternalTemperature - dblExternalTemperature)
                 'Calculate the gain/loss ratio
-                dblTheta = dblSummer / dblPOFiR
+                dblTheta = dblGains / dblPOFiR
 
                 'Calculate the utilisation factor for losses
                 If dblTheta <= 0 Then

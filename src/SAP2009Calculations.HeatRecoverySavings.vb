@@ -57,7 +57,7 @@ Partial Public Class SAP2009Calculations
         Dim dblTemp As Double
 
         Dim StringA As String
-        Dim StringB As String
+        Dim strWhere As String
 
         Dim objResult As Object = Nothing
         Dim dblResult As Double
@@ -119,9 +119,9 @@ Partial Public Class SAP2009Calculations
                 Else
                     strProductTable = If(pData._FGHRSIllustrative2, "991 RdSAP2009-Product_FGHRS_I", "991 RdSAP2009-Product_FGHRS")
                 End If
-                StringB = "ProductCode = " & lngProductCode
+                strWhere = "ProductCode = " & lngProductCode
 
-                If sqlOpenDR(objDR, strProductTable, Nothing, StringB, Nothing, 0, 1) Then
+                If sqlOpenDR(objDR, strProductTable, Nothing, strWhere, Nothing, 0, 1) Then
 
                     strHeatStore = CStr(objDR("HeatStore"))
 
@@ -196,8 +196,8 @@ Partial Public Class SAP2009Calculations
                             If IsBoilerEfficiencySourceDatabase(pData.BoilerSelect) Then
 
                                 strProductTable = GetBoilerDatabaseTableName(pData.BoilerSelect)
-                                StringB = "BoilerCode = " & pData.BoilerCode
-                                blnOK = sqlFindField(strProductTable, "StoreType", objResult, StringB, Nothing)
+                                strWhere = "BoilerCode = " & pData.BoilerCode
+                                blnOK = sqlFindField(strProductTable, "StoreType", objResult, strWhere, Nothing)
                                 If blnOK Then
                                     strStoreType = NullToZLS(objResult, Nothing)
                                     If strStoreType = "Storage Combination Boiler (Primary)" Then
@@ -234,11 +234,11 @@ Partial Public Class SAP2009Calculations
                         (IsMH_Fuel_Gas(pData.PrimaryHeatingFuel2) And IsWH_FromCombiOrStorageCombi2(pData.HotWaterHeatingType))) And _
                         Contains(pData.KeepHotFacility, "Electricity") Then
 
-                        StringB = "KeepHotFacility = " & sqlText(pData.KeepHotFacility)
+                        strWhere = "KeepHotFacility = " & sqlText(pData.KeepHotFacility)
 
                         ' When no keep-hot row matches, dblField230f keeps whatever value it
                         ' held.
-                        If sqlOpenDR(objDR, "991 RdSAP2009-SAP_KeepHotLosses", Nothing, StringB, Nothing, 0, 1) Then
+                        If sqlOpenDR(objDR, "991 RdSAP2009-SAP_KeepHotLosses", Nothing, strWhere, Nothing, 0, 1) Then
 
                             ' Added support for 'CalculateKeepHotLoss'
                             If ((IsBoilerEfficiencySourceDatabase_Gas(pData.BoilerSelect) And IsWH_FromCombiOrStorageCombi1(pData.HotWaterHeatingType)) Or
@@ -462,7 +462,7 @@ Partial Public Class SAP2009Calculations
         Dim k As Integer
 
         Dim strProductTable As String
-        Dim StringB As String
+        Dim strWhere As String
 
 
         CalculateSAP_FGHRSSolar = True
@@ -486,10 +486,10 @@ Partial Public Class SAP2009Calculations
             pCalc.dblG3a = GetSolarShading(pData.FGHRSPVShading1)
 
             strProductTable = If(pData._FGHRSIllustrative1, "991 RdSAP2009-Product_FGHRS_I", "991 RdSAP2009-Product_FGHRS")
-            StringB = "ProductCode = " & pData.FGHRSCode1
+            strWhere = "ProductCode = " & pData.FGHRSCode1
 
             ' No matching row gives a cable loss of 0.
-            If sqlFindField(strProductTable, "CableLoss", objResult, StringB, Nothing) Then
+            If sqlFindField(strProductTable, "CableLoss", objResult, strWhere, Nothing) Then
                 pCalc.dblG4a = NullToDouble(objResult, 0)
             Else
                 'Table 2a
@@ -516,9 +516,9 @@ Partial Public Class SAP2009Calculations
             End If
 
             strProductTable = If(pData._FGHRSIllustrative1, "991 RdSAP2009-Product_FGHRS_I", "991 RdSAP2009-Product_FGHRS")
-            StringB = "ProductCode = " & pData.FGHRSCode1
+            strWhere = "ProductCode = " & pData.FGHRSCode1
 
-            If sqlFindField(strProductTable, "HeatStoreTotalVolume", objResult, StringB, Nothing) Then
+            If sqlFindField(strProductTable, "HeatStoreTotalVolume", objResult, strWhere, Nothing) Then
                 pCalc.dblG8a = NullToDouble(objResult, 0)
             Else
                 pCalc.dblG8a = 0
@@ -604,9 +604,9 @@ Partial Public Class SAP2009Calculations
             pCalc.dblG3b = GetSolarShading(pData.FGHRSPVShading2)
 
             strProductTable = If(pData._FGHRSIllustrative2, "991 RdSAP2009-Product_FGHRS_I", "991 RdSAP2009-Product_FGHRS")
-            StringB = "ProductCode = " & pData.FGHRSCode2
+            strWhere = "ProductCode = " & pData.FGHRSCode2
 
-            If sqlFindField(strProductTable, "CableLoss", objResult, StringB, Nothing) Then
+            If sqlFindField(strProductTable, "CableLoss", objResult, strWhere, Nothing) Then
                 pCalc.dblG4b = NullToDouble(objResult, 0)
             Else
                 'Table 2b
@@ -630,9 +630,9 @@ Partial Public Class SAP2009Calculations
 
 
             strProductTable = If(pData._FGHRSIllustrative2, "991 RdSAP2009-Product_FGHRS_I", "991 RdSAP2009-Product_FGHRS")
-            StringB = "ProductCode = " & pData.FGHRSCode2
+            strWhere = "ProductCode = " & pData.FGHRSCode2
 
-            If sqlFindField(strProductTable, "HeatStoreTotalVolume", objResult, StringB, Nothing) Then
+            If sqlFindField(strProductTable, "HeatStoreTotalVolume", objResult, strWhere, Nothing) Then
                 pCalc.dblG8b = NullToDouble(objResult, 0)
             Else
                 pCalc.dblG8b = 0
@@ -712,7 +712,7 @@ Partial Public Class SAP2009Calculations
 
         Dim objDR As SqlDataReader = Nothing
 
-        Dim StringB As String
+        Dim strWhere As String
 
         Dim strProductTable As String
 
@@ -736,9 +736,9 @@ Partial Public Class SAP2009Calculations
 
             strProductTable = If(pData._WWHRSIllustrative1, "991 RdSAP2009-Product_WWHRS_I", "991 RdSAP2009-Product_WWHRS")
 
-            StringB = "ProductCode = " & pData.WWHRSCode1
+            strWhere = "ProductCode = " & pData.WWHRSCode1
 
-            If sqlOpenDR(objDR, strProductTable, Nothing, StringB, Nothing, 0, 1) Then
+            If sqlOpenDR(objDR, strProductTable, Nothing, strWhere, Nothing, 0, 1) Then
                 ' Each unit adds (bath showers × 0.635 + other showers) × Efficiency × Factor.
                 ' For example, 2 and 1 showers with Efficiency 50 and Factor 0.9 give 57.15 +
                 ' 45 = 102.15.
@@ -753,8 +753,8 @@ Partial Public Class SAP2009Calculations
                 strProductTable = If(pData._WWHRSIllustrative2, "991 RdSAP2009-Product_WWHRS_I", "991 RdSAP2009-Product_WWHRS")
 
 
-                StringB = "ProductCode = " & pData.WWHRSCode2
-                If sqlOpenDR(objDR, strProductTable, Nothing, StringB, Nothing, 0, 1) Then
+                strWhere = "ProductCode = " & pData.WWHRSCode2
+                If sqlOpenDR(objDR, strProductTable, Nothing, strWhere, Nothing, 0, 1) Then
                     result = result + ((pData.WWHRSShowersBath2 * 0.635 * objDR("Efficiency") * objDR("Factor")) + _
                         (pData.WWHRSShowersNoBath2 * objDR("Efficiency") * objDR("Factor")))
                     sqlCloseDR(objDR)

@@ -293,7 +293,7 @@ Partial Public Class SAP2009Calculations
         Dim fStartOfTable As Boolean
         Dim fStartOfData As Boolean
         Dim fEndOfTable As Boolean
-        Dim fmaker As ManufacturerRecord
+        Dim recManufacturer As ManufacturerRecord
 
         Call sqlBatchCreate()
 
@@ -325,28 +325,28 @@ Partial Public Class SAP2009Calculations
                 ' fStartOfData still set.
                 If (i <> "$") And (i <> "#") Then ' first valid data line.
                     ' Read the next record
-                    fmaker.ManufacturerCode = CLng(Val(GetProductDatabaseField(strLine, 1)))
-                    fmaker.Manufacturer = GetProductDatabaseField(strLine, 2)
-                    fmaker.Address1 = GetProductDatabaseField(strLine, 3)
-                    fmaker.Address2 = GetProductDatabaseField(strLine, 4)
-                    fmaker.Address3 = GetProductDatabaseField(strLine, 5)
-                    fmaker.Address4 = GetProductDatabaseField(strLine, 6)
-                    fmaker.Town = GetProductDatabaseField(strLine, 7)
-                    fmaker.County = GetProductDatabaseField(strLine, 8)
-                    fmaker.Postcode = GetProductDatabaseField(strLine, 9)
-                    fmaker.Country = GetProductDatabaseField(strLine, 10)
-                    fmaker.Telephone = GetProductDatabaseField(strLine, 11)
-                    fmaker.Internet = GetProductDatabaseField(strLine, 12)
-                    fmaker.DateUpdated = GetProductDatabaseField(strLine, 13)
+                    recManufacturer.ManufacturerCode = CLng(Val(GetProductDatabaseField(strLine, 1)))
+                    recManufacturer.Manufacturer = GetProductDatabaseField(strLine, 2)
+                    recManufacturer.Address1 = GetProductDatabaseField(strLine, 3)
+                    recManufacturer.Address2 = GetProductDatabaseField(strLine, 4)
+                    recManufacturer.Address3 = GetProductDatabaseField(strLine, 5)
+                    recManufacturer.Address4 = GetProductDatabaseField(strLine, 6)
+                    recManufacturer.Town = GetProductDatabaseField(strLine, 7)
+                    recManufacturer.County = GetProductDatabaseField(strLine, 8)
+                    recManufacturer.Postcode = GetProductDatabaseField(strLine, 9)
+                    recManufacturer.Country = GetProductDatabaseField(strLine, 10)
+                    recManufacturer.Telephone = GetProductDatabaseField(strLine, 11)
+                    recManufacturer.Internet = GetProductDatabaseField(strLine, 12)
+                    recManufacturer.DateUpdated = GetProductDatabaseField(strLine, 13)
 
-                    Select Case fmaker.Country
+                    Select Case recManufacturer.Country
                         ' A Nothing case matches an empty country string. Under Option Compare
                         ' Text, case variants such as "uk" also match, so blank and UK-nation
                         ' entries are all stored as "United Kingdom".
                         Case Nothing, "UK", "U.K.", "England", "Scotland", "Wales", "Northern Ireland", "N. Ireland", "NI", "N.I."
-                            fmaker.Country = "United Kingdom"
+                            recManufacturer.Country = "United Kingdom"
                         Case "Republic of Ireland"
-                            fmaker.Country = "Ireland"
+                            recManufacturer.Country = "Ireland"
                         Case Else                                                                                                           ' do nothing
                     End Select
                     Dim tableName As String
@@ -355,11 +355,11 @@ Partial Public Class SAP2009Calculations
                     Else
                         tableName = "991 RdSAP2009-Product_Manufacturer1"
                     End If
-                    Dim criteria1 As String = "ManufacturerCode, Manufacturer, Address1, Address2, Address3, Address4, Town, County, Postcode, Country, Telephone, Internet, DateUpdated"
-                    Dim criteria2 As String = CLng(fmaker.ManufacturerCode) & ", " & sqlText(fmaker.Manufacturer) & ", " & sqlText(fmaker.Address1) & ", " & sqlText(fmaker.Address2) & ", " & sqlText(fmaker.Address3) & ", " & sqlText(fmaker.Address4) & ", " & sqlText(fmaker.Town) & ", " & sqlText(fmaker.County) & ", " & sqlText(fmaker.Postcode) & ", " & sqlText(fmaker.Country) & ", " & sqlText(fmaker.Telephone) & ", " & sqlText(fmaker.Internet) & ", " & sqlTime(fmaker.DateUpdated)
+                    Dim strFieldList As String = "ManufacturerCode, Manufacturer, Address1, Address2, Address3, Address4, Town, County, Postcode, Country, Telephone, Internet, DateUpdated"
+                    Dim strValueList As String = CLng(recManufacturer.ManufacturerCode) & ", " & sqlText(recManufacturer.Manufacturer) & ", " & sqlText(recManufacturer.Address1) & ", " & sqlText(recManufacturer.Address2) & ", " & sqlText(recManufacturer.Address3) & ", " & sqlText(recManufacturer.Address4) & ", " & sqlText(recManufacturer.Town) & ", " & sqlText(recManufacturer.County) & ", " & sqlText(recManufacturer.Postcode) & ", " & sqlText(recManufacturer.Country) & ", " & sqlText(recManufacturer.Telephone) & ", " & sqlText(recManufacturer.Internet) & ", " & sqlTime(recManufacturer.DateUpdated)
                     ' Rows are only appended; nothing here removes existing rows, so loading
                     ' the same file again adds them a second time.
-                    fOK = sqlBatchAppend(tableName, criteria1, criteria2)
+                    fOK = sqlBatchAppend(tableName, strFieldList, strValueList)
                 End If
             End If
 

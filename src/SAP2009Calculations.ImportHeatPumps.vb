@@ -32,7 +32,7 @@ Partial Public Class SAP2009Calculations
         Dim strFieldText As String
         Dim strValueText As String
 
-        Dim fIllustrationChange As Integer
+        Dim intShift As Integer
 
         Dim fOK As Boolean
         Dim fSessionStarted As Boolean
@@ -45,7 +45,7 @@ Partial Public Class SAP2009Calculations
 
         ' This shift moves every field after position 2 by one place. For example, DateUpdated is
         ' field 3 in an actual record and field 4 in an illustrative one.
-        fIllustrationChange = IIf(fIllustrative, 1, 0)
+        intShift = IIf(fIllustrative, 1, 0)
 
         fSessionStarted = False
         fRecordStarted = False
@@ -110,42 +110,42 @@ Partial Public Class SAP2009Calculations
                     ' written for the illustrative table, so this label never reaches the actual
                     ' table.
                     .ProductType = IIf(fIllustrative, GetProductDatabaseField(strLine, 3), Nothing)
-                    .DateUpdated = GetProductDatabaseField(strLine, 3 + fIllustrationChange) 'search key
-                    .APMVersionNumber = GetProductDatabaseField(strLine, 4 + fIllustrationChange)
-                    .OriginalManufacturer = GetProductDatabaseField(strLine, 5 + fIllustrationChange)
-                    .Brand = GetProductDatabaseField(strLine, 6 + fIllustrationChange)
-                    .Model = GetProductDatabaseField(strLine, 7 + fIllustrationChange)
-                    .Version = GetProductDatabaseField(strLine, 8 + fIllustrationChange)
-                    .FirstYearOfManufacture = GetProductDatabaseField(strLine, 9 + fIllustrationChange)
-                    .LastYearOfManufacture = GetProductDatabaseField(strLine, 10 + fIllustrationChange)
-                    .DataQuality = GetProductDatabaseField(strLine, 11 + fIllustrationChange)
-                    .Fuel = GetProductDatabaseField(strLine, 12 + fIllustrationChange)
-                    .EmitterType = GetProductDatabaseField(strLine, 13 + fIllustrationChange)
-                    .FlueType = GetProductDatabaseField(strLine, 14 + fIllustrationChange)
-                    .HeatSource = GetProductDatabaseField(strLine, 15 + fIllustrationChange)
-                    .ServiceProvision = GetProductDatabaseField(strLine, 16 + fIllustrationChange)
-                    .HWVessel = GetProductDatabaseField(strLine, 17 + fIllustrationChange)
-                    .VesselVolume = Val(GetProductDatabaseField(strLine, 18 + fIllustrationChange))
-                    .VesselHeatLoss = Val(GetProductDatabaseField(strLine, 19 + fIllustrationChange))
-                    .VesselHeatExchangerArea = Val(GetProductDatabaseField(strLine, 20 + fIllustrationChange))
-                    .EfficiencyClass = GetProductDatabaseField(strLine, 21 + fIllustrationChange)
-                    .EfficiencyWaterHeating_2 = Val(GetProductDatabaseField(strLine, 22 + fIllustrationChange))
-                    .ElectricityUsed_2 = Val(GetProductDatabaseField(strLine, 23 + fIllustrationChange))
-                    .EfficiencyWaterHeating_3 = Val(GetProductDatabaseField(strLine, 24 + fIllustrationChange))
-                    .ElectricityUsed_3 = Val(GetProductDatabaseField(strLine, 25 + fIllustrationChange))
-                    .Reversible = GetProductDatabaseField(strLine, 26 + fIllustrationChange)
-                    .EER = Val(GetProductDatabaseField(strLine, 27 + fIllustrationChange))
-                    .MaximumOutput = Val(GetProductDatabaseField(strLine, 28 + fIllustrationChange))
-                    .HeatingDuration = GetProductDatabaseField(strLine, 29 + fIllustrationChange)
-                    .VentilationCode = Val(GetProductDatabaseField(strLine, 30 + fIllustrationChange))
-                    .CompensatorEffect = GetProductDatabaseField(strLine, 31 + fIllustrationChange)
-                    .SeparateCirculator = GetProductDatabaseField(strLine, 32 + fIllustrationChange)
-                    .TotalAirFlowRates = Val(GetProductDatabaseField(strLine, 33 + fIllustrationChange))
+                    .DateUpdated = GetProductDatabaseField(strLine, 3 + intShift) 'search key
+                    .APMVersionNumber = GetProductDatabaseField(strLine, 4 + intShift)
+                    .OriginalManufacturer = GetProductDatabaseField(strLine, 5 + intShift)
+                    .Brand = GetProductDatabaseField(strLine, 6 + intShift)
+                    .Model = GetProductDatabaseField(strLine, 7 + intShift)
+                    .Version = GetProductDatabaseField(strLine, 8 + intShift)
+                    .FirstYearOfManufacture = GetProductDatabaseField(strLine, 9 + intShift)
+                    .LastYearOfManufacture = GetProductDatabaseField(strLine, 10 + intShift)
+                    .DataQuality = GetProductDatabaseField(strLine, 11 + intShift)
+                    .Fuel = GetProductDatabaseField(strLine, 12 + intShift)
+                    .EmitterType = GetProductDatabaseField(strLine, 13 + intShift)
+                    .FlueType = GetProductDatabaseField(strLine, 14 + intShift)
+                    .HeatSource = GetProductDatabaseField(strLine, 15 + intShift)
+                    .ServiceProvision = GetProductDatabaseField(strLine, 16 + intShift)
+                    .HWVessel = GetProductDatabaseField(strLine, 17 + intShift)
+                    .VesselVolume = Val(GetProductDatabaseField(strLine, 18 + intShift))
+                    .VesselHeatLoss = Val(GetProductDatabaseField(strLine, 19 + intShift))
+                    .VesselHeatExchangerArea = Val(GetProductDatabaseField(strLine, 20 + intShift))
+                    .EfficiencyClass = GetProductDatabaseField(strLine, 21 + intShift)
+                    .EfficiencyWaterHeating_2 = Val(GetProductDatabaseField(strLine, 22 + intShift))
+                    .ElectricityUsed_2 = Val(GetProductDatabaseField(strLine, 23 + intShift))
+                    .EfficiencyWaterHeating_3 = Val(GetProductDatabaseField(strLine, 24 + intShift))
+                    .ElectricityUsed_3 = Val(GetProductDatabaseField(strLine, 25 + intShift))
+                    .Reversible = GetProductDatabaseField(strLine, 26 + intShift)
+                    .EER = Val(GetProductDatabaseField(strLine, 27 + intShift))
+                    .MaximumOutput = Val(GetProductDatabaseField(strLine, 28 + intShift))
+                    .HeatingDuration = GetProductDatabaseField(strLine, 29 + intShift)
+                    .VentilationCode = Val(GetProductDatabaseField(strLine, 30 + intShift))
+                    .CompensatorEffect = GetProductDatabaseField(strLine, 31 + intShift)
+                    .SeparateCirculator = GetProductDatabaseField(strLine, 32 + intShift)
+                    .TotalAirFlowRates = Val(GetProductDatabaseField(strLine, 33 + intShift))
 
-                    .AirFlowRate_1 = Val(GetProductDatabaseField(strLine, 34 + fIllustrationChange))
-                    .AirFlowRate_2 = Val(GetProductDatabaseField(strLine, 35 + fIllustrationChange))
-                    .AirFlowRate_3 = Val(GetProductDatabaseField(strLine, 36 + fIllustrationChange))
-                    .TotalPlantSizeRatios = Val(GetProductDatabaseField(strLine, 37 + fIllustrationChange))
+                    .AirFlowRate_1 = Val(GetProductDatabaseField(strLine, 34 + intShift))
+                    .AirFlowRate_2 = Val(GetProductDatabaseField(strLine, 35 + intShift))
+                    .AirFlowRate_3 = Val(GetProductDatabaseField(strLine, 36 + intShift))
+                    .TotalPlantSizeRatios = Val(GetProductDatabaseField(strLine, 37 + intShift))
 
                     ' The fixed fields end at 37, or 38 for illustrative records. After that the
                     ' line has a tail of variable length made of four-field groups: ratio,
@@ -156,7 +156,7 @@ Partial Public Class SAP2009Calculations
                     ' TotalAirFlowRates 2 and TotalPlantSizeRatios 3 has A1 at fields 38-41, B1 at
                     ' 42-45, C1 at 46-49, A2 at 50-53, B2 at 54-57 and C2 at 58-61, so the line
                     ' holds 61 fields.
-                    intRecordFieldIndex = 38 + fIllustrationChange
+                    intRecordFieldIndex = 38 + intShift
 
                     ' A count of 0, or a field Val cannot read, loads no groups. At most seven
                     ' groups are read per air flow rate. With a count above 7, the eighth group's

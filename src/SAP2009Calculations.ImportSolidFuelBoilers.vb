@@ -33,13 +33,13 @@ Partial Public Class SAP2009Calculations
         Dim fStart As Boolean
         Dim fEndOfTable As Boolean
 
-        Dim intSmallTable As Integer
+        Dim intShift As Integer
 
         Dim tb As SolidFuelBoilerRecord
 
         ' The illustrative table has an extra ProductType field at position 3, so every later
         ' field sits one position further on.
-        intSmallTable = IIf(fIllustrative, 1, 0)
+        intShift = IIf(fIllustrative, 1, 0)
 
         fStart = False
         fAppend = False
@@ -76,38 +76,38 @@ Partial Public Class SAP2009Calculations
                 tb.BoilerCode = Val(GetProductDatabaseField(LineItem, 1))
                 tb.ManufacturerCode = Val(GetProductDatabaseField(LineItem, 2))
                 tb.ProductType = IIf(fIllustrative, GetProductDatabaseField(LineItem, 3), Nothing)
-                tb.DateUpdated = GetProductDatabaseField(LineItem, intSmallTable + 3)
-                tb.OriginalManufacturer = GetProductDatabaseField(LineItem, intSmallTable + 4)
-                tb.Brand = GetProductDatabaseField(LineItem, intSmallTable + 5)
-                tb.Model = GetProductDatabaseField(LineItem, intSmallTable + 6)
-                tb.Version = GetProductDatabaseField(LineItem, intSmallTable + 7)
-                tb.ID = GetProductDatabaseField(LineItem, intSmallTable + 8)
-                tb.FirstYearOfManufacture = GetProductDatabaseField(LineItem, intSmallTable + 9)
-                tb.LastYearOfManufacture = GetProductDatabaseField(LineItem, intSmallTable + 10)
-                tb.Fuel = GetProductDatabaseField(LineItem, intSmallTable + 11)
-                tb.MainType = GetProductDatabaseField(LineItem, intSmallTable + 12)
-                tb.FlueType = GetProductDatabaseField(LineItem, intSmallTable + 13)
-                tb.FanAssistance = GetProductDatabaseField(LineItem, intSmallTable + 14)
-                tb.FuelFeed = GetProductDatabaseField(LineItem, intSmallTable + 15)
-                tb.BoilerPowerBottomOfRange = Val(GetProductDatabaseField(LineItem, intSmallTable + 16))
-                tb.BoilerPowerTopOfRange = Val(GetProductDatabaseField(LineItem, intSmallTable + 17))
-                tb.BoilerPowerMinimumBurnRate = Val(GetProductDatabaseField(LineItem, intSmallTable + 18))
-                tb.EfficiencyClass = GetProductDatabaseField(LineItem, intSmallTable + 19)
-                tb.Efficiency = Val(GetProductDatabaseField(LineItem, intSmallTable + 20))
+                tb.DateUpdated = GetProductDatabaseField(LineItem, intShift + 3)
+                tb.OriginalManufacturer = GetProductDatabaseField(LineItem, intShift + 4)
+                tb.Brand = GetProductDatabaseField(LineItem, intShift + 5)
+                tb.Model = GetProductDatabaseField(LineItem, intShift + 6)
+                tb.Version = GetProductDatabaseField(LineItem, intShift + 7)
+                tb.ID = GetProductDatabaseField(LineItem, intShift + 8)
+                tb.FirstYearOfManufacture = GetProductDatabaseField(LineItem, intShift + 9)
+                tb.LastYearOfManufacture = GetProductDatabaseField(LineItem, intShift + 10)
+                tb.Fuel = GetProductDatabaseField(LineItem, intShift + 11)
+                tb.MainType = GetProductDatabaseField(LineItem, intShift + 12)
+                tb.FlueType = GetProductDatabaseField(LineItem, intShift + 13)
+                tb.FanAssistance = GetProductDatabaseField(LineItem, intShift + 14)
+                tb.FuelFeed = GetProductDatabaseField(LineItem, intShift + 15)
+                tb.BoilerPowerBottomOfRange = Val(GetProductDatabaseField(LineItem, intShift + 16))
+                tb.BoilerPowerTopOfRange = Val(GetProductDatabaseField(LineItem, intShift + 17))
+                tb.BoilerPowerMinimumBurnRate = Val(GetProductDatabaseField(LineItem, intShift + 18))
+                tb.EfficiencyClass = GetProductDatabaseField(LineItem, intShift + 19)
+                tb.Efficiency = Val(GetProductDatabaseField(LineItem, intShift + 20))
                 ' SAP_NO_OF_IMPROVEMENT_ROWS is 21, so this reads field 21, or 22 in the
                 ' illustrative table. Likewise intNoOfTB is 23 and intDaysInFeb is 28 below.
-                tb.EfficiencyCategory = GetProductDatabaseField(LineItem, intSmallTable + SAP_NO_OF_IMPROVEMENT_ROWS)
-                tb.FuelInputFull = Val(GetProductDatabaseField(LineItem, intSmallTable + 22))
-                tb.HeatOutputWaterFull = Val(GetProductDatabaseField(LineItem, intSmallTable + intNoOfTB))
-                tb.HeatOutputRoomFull = Val(GetProductDatabaseField(LineItem, intSmallTable + 24))
-                tb.FuelInputPartial = Val(GetProductDatabaseField(LineItem, intSmallTable + 25))
-                tb.HeatOutputWaterPartial = Val(GetProductDatabaseField(LineItem, intSmallTable + 26))
-                tb.HeatOutputRoomPartial = Val(GetProductDatabaseField(LineItem, intSmallTable + 27))
-                tb.PLETestMethod = GetProductDatabaseField(LineItem, intSmallTable + intDaysInFeb)
-                tb.BurnerControl = GetProductDatabaseField(LineItem, intSmallTable + 29)
-                tb.ElectricalPowerBoilerFiring = Val(GetProductDatabaseField(LineItem, intSmallTable + 30))
-                tb.ElectricalPowerBoilerNotFiring = Val(GetProductDatabaseField(LineItem, intSmallTable + 31))
-                tb.VentilationRate = Val(GetProductDatabaseField(LineItem, intSmallTable + 32))
+                tb.EfficiencyCategory = GetProductDatabaseField(LineItem, intShift + SAP_NO_OF_IMPROVEMENT_ROWS)
+                tb.FuelInputFull = Val(GetProductDatabaseField(LineItem, intShift + 22))
+                tb.HeatOutputWaterFull = Val(GetProductDatabaseField(LineItem, intShift + intNoOfTB))
+                tb.HeatOutputRoomFull = Val(GetProductDatabaseField(LineItem, intShift + 24))
+                tb.FuelInputPartial = Val(GetProductDatabaseField(LineItem, intShift + 25))
+                tb.HeatOutputWaterPartial = Val(GetProductDatabaseField(LineItem, intShift + 26))
+                tb.HeatOutputRoomPartial = Val(GetProductDatabaseField(LineItem, intShift + 27))
+                tb.PLETestMethod = GetProductDatabaseField(LineItem, intShift + intDaysInFeb)
+                tb.BurnerControl = GetProductDatabaseField(LineItem, intShift + 29)
+                tb.ElectricalPowerBoilerFiring = Val(GetProductDatabaseField(LineItem, intShift + 30))
+                tb.ElectricalPowerBoilerNotFiring = Val(GetProductDatabaseField(LineItem, intShift + 31))
+                tb.VentilationRate = Val(GetProductDatabaseField(LineItem, intShift + 32))
 
                 ' In the actual table ProductType is Nothing and becomes "Illustrative" here. It
                 ' is only written to the database when fIllustrative is set.

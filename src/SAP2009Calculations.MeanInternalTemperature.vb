@@ -84,7 +84,7 @@ Partial Public Class SAP2009Calculations
         ' This writes one utilisation factor per month into the array for intType, and cooling
         ' types also keep the loss and the gain-loss ratio. Cooling types use aField103 gains and
         ' the cooling external temperatures only in summer months.
-        Dim dblHTC2 As Double ' SAP heat transfer coefficient
+        Dim dblTMP As Double ' thermal mass parameter (35)
         Dim dblTargetTemperature As Double
         Dim dblTau As Double
         Dim dblG As Double
@@ -92,7 +92,7 @@ Partial Public Class SAP2009Calculations
         Dim dblLoss As Double
         Dim dblGainUtilisationFactor As Double
         Dim dblTauFactor As Double
-        Dim dblThermalMassParameter As Double
+        Dim dblHLP As Double
         Dim dblExternalTemperature As Double
         Dim dblGLR As Double ' Gain Loss Ratio
         Dim strMET As String
@@ -101,8 +101,8 @@ Partial Public Class SAP2009Calculations
             '
             ' Get input data
             '
-            dblHTC2 = pCalc.dblField35
-            dblThermalMassParameter = pCalc.aField40(i - 1)
+            dblTMP = pCalc.dblField35
+            dblHLP = pCalc.aField40(i - 1)
             dblG = pCalc.aField39(i - 1)
             ' Any sapTi value ordered at or after sapTi_LivingArea_Cooling counts as a cooling
             ' type here and in CalculateSAP_MIT. The cooling members must keep that place in the
@@ -121,12 +121,12 @@ Partial Public Class SAP2009Calculations
                 Case sapTi.sapTi_RestOfDwelling, sapTi.sapTi_RestOfDwelling_MH2, sapTi.sapTi_RestOfDwelling_Cooling
                     Select Case intControlNumber
                         Case 1
-                            ' For example, a thermal mass parameter of 4 gives 21 - 2 = 19 for
+                            ' For example, a heat loss parameter of 4 gives 21 - 2 = 19 for
                             ' control 1. Other controls give 21 - 4 + 0.085 * 16 = 18.36. No cap
                             ' at 6 applies in this method.
-                            dblTargetTemperature = dblHeatingTemperature - 0.5 * dblThermalMassParameter
+                            dblTargetTemperature = dblHeatingTemperature - 0.5 * dblHLP
                         Case Else
-                            dblTargetTemperature = dblHeatingTemperature - dblThermalMassParameter + 0.085 * dblThermalMassParameter ^ 2
+                            dblTargetTemperature = dblHeatingTemperature - dblHLP + 0.085 * dblHLP ^ 2
                     End Select
                 Case sapTi.sapTi_WholeDwelling
                     ' aField93 must already hold the whole-dwelling mean temperature, because it
@@ -149,7 +149,7 @@ Partial Public Class SAP2009Calculations
             '
             '' Get Tau
             '
-            dblTau = dblHTC2 / (3.6 * dblThermalMassParameter)
+            dblTau = dblTMP / (3.6 * dblHLP)
             '
             ' Get Alpha
             '
@@ -223,8 +223,8 @@ Partial Public Class SAP2009Calculations
         Dim dblGA_months As Double ' utilisation factor
         Dim dblGB_months As Double ' heat transfer coefficient
         Dim dblGain As Double
-        Dim dblHTC2 As Double
-        Dim dblThermalMassParameter As Double
+        Dim dblTMP As Double
+        Dim dblHLP As Double
         Dim dblTau As Double
         Dim dblAlpha As Double
         Dim dblHeatingTemperatureN As Double
@@ -408,17 +408,17 @@ Partial Public Class SAP2009Calculations
             '
             ' Get input data
             '
-            dblHTC2 = pCalc.dblField35
-            dblThermalMassParameter = pCalc.aField40(intArrayIndex)
-            ' The rest of dwelling caps the thermal mass parameter at 6, while the living area
+            dblTMP = pCalc.dblField35
+            dblHLP = pCalc.aField40(intArrayIndex)
+            ' The rest of dwelling caps the heat loss parameter at 6, while the living area
             ' uses it as is. For example, 8 becomes 6, so control 1 gives 18.
-            If (intType = sapTi.sapTi_RestOfDwelling Or intType = sapTi.sapTi_RestOfDwelling_Cooling) And dblThermalMassParameter > 6 Then
-                dblThermalMassParameter = 6
+            If (intType = sapTi.sapTi_RestOfDwelling Or intType = sapTi.sapTi_RestOfDwelling_Cooling) And dblHLP > 6 Then
+                dblHLP = 6
             End If
             '
             '' Get Tau and hence Alpha
             '
-            dblTau = dblHTC2 / (3.6 * dblThermalMassParameter)
+            dblTau = dblTMP / (3.6 * dblHLP)
             ' This alpha is 4 + tau / 4, not the 1 + tau / 15 of CalculateSAP_UF. For example, tau
             ' 27.78 gives 10.94 here and 2.85 there. aAlpha stores the CalculateSAP_UF one.
             dblAlpha = 4 + 0.25 * dblTau
@@ -429,9 +429,9 @@ Partial Public Class SAP2009Calculations
                 dblHeatingTemperatureN = dblHeatingTemperature
             ElseIf intType = sapTi.sapTi_RestOfDwelling Or intType = sapTi.sapTi_RestOfDwelling_Cooling Then
                 If intControlNumber = 1 Then
-                    dblHeatingTemperatureN = dblHeatingTemperature - 0.5 * dblThermalMassParameter
+                    dblHeatingTemperatureN = dblHeatingTemperature - 0.5 * dblHLP
                 Else
-                    dblHeatingTemperatureN = dblHeatingTemperature - dblThermalMassParameter + 0.085 * dblThermalMassParameter ^ 2
+                    dblHeatingTemperatureN = dblHeatingTemperature - dblHLP + 0.085 * dblHLP ^ 2
                 End If
             End If
             dblTh = dblHeatingTemperatureN
@@ -569,21 +569,21 @@ Partial Public Class SAP2009Calculations
             '' Mean internal temperature with different heating patterns for two heating systems (rest of dwelling)
             '
             If (intType = sapTi.sapTi_RestOfDwelling Or intType = sapTi.sapTi_RestOfDwelling_Cooling) And strNoOfHeatingSystems = HeatingSystem_Separate And intControlNumber2 <> intControlNumber Then
-                ' This block overwrites the first-system working values (thermal mass, tau, alpha,
+                ' This block overwrites the first-system working values (heat loss parameter, tau, alpha,
                 ' Th, external temperature). Afterwards only the ...2 results, dblMonthlyMeanTemp
                 ' and the first-system U and T values are read, and those are kept in separate
                 ' variables.
-                dblHTC2 = pCalc.dblField35
-                dblThermalMassParameter = pCalc.aField40(intArrayIndex)    ' thermal mass parameter
-                If dblThermalMassParameter > 6 Then
-                    dblThermalMassParameter = 6
+                dblTMP = pCalc.dblField35
+                dblHLP = pCalc.aField40(intArrayIndex)    ' heat loss parameter (40)
+                If dblHLP > 6 Then
+                    dblHLP = 6
                 End If
-                dblTau = dblHTC2 / (3.6 * dblThermalMassParameter)    ' Time Constant
+                dblTau = dblTMP / (3.6 * dblHLP)    ' Time Constant
                 dblAlpha = 4 + 0.25 * dblTau
                 If intControlNumber2 = 1 Then
-                    dblHeatingTemperatureN = dblHeatingTemperature - 0.5 * dblThermalMassParameter
+                    dblHeatingTemperatureN = dblHeatingTemperature - 0.5 * dblHLP
                 Else
-                    dblHeatingTemperatureN = dblHeatingTemperature - dblThermalMassParameter + 0.085 * dblThermalMassParameter ^ 2
+                    dblHeatingTemperatureN = dblHeatingTemperature - dblHLP + 0.085 * dblHLP ^ 2
                 End If
                 dblTh = dblHeatingTemperatureN
                 '
@@ -845,29 +845,29 @@ Partial Public Class SAP2009Calculations
 
     ''' <summary>
     ''' This writes the rest-of-dwelling heating temperature per month into aField88, with the
-    ''' thermal mass parameter capped at 6. For separate systems with different controls, the second
+    ''' heat loss parameter capped at 6. For separate systems with different controls, the second
     ''' control's value overwrites aField88 when dblBoilerFraction2 exceeds 1 - dblField91, and
     ''' otherwise goes to aField88b.
     ''' </summary>
     Private Sub CalculateSAP_HPT(ByRef pCalc As SAP2009Calculations.SAP2009XMLresults, ByVal intControlNumber As Integer, ByVal strNoOfHeatingSystems As String, ByVal intControlNumber2 As Integer, ByVal dblBoilerFraction2 As Double)
         '
-        Dim dblThermalMassParameter As Double
+        Dim dblHLP As Double
         Dim dblMainFraction2 As Double = 0
         Dim dblHeatingTemperature_rest_of_dwelling As Double
         '
         ' Heating temperature for the rest of dwelling using heating system 1 control
         '
         For i As Integer = 1 To 12
-            dblThermalMassParameter = pCalc.aField40(i - 1)
-            If dblThermalMassParameter > 6 Then
-                dblThermalMassParameter = 6
+            dblHLP = pCalc.aField40(i - 1)
+            If dblHLP > 6 Then
+                dblHLP = 6
             End If
             If intControlNumber = 1 Then
-                dblHeatingTemperature_rest_of_dwelling = dblHeatingTemperature - 0.5 * dblThermalMassParameter
+                dblHeatingTemperature_rest_of_dwelling = dblHeatingTemperature - 0.5 * dblHLP
             Else
                 ' For example, a parameter of 8 is capped to 6, giving 21 - 6 + 0.085 * 36 =
                 ' 18.06.
-                dblHeatingTemperature_rest_of_dwelling = dblHeatingTemperature - dblThermalMassParameter + 0.085 * dblThermalMassParameter ^ 2
+                dblHeatingTemperature_rest_of_dwelling = dblHeatingTemperature - dblHLP + 0.085 * dblHLP ^ 2
             End If
             pCalc.aField88(i - 1) = dblHeatingTemperature_rest_of_dwelling
         Next
@@ -875,14 +875,14 @@ Partial Public Class SAP2009Calculations
         If strNoOfHeatingSystems = HeatingSystem_Separate And intControlNumber2 <> intControlNumber Then
             dblMainFraction2 = 1 - pCalc.dblField91
             For i As Integer = 1 To 12
-                dblThermalMassParameter = pCalc.aField40(i - 1)
-                If dblThermalMassParameter > 6 Then
-                    dblThermalMassParameter = 6
+                dblHLP = pCalc.aField40(i - 1)
+                If dblHLP > 6 Then
+                    dblHLP = 6
                 End If
                 If intControlNumber2 = 1 Then
-                    dblHeatingTemperature_rest_of_dwelling = dblHeatingTemperature - 0.5 * dblThermalMassParameter
+                    dblHeatingTemperature_rest_of_dwelling = dblHeatingTemperature - 0.5 * dblHLP
                 Else
-                    dblHeatingTemperature_rest_of_dwelling = dblHeatingTemperature - dblThermalMassParameter + 0.085 * dblThermalMassParameter ^ 2
+                    dblHeatingTemperature_rest_of_dwelling = dblHeatingTemperature - dblHLP + 0.085 * dblHLP ^ 2
                 End If
                 If dblBoilerFraction2 > dblMainFraction2 Then
                     pCalc.aField88(i - 1) = dblHeatingTemperature_rest_of_dwelling  ' Main 1 Control 1

@@ -13,7 +13,7 @@ Partial Public Class SAP2009Calculations
         'this is for S S & H from SAP appendix S-see fiche_building.pas for details
         'first read the envelope elements, the surfaces which provide the thermal envelope
         'for input and output see fiche_building.pas
-        Dim sqlCount As New SAP2009sqlInterface()
+        Dim objSql As New SAP2009sqlInterface()
         Dim dr_Envelopes As SqlDataReader = Nothing
         Dim GotDR_Envelopes As Boolean
         Dim strQuery As String = Nothing
@@ -23,12 +23,12 @@ Partial Public Class SAP2009Calculations
 
         ' One connection serves both the count and the reader, and it is closed at the end of the
         ' method.
-        sqlCount.sqlOpenConnection()
+        objSql.sqlOpenConnection()
 
         'first look for record count in table to dimension array
         strFrom = "991 RdSAP2009-P_Data-Envelopes"
         strWhere = "PropertyCode = " & CStr(lngPropertyCode)
-        sqlIdMax = sqlCount.sqlCount(strFrom, strWhere)
+        sqlIdMax = objSql.sqlCount(strFrom, strWhere)
         sqlId = 0
         ' The count takes every envelope of the property, the query below only those of a known
         ' type, so the array is cut to the rows read after the loop. A count of zero gives ReDim
@@ -54,7 +54,7 @@ Partial Public Class SAP2009Calculations
 
         'execute query
         Try
-        If sqlCount.sqlOpenDR2(dr_Envelopes, strQuery, 1) Then
+        If objSql.sqlOpenDR2(dr_Envelopes, strQuery, 1) Then
             Try
             ' The loop reads fields before it first calls Read, so it relies on sqlOpenDR2
             ' returning True only when the reader already sits on the first row.
@@ -79,12 +79,12 @@ Partial Public Class SAP2009Calculations
             End While
             ' The reader is closed only when it was opened.
             Finally
-                sqlCount.sqlCloseDR(dr_Envelopes)
+                objSql.sqlCloseDR(dr_Envelopes)
             End Try
         End If
         ReDim Preserve Energy.Envelopes(sqlId - 1)
         Finally
-        sqlCount.sqlCloseConnection()
+        objSql.sqlCloseConnection()
         End Try
 
     End Sub
@@ -98,19 +98,18 @@ Partial Public Class SAP2009Calculations
         'this adds in the openings data
         'these are all associated wwith an envelope surface element
         'for input and output see fiche_building.pas
-        Dim sqlCount As New SAP2009sqlInterface()
+        Dim objSql As New SAP2009sqlInterface()
         Dim dr_Openings As SqlDataReader = Nothing
-        Dim GotDR_Envelopes As Boolean
+        Dim GotDR_Openings As Boolean
         Dim strQuery As String
-        Dim strFrom As String
+        Dim strSQL As String
         Dim strWhere As String
         Dim strOrderBy As String
         Dim sqlId, sqlIdMax As Long
 
-        Dim strQueryA As String
-        Dim strQueryB As String
+        Dim strJoin As String
 
-        sqlCount.sqlOpenConnection()
+        objSql.sqlOpenConnection()
 
         'get all openings of this property in its envelopes
         strQuery = "SELECT "
@@ -132,34 +131,34 @@ Partial Public Class SAP2009Calculations
         strQuery = strQuery & "[991 RdSAP2009-P_Data-Openings].OverhangWidthCode, "
         strQuery = strQuery & "[991 RdSAP2009-P_Data-Openings].OverhangRatio"
 
-        strQueryA = "FROM [991 RdSAP2009-P_Data-Envelopes] INNER JOIN "
-        strQueryA = strQueryA & "[991 RdSAP2009-P_Data-Openings] ON [991 RdSAP2009-P_Data-Envelopes].EnvelopeCode = [991 RdSAP2009-P_Data-Openings].EnvelopeCode"
+        strJoin = "FROM [991 RdSAP2009-P_Data-Envelopes] INNER JOIN "
+        strJoin = strJoin & "[991 RdSAP2009-P_Data-Openings] ON [991 RdSAP2009-P_Data-Envelopes].EnvelopeCode = [991 RdSAP2009-P_Data-Openings].EnvelopeCode"
 
         ' The openings table is filtered through its envelope's PropertyCode. An opening whose
         ' EnvelopeCode matches no envelope of this property is never loaded.
-        strQueryB = "WHERE ([991 RdSAP2009-P_Data-Envelopes].PropertyCode = " & CStr(lngPropertyCode) & ")"
+        strWhere = "WHERE ([991 RdSAP2009-P_Data-Envelopes].PropertyCode = " & CStr(lngPropertyCode) & ")"
 
         ' Openings are ordered by OpeningCode, not grouped by surface. Each opening finds its
         ' surface only through its EnvelopeCode.
         strOrderBy = "ORDER BY [991 RdSAP2009-P_Data-Openings].OpeningCode"
 
         'first look for record count in table to dimension array
-        strFrom = strQueryA & " " & strQueryB
+        strSQL = strJoin & " " & strWhere
         ' The count reuses the same FROM and WHERE strings as the main query. This keeps the array
         ' length equal to the number of rows read. Change both together or not at all.
-        sqlIdMax = sqlCount.sqlCount2(strFrom)
+        sqlIdMax = objSql.sqlCount2(strSQL)
         sqlId = 0
         ReDim Energy.Openings(sqlIdMax - 1)
 
         'execute query
-        strFrom = strQuery & " " & strQueryA & " " & strQueryB & " " & strOrderBy
+        strSQL = strQuery & " " & strJoin & " " & strWhere & " " & strOrderBy
 
         Try
-        If sqlCount.sqlOpenDR2(dr_Openings, strFrom, 1) Then
+        If objSql.sqlOpenDR2(dr_Openings, strSQL, 1) Then
             Try
-            GotDR_Envelopes = True
+            GotDR_Openings = True
             'read extra Level Record Data
-            While GotDR_Envelopes
+            While GotDR_Openings
                 Energy.Openings(sqlId).EnvelopeCode = dr_Openings("EnvelopeCode")
                 Energy.Openings(sqlId).OpeningCode = dr_Openings("OpeningCode")
                 Energy.Openings(sqlId).OpeningTypeCode = dr_Openings("OpeningTypeCode")
@@ -180,14 +179,14 @@ Partial Public Class SAP2009Calculations
                 Energy.Openings(sqlId).OverhangRatio = dr_Openings("OverhangRatio")
 
                 sqlId += 1
-                GotDR_Envelopes = dr_Openings.Read
+                GotDR_Openings = dr_Openings.Read
             End While
             Finally
-                sqlCount.sqlCloseDR(dr_Openings)
+                objSql.sqlCloseDR(dr_Openings)
             End Try
         End If
         Finally
-        sqlCount.sqlCloseConnection()
+        objSql.sqlCloseConnection()
         End Try
 
     End Sub

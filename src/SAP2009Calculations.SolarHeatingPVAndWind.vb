@@ -641,9 +641,9 @@ Partial Public Class SAP2009Calculations
                 End If
 
                 '' Only support this fuel - not to be used for other products with electricity mixtures
-                strFuelType = "FuelType = " & sqlText("Electricity (sold to grid)")
+                strWhere = "FuelType = " & sqlText("Electricity (sold to grid)")
 
-                If sqlOpenDR(dr, strTableNameFuelPrices, Nothing, strFuelType, Nothing, 0, 1) Then
+                If sqlOpenDR(dr, strTableNameFuelPrices, Nothing, strWhere, Nothing, 0, 1) Then
                     dblPrice = CDbl(dr(strFieldNameUnitPrice))
                 Else
                     dblPrice = 11.46

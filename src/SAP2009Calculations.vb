@@ -456,10 +456,8 @@ Partial Public Class SAP2009Calculations
     End Function
 
     Public Function GetCurrentProductDatabaseDate() As Object
-        Dim v_Version As Object = Nothing
         Dim vDate As Object = Nothing
-        If sqlFindField("Product_DatabaseVersion", "ProductDatabaseDate", vDate, Nothing, Nothing) Then v_Version = vDate
-        GetCurrentProductDatabaseDate = v_Version
+        If sqlFindField("Product_DatabaseVersion", "ProductDatabaseDate", vDate, Nothing, Nothing) Then GetCurrentProductDatabaseDate = vDate
     End Function
 
     Public Function GetCurrentEDVersion() As String
@@ -470,10 +468,8 @@ Partial Public Class SAP2009Calculations
     End Function
 
     Public Function GetCurrentEDDate() As Object
-        Dim v_Version As Object = Nothing
         Dim vDate As Object = Nothing
-        If sqlFindField("ED_DatabaseVersion", "EDDate", vDate, Nothing, Nothing) Then v_Version = vDate
-        GetCurrentEDDate = v_Version
+        If sqlFindField("ED_DatabaseVersion", "EDDate", vDate, Nothing, Nothing) Then GetCurrentEDDate = vDate
     End Function
 
     Public Sub SetCurrentEDVersion(ByVal strVersion As String)

@@ -24,12 +24,12 @@ Partial Public Class SAP2009Outputs
     ''' </summary>
     Private Sub SaveBoilerDetails(ByVal objData As SAP2009Data)
         Dim rsBoiler As SqlDataReader = Nothing, rsMaker As SqlDataReader = Nothing
-        Dim strTableName As String, strSQL As String
+        Dim strTableName As String, strWhere As String
 
         Dim intFlowRate, intFlowRates As Integer
         Dim strPLS As String
 
-        Dim strFieldName As String = Nothing
+        Dim strManufacturerTable As String = Nothing
 
         strTableName = Nothing
 
@@ -43,18 +43,17 @@ Partial Public Class SAP2009Outputs
         strTableName = GetBoilerDatabaseTableName(objData.BoilerSelect)
 
         ' The code is concatenated without quotes, so BoilerCode is matched as a number.
-        strSQL = "BoilerCode = " & objData.BoilerCode
-        If sqlOpenDR(rsBoiler, strTableName, Nothing, strSQL, Nothing, 0, 2) Then
+        strWhere = "BoilerCode = " & objData.BoilerCode
+        If sqlOpenDR(rsBoiler, strTableName, Nothing, strWhere, Nothing, 0, 2) Then
 
             'Get the manufacturer's details from the manufacturers table
-            strFieldName = "991 RdSAP2009-Product_Manufacturer1"
-            ' strFieldName holds a table name here, not a field. Manufacturer1 is tried first
-            ' for this code.
-            strSQL = "ManufacturerCode = " & rsBoiler("ManufacturerCode")
+            strManufacturerTable = "991 RdSAP2009-Product_Manufacturer1"
+            ' Manufacturer1 is tried first for this code.
+            strWhere = "ManufacturerCode = " & rsBoiler("ManufacturerCode")
             ' Manufacturer2 is switched to without a check of its own. A code found in neither
             ' table makes the next sqlOpenDR return False, and nothing more is drawn.
-            If Not sqlHasRecords(strFieldName, strSQL) Then strFieldName = "991 RdSAP2009-Product_Manufacturer2"
-            If sqlOpenDR(rsMaker, strFieldName, Nothing, strSQL, Nothing, 0, 1) Then
+            If Not sqlHasRecords(strManufacturerTable, strWhere) Then strManufacturerTable = "991 RdSAP2009-Product_Manufacturer2"
+            If sqlOpenDR(rsMaker, strManufacturerTable, Nothing, strWhere, Nothing, 0, 1) Then
 
                 ' Both the manufacturer and the product sections are drawn only inside this
                 ' block. If no manufacturer row is found, neither section appears, but the

@@ -17,7 +17,7 @@ Partial Public Class SAP2009Outputs
         Dim strElement(5) As String
         Dim dblTotalArea(5) As Double, dblTotalUA(5) As Double, dblAvgU(5) As Double
         Dim dblLimitU(5) As Double, dblLimitHighestU(5) As Double, dblHighestU(5) As Double
-        Dim dblCrModel As Double
+        Dim dblSFPLimit As Double
         Dim fPass As Boolean, fPassElement As Boolean
         Dim dblDHUmin As Double
         Dim strMH_Dom_Ind As String, strMH_Dom_Min As String
@@ -63,7 +63,7 @@ Partial Public Class SAP2009Outputs
         fMainControlsCompliant = False
         fMVHRCompliant = False
 
-        dblCrModel = 0
+        dblSFPLimit = 0
 
         dblCurtainWallU = 0
         dblStorageVolumeLitres = 0
@@ -771,13 +771,13 @@ Partial Public Class SAP2009Outputs
 
         ' Specific fan power
         If objData.VentilationType = "Mechanical extract (centralised)" Then
-            dblCrModel = 0.7
+            dblSFPLimit = 0.7
             strSFPText = CStr(objData.SFPValue)
-            fPassElement = objData.SFPValue <= dblCrModel
+            fPassElement = objData.SFPValue <= dblSFPLimit
 
         ElseIf IsMEVdecentralised(objData.VentilationType) Then
             ' decentralised mech vents
-            dblCrModel = 0.7
+            dblSFPLimit = 0.7
             fPassElement = True
 
             If objData.KitchenSFP1 > 0 Then
@@ -785,21 +785,21 @@ Partial Public Class SAP2009Outputs
                 ' fan listed needs no separator. Later fans add ", " first, e.g. "0.4, 0.5". Fans
                 ' with an SFP of zero or less are left out.
                 strSFPText += CStr(objData.KitchenSFP1)
-                fPassElement = objData.KitchenSFP1 <= dblCrModel
+                fPassElement = objData.KitchenSFP1 <= dblSFPLimit
             End If
             If objData.KitchenSFP2 > 0 Then
                 If strSFPText <> Nothing Then
                     strSFPText += ", "
                 End If
                 strSFPText += CStr(objData.KitchenSFP2)
-                If fPassElement Then fPassElement = objData.KitchenSFP2 <= dblCrModel
+                If fPassElement Then fPassElement = objData.KitchenSFP2 <= dblSFPLimit
             End If
             If objData.KitchenSFP3 > 0 Then
                 If strSFPText <> Nothing Then
                     strSFPText += ", "
                 End If
                 strSFPText += CStr(objData.KitchenSFP3)
-                If fPassElement Then fPassElement = objData.KitchenSFP3 <= dblCrModel
+                If fPassElement Then fPassElement = objData.KitchenSFP3 <= dblSFPLimit
             End If
 
             If objData.OtherSFP1 > 0 Then
@@ -807,38 +807,36 @@ Partial Public Class SAP2009Outputs
                     strSFPText += ", "
                 End If
                 strSFPText += CStr(objData.OtherSFP1)
-                If fPassElement Then fPassElement = objData.OtherSFP1 <= dblCrModel
+                If fPassElement Then fPassElement = objData.OtherSFP1 <= dblSFPLimit
             End If
             If objData.OtherSFP2 > 0 Then
                 If strSFPText <> Nothing Then
                     strSFPText += ", "
                 End If
                 strSFPText += CStr(objData.OtherSFP2)
-                If fPassElement Then fPassElement = objData.OtherSFP2 <= dblCrModel
+                If fPassElement Then fPassElement = objData.OtherSFP2 <= dblSFPLimit
             End If
             If objData.OtherSFP3 > 0 Then
                 If strSFPText <> Nothing Then
                     strSFPText += ", "
                 End If
                 strSFPText += CStr(objData.OtherSFP3)
-                If fPassElement Then fPassElement = objData.OtherSFP3 <= dblCrModel
+                If fPassElement Then fPassElement = objData.OtherSFP3 <= dblSFPLimit
             End If
 
         Else
             If objData.VentilationType = "Positive input (from outside)" Then
-                dblCrModel = 0.5
+                dblSFPLimit = 0.5
                 strSFPText = CStr(objData.SFPValue)
-                fPassElement = objData.SFPValue <= dblCrModel
+                fPassElement = objData.SFPValue <= dblSFPLimit
 
             Else    ' everything else
                 If IsMVHR(objData.VentilationType) Then
 
-                    ' The MVHR fan power limit is the value of dblBoxLineWidth. The window and
-                    ' door key features below use the same value as their threshold.
-                    dblCrModel = dblBoxLineWidth
+                    dblSFPLimit = 1.5
                     strSFPText = CStr(objData.SFPValue)
 
-                    fPassElement = objData.SFPValue <= dblCrModel
+                    fPassElement = objData.SFPValue <= dblSFPLimit
 
                     ' MVHR heat recovery efficiency must be at least 70%.
                     fMVHRCompliant = objData.MVHRValue >= 70
@@ -852,21 +850,21 @@ Partial Public Class SAP2009Outputs
         ' non applicable for intermittent extract fans or passive stack or natural vent
 
         If IsMVnoHR(objData.VentilationType) Then
-            ' IsMVnoHR is tested before dblCrModel, so these types always print "No", even when a
+            ' IsMVnoHR is tested before dblSFPLimit, so these types always print "No", even when a
             ' limit was set above.
             DrawString(objData.VentilationType, aCol(1), XFontStyle.Regular, 8, False)
             DrawStringY("No", aCol(9), CType(-1, XFontStyle), 8, False)
         Else
-            ' dblCrModel stays 0 when no branch above recognised the ventilation type, and the
+            ' dblSFPLimit stays 0 when no branch above recognised the ventilation type, and the
             ' section then prints "None".
-            If dblCrModel = 0 Then
+            If dblSFPLimit = 0 Then
                 DrawString("None", aCol(1), XFontStyle.Regular, 8, False)
                 DrawStringY(" ", aCol(9), CType(-1, XFontStyle), 8, False)
             Else
                 'fans SFP
                 DrawString(objData.VentilationType, aCol(1), XFontStyle.Regular, 8, False)
                 DrawStringY("Specific Fan Power = " & strSFPText, aCol(2), CType(-1, XFontStyle), 8, False)
-                DrawString("Maximum Permitted = " & CStr(dblCrModel), aCol(2), CType(-1, XFontStyle), 8, False)
+                DrawString("Maximum Permitted = " & CStr(dblSFPLimit), aCol(2), CType(-1, XFontStyle), 8, False)
                 DrawStringY(BooleanToYesNo(fPassElement), aCol(9), CType(-1, XFontStyle), 8, False)
                 ' MVHR
                 If IsMVHR(objData.VentilationType) Then
@@ -933,7 +931,7 @@ Partial Public Class SAP2009Outputs
 
         For Each objOpeningsDER In objData.Openings
 
-            If objOpeningsDER.UValue < dblBoxLineWidth Then
+            If objOpeningsDER.UValue < 1.5 Then
                 If IsOpeningTypeDoor(objOpeningsDER.OpeningTypeCode) Then
                     DrawString("Door U-Value", aCol(1), XFontStyle.Regular, 8, False)
                 Else

@@ -607,14 +607,14 @@ Partial Public Class SAP2009Outputs
         ''' </summary>
         Function FigureOutTotalCost(ByVal CostLevel As RecommendationCost) As Double
 
-            Dim intCostTotal As Double = 0
+            Dim dblCostSavingTotal As Double = 0
 
             Dim myIMs As CalcRecommendations() = GetCostMeasures(CostLevel)
             For Each objRec As CalcRecommendations In myIMs
-                intCostTotal += objRec.CostSaving
+                dblCostSavingTotal += objRec.CostSaving
             Next
 
-            Return intCostTotal
+            Return dblCostSavingTotal
 
         End Function
 

@@ -112,12 +112,12 @@ Partial Public Class SAP2009Outputs
     Private Function GetManifestResourceStream(ByVal strNameEndsWith As String) As Stream
         Dim objAssemblyThatCalledThis As Assembly = [Assembly].GetCallingAssembly
         Dim astrResourceNames() As String = objAssemblyThatCalledThis.GetManifestResourceNames
-        Dim strTest As String
+        Dim strResourceName As String
         Dim objStream As Stream = Nothing
 
-        For Each strTest In astrResourceNames
-            If strTest.EndsWith(strNameEndsWith) Then
-                objStream = objAssemblyThatCalledThis.GetManifestResourceStream(strTest)
+        For Each strResourceName In astrResourceNames
+            If strResourceName.EndsWith(strNameEndsWith) Then
+                objStream = objAssemblyThatCalledThis.GetManifestResourceStream(strResourceName)
             End If
         Next
 

@@ -821,12 +821,12 @@ Public Class SAP2009sqlInterface
             lv.BeginUpdate()
 
             While pb
-                Dim oleMatLi As New ListViewItem
+                Dim objItem As New ListViewItem
 
-                oleMatLi.Tag = drData(0)
-                oleMatLi.Text = drData(1)
+                objItem.Tag = drData(0)
+                objItem.Text = drData(1)
 
-                lv.Items.Add(oleMatLi)
+                lv.Items.Add(objItem)
 
                 pb = drData.Read
             End While
