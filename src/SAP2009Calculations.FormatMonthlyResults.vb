@@ -24,7 +24,7 @@ Partial Public Class SAP2009Calculations
         ' The stored month is one-based while the series index is zero-based. intMonth 0 is
         ' written as Month = 1, and intMonth 11 as Month = 12. The values list makes the same
         ' shift, so both ways of saving agree.
-        strFormat += ", Month = " & CStr(CType(intMonth + 1, Integer))
+        strFormat += ", Month = " & CStr(intMonth + 1)
         strFormat += ", Field22 = " & Calculations.aField22(intMonth)
         strFormat += ", Field22a = " & Calculations.aField22a(intMonth)
         strFormat += ", Field22b = " & Calculations.aField22b(intMonth)
@@ -229,7 +229,7 @@ Partial Public Class SAP2009Calculations
         strFormat += CStr(Calculations.PropertyCode)
         ' Month is written one-based here too, so intMonth 0 is saved as 1, matching the update
         ' list.
-        strFormat += ", " & CStr(CType(intMonth + 1, Integer))
+        strFormat += ", " & CStr(intMonth + 1)
         strFormat += ", " & Calculations.aField22(intMonth)
         strFormat += ", " & Calculations.aField22a(intMonth)
         strFormat += ", " & Calculations.aField22b(intMonth)

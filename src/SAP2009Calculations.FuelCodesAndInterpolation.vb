@@ -230,7 +230,7 @@ Partial Public Class SAP2009Calculations
     ''' </summary>
     Public Function GetFuel_MH_Community(ByVal strElectricityTariff As String, ByVal strFuel As String) As String
 
-        Select Case CStr(strFuel)
+        Select Case strFuel
 
             Case "Gas"
                 strFuel = "Community scheme - boilers (Gas)"
@@ -436,9 +436,7 @@ Partial Public Class SAP2009Calculations
 
         dblInterpolated = InterPolate(dblLowerIndex, dblUpperIndex, dblIndex, dblLowerReciprocal, dblUpperReciprocal)
 
-        Dim dblResult As Double = Reciprocal(dblInterpolated)
-
-        Return dblResult
+        Return Reciprocal(dblInterpolated)
     End Function
 
     ''' <summary>

@@ -178,7 +178,7 @@ Partial Public Class SAP2009Calculations
 
         If IsBoilerEfficiencySourceDatabase(strBoilerSelect) Then
             If sqlOpenDR(dtr,
-                         GetBoilerDatabaseTableName(CStr(strBoilerSelect)),
+                         GetBoilerDatabaseTableName(strBoilerSelect),
                          Nothing,
                          "BoilerCode = " & lngBoilerCode,
                          Nothing,

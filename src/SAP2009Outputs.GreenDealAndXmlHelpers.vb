@@ -241,25 +241,19 @@ Partial Public Class SAP2009Outputs
     Private Function FormatDateXML(ByVal strDate As String) As String
         Dim dtmDate As DateTime = DateValue(strDate)
         ' DateValue parses with the current culture and drops any time part.
-        Dim strNewDate As String = Format(dtmDate, "yyyy-MM-dd")
-
-        Return strNewDate
+        Return Format(dtmDate, "yyyy-MM-dd")
     End Function
 
     Private Function FormatMonthYearXML(ByVal strDate As String) As String
         Dim dtmDate As DateTime = DateValue(strDate)
         ' "MMM" gives the month abbreviation of the current culture.
-        Dim strNewDate As String = Format(dtmDate, "MMM-yyyy")
-
-        Return strNewDate
+        Return Format(dtmDate, "MMM-yyyy")
     End Function
 
     Private Function FormatCurrentTimeXML() As String
         Dim dtmDate As DateTime = DateTime.UtcNow
         ' "T" and "Z" are copied literally, and "f" gives a single fractional-second digit.
-        Dim strNewDate As String = Format(dtmDate, "yyyy-MM-ddTHH:mm:ss.fZ")
-
-        Return strNewDate
+        Return Format(dtmDate, "yyyy-MM-ddTHH:mm:ss.fZ")
     End Function
 
     Private Function GlazedAreaCode(ByVal value As String) As Integer
