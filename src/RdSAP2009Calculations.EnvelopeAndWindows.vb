@@ -403,9 +403,9 @@ Partial Public Class RdSAP2009Calculations
         objOpening.Name = strName
         objOpening.OrientationCode = lngOrientationCode
         ' Source code 2 means BFRC data and every other source gets 3.
-        objOpening.SourceCode = IIf(strSource = "BFRC", 2, 3)
+        objOpening.SourceCode = IIf(strSource = "BFRC", lngWindowSourceBFRC, lngWindowSourceManufacturer)
         objOpening.FrameFactorKnown = True
-        objOpening.FrameFactor = 0.7#
+        objOpening.FrameFactor = lngFrameFactorAll
         ' With a width of 1, height equals area, so the opening keeps Width × Height = Area.
         objOpening.Width = 1.0#
         objOpening.Height = dblArea
@@ -497,11 +497,11 @@ Partial Public Class RdSAP2009Calculations
         objOpening.Name = strName
         objOpening.OrientationCode = lngOrientationUnknown
         objOpening.ConstructionCode = lngGlazingCode
-        objOpening.SourceCode = IIf(strSource = "BFRC", 2, 3)
+        objOpening.SourceCode = IIf(strSource = "BFRC", lngWindowSourceBFRC, lngWindowSourceManufacturer)
         objOpening.UValue = dblUValue
         objOpening.GValue = dblGValue
         objOpening.FrameFactorKnown = True
-        objOpening.FrameFactor = 0.7
+        objOpening.FrameFactor = lngFrameFactorAll
         objOpening.Width = 1.0#
         objOpening.Height = dblArea
         objOpening.Area = objOpening.Width * objOpening.Height
@@ -529,11 +529,11 @@ Partial Public Class RdSAP2009Calculations
         ' opening type.
         objOpening.OrientationCode = lngOrientationUnknown
         objOpening.ConstructionCode = lngGlazingCode
-        objOpening.SourceCode = 3
+        objOpening.SourceCode = lngWindowSourceManufacturer
         objOpening.UValue = dblUValue
         objOpening.GValue = dblGValue
         objOpening.FrameFactorKnown = True
-        objOpening.FrameFactor = 0.7
+        objOpening.FrameFactor = lngFrameFactorAll
         objOpening.Width = 1.0#
         objOpening.Height = dblArea
         objOpening.Area = objOpening.Width * objOpening.Height

@@ -254,7 +254,7 @@ Partial Public Class SAP2009Calculations
             aryOpeningsTER(intIndex).Name = "Doors Type 1"
             aryOpeningsTER(intIndex).OrientationCode = 12
             aryOpeningsTER(intIndex).ConstructionCode = REFERENCE_WINDOW_CODE
-            aryOpeningsTER(intIndex).SourceCode = 1
+            aryOpeningsTER(intIndex).SourceCode = lngWindowSourceList
             aryOpeningsTER(intIndex).UValue = 2
             aryOpeningsTER(intIndex).GValue = 0
             aryOpeningsTER(intIndex).FrameFactor = 0
@@ -266,12 +266,12 @@ Partial Public Class SAP2009Calculations
             aryOpeningsTER(intIndex).EnvelopeCode = 1
             aryOpeningsTER(intIndex).OpeningTypeCode = sapOpeningType.sapOpeningType_Window
             aryOpeningsTER(intIndex).Name = "Windows Type 1"
-            aryOpeningsTER(intIndex).OrientationCode = 8
+            aryOpeningsTER(intIndex).OrientationCode = REFERENCE_ORIENTATION_CODE
             aryOpeningsTER(intIndex).ConstructionCode = REFERENCE_WINDOW_CODE
-            aryOpeningsTER(intIndex).SourceCode = 1
-            aryOpeningsTER(intIndex).UValue = 2
+            aryOpeningsTER(intIndex).SourceCode = lngWindowSourceList
+            aryOpeningsTER(intIndex).UValue = REFERENCE_WINDOW_UVALUE
             aryOpeningsTER(intIndex).GValue = REFERENCE_WINDOW_GVALUE
-            aryOpeningsTER(intIndex).FrameFactor = 0.7
+            aryOpeningsTER(intIndex).FrameFactor = REFERENCE_WINDOW_FF
             aryOpeningsTER(intIndex).Area = dblWindowDoorArea - dblDoorArea
             aryOpeningsTER(intIndex).OverhangWidthCode = 1
             aryOpeningsTER(intIndex).OverhangRatio = "None"
