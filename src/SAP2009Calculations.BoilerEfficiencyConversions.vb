@@ -4,8 +4,9 @@ Partial Public Class SAP2009Calculations
     Inherits SAP2009sqlInterface
 
     ''' <summary>
-    ''' Used in CalculateSAP_UFC as the divisor of the time constant in the utilisation parameter, a
-    ''' = 1 + tau / 15.
+    ''' Assumed air permeability at 50 Pa, m3/(h.m2), of a dwelling that was not pressure tested:
+    ''' worksheet (17) for a small development (CalculateSAP_Ventilation) and the test value given to the DER
+    ''' dwelling when the original had no pressure test (CalculateDER2009).
     ''' </summary>
     Public Const ASSUMED_PRESSURE_TEST_LEAKAGE_RATE As Double = 15
 
@@ -43,7 +44,7 @@ Partial Public Class SAP2009Calculations
                 dblTimeConstant = dblTMP / (3.6 * dblHLP)
                 ' Example: dblField35 = 162 and aField40 = 1 give a time constant of 162 / 3.6 =
                 ' 45 and a = 1 + 45 / 15 = 4.
-                dblUtilisationParameter = 1 + dblTimeConstant / ASSUMED_PRESSURE_TEST_LEAKAGE_RATE
+                dblUtilisationParameter = 1 + dblTimeConstant / 15
                 'Calculate the heat loss rate
                 dblPOFiR = dblHTC * (dblInternalTemperature - dblExternalTemperature)
                 'Calculate the gain/loss ratio

@@ -13,12 +13,10 @@ Partial Public Class SAP2009Calculations
     '	Returns:		Band	
 
     Public Function GetSAPBand(intSAPRating As Integer) As String
-        ' Ratings below 1 match no branch, so the function returns Nothing. The F lower bound
-        ' comes from a constant whose value 21 follows G's upper bound of 20, so changing that
-        ' constant moves this band edge.
+        ' Ratings below 1 match no branch, so the function returns Nothing.
         If intSAPRating >= 1 And intSAPRating <= 20 Then
             GetSAPBand = "G"
-        ElseIf intSAPRating >= SAP_NO_OF_IMPROVEMENT_ROWS And intSAPRating <= 38 Then
+        ElseIf intSAPRating >= 21 And intSAPRating <= 38 Then
             GetSAPBand = "F"
         ElseIf intSAPRating >= 39 And intSAPRating <= 54 Then
             GetSAPBand = "E"
@@ -64,8 +62,7 @@ Partial Public Class SAP2009Calculations
 
         pData.HotWaterHeatingType = "Electric instantaneous at point of use"
 
-        ' MAXIMUM_SAP is reused here as 100 percent low-energy lighting.
-        pData.PercentLowEnergyLights = MAXIMUM_SAP
+        pData.PercentLowEnergyLights = 100
         'SAP 2009 calcualtion fails if shading set to V Low
         If pData.Shading = "Very little" Then pData.Shading = "Average/unknown"
 

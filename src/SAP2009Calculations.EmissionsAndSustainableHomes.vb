@@ -37,9 +37,9 @@ Partial Public Class SAP2009Calculations
                 intCSH = 2
             ElseIf intDiff >= 25 And intDiff < 44 Then
                 intCSH = 3
-            ElseIf intDiff >= 44 And intDiff < MAXIMUM_SAP Then
+            ElseIf intDiff >= 44 And intDiff < 100 Then
                 intCSH = 4
-            ElseIf intDiff >= MAXIMUM_SAP Then
+            ElseIf intDiff >= 100 Then
                 If Energy.ZCpass = False Then
                     intCSH = 5
                 Else
@@ -76,7 +76,7 @@ Partial Public Class SAP2009Calculations
                 intSHcredits = 12
             ElseIf intDiff >= 89 And intDiff <= 99 Then
                 intSHcredits = 13
-            ElseIf intDiff >= MAXIMUM_SAP Then
+            ElseIf intDiff >= 100 Then
                 If Energy.ZCpass = False Then
                     intSHcredits = 14
                 Else

@@ -190,7 +190,7 @@ Partial Public Class SAP2009Calculations
                     ' is "Storage Combination Boiler (Primary)". A failed lookup leaves it
                     ' unscaled; for example, 15 scaled to 19.5 gives about 0.942.
                     If IsWH_FromStorageCombi(pData.HotWaterHeatingType) Then
-                        If dblTemp < ASSUMED_PRESSURE_TEST_LEAKAGE_RATE Then
+                        If dblTemp < 15 Then
                             dblTemp = 0
                         Else
                             If IsBoilerEfficiencySourceDatabase(pData.BoilerSelect) Then
@@ -216,14 +216,13 @@ Partial Public Class SAP2009Calculations
 
                     ' Worked values: 15 gives 1, and 45 gives 1.1925 - 0.77 × 45 / 60 = 0.615.
                     ' 75 gives 0.23 from both pieces, and 144 gives 0. The pieces join, so the
-                    ' factor falls steadily from 1 to 0. The constants act here only as the
-                    ' numbers 15, 75 and 60, so changing them changes this curve.
-                    If dblTemp <= ASSUMED_PRESSURE_TEST_LEAKAGE_RATE Then
+                    ' factor falls steadily from 1 to 0.
+                    If dblTemp <= 15 Then
                         dblCombustionEfficiency = 1
-                    ElseIf dblTemp > ASSUMED_PRESSURE_TEST_LEAKAGE_RATE And dblTemp < TARGET_BOILER_EFFICIENCY_GAS_RANGE_COOKER Then
+                    ElseIf dblTemp > 15 And dblTemp < 75 Then
                         ' 15 to 75
-                        dblCombustionEfficiency = 1.1925 - (0.77 * dblTemp) / TARGET_BOILER_EFFICIENCY_OIL_ROOM_HEATER
-                    ElseIf dblTemp >= TARGET_BOILER_EFFICIENCY_GAS_RANGE_COOKER And dblTemp < 144.0 Then
+                        dblCombustionEfficiency = 1.1925 - (0.77 * dblTemp) / 60
+                    ElseIf dblTemp >= 75 And dblTemp < 144.0 Then
                         ' 75 to 144
                         dblCombustionEfficiency = 0.48 - (dblTemp / 300.0)
                     Else
@@ -374,11 +373,11 @@ Partial Public Class SAP2009Calculations
                                 dblCC = InterPolate(dblResult, dblResult2, d2, dblG11_topC, dblG11_bottomC)
 
                                 'Q7
-                                If G11 < TARGET_BOILER_EFFICIENCY_OIL_RANGE_COOKER Then
-                                    d3 = TARGET_BOILER_EFFICIENCY_OIL_RANGE_COOKER
+                                If G11 < 80 Then
+                                    d3 = 80
                                     d5 = (dblCA * LN(d3)) + (dblCB * d3) + dblCC
-                                    d5 = d5 * (G11 / TARGET_BOILER_EFFICIENCY_OIL_RANGE_COOKER)
-                                ElseIf G11 >= TARGET_BOILER_EFFICIENCY_OIL_RANGE_COOKER And G11 <= 309 Then
+                                    d5 = d5 * (G11 / 80)
+                                ElseIf G11 >= 80 And G11 <= 309 Then
                                     d5 = (dblCA * LN(G11)) + (dblCB * G11) + dblCC
                                 Else
                                     d3 = 309

@@ -87,20 +87,14 @@ Partial Public Class SAP2009Calculations
                 rcd.CaseLoss = Val(GetProductDatabaseField(strLine, 18))
                 rcd.OutputPower = Val(GetProductDatabaseField(strLine, 19))
                 rcd.EfficiencyClass = GetProductDatabaseField(strLine, 20)
-                ' SAP_NO_OF_IMPROVEMENT_ROWS is used here only for its value, 21. Changing that
-                ' constant would move Efficiency to another column.
-                rcd.Efficiency = Val(GetProductDatabaseField(strLine, SAP_NO_OF_IMPROVEMENT_ROWS))
+                rcd.Efficiency = Val(GetProductDatabaseField(strLine, 21))
                 rcd.EfficiencyWinter = Val(GetProductDatabaseField(strLine, 22))
-                ' intNoOfTB is used only for its value, 23, which selects the EfficiencySummer
-                ' column.
-                rcd.EfficiencySummer = Val(GetProductDatabaseField(strLine, intNoOfTB))
+                rcd.EfficiencySummer = Val(GetProductDatabaseField(strLine, 23))
                 rcd.EfficiencyHotWater = Val(GetProductDatabaseField(strLine, 24))
                 rcd.EfficiencySAP2005 = Val(GetProductDatabaseField(strLine, 25))
                 rcd.EfficiencyCategory = GetProductDatabaseField(strLine, 26)
                 rcd.TestGasForLPG = GetProductDatabaseField(strLine, 27)
-                ' intDaysInFeb is used only for its value, 28, which selects the SAPequationUsed
-                ' column.
-                rcd.SAPequationUsed = GetProductDatabaseField(strLine, intDaysInFeb)
+                rcd.SAPequationUsed = GetProductDatabaseField(strLine, 28)
                 rcd.Ignition = GetProductDatabaseField(strLine, 29)
                 rcd.BurnerControl = GetProductDatabaseField(strLine, 30)
                 rcd.ElectricalPowerBoilerFiring = Val(GetProductDatabaseField(strLine, 31))

@@ -161,16 +161,12 @@ Partial Public Class SAP2009Calculations
                 r.HeatRecoveredUseful = Val(GetProductDatabaseField(strIn, i + 19))
                 r.Power = Val(GetProductDatabaseField(strIn, i + 20))
 
-                ' The constant's value, 21, is used here as a field position (21 + i), so changing
-                ' that constant changes which field is read as Photovoltaic.
-                r.Photovoltaic = GetProductDatabaseField(strIn, i + SAP_NO_OF_IMPROVEMENT_ROWS)
+                r.Photovoltaic = GetProductDatabaseField(strIn, i + 21)
 
                 ' Distribution Loss
                 r.CableLoss = Val(GetProductDatabaseField(strIn, i + 22))
 
-                ' intNoOfTB = 23 is the field position of TotalEquations (23 + i). The coefficient
-                ' sets below start from a fixed 24 + i and do not follow this constant.
-                r.TotalEquations = Val(GetProductDatabaseField(strIn, i + intNoOfTB))
+                r.TotalEquations = Val(GetProductDatabaseField(strIn, i + 23))
 
 
                 Dim Index As Integer

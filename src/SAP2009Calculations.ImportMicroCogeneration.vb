@@ -99,19 +99,15 @@ Partial Public Class SAP2009Calculations
                 rPB.EfficiencyWaterHeating_3 = Val(GetProductDatabaseField(sLine, intShift + 19))
                 rPB.ElectricityUsed_3 = Val(GetProductDatabaseField(sLine, intShift + 20))
 
-                ' SAP_NO_OF_IMPROVEMENT_ROWS is 21, so this reads field 21, or 22 for illustrative
-                ' rows.
-                rPB.CogenPowerBottomOfRange = Val(GetProductDatabaseField(sLine, intShift + SAP_NO_OF_IMPROVEMENT_ROWS))
+                rPB.CogenPowerBottomOfRange = Val(GetProductDatabaseField(sLine, intShift + 21))
                 rPB.CogenPowerTopOfRange = Val(GetProductDatabaseField(sLine, intShift + 22))
-                ' intNoOfTB is 23, so this reads field 23, or 24 for illustrative rows.
-                rPB.HeatingDuration = GetProductDatabaseField(sLine, intShift + intNoOfTB)
+                rPB.HeatingDuration = GetProductDatabaseField(sLine, intShift + 23)
                 rPB.SeparateCirculator = GetProductDatabaseField(sLine, intShift + 24)
                 ' CInt rounds halves to even, e.g. 2.5 gives 2 and 3.5 gives 4.
                 rPB.TotalPlantSizeRatios = CInt(Val(GetProductDatabaseField(sLine, intShift + 25)))
                 rPB.PlantSizeRatio_A = Val(GetProductDatabaseField(sLine, intShift + 26))
                 rPB.Efficiency_A = Val(GetProductDatabaseField(sLine, intShift + 27))
-                ' intDaysInFeb is 28, so this reads field 28, or 29 for illustrative rows.
-                rPB.Electricity_A = Val(GetProductDatabaseField(sLine, intShift + intDaysInFeb))
+                rPB.Electricity_A = Val(GetProductDatabaseField(sLine, intShift + 28))
                 rPB.PlantSizeRatio_B = Val(GetProductDatabaseField(sLine, intShift + 29))
                 rPB.Efficiency_B = Val(GetProductDatabaseField(sLine, intShift + 30))
                 rPB.Electricity_B = Val(GetProductDatabaseField(sLine, intShift + 31))

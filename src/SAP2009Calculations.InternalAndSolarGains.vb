@@ -53,8 +53,7 @@ Partial Public Class SAP2009Calculations
             H = (23 + 5 * pCalc.dblField42)
             za = -40 * pCalc.dblField42
         Else
-            ' Here the constant's value of 60 serves as the occupant multiplier.
-            pc = TARGET_BOILER_EFFICIENCY_OIL_ROOM_HEATER * pCalc.dblField42
+            pc = 60 * pCalc.dblField42
             BB = 1
             gF = 1
             H = (35 + 7 * pCalc.dblField42)
@@ -225,7 +224,7 @@ Partial Public Class SAP2009Calculations
             End If
         Next j
 
-        pCalc.SHemissionsCooking = (119 + dblSummerTemperature * pCalc.dblField42) / dblFloorArea '59(7) & 59(8)
+        pCalc.SHemissionsCooking = (119 + 24 * pCalc.dblField42) / dblFloorArea '59(7) & 59(8)
 
         If pData.PercentLowEnergyLights > 0 Then
             pCalc.dblLightingEB = ez

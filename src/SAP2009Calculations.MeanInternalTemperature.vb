@@ -153,7 +153,7 @@ Partial Public Class SAP2009Calculations
             '
             ' Get Alpha
             '
-            dblTauFactor = 1 + dblTau / ASSUMED_PRESSURE_TEST_LEAKAGE_RATE
+            dblTauFactor = 1 + dblTau / 15
             '
             ' Calculate Gain Loss Ratio
             '
@@ -500,19 +500,19 @@ Partial Public Class SAP2009Calculations
                 dblHoursOff2 = 8
             End If
             ' The reduction is quadratic while the hours off fit within alpha and linear after. At
-            ' hours off = alpha both give 0.5 * alpha * (Th - T) / dblSummerTemperature, so there
+            ' hours off = alpha both give 0.5 * alpha * (Th - T) / 24, so there
             ' is no jump. For example, Th 21, uncontrolled 15, alpha 10.94 and 7 hours give 0.5 *
             ' 49 * 6 / (24 * 10.94) = 0.56.
             If dblHoursOff1 <= dblAlpha Then
-                dblU1_weekDay = 0.5 * Math.Pow(dblHoursOff1, 2) * (dblTh - dblMonthlyMeanTempSummer) / (dblSummerTemperature * dblAlpha)
+                dblU1_weekDay = 0.5 * Math.Pow(dblHoursOff1, 2) * (dblTh - dblMonthlyMeanTempSummer) / (24 * dblAlpha)
             Else
-                dblU1_weekDay = (dblTh - dblMonthlyMeanTempSummer) * (dblHoursOff1 - 0.5 * dblAlpha) / dblSummerTemperature
+                dblU1_weekDay = (dblTh - dblMonthlyMeanTempSummer) * (dblHoursOff1 - 0.5 * dblAlpha) / 24
             End If
 
             If dblHoursOff2 <= dblAlpha Then
-                dblU2_weekDay = 0.5 * Math.Pow(dblHoursOff2, 2) * (dblTh - dblMonthlyMeanTempSummer) / (dblSummerTemperature * dblAlpha)
+                dblU2_weekDay = 0.5 * Math.Pow(dblHoursOff2, 2) * (dblTh - dblMonthlyMeanTempSummer) / (24 * dblAlpha)
             Else
-                dblU2_weekDay = (dblTh - dblMonthlyMeanTempSummer) * (dblHoursOff2 - 0.5 * dblAlpha) / dblSummerTemperature
+                dblU2_weekDay = (dblTh - dblMonthlyMeanTempSummer) * (dblHoursOff2 - 0.5 * dblAlpha) / 24
             End If
             ' For example, reductions of 0.56 (7 hours) and 0.73 (8 hours) give 21 - 1.29 = 19.71.
             dblT_weekDay = dblTh - (dblU1_weekDay + dblU2_weekDay)
@@ -533,15 +533,15 @@ Partial Public Class SAP2009Calculations
                 dblHoursOff2 = 8
             End If
             If dblHoursOff1 <= dblAlpha Then
-                dblU1_weekEnd = 0.5 * Math.Pow(dblHoursOff1, 2) * (dblTh - dblMonthlyMeanTempSummer) / (dblSummerTemperature * dblAlpha)
+                dblU1_weekEnd = 0.5 * Math.Pow(dblHoursOff1, 2) * (dblTh - dblMonthlyMeanTempSummer) / (24 * dblAlpha)
             Else
-                dblU1_weekEnd = (dblTh - dblMonthlyMeanTempSummer) * (dblHoursOff1 - 0.5 * dblAlpha) / dblSummerTemperature
+                dblU1_weekEnd = (dblTh - dblMonthlyMeanTempSummer) * (dblHoursOff1 - 0.5 * dblAlpha) / 24
             End If
 
             If dblHoursOff2 <= dblAlpha Then
-                dblU2_weekEnd = 0.5 * Math.Pow(dblHoursOff2, 2) * (dblTh - dblMonthlyMeanTempSummer) / (dblSummerTemperature * dblAlpha)
+                dblU2_weekEnd = 0.5 * Math.Pow(dblHoursOff2, 2) * (dblTh - dblMonthlyMeanTempSummer) / (24 * dblAlpha)
             Else
-                dblU2_weekEnd = (dblTh - dblMonthlyMeanTempSummer) * (dblHoursOff2 - 0.5 * dblAlpha) / dblSummerTemperature
+                dblU2_weekEnd = (dblTh - dblMonthlyMeanTempSummer) * (dblHoursOff2 - 0.5 * dblAlpha) / 24
             End If
             ' Mean internal temperature (weekend)
             dblT_weekEnd = dblTh - (dblU1_weekEnd + dblU2_weekEnd)
@@ -625,15 +625,15 @@ Partial Public Class SAP2009Calculations
                     dblHoursOff2 = 8
                 End If
                 If dblHoursOff1 <= dblAlpha Then
-                    dblU1_weekDay2 = 0.5 * Math.Pow(dblHoursOff1, 2) * (dblTh - dblMonthlyMeanTempSummer) / (dblSummerTemperature * dblAlpha)
+                    dblU1_weekDay2 = 0.5 * Math.Pow(dblHoursOff1, 2) * (dblTh - dblMonthlyMeanTempSummer) / (24 * dblAlpha)
                 Else
-                    dblU1_weekDay2 = (dblTh - dblMonthlyMeanTempSummer) * (dblHoursOff1 - 0.5 * dblAlpha) / dblSummerTemperature
+                    dblU1_weekDay2 = (dblTh - dblMonthlyMeanTempSummer) * (dblHoursOff1 - 0.5 * dblAlpha) / 24
                 End If
 
                 If dblHoursOff2 <= dblAlpha Then
-                    dblU2_weekDay2 = 0.5 * Math.Pow(dblHoursOff2, 2) * (dblTh - dblMonthlyMeanTempSummer) / (dblSummerTemperature * dblAlpha)
+                    dblU2_weekDay2 = 0.5 * Math.Pow(dblHoursOff2, 2) * (dblTh - dblMonthlyMeanTempSummer) / (24 * dblAlpha)
                 Else
-                    dblU2_weekDay2 = (dblTh - dblMonthlyMeanTempSummer) * (dblHoursOff2 - 0.5 * dblAlpha) / dblSummerTemperature
+                    dblU2_weekDay2 = (dblTh - dblMonthlyMeanTempSummer) * (dblHoursOff2 - 0.5 * dblAlpha) / 24
                 End If
 
                 dblT_weekDay2 = dblTh - (dblU1_weekDay2 + dblU2_weekDay2)
@@ -648,15 +648,15 @@ Partial Public Class SAP2009Calculations
                     dblHoursOff2 = 8
                 End If
                 If dblHoursOff1 <= dblAlpha Then
-                    dblU1_weekEnd2 = 0.5 * Math.Pow(dblHoursOff1, 2) * (dblTh - dblMonthlyMeanTempSummer) / (dblSummerTemperature * dblAlpha)
+                    dblU1_weekEnd2 = 0.5 * Math.Pow(dblHoursOff1, 2) * (dblTh - dblMonthlyMeanTempSummer) / (24 * dblAlpha)
                 Else
-                    dblU1_weekEnd2 = (dblTh - dblMonthlyMeanTempSummer) * (dblHoursOff1 - 0.5 * dblAlpha) / dblSummerTemperature
+                    dblU1_weekEnd2 = (dblTh - dblMonthlyMeanTempSummer) * (dblHoursOff1 - 0.5 * dblAlpha) / 24
                 End If
 
                 If dblHoursOff2 <= dblAlpha Then
-                    dblU2_weekEnd2 = 0.5 * Math.Pow(dblHoursOff2, 2) * (dblTh - dblMonthlyMeanTempSummer) / (dblSummerTemperature * dblAlpha)
+                    dblU2_weekEnd2 = 0.5 * Math.Pow(dblHoursOff2, 2) * (dblTh - dblMonthlyMeanTempSummer) / (24 * dblAlpha)
                 Else
-                    dblU2_weekEnd2 = (dblTh - dblMonthlyMeanTempSummer) * (dblHoursOff2 - 0.5 * dblAlpha) / dblSummerTemperature
+                    dblU2_weekEnd2 = (dblTh - dblMonthlyMeanTempSummer) * (dblHoursOff2 - 0.5 * dblAlpha) / 24
                 End If
                 dblT_weekEnd2 = dblTh - (dblU1_weekEnd2 + dblU2_weekEnd2)
                 ' Mean internal temperature for heating system 2

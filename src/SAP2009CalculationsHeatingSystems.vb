@@ -258,8 +258,7 @@ Partial Public Class SAP2009Calculations
                 If strHotWaterHeatingType = "Electric single immersion" Then
 
                     '215 05-09-2011
-                    dblOffPeakFraction = ((14530 - 762 * dblOccupancy) / dblCylinderVolume - TARGET_BOILER_EFFICIENCY_OIL_RANGE_COOKER +
-                                            TARGET_PRESSURE_TEST_LEAKAGE_RATE * dblOccupancy) / 100
+                    dblOffPeakFraction = ((14530 - 762 * dblOccupancy) / dblCylinderVolume - 80 + 10 * dblOccupancy) / 100
                 ElseIf strHotWaterHeatingType = "Electric dual immersion" Then
                     '215 05-09-2011 corrected formula
                     'Off peak fraction (365) = (((6.8 – 0.024 × C56) × CS66 + 14 – 0.07 × C56) / 100)
@@ -272,8 +271,7 @@ Partial Public Class SAP2009Calculations
 
                     ' On 10-hour the cylinder volume is scaled by 1.5. For V = 110 and N = 2.5
                     ' this is (12625 / 165 - 80 + 25) / 100 = 0.215.
-                    dblOffPeakFraction = ((14530 - 762 * dblOccupancy) / (dblCylinderVolume * 1.5) -
-                                           TARGET_BOILER_EFFICIENCY_OIL_RANGE_COOKER + TARGET_PRESSURE_TEST_LEAKAGE_RATE * dblOccupancy) / 100
+                    dblOffPeakFraction = ((14530 - 762 * dblOccupancy) / (dblCylinderVolume * 1.5) - 80 + 10 * dblOccupancy) / 100
                 ElseIf strHotWaterHeatingType = "Electric dual immersion" Then
                     '215 05-09-2011 corrected formula
                     'Off peak fraction (365) = (((6.8 – 0.036 × C56) × CS66 + 14 – 0.105 × C56) / 100)
@@ -314,8 +312,7 @@ Partial Public Class SAP2009Calculations
         If dblCylinderVolume <> 0 Then
             If strTariff = Tariff_7 Then
                 If strSummerImmersionType = "Single" Then
-                    dblOffPeakFraction = ((14530 - 762 * dblOccupancy) / dblCylinderVolume - TARGET_BOILER_EFFICIENCY_OIL_RANGE_COOKER +
-                                            TARGET_PRESSURE_TEST_LEAKAGE_RATE * dblOccupancy) / 100
+                    dblOffPeakFraction = ((14530 - 762 * dblOccupancy) / dblCylinderVolume - 80 + 10 * dblOccupancy) / 100
                 ElseIf strSummerImmersionType = "Dual" Then
                     'Off peak fraction (365) = (((6.8 – 0.024 × C56) × CS66 + 14 – 0.07 × C56) / 100)
                     dblOffPeakFraction = ((6.8 - 0.024 * dblCylinderVolume) * dblOccupancy + 14 - 0.07 * dblCylinderVolume) / 100
@@ -323,8 +320,7 @@ Partial Public Class SAP2009Calculations
             ElseIf strTariff = Tariff_10 Then
                 'the cell references here are to Table 12A
                 If strSummerImmersionType = "Single" Then
-                    dblOffPeakFraction = ((14530 - 762 * dblOccupancy) / (dblCylinderVolume * 1.5) -
-                                           TARGET_BOILER_EFFICIENCY_OIL_RANGE_COOKER + TARGET_PRESSURE_TEST_LEAKAGE_RATE * dblOccupancy) / 100
+                    dblOffPeakFraction = ((14530 - 762 * dblOccupancy) / (dblCylinderVolume * 1.5) - 80 + 10 * dblOccupancy) / 100
                 ElseIf strSummerImmersionType = "Dual" Then
 
                     '215 05-09-2011 corrected formula
