@@ -765,8 +765,6 @@ Public Class SAP2009General
   Public Function NullToDate(ByVal objValue As Object) As Object
     If Not IsDBNull(objValue) Then
       NullToDate = objValue
-    ElseIf IsNull(objValue) Then
-      NullToDate = objValue
     Else
       NullToDate = 0
     End If
