@@ -325,6 +325,7 @@ Partial Public Class RdSAP2009Calculations
 
                 RE_Enhanced.PrimaryHeatingType1 = "Individual heating system"
                 RE_Enhanced.PrimaryHeatingType2 = "Wood pellets"
+                RE_Enhanced.FuelCodePrimary = 23 'Wood pellets (main heating)
 
                 RE_Enhanced.BoilerSelect = BOILER_SOURCE_DATABASE_SOLID_FUEL_I
                 RE_Enhanced.BoilerManufacturer = dr.Item("Brand")

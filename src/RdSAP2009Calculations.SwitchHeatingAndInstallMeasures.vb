@@ -386,6 +386,7 @@ Partial Public Class RdSAP2009Calculations
                 'Set Replacement Boiler
                 RE_Enhanced.PrimaryHeatingType1 = "Individual heating system"
                 RE_Enhanced.PrimaryHeatingType2 = "Wood logs"
+                RE_Enhanced.FuelCodePrimary = 20 'Wood logs
                 RE_Enhanced.BoilerSelect = BOILER_SOURCE_DATABASE_SOLID_FUEL_I
 
                 RE_Enhanced.BoilerManufacturer = drSQL("Brand")

@@ -334,6 +334,20 @@ Public Class ImprovementTests
         IM = Improved(re)
         Assert.Equal(SAP2009Calculations.s_R, IM.S_Status)
         Assert.True(IM.S_SAPchange > 10)
+
+        ' Coal off the gas network: room heaters give way to a pellet stove (K), a boiler to a log
+        ' boiler (J); the improved survey names the new fuel and its code alike.
+        Dim objImproved As SAP2009Calculations.RdSAP2009Data = Nothing
+        re = OldHouse()
+        re.MainsGasAvailable = False : re.PrimaryHeatingType2 = "House coal" : re.FuelCodePrimary = 11 : re.FlueType = "Chimney"
+        re.PrimaryHeatingGroup = 6 : re.PrimaryHeatingType3 = "Solid fuel room htrs" : re.PrimaryHeatingType4 = "Open fire in grate"
+        Assert.Equal(SAP2009Calculations.s_R, Improved(re, Nothing, Nothing, objImproved).K_Status)
+        Assert.Equal("Wood pellets", objImproved.PrimaryHeatingType2)
+        Assert.Equal(23L, objImproved.FuelCodePrimary)
+        re.PrimaryHeatingGroup = 1 : re.PrimaryHeatingType3 = "Solid fuel boilers" : re.PrimaryHeatingType4 = "Open fire, back boiler to rads"
+        Assert.Equal(SAP2009Calculations.s_R, Improved(re, Nothing, Nothing, objImproved).J_Status)
+        Assert.Equal("Wood logs", objImproved.PrimaryHeatingType2)
+        Assert.Equal(20L, objImproved.FuelCodePrimary)
     End Sub
 
 End Class
