@@ -567,8 +567,9 @@ Partial Public Class SAP2009Calculations
         If dblSolarTransmittanceFactor <> 0 Then
             dblG = dblSolarTransmittanceFactor
         Else
-            ' CalculateSAP_Overheating_P7 passes the table's g for an opening without a GValue.
-            dblG = GetSolarTransmittanceFactor(CLng(strConstruction))
+            ' CalculateSAP_Overheating_P7 passes the table's g for an opening without a GValue,
+            ' so a 0 here is the table's own g for the construction (as for curtain walling).
+            dblG = dblSolarTransmittanceFactor
         End If
 
         ' BFRC declared values are used as given, so the frame factor and multiplier are both 1.
