@@ -459,7 +459,7 @@ Partial Public Class RdSAP2009Calculations
                 objOpening.UValue = dblUValue
                 objOpening.GValue = dblGValue
             Else
-                objOpening.UValue = IIf(fRooflight, 2, SAP_MINIMUM_FLOOR_HEIGHT)
+                objOpening.UValue = IIf(fRooflight, 2, 1.8)
                 objOpening.GValue = 0.68
             End If
             fTripleGlazed = True

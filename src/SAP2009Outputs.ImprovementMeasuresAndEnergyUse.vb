@@ -237,7 +237,7 @@ Partial Public Class SAP2009Outputs
             Energy_Enhanced.SolarHeatingZLCEfficiencyKnown = True
             Energy_Enhanced.SolarHeatingZLCEfficiency = 0.7
             Energy_Enhanced.SolarHeatingCollectorHeatLossKnown = True
-            Energy_Enhanced.SolarHeatingCollectorHeatLoss = SAP_MINIMUM_FLOOR_HEIGHT
+            Energy_Enhanced.SolarHeatingCollectorHeatLoss = 1.8
             Energy_Enhanced.SolarHeatingCollectorOrientation = "South"
             Energy_Enhanced.SolarHeatingCollectorAngle = "30 degrees"
             Energy_Enhanced.SolarHeatingShading = "Modest"
@@ -308,7 +308,7 @@ Partial Public Class SAP2009Outputs
             Energy_Normal2.SolarHeatingZLCEfficiencyKnown = True
             Energy_Normal2.SolarHeatingZLCEfficiency = 0.7
             Energy_Normal2.SolarHeatingCollectorHeatLossKnown = True
-            Energy_Normal2.SolarHeatingCollectorHeatLoss = SAP_MINIMUM_FLOOR_HEIGHT
+            Energy_Normal2.SolarHeatingCollectorHeatLoss = 1.8
             Energy_Normal2.SolarHeatingCollectorOrientation = "South"
             Energy_Normal2.SolarHeatingCollectorAngle = "30 degrees"
             Energy_Normal2.SolarHeatingShading = "Modest"
