@@ -231,13 +231,13 @@ Partial Public Class SAP2009Calculations
             pCalc.dblLightingC1 = L2
             pCalc.dblLightingC2 = c2
             pCalc.dblLightingGL = gL
-            pCalc.dblLightingEL = CO2.dblLightingEnergy
+            If Not fCalculateCooling Then pCalc.dblLightingEL = CO2.dblLightingEnergy
         Else
             pCalc.dblLightingEB = ez
             pCalc.dblLightingC1 = L2
             pCalc.dblLightingC2 = c2
             pCalc.dblLightingGL = gL
-            pCalc.dblLightingEL = CO2.dblLightingEnergy
+            If Not fCalculateCooling Then pCalc.dblLightingEL = CO2.dblLightingEnergy
         End If
 
         'column 3 of section 3f 

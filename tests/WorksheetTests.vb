@@ -326,6 +326,8 @@ Public Class WorksheetTests
             Assert.Equal(.dblField107 / 100, .dblField108, 6)
             Assert.Equal(.dblField99 + .dblField108, .dblField109, 6)
             Assert.Equal(.dblField107 / 4.05, .dblField221, 6)
+            ' The summer pass leaves the year's lighting (232) as the house without cooling has it.
+            Assert.Equal(618.28, .dblField232, 2)
         End With
     End Sub
 
