@@ -667,7 +667,7 @@ Partial Public Class SAP2009Outputs
             dblInPUFansPumpsCosts = (objCalc.dblField230g * objCalc.dblFuelPricePumpsAndFans * 0.01)
 
             dblHeatingCost = RoundUp(objCalc.dblField240 + objCalc.dblField241 + objCalc.dblField242 + objCalc.dblField249 + objCalc.dblField249MV - dblSAPumpsFansCosts - dblInPUFansPumpsCosts + objCalc.dblField251, 0)
-            dblHWCost = RoundUp(objCalc.dblField245 + objCalc.dblField245Summer + objCalc.dblField246 + objCalc.dblField246Summer + objCalc.dblField247 + objCalc.dblField247Summer + dblSAPumpsFansCosts + dblInPUFansPumpsCosts, 0)
+            dblHWCost = RoundUp(objCalc.dblField245 + objCalc.dblField245Summer + objCalc.dblField246 + objCalc.dblField246Summer + objCalc.dblField247 + objCalc.dblField247Summer + objCalc.dblField342a_DHW + objCalc.dblField342b_DHW + objCalc.dblField342c_DHW + dblSAPumpsFansCosts + dblInPUFansPumpsCosts, 0)
 
         Else
 

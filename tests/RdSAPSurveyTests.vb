@@ -627,6 +627,13 @@ Partial Public Class RdSAPConversionTests
         Assert.True(objData.DHWonlyHeatEfficiencyKnown)
         Assert.Equal(1.0, objData.DHWonlyFraction)
         Assert.Equal(SAP2009Calculations.DistributionLossSource_Unknown, objData.DHWonlyMainsDistributionType)
+        ' The certificate's hot water cost is the scheme's.
+        Dim dblHWCost, dblOther As Double
+        objCalc.CalculateEnergyUse(objData, objResults, dblOther, dblOther, dblOther, dblOther, dblHWCost, dblOther)
+        With objResults
+            Assert.True(.dblField342b_DHW > 0)
+            Assert.Equal(Math.Round(.dblField342a_DHW + .dblField342b_DHW + .dblField342c_DHW), dblHWCost)
+        End With
     End Sub
 
     <Fact>
