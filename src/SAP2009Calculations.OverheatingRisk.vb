@@ -564,13 +564,9 @@ Partial Public Class SAP2009Calculations
         Dim fResult As Boolean = True
         Dim strFieldName As String
 
-        If dblSolarTransmittanceFactor <> 0 Then
-            dblG = dblSolarTransmittanceFactor
-        Else
-            ' CalculateSAP_Overheating_P7 passes the table's g for an opening without a GValue,
-            ' so a 0 here is the table's own g for the construction (as for curtain walling).
-            dblG = dblSolarTransmittanceFactor
-        End If
+        ' CalculateSAP_Overheating_P7 passes the table's g for an opening without a GValue, so a
+        ' 0 here is the table's own g for the construction (as for curtain walling).
+        dblG = dblSolarTransmittanceFactor
 
         ' BFRC declared values are used as given, so the frame factor and multiplier are both 1.
         If strSource = WINDOW_SOURCE_BFRC Then
